@@ -1,0 +1,26 @@
+using System.Collections.Generic;
+using GSTDALC;
+
+namespace App
+{
+    /// <summary>
+    /// Carries only the shared parameter field and inherits everything else from BaseDALC.
+    /// </summary>
+    internal sealed class UserProfileDALC : BaseDALC
+    {
+        #region " Private Variable "
+        Dictionary<string, string> dbParams;
+
+        #endregion
+
+        #region " Constructor "
+
+        public UserProfileDALC()
+        {
+        }
+
+        #endregion
+
+    }
+
+}

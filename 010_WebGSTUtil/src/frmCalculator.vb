@@ -1,0 +1,129 @@
+Partial Public Class frmCalculator
+    Dim IsUsed As Boolean
+    Shared op As String
+    Dim IsDoted As Boolean = False
+    Shared Ops As String
+    Dim cNum, tNum As Decimal
+    Shared tts As frmCalculator
+    Shared IsWFBuild As Boolean = False
+
+    Public Sub New()
+        InitializeComponent()
+        AddHandler Button7.Click, AddressOf Button_Click
+        AddHandler Button8.Click, AddressOf Button_Click
+        AddHandler Button9.Click, AddressOf Button_Click
+        AddHandler cDiv.Click, AddressOf Button_Click
+        AddHandler cMul.Click, AddressOf Button_Click
+        AddHandler Button5.Click, AddressOf Button_Click
+        AddHandler Button6.Click, AddressOf Button_Click
+        AddHandler Button4.Click, AddressOf Button_Click
+        AddHandler Button1.Click, AddressOf Button_Click
+        AddHandler cSub.Click, AddressOf Button_Click
+        AddHandler Button2.Click, AddressOf Button_Click
+        AddHandler Button3.Click, AddressOf Button_Click
+        AddHandler cDot.Click, AddressOf Button_Click
+        AddHandler cPlus.Click, AddressOf Button_Click
+        AddHandler Button0.Click, AddressOf Button_Click
+        AddHandler PercentButton.Click, AddressOf Button_Click
+    End Sub
+
+    Public Shared Function dispalyCal(ByVal msg As Char, Optional ByVal value As Decimal = 0, Optional ByVal withoutField As Boolean = False) As String
+        IsWFBuild = withoutField
+        ' op is Shared and is only replaced when a nonzero value is passed, so a call with 0 keeps
+        ' the operator from the previous call.
+        If value <> 0 Then
+            op = msg
+        End If
+        ' One shared form instance is reused by every call, so instance fields such as cNum, tNum
+        ' and IsDoted carry over between calls.
+        If tts Is Nothing Then
+            tts = New frmCalculator()
+        End If
+        ' These are reapplied on each call because the reused form may have been left minimized.
+        tts.WindowState = FormWindowState.Normal
+        tts.ShowInTaskbar = True
+        tts.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
+        tts.StartPosition = FormStartPosition.CenterScreen
+        tts.txtData.Text = CStr(value)
+        tts.ShowDialog()
+        ' Ops is Shared and is not cleared here, so closing without Enter returns whatever an
+        ' earlier call left in it.
+        Return Ops
+    End Function
+
+    Private Sub frmCalculator_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ' Val reads only "." as the decimal separator and returns 0 for empty text.
+        cNum = CDec(Val(txtData.Text))
+        tNum = cNum
+    End Sub
+
+    Private Sub frmCalculator_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
+        If e.KeyCode = Keys.D0 OrElse e.KeyCode = Keys.NumPad0 Then
+            AddChar("0"c)
+        ElseIf e.KeyCode = Keys.D1 OrElse e.KeyCode = Keys.NumPad1 Then
+            AddChar("1"c)
+        ElseIf e.KeyCode = Keys.D2 OrElse e.KeyCode = Keys.NumPad2 Then
+            AddChar("2"c)
+        ElseIf e.KeyCode = Keys.D3 OrElse e.KeyCode = Keys.NumPad3 Then
+            AddChar("3"c)
+        ElseIf e.KeyCode = Keys.D4 OrElse e.KeyCode = Keys.NumPad4 Then
+            AddChar("4"c)
+        ElseIf e.KeyCode = Keys.D5 OrElse e.KeyCode = Keys.NumPad5 Then
+            AddChar("5"c)
+        ElseIf e.KeyCode = Keys.D6 OrElse e.KeyCode = Keys.NumPad6 Then
+            AddChar("6"c)
+        ElseIf e.KeyCode = Keys.D7 OrElse e.KeyCode = Keys.NumPad7 Then
+            AddChar("7"c)
+        ElseIf e.KeyCode = Keys.D8 OrElse e.KeyCode = Keys.NumPad8 Then
+            AddChar("8"c)
+        ElseIf e.KeyCode = Keys.D9 OrElse e.KeyCode = Keys.NumPad9 Then
+            AddChar("9"c)
+        ElseIf e.KeyCode = Keys.Decimal Or e.KeyCode = Keys.OemPeriod Then
+            AddChar("."c)
+        ElseIf e.KeyCode = Keys.Enter Then
+            ' The result goes back as text, so the caller must parse it.
+            Ops = CStr(tNum)
+            Me.Text = "Sucessfully Inserted"
+            Me.Close()
+        ElseIf e.KeyCode = Keys.Divide OrElse (e.KeyCode = Keys.OemQuestion OrElse e.Shift AndAlso e.KeyCode = Keys.D7) Then
+            IsUsed = True
+            Calculate(cNum, CDec(Val(txtData.Text)), "/"c)
+            ' The display restarts at "0" and the point flag is cleared so the next operand can
+            ' take its own decimal point.
+            txtData.Text = "0"
+            IsDoted = False
+        ElseIf e.KeyCode = Keys.Multiply OrElse e.KeyCode = Keys.X OrElse e.KeyCode = Keys.M Then
+            IsUsed = True
+            Calculate(cNum, CDec(Val(txtData.Text)), "*"c)
+            txtData.Text = "0"
+            IsDoted = False
+        ElseIf e.KeyCode = Keys.Add OrElse (e.KeyCode = Keys.A OrElse e.Shift AndAlso e.KeyCode = Keys.Oemplus) Then
+            IsUsed = True
+            Calculate(cNum, CDec(Val(txtData.Text)), "+"c)
+            txtData.Text = "0"
+            IsDoted = False
+        ElseIf e.KeyCode = Keys.Subtract OrElse e.KeyCode = Keys.OemMinus Then
+            IsUsed = True
+            Calculate(cNum, CDec(Val(txtData.Text)), "-"c)
+            txtData.Text = "0"
+            IsDoted = False
+        ElseIf e.KeyCode = Keys.Oemplus OrElse e.KeyCode = Keys.Space Then
+            Calculate(cNum, CDec(Val(txtData.Text)), "="c)
+            ' In withoutField mode the dialog stays open after "=".
+            If Not IsWFBuild Then
+                Me.Close()
+                Exit Sub
+            End If
+        ElseIf e.KeyCode = Keys.Back Then
+            If Len(txtData.Text) > 0 Then
+                ' A display worth zero, such as "0." or "0.0", is reset to "0" instead of trimmed.
+                If Val(txtData.Text) <> 0 Then
+                    txtData.Text = Strings.Left(txtData.Text, Len(txtData.Text) - 1)
+                    Exit Sub
+                End If
+            End If
+            IsDoted = False
+            txtData.Text = "0"
+        End If
+    End Sub
+End Class

@@ -1,0 +1,148 @@
+Option Strict On
+Option Explicit On
+
+Public Class frmCalculator
+    Private showAgain As Boolean
+    Private Shared msgString As String
+    Private result As Boolean = False
+    Private Shared drs As String
+    Private oldValue As Decimal
+    Private result2 As Decimal
+    ''' <summary>
+    ''' One shared form instance is created on first use and reused by every call, so state left on
+    ''' it carries over between calls.
+    ''' </summary>
+    Private Shared calFrom As frmCalculator
+    Private Shared calledWithoutField As Boolean = False
+    Sub New()
+
+        ' This call is required by the designer.
+        InitializeComponent()
+
+        ' Add any initialization after the InitializeComponent() call.
+
+        AddHandler c7.Click, AddressOf calculatorButton_Click
+        AddHandler c8.Click, AddressOf calculatorButton_Click
+        AddHandler c9.Click, AddressOf calculatorButton_Click
+        AddHandler cDiv.Click, AddressOf calculatorButton_Click
+        AddHandler cMul.Click, AddressOf calculatorButton_Click
+        AddHandler c5.Click, AddressOf calculatorButton_Click
+        AddHandler c6.Click, AddressOf calculatorButton_Click
+        AddHandler c4.Click, AddressOf calculatorButton_Click
+        AddHandler c1.Click, AddressOf calculatorButton_Click
+        AddHandler cSub.Click, AddressOf calculatorButton_Click
+        AddHandler c2.Click, AddressOf calculatorButton_Click
+        AddHandler c3.Click, AddressOf calculatorButton_Click
+        AddHandler cDot.Click, AddressOf calculatorButton_Click
+        AddHandler cPlus.Click, AddressOf calculatorButton_Click
+        AddHandler c0.Click, AddressOf calculatorButton_Click
+        AddHandler cPer.Click, AddressOf calculatorButton_Click
+    End Sub
+    Public Function dispalyCal(ByVal msg As Char, Optional ByVal value As Decimal = 0, Optional ByVal withoutField As Boolean = False) As String
+        calledWithoutField = withoutField
+        ' msgString keeps its earlier value when the starting amount is zero.
+        If value <> 0 Then
+            msgString = msg
+        End If
+
+        If calFrom Is Nothing Then
+            calFrom = New frmCalculator()
+        End If
+        calFrom.WindowState = FormWindowState.Normal
+        calFrom.TopMost = True
+        calFrom.FormBorderStyle = FormBorderStyle.FixedToolWindow
+        calFrom.StartPosition = FormStartPosition.CenterScreen
+        calFrom.txtData.Text = value.ToString()
+
+        Dim dialog As DialogResult = calFrom.ShowDialog()
+        ' drs is assigned only on Enter; closing any other way returns whatever the last Enter
+        ' stored.
+        Return drs
+
+    End Function
+
+
+    Private Sub getDataValue(ByVal c As Object, ByVal e As EventArgs) Handles MyBase.Activated
+
+        ' Val reads the leading number and yields 0 for empty text; appending "" keeps a Nothing
+        ' Text from reaching it.
+        oldValue = CDec(Val(txtData.Text & ""))
+
+
+        result2 = oldValue
+    End Sub
+
+    Private Sub KeyPressing(ByVal c As Object, ByVal e As KeyEventArgs) Handles MyBase.KeyDown
+
+        ' Key codes follow the Keys enum: 96-105 are numpad digits, 48-57 top-row digits. The
+        ' first matching branch wins, so 56 and 53 are taken as digits before the later branches
+        ' that also test them.
+        If e.KeyCode = 105 OrElse e.KeyCode = 57 Then
+            getDataValue("9"c)
+        ElseIf e.KeyCode = 104 OrElse e.KeyCode = 56 Then
+            getDataValue("8"c)
+        ElseIf e.KeyCode = 103 OrElse e.KeyCode = 55 Then
+            getDataValue("7"c)
+        ElseIf e.KeyCode = 102 OrElse e.KeyCode = 54 Then
+            getDataValue("6"c)
+        ElseIf e.KeyCode = 101 OrElse e.KeyCode = 53 Then
+            getDataValue("5"c)
+        ElseIf e.KeyCode = 100 OrElse e.KeyCode = 52 Then
+            getDataValue("4"c)
+        ElseIf e.KeyCode = 99 OrElse e.KeyCode = 51 Then
+            getDataValue("3"c)
+        ElseIf e.KeyCode = 98 OrElse e.KeyCode = 50 Then
+            getDataValue("2"c)
+        ElseIf e.KeyCode = 97 OrElse e.KeyCode = 49 Then
+            getDataValue("1"c)
+        ElseIf e.KeyCode = 96 OrElse e.KeyCode = 48 Then
+            getDataValue("0"c)
+        ElseIf e.KeyCode = 110 Or e.KeyCode = 190 Then
+            getDataValue("."c)
+        ElseIf e.KeyCode = 13 Then
+            drs = result2.ToString()
+            Me.Text = ""
+            Me.Close()
+        ElseIf e.KeyCode = 109 OrElse (e.KeyCode = 189 OrElse e.Control AndAlso e.KeyCode = 83) Then
+            showAgain = True
+            calculate1(oldValue, CDec(Val(txtData.Text)), "-"c)
+            txtData.Text = ""
+            result = True
+        ElseIf e.KeyCode = 111 OrElse (e.KeyCode = 191 OrElse e.KeyCode = 68) Then
+            showAgain = True
+            calculate1(oldValue, CDec(Val(txtData.Text)), "/"c)
+            txtData.Text = ""
+            result = True
+        ElseIf e.KeyCode = 106 OrElse (e.KeyCode = 56 OrElse e.Control AndAlso e.KeyCode = 67) Then
+            showAgain = True
+            calculate1(oldValue, CDec(Val(txtData.Text)), "*"c)
+            txtData.Text = ""
+            result = True
+        ElseIf e.KeyCode = 107 OrElse e.KeyCode = 187 Then
+            showAgain = True
+            calculate1(oldValue, CDec(Val(txtData.Text)), "+"c)
+            txtData.Text = ""
+            result = True
+        ElseIf e.KeyCode = 80 OrElse e.KeyCode = 53 Then
+            calculate1(oldValue, CDec(Val(txtData.Text)), "%"c)
+            If Not calledWithoutField Then
+                Me.Close()
+            End If
+        ElseIf e.KeyCode = 8 Then
+
+            ' Trims one character while more than one remains and the value is non-zero, e.g.
+            ' "125" becomes "12"; a single character or a zero value such as "0.0" clears the box.
+            If Len(txtData.Text) > 1 Then
+
+                If Val(txtData.Text & "") <> 0 Then
+                    txtData.Text = Strings.Left(txtData.Text, Len(txtData.Text) - 1)
+                    Return
+                End If
+            End If
+
+
+            result = True
+            txtData.Text = ""
+        End If
+    End Sub
+End Class

@@ -1,0 +1,85 @@
+using System;
+using System.Configuration;
+using System.Data.EntityClient;
+using System.Net.Mail;
+using System.Web.UI;
+using System.Web.UI.HtmlControls;
+using System.Linq;
+
+namespace GstRegistration
+{
+    public partial class ForgotIris : System.Web.UI.Page
+    {
+        Decimal compid = Convert.ToDecimal(System.Configuration.ConfigurationManager.AppSettings["compid"]);
+        protected void Page_Load(object sender, EventArgs e)
+        {
+
+            if (Session["header"] == null)
+            {
+                Session["header"] = Utility.GetHeader();
+            }
+            if (IsPostBack)
+            {
+                try
+                {
+                    msg.InnerText = "";
+                    msgSuccess.InnerText = "";
+                    if (Request.Form["uid"] == null)
+                    {
+                        msg.InnerText = "Please enter valid Login Id "; return;
+                    }
+
+
+                    gstrcomp2Entities1 Pobj = new gstrcomp2Entities1(new System.Data.EntityClient.EntityConnection(Utility.getconstr()));
+
+                    var obj = (from s in Pobj.checkavailabilityofuseridgst(compid, Request.Form["uid"]) select s).FirstOrDefault();
+
+                    if (obj != null)
+                    {
+                        string tome = "";
+
+                        tome = obj.email;
+                        if (string.IsNullOrEmpty(tome))
+                        {
+
+                            string uname = Request.Form["uid"];
+                            var pet = (from o in Pobj.partymasterlogins where o.username == uname && o.partyid == 0 select o).FirstOrDefault();
+                            if (pet != null)
+                            {
+                                int pid = Convert.ToInt32(pet.Id);
+
+                                tome = (from o in Pobj.tempemails where o.partyidloginid == pid select o).FirstOrDefault().email;    
+
+                            }
+
+
+                        }
+                        if (!string.IsNullOrEmpty(tome) && tome.Trim() != "")
+                        {
+
+                            Encryption64 ob1 = new Encryption64();
+                            
+                            string forgotLink = "http://" + Request.Url.Host + "/partyregistrationiris.aspx?uname=" + ob1.Encrypt(Request.Form["uid"].ToString(), "KEY_HERE") + "&type=" + ob1.Encrypt(obj.type.ToString(), "KEY_HERE");
+                            if (Utility.SendMailtoContact("<div width='600' ><h3>Forgot Password</h3><p> Hi " + Request.Form["uid"] + ",<br/>You requested a password reset for your account at " + Request.Url.Host + " .</p><p> You can do this by clicking the Link below.</p><p> <a href='" + forgotLink + "' >Click Here To Reset Password </a> </p> </div>", tome, "Reset Password Link "))
+                            {
+                                msgSuccess.InnerText = "Reset Password link succesfully sent to your Registered Email ID...";
+                            }
+                        }
+                        else
+                        {
+                            msg.InnerHtml = "Cannot find valid email id, contact to administrator.";
+
+                        }
+                    }
+                    else { msg.InnerText = "Invalid User ID..."; }
+
+                }
+                catch (Exception ex)
+                {
+                    msg.InnerHtml = ex.Message;
+                }
+
+            }
+        }
+    }
+}
