@@ -334,7 +334,7 @@ public partial class Frm_ProgressBar : Form
             ErrorMessages = ErrorMessages + e.FileName + "  " + Convert.ToString(e.Exception.Message) + Environment.NewLine;
             // Skip lets DotNetZip carry on with the remaining entries after this one fails,
             // instead of aborting the whole extraction.
-            e.CurrentEntry.ActionOnError = Ionic.Zip.ZipErrorAction.Skip;
+            e.CurrentEntry.ZipErrorAction = Ionic.Zip.ZipErrorAction.Skip;
             WriteLog("Success  : " + e.FileName);
         }
         catch (Exception ex)
