@@ -49,14 +49,16 @@ namespace GST.Tests
         public void StaysIdleWithoutAnArchiveToUnpack()
         {
             string app = Prepare(out string exe);
+            string log = Path.Combine(app, "start.log");
             using (var p = Repo.StartMono(exe))
             {
-                bool exited = p.WaitForExit(4000);
+                Assert.True(Repo.WaitFor(() => File.Exists(log), 60), "webse did not start");
+                bool exited = p.WaitForExit(3000);
                 if (!exited) p.Kill();
                 Assert.False(exited);
             }
             Assert.False(File.Exists(Path.Combine(app, "HostApp.zip")));
-            Assert.DoesNotContain("Assembly Path", File.ReadAllText(Path.Combine(app, "start.log")));
+            Assert.DoesNotContain("Assembly Path", File.ReadAllText(log));
         }
 
         [Theory]
