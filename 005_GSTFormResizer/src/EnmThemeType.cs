@@ -8,7 +8,7 @@ using GstUtility.Model.Domain;
 namespace GSTFormResizer
 {
     /// <summary>
-    /// Members take implicit values 0 through 4; reordering or inserting renumbers them.
+    /// Members take implicit values 0 through 6; reordering or inserting renumbers them.
     /// </summary>
     public enum EnmThemeType
     {
@@ -16,6 +16,8 @@ namespace GSTFormResizer
         Theme2,
         Theme3,
         Theme4,
-        Theme5
+        Theme5,
+        Client_Theem,
+        Admin_Theem
     }
 }

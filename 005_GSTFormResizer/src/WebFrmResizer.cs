@@ -164,9 +164,10 @@ namespace GSTFormResizer
             try {
                 objWebFrm.AutoScaleMode = AutoScaleMode.Dpi;
 
-                // The ratios are assigned as the form's auto-scale dimensions. A failure here is
+                // Auto-scaling multiplies the form by its current dimensions over these, so the
+                // current ones divided by the ratios scale it by the ratios. A failure here is
                 // ignored and the column pass below still runs.
-                objWebFrm.AutoScaleDimensions = new SizeF(FrmWdt, FrmHgt);
+                objWebFrm.AutoScaleDimensions = new SizeF(objWebFrm.CurrentAutoScaleDimensions.Width / FrmWdt, objWebFrm.CurrentAutoScaleDimensions.Height / FrmHgt);
             } catch (Exception ex) { }// Set the control perameters
 
             try {

@@ -1,0 +1,48 @@
+using System.Drawing;
+
+namespace InstateThemeSetter
+{
+    /// <summary>
+    /// The client theme's form back colour.
+    /// </summary>
+    public class colorpallete
+    {
+        public static Color GetBackColorPallete()
+        {
+            return Color.FromArgb(235, 242, 250);
+        }
+    }
+
+    /// <summary>
+    /// The admin theme's panel and caption colour.
+    /// </summary>
+    public class AdminColourSettings
+    {
+        public static Color BackColour()
+        {
+            return Color.FromArgb(128, 0, 0);
+        }
+    }
+
+    /// <summary>
+    /// Where the client theme's caption gradient starts.
+    /// </summary>
+    public class MileStone_Console_Settings
+    {
+        public static Color BackColour()
+        {
+            return Color.FromArgb(0, 51, 102);
+        }
+    }
+
+    /// <summary>
+    /// Where the client theme's caption gradient ends.
+    /// </summary>
+    public class Client_Footer_Controller
+    {
+        public static Color BackColour()
+        {
+            return Color.FromArgb(0, 122, 204);
+        }
+    }
+}
