@@ -69,8 +69,9 @@ namespace GSTFormResizer.Example
             Frm.Controls.Add(Caption);
 
             new WebFrmResizer().ResizeFrmControls(Frm, 1024, 768);
-            new WebTheemApply().UpdateTheme(Frm, Theme);
+            // The button style recolours panels and the caption too; the theme, applied after it, has the last word.
             new WebButtonSet().UpdateButtonStyle(Frm, 150);
+            new WebTheemApply().UpdateTheme(Frm, Theme);
 
             Application.Run(Frm);
         }
