@@ -47,7 +47,7 @@ namespace GSTSETUPIIS.Example
             using (MySqlConnection connection = new MySqlConnection(conStr.ConnectionString))
             {
                 connection.Open();
-                MySqlCommand command = new MySqlCommand("SELECT CONVERT(TABLE_NAME USING utf8mb4), COUNT(*) FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = ?db GROUP BY TABLE_NAME ORDER BY TABLE_NAME", connection);
+                MySqlCommand command = new MySqlCommand("SELECT TABLE_NAME, COUNT(*) FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = ?db GROUP BY TABLE_NAME ORDER BY TABLE_NAME", connection);
                 command.Parameters.AddWithValue("?db", mdl_global.ServiceDbName);
 
                 using (MySqlDataReader reader = command.ExecuteReader())
