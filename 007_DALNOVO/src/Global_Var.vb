@@ -6,7 +6,7 @@ Module global_var
     Public Global_ServerPort As Int32 = 8090
     Public Global_ServerName As String = "localhost"
 #End Region
-    Public DownLoadPath As String = "http://liveupdate.example/LiveUpdate/WGST/"
+    Public DownLoadPath As String = My.Settings.DownLoadPath
     Public xmlFileName As String = "gstliveupdate.xml"
     ''' <summary>
     ''' Ends with a backslash, so folder and file names below are appended directly. For example, a

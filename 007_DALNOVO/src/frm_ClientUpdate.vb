@@ -255,7 +255,7 @@ Public Class frm_ClientUpdate
 
     Private Function ResolveEntryPath(ByVal InstallDir As String, ByVal entryName As String) As String
         Try
-            Dim basePath As String = Path.GetFullPath(InstallDir).TrimEnd("\"c, "/"c) & "\"
+            Dim basePath As String = Path.GetFullPath(InstallDir.TrimEnd("\"c, "/"c) & "\")
             Dim target As String = Path.GetFullPath(basePath & entryName)
             If target.Length > basePath.Length AndAlso target.StartsWith(basePath, StringComparison.OrdinalIgnoreCase) Then
                 Return target

@@ -215,7 +215,7 @@ Public Class frm_LiveUpdate
                 Continue While
             End If
 
-            pFileStream = System.IO.File.OpenWrite(pTargetPath)
+            pFileStream = System.IO.File.Create(pTargetPath)
 
             ' read until there is no data left
             Do

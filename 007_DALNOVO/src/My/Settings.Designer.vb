@@ -43,6 +43,16 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        '''<summary>The folder on the live-update server that holds gstliveupdate.xml and the update archives.</summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8091/LiveUpdate/WGST/")> _
+        Public ReadOnly Property DownLoadPath() As String
+            Get
+                Return CType(Me("DownLoadPath"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
