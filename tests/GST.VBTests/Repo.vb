@@ -1,7 +1,8 @@
 Imports System
+Imports System.Diagnostics
 Imports System.IO
 
-''' <summary>Paths into the checkout and the VB parts' build output.</summary>
+''' <summary>Paths into the checkout and the VB parts' build output, and starting a program under Mono.</summary>
 Module Repo
     Public ReadOnly Root As String = FindRoot()
 
@@ -15,5 +16,61 @@ Module Repo
 
     Public Function Output(project As String) As String
         Return Path.Combine(Root, project, "bin", "Debug")
+    End Function
+
+    ''' <summary>A fresh folder holding a copy of a program's build output, subfolders too, so a run can change it.</summary>
+    Public Function CopyOutput(project As String) As String
+        Dim source As String = Output(project)
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "gsttest-" & Guid.NewGuid().ToString("N"))
+        For Each f As String In Directory.GetFiles(source, "*", SearchOption.AllDirectories)
+            Dim target As String = Path.Combine(dir, f.Substring(source.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(target))
+            File.Copy(f, target)
+        Next
+        Return dir
+    End Function
+
+    ''' <summary>Starts a program as a user does: mono in its own folder, with MONO_IOMAP=all.</summary>
+    Public Function StartMono(exe As String) As Process
+        Dim psi As New ProcessStartInfo("mono", """" & exe & """") With {
+            .UseShellExecute = False,
+            .WorkingDirectory = Path.GetDirectoryName(exe)}
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        Return Process.Start(psi)
+    End Function
+
+    ''' <summary>Waits up to the given seconds for a condition, polling.</summary>
+    Public Function WaitFor(condition As Func(Of Boolean), seconds As Integer, Optional [each] As Action = Nothing) As Boolean
+        Dim sw As Stopwatch = Stopwatch.StartNew()
+        While sw.Elapsed.TotalSeconds < seconds
+            If condition() Then Return True
+            If [each] IsNot Nothing Then [each]()
+            Threading.Thread.Sleep(300)
+        End While
+        Return condition()
+    End Function
+End Module
+
+''' <summary>Answers the dialogs of a WinForms program under Xvfb the way a user does: a click on the named button.</summary>
+Module Screen
+    Private Function Xdotool(args As String) As String
+        Dim p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+        Dim text As String = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return text
+    End Function
+
+    ''' <summary>Clicks every visible button with this caption; true when one was found.</summary>
+    Public Function Click(caption As String) As Boolean
+        Dim found As Boolean = False
+        For Each id As String In Xdotool("search --onlyvisible --name ""^" & caption & "$""").Split({ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
+            found = True
+            Xdotool("mousemove --window " & id & " 5 5")
+            Threading.Thread.Sleep(200)
+            Xdotool("mousedown 1")
+            Threading.Thread.Sleep(100)
+            Xdotool("mouseup 1")
+        Next
+        Return found
     End Function
 End Module
