@@ -60,12 +60,12 @@ Public Class Part007Tests
     ''' the program runs.</summary>
     Private Shared Sub RunWithLiveUpdate(app As String, user As Action)
         Dim server As Process = StartLiveUpdate(app, app & "-server")
+        Dim p As Process = Repo.StartMono(Path.Combine(app, "DALNOVO.exe"))
         Try
-            Using p As Process = Repo.StartMono(Path.Combine(app, "DALNOVO.exe"))
-                user()
-                Assert.True(p.WaitForExit(20000), "DALNOVO stayed open")
-            End Using
+            user()
+            Assert.True(p.WaitForExit(20000), "DALNOVO stayed open")
         Finally
+            If Not p.HasExited Then p.Kill()
             server.Kill()
         End Try
     End Sub
@@ -108,6 +108,7 @@ Public Class Part007Tests
 
         ' "Updates are not available at this time !", then the user cancels and answers Yes to "Do you want to Exit?".
         Dim answer As Action = Sub()
+                                   Screen.Click("OK")
                                    Screen.Click("&Cancel")
                                    Screen.Click("Yes")
                                End Sub
