@@ -30,6 +30,21 @@ namespace GSTDALC
             ApplicationDatatype = Dbtype;
         }
 
+        /// <summary>
+        /// Whether the application's MySQL database is there. The check is gated by the licence module,
+        /// as all database checks are.
+        /// </summary>
+        public static bool MySqlDatabaseExist(string DatabaseName)
+        {
+            return GSTD.Modules.CheckLicenseModules(DatabaseName);
+        }
+
+        /// <summary>The SQL Server counterpart, gated by the licence module in the same way.</summary>
+        public static bool CreateMsSqlDatabase(string DatabaseName)
+        {
+            return GSTD.Modules.CheckLicenseModules_MSSQL(DatabaseName);
+        }
+
         public static void SetMasterAndLavel(PartyMasterType MasterType, PartyMasterLavel PartyLevel)
         {
             GlobalPartyLevel = PartyLevel;

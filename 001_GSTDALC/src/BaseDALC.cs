@@ -117,6 +117,12 @@ namespace GSTDALC
                 }
         }
        
+        /// <summary>Sets one named value of a data class's parameter list.</summary>
+        protected void AddParameter(Dictionary<string, string> Parameters, string Name, string Value)
+        {
+            Parameters[Name] = Value;
+        }
+
         #region IDisposable Support
         /// <summary>
         /// Standard dispose pattern shape. There are no unmanaged resources here; connections are
@@ -164,7 +170,7 @@ namespace GSTDALC
         /// depth. The whole batch commits only if the status flag is 92 when the finally block
         /// runs. Any other value rolls back everything written by this call.
         /// </summary>
-        public bool Insert_New(List<EntityPChild> objEntity, ref WebtelException.WebtelException webexception)
+        public bool Insert_New(List<EntityPChild> objEntity, ref BrasatiaException.BrasatiaException webexception)
         {
 
             bool result = false;
@@ -245,7 +251,7 @@ namespace GSTDALC
             else if (AppDatabasetype == DatabaseType.mssql)
             {
                 // SQL Server counterpart of the branch above, with the same flag-driven commit
-                // rules. Each node is written by DataflowSql.Insert and not by the MySQL command
+                // rules. Each node is written by clsDatabaseUtil.GetInsertQuery and not by the MySQL command
                 // builder.
                 try
                 {
@@ -372,7 +378,7 @@ namespace GSTDALC
         }
         /// <summary>
         /// SQL Server twin of Childs, with the same rules for Delete nodes, zero ids and child
-        /// ordering. Commands are built by DataflowSql.Insert.
+        /// ordering. Commands are built by clsDatabaseUtil.GetInsertQuery.
         /// </summary>
         private bool ChildsSql(EntityBaseNew objEntity)
         {
@@ -385,7 +391,7 @@ namespace GSTDALC
             {
                 MasterId = objEntity.MasterRef;
             }
-            else if (DataflowSql.Insert(objEntity, ref cmd))
+            else if (clsDatabaseUtil.GetInsertQuery(objEntity, ref cmd))
             {
                 // Only the out value matters. A null or non-numeric scalar leaves MasterId at 0,
                 // which counts as failure.
@@ -430,7 +436,7 @@ namespace GSTDALC
         /// Two-level save: each list element is a master, and its direct Child entries are details.
         /// Details of details are not visited, unlike Insert_New.
         /// </summary>
-        public bool InsertNew(List<EntityPChild> objEntity, ref WebtelException.WebtelException webexception)
+        public bool InsertNew(List<EntityPChild> objEntity, ref BrasatiaException.BrasatiaException webexception)
         {
 
             long MasterId, ChildId;
@@ -569,7 +575,7 @@ namespace GSTDALC
                                 if (objChild != null)
                                 {
                                     cmd = new SqlCommand();
-                                    if (DataflowSql.Insert(objChild, ref cmd))
+                                    if (clsDatabaseUtil.GetInsertQuery(objChild, ref cmd))
                                     {
                                         // Only the out value is used. A zero id fails the batch.
                                         bool RowCount = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
@@ -584,7 +590,7 @@ namespace GSTDALC
                                                 // detail command is built.
                                                 child.MasterRef = MasterId;
                                                 cmd = new SqlCommand();
-                                                if (DataflowSql.Insert(child, ref cmd))
+                                                if (clsDatabaseUtil.GetInsertQuery(child, ref cmd))
                                                 {
                                                     bool RowCount1 = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
 
@@ -658,7 +664,7 @@ namespace GSTDALC
         /// be castable to EntityPChild and then to EntityBaseNew. Any other element throws inside
         /// the loop, sets flag 1 and causes a rollback.
         /// </summary>
-        public bool InsertNew1(System.Collections.ArrayList objEntity, ref WebtelException.WebtelException webexception)
+        public bool InsertNew1(System.Collections.ArrayList objEntity, ref BrasatiaException.BrasatiaException webexception)
         {
 
             long MasterId, ChildId;
@@ -786,7 +792,7 @@ namespace GSTDALC
                                 if (objChild != null)
                                 {
                                     cmd = new SqlCommand();
-                                    if (DataflowSql.Insert(objChild, ref cmd))
+                                    if (clsDatabaseUtil.GetInsertQuery(objChild, ref cmd))
                                     {
                                         // A zero or unparsable master id aborts the batch.
                                         bool RowCount = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
@@ -803,7 +809,7 @@ namespace GSTDALC
                                                 // command is built.
                                                 child.MasterRef = MasterId;
                                                 cmd = new SqlCommand();
-                                                if (DataflowSql.Insert(child, ref cmd))
+                                                if (clsDatabaseUtil.GetInsertQuery(child, ref cmd))
                                                 {
                                                     bool RowCount1 = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
 
@@ -873,10 +879,10 @@ namespace GSTDALC
         #endregion
         #region function Insert
         /// <summary>
-        /// Two-level save that uses BuildSaveCommand on MySQL and DataflowSql.Insert on SQL Server.
+        /// Two-level save that uses BuildSaveCommand on MySQL and clsDatabaseUtil.GetInsertQuery on SQL Server.
         /// The return type is object, but the returned value is the bool result.
         /// </summary>
-        public object Insert(List<EntityPChild> objEntity, ref WebtelException.WebtelException webexception)
+        public object Insert(List<EntityPChild> objEntity, ref BrasatiaException.BrasatiaException webexception)
         {
 
             long MasterId, ChildId;
@@ -1000,10 +1006,10 @@ namespace GSTDALC
                                 if (objChild != null)
                                 {
                                     cmd = new SqlCommand();
-                                    // SQL Server uses the same DataflowSql.Insert builder as
+                                    // SQL Server uses the same clsDatabaseUtil.GetInsertQuery builder as
                                     // InsertNew, so on this engine both methods issue the same
                                     // commands.
-                                    if (DataflowSql.Insert(objChild, ref cmd))
+                                    if (clsDatabaseUtil.GetInsertQuery(objChild, ref cmd))
                                     {
                                         // A zero or unparsable master id aborts the batch.
                                         bool RowCount = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
@@ -1018,7 +1024,7 @@ namespace GSTDALC
                                                 // command is built.
                                                 child.MasterRef = MasterId;
                                                 cmd = new SqlCommand();
-                                                if (DataflowSql.Insert(child, ref cmd))
+                                                if (clsDatabaseUtil.GetInsertQuery(child, ref cmd))
                                                 {
                                                     bool RowCount1 = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
 
@@ -1099,7 +1105,7 @@ namespace GSTDALC
         /// only if its remove command affects at least one row. A master that affects zero rows
         /// sets flag 1 and aborts the whole batch.
         /// </summary>
-        public bool Delete(List<EntityPChild> objEntity, ref WebtelException.WebtelException webexception)
+        public bool Delete(List<EntityPChild> objEntity, ref BrasatiaException.BrasatiaException webexception)
         {
             bool result = false;
             // This variable is shared across masters and is overwritten by each master's MasterRef
@@ -1126,7 +1132,7 @@ namespace GSTDALC
                                         // The affected-row count is the only success test for the
                                         // master. A master that is already gone therefore fails
                                         // the batch and rolls back earlier deletes.
-                                        if (mysqlcon.mysqlQueryCount(mysqlcmd) > 0)
+                                        if (mysqlcon.ExecuteNonQuery(mysqlcmd) > 0)
                                         {
                                             // The details are removed by the entity's stored
                                             // MasterRef, not by an id returned from the database.
@@ -1231,13 +1237,13 @@ namespace GSTDALC
                                 if (objParentBase != null)
                                 {
                                     cmd = new SqlCommand();
-                                    // DataflowSql.Delete builds the master's delete command. If it
+                                    // clsDatabaseUtil.GetMasterDeleteQuery builds the master's delete command. If it
                                     // returns false, the master is skipped and the flag keeps its
                                     // previous value.
-                                    if (DataflowSql.Delete(objParentBase, ref cmd))
+                                    if (clsDatabaseUtil.GetMasterDeleteQuery(objParentBase, ref cmd))
                                     {
                                         // Zero affected rows for a master aborts the batch.
-                                        if (con.GetQueryCount(cmd) > 0)
+                                        if (con.ExecuteNonQuery(cmd) > 0)
                                         {
                                             // The details are removed using the master's stored
                                             // MasterRef.
@@ -1251,13 +1257,13 @@ namespace GSTDALC
                                                 foreach (EntityBaseNew child in objParent.Child)
                                                 {
                                                     cmd = new SqlCommand();
-                                                    // DataflowSql.Deleteparent builds the detail removal
+                                                    // clsDatabaseUtil.GetChildDeleteQuery builds the detail removal
                                                     // from the master id.
-                                                    if (DataflowSql.Deleteparent(child, ref cmd, MasterId))
+                                                    if (clsDatabaseUtil.GetChildDeleteQuery(child, ref cmd, MasterId))
                                                     {
                                                         // The detail result is ignored. Only an exception
                                                         // fails the batch.
-                                                        int Count = con.ExecuteScalaIntQuery(cmd);
+                                                        int Count = con.ExecuteDeleteQuery(cmd);
 
                                                         if (webex.WFlag == 1)
                                                         {
@@ -1329,7 +1335,7 @@ namespace GSTDALC
         /// Runs one text statement with no transaction, so it takes effect as soon as it executes.
         /// It returns true and sets flag 92 only when at least one row is affected.
         /// </summary>
-        public bool Delete(string Query, ref WebtelException.WebtelException webexception)
+        public bool Delete(string Query, ref BrasatiaException.BrasatiaException webexception)
         {
             bool result = false;
             webex = webexception;
@@ -1344,7 +1350,7 @@ namespace GSTDALC
                         // The statement text is used exactly as given, with no parameters, so
                         // callers must build it fully.
                         Clib.cmd_get_query(mysqlcmd, Query);
-                        if (mysqlcon.mysqlQueryCount(mysqlcmd) > 0)
+                        if (mysqlcon.ExecuteNonQuery(mysqlcmd) > 0)
                         {
                             webex.WSet(92);
                             result = true;
@@ -1379,7 +1385,7 @@ namespace GSTDALC
                         Clib.set_cmd_type(cmd, CommandType.Text);
                         Clib.cmd_get_query(cmd, Query);
                         // Zero affected rows returns false and leaves the flag unchanged.
-                        if (con.GetQueryCount(cmd) > 0)
+                        if (con.ExecuteNonQuery(cmd) > 0)
                         {
                             webex.WSet(92);
                             result = true;
@@ -1410,7 +1416,7 @@ namespace GSTDALC
         /// Runs several text statements in one transaction. Each statement overwrites the flag: 92
         /// if it affects rows, 1 if it affects none.
         /// </summary>
-        public bool Delete(List<string> DelQueryList, ref WebtelException.WebtelException webexception)
+        public bool Delete(List<string> DelQueryList, ref BrasatiaException.BrasatiaException webexception)
         {
             bool result = false;
             webex = webexception;
@@ -1429,7 +1435,7 @@ namespace GSTDALC
                                 Clib.cmd_get_query(mysqlcmd, Query);
                                 // The loop does not stop on a statement that affects zero rows.
                                 // Later statements still run.
-                                if (mysqlcon.mysqlQueryCount(mysqlcmd) > 0)
+                                if (mysqlcon.ExecuteNonQuery(mysqlcmd) > 0)
                                 {
                                     webex.WSet(92);
                                     result = true;
@@ -1484,7 +1490,7 @@ namespace GSTDALC
                                 Clib.cmd_get_query(cmd, Query);
                                 // The SQL Server branch follows the same last-statement rule as
                                 // the MySQL branch.
-                                if (con.GetQueryCount(cmd) > 0)
+                                if (con.ExecuteNonQuery(cmd) > 0)
                                 {
                                     webex.WSet(92);
                                     result = true;
@@ -1539,7 +1545,7 @@ namespace GSTDALC
         /// Runs the queries in order and places each result in its own table. QueryTableName is
         /// passed alongside Querylist to supply the table names.
         /// </summary>
-        public DataSet GetDataSet(List<string> Querylist, List<string> QueryTableName, ref WebtelException.WebtelException webexception)
+        public DataSet GetDataSet(List<string> Querylist, List<string> QueryTableName, ref BrasatiaException.BrasatiaException webexception)
         {
             DataSet result = new DataSet();
             webex = webexception;
@@ -1582,7 +1588,7 @@ namespace GSTDALC
                         Clib.set_cmd_type(cmd, CommandType.Text);
                         // SQL Server runs the same sequence through the connection helper instead
                         // of Clib.
-                        result = con.ExecSeqDataSet(cmd, Querylist, QueryTableName);
+                        result = con.GetDataSet(cmd, Querylist, QueryTableName);
                         webex.WSet(92);
                     }
                 }
@@ -1610,7 +1616,7 @@ namespace GSTDALC
         /// Takes a dictionary of queries, so the order in which they run follows the dictionary's
         /// enumeration order.
         /// </summary>
-        public DataSet GetDataSet(Dictionary<string, string> lstQuery, ref WebtelException.WebtelException webexception)
+        public DataSet GetDataSet(Dictionary<string, string> lstQuery, ref BrasatiaException.BrasatiaException webexception)
         {
             DataSet result = new DataSet();
             webex = webexception;
@@ -1650,7 +1656,7 @@ namespace GSTDALC
                     {
                         cmd = new SqlCommand();
                         Clib.set_cmd_type(cmd, CommandType.Text);
-                        result = con.ExecSeqQueryObject(cmd, lstQuery);
+                        result = con.GetDataSet(cmd, lstQuery);
                     }
                 }
                 catch (Exception e)
@@ -1679,7 +1685,7 @@ namespace GSTDALC
         /// Calls a stored procedure by name with no parameters and returns every result set it
         /// produces.
         /// </summary>
-        public DataSet GetDataSet(string ProcName, ref WebtelException.WebtelException webexception)
+        public DataSet GetDataSet(string ProcName, ref BrasatiaException.BrasatiaException webexception)
         {
             DataSet result = new DataSet();
             webex = webexception;
@@ -1694,7 +1700,7 @@ namespace GSTDALC
                         // With CommandType.StoredProcedure, the command text must be the procedure
                         // name alone.
                         Clib.cmd_get_query(mysqlcmd, ProcName);
-                        result = MySqlDatabaseSetup.DataSetQueryDirect(mysqlcon, mysqlcmd);
+                        result = mysqlcon.GetDataSet(mysqlcmd);
 
 
 
@@ -1725,7 +1731,7 @@ namespace GSTDALC
                         cmd = new SqlCommand();
                         Clib.set_cmd_type(cmd, CommandType.StoredProcedure);
                         Clib.cmd_get_query(cmd, ProcName);
-                        result = SqlDataflowSetup.DataSetQueryDirect(con, cmd);
+                        result = con.GetDataSet(cmd);
                         webex.WSet(92);
                     }
                 }
@@ -1754,7 +1760,7 @@ namespace GSTDALC
         /// built with. On an instance built for SQL Server, mysqlcon is null, so the call ends in
         /// the catch with flag 1.
         /// </summary>
-        public DataSet ExecuteProcedure(string ProcedureName, List<MySqlParameter> _ParameterList, ref WebtelException.WebtelException webexception)
+        public DataSet ExecuteProcedure(string ProcedureName, List<MySqlParameter> _ParameterList, ref BrasatiaException.BrasatiaException webexception)
         {
             DataSet result = new DataSet();
             webex = webexception;
@@ -1765,7 +1771,7 @@ namespace GSTDALC
 
 
                     mysqlcmd = new MySqlCommand();
-                    result = MySqlDatabaseSetup.ExecuteProcedure(mysqlcon, mysqlcmd, ProcedureName, _ParameterList);
+                    result = mysqlcon.ExecuteProcedure(mysqlcmd, ProcedureName, _ParameterList);
                     webex.WSet(92);
                 }
             }
@@ -1791,7 +1797,7 @@ namespace GSTDALC
         /// The SQL Server counterpart always uses the SQL Server connection. On an instance built
         /// for MySQL, con is null, so the call ends in the catch with flag 1.
         /// </summary>
-        public DataSet ExecuteProcedureMsSql(string ProcedureName, List<SqlParameter> _ParameterList, ref WebtelException.WebtelException webexception)
+        public DataSet ExecuteProcedureMsSql(string ProcedureName, List<SqlParameter> _ParameterList, ref BrasatiaException.BrasatiaException webexception)
         {
             DataSet result = new DataSet();
             webex = webexception;
@@ -1802,7 +1808,7 @@ namespace GSTDALC
 
 
                     cmd = new SqlCommand();
-                    result = SqlDataflowSetup.ExecuteProcedure(con, cmd, ProcedureName, _ParameterList);
+                    result = con.ExecuteProcedure(cmd, ProcedureName, _ParameterList);
                     webex.WSet(92);
                 }
             }
@@ -1831,7 +1837,7 @@ namespace GSTDALC
         /// the command's scalar result. Unlike the insert methods, the details' MasterRef is not
         /// reassigned here, so the details keep whatever reference they already hold.
         /// </summary>
-        public bool UpdateNew(List<EntityPChild> objEntity, ref WebtelException.WebtelException webexception)
+        public bool UpdateNew(List<EntityPChild> objEntity, ref BrasatiaException.BrasatiaException webexception)
         {
 
             long MasterId, ChildId;
@@ -1949,9 +1955,9 @@ namespace GSTDALC
                                 if (objChild != null)
                                 {
                                     cmd = new SqlCommand();
-                                    // DataflowSql.Update builds the SQL Server command. If it
+                                    // clsDatabaseUtil.GetUpdateQuretyNew builds the SQL Server command. If it
                                     // returns false, the master is skipped.
-                                    if (DataflowSql.Update(objChild, ref cmd))
+                                    if (clsDatabaseUtil.GetUpdateQuretyNew(objChild, ref cmd))
                                     {
                                         // A zero or unparsable master id aborts the batch.
                                         bool RowCount = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
@@ -1964,7 +1970,7 @@ namespace GSTDALC
                                             {
 
                                                 cmd = new SqlCommand();
-                                                if (DataflowSql.Update(child, ref cmd))
+                                                if (clsDatabaseUtil.GetUpdateQuretyNew(child, ref cmd))
                                                 {
                                                     bool RowCount1 = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
 
@@ -2039,7 +2045,7 @@ namespace GSTDALC
         /// returns without an exception, even when the returned bool is false. Read the return
         /// value to learn the outcome.
         /// </summary>
-        public bool ExecuteProcedureinsert(string ProcedureName, List<MySqlParameter> _ParameterList, ref WebtelException.WebtelException webexception)
+        public bool ExecuteProcedureinsert(string ProcedureName, List<MySqlParameter> _ParameterList, ref BrasatiaException.BrasatiaException webexception)
         {
             bool result = false;
             webex = webexception;
@@ -2048,7 +2054,7 @@ namespace GSTDALC
                 if (mysqlcon.mysqlConnectionOpen())
                 {
                     mysqlcmd = new MySqlCommand();
-                    result = MySqlDatabaseSetup.ExecuteProcedureinsert(mysqlcon, mysqlcmd, ProcedureName, _ParameterList);
+                    result = mysqlcon.ExecuteProcedureinsert(mysqlcmd, ProcedureName, _ParameterList);
                     webex.WSet(92);
                 }
             }
@@ -2074,7 +2080,7 @@ namespace GSTDALC
         /// Same contract as Delete(string): a single statement, no transaction, true only when rows
         /// are affected. When zero rows are affected, the caller's flag is left unchanged.
         /// </summary>
-        public bool Update(string Query, ref WebtelException.WebtelException webexception)
+        public bool Update(string Query, ref BrasatiaException.BrasatiaException webexception)
         {
             bool result = false;
             webex = webexception;
@@ -2089,7 +2095,7 @@ namespace GSTDALC
                         Clib.cmd_get_query(mysqlcmd, Query);
                         // An update that matches rows but changes nothing may report zero affected
                         // rows, depending on the server's affected-rows setting.
-                        if (mysqlcon.mysqlQueryCount(mysqlcmd) > 0)
+                        if (mysqlcon.ExecuteNonQuery(mysqlcmd) > 0)
                         {
                             webex.WSet(92);
                             result = true;
@@ -2122,7 +2128,7 @@ namespace GSTDALC
                         Clib.set_cmd_type(cmd, CommandType.Text);
                         Clib.cmd_get_query(cmd, Query);
                         // The SQL Server branch uses the same affected-row rule.
-                        if (con.GetQueryCount(cmd) > 0)
+                        if (con.ExecuteNonQuery(cmd) > 0)
                         {
                             webex.WSet(92);
                             result = true;

@@ -409,13 +409,13 @@ namespace GSTDALC
 						// Settings.DatabaseName is appended to the SQL text as it stands, so it
 						// must be a valid identifier for the server.
 						String strSql = StringTable.zn(149167) + Settings.DatabaseName;
-						clsMySQLDatabaseUtil objDB = MySQLDB_DALC.GetDatabaseUtils(StringTable.zn(149143));
-						if (clsMySQLDatabaseUtil.DBConnect(objDB) == true)
+						clsMySQLDatabaseUtil objDB = new clsMySQLDatabaseUtil(StringTable.zn(149143));
+						if (objDB.mysqlConnectionOpen() == true)
 						{
 							MySqlCommand objSqlCmd = new MySqlCommand();
 							objSqlCmd.CommandText = strSql;
 							objSqlCmd.CommandType = CommandType.Text;
-							int _NoofRecordsUpdated = MySQLDB.ExecuteNonQuery(objDB, objSqlCmd);
+							int _NoofRecordsUpdated = objDB.ExecuteNonQuery(objSqlCmd);
 							// The affected-row count is ignored. Success is decided by checking
 							// again whether the database now exists.
 							blnRetValue = CheckDatabaseExists(Settings.DatabaseName);
@@ -440,13 +440,13 @@ namespace GSTDALC
 					if (!SqlDatabaseExists(Settings.DatabaseName))
 					{
 						String strSql = StringTable.zn(149167) + Settings.DatabaseName;
-						clsDatabaseUtil objDB = MSSQLDB_DALC.GetDatabaseUtils(StringTable.zn(149154));
-						if (clsDatabaseUtil.DBConnect(objDB) == true)
+						clsDatabaseUtil objDB = new clsDatabaseUtil(StringTable.zn(149154));
+						if (objDB.Open() == true)
 						{
 							SqlCommand objSqlCmd = new SqlCommand();
 							objSqlCmd.CommandText = strSql;
 							objSqlCmd.CommandType = CommandType.Text;
-							int _NoofRecordsUpdated = MSSQLDB.ExecuteNonQuery(objDB, objSqlCmd);
+							int _NoofRecordsUpdated = objDB.ExecuteNonQuery(objSqlCmd);
 							blnRetValue = CheckDatabaseExists(Settings.DatabaseName);
 						}//End of If
 					}
@@ -471,18 +471,18 @@ namespace GSTDALC
 		{
 			Boolean blnRetValue = false;
 			Boolean blnServerAvailable = GSTD.Modules.CheckLicenseModules_MSSQL(StringTable.zn(149154));
-			clsDatabaseUtil objDB = MSSQLDB_DALC.GetDatabaseUtils(StringTable.zn(149154));
+			clsDatabaseUtil objDB = new clsDatabaseUtil(StringTable.zn(149154));
 			try
 			{
-				Boolean blnConnected = clsDatabaseUtil.DBConnect(objDB);
+				Boolean blnConnected = objDB.Open();
 				SqlCommand objSqlCmd = new SqlCommand();
 				objSqlCmd.CommandType = CommandType.Text;
 				// Single quotes are doubled so that the name stays inside the SQL string literal.
 				// For example, O'Brien becomes O''Brien. A null name is searched as an empty
 				// string.
 				objSqlCmd.CommandText = StringTable.zn(149200) + (pDatabaseName ?? String.Empty).Replace("'", "''") + StringTable.zn(133397);
-				Int32 intCount = Convert.ToInt32(MSSQLDB.ExecuteScalar(objDB, objSqlCmd));
-				Boolean blnDisconnected = clsDatabaseUtil.DBDisconnect(objDB);
+				Int32 intCount = Convert.ToInt32(objDB.ExecuteScalar(objSqlCmd));
+				Boolean blnDisconnected = objDB.Close();
 				objSqlCmd = null;
 				if (intCount > 0)
 				{
@@ -518,8 +518,8 @@ namespace GSTDALC
 								xmlDoc.XmlResolver = null;
 								xmlDoc.LoadXml(strScript);
 								System.Xml.XmlNodeList xmlNodeList = xmlDoc.SelectNodes(StringTable.zn(149363));
-								clsMySQLDatabaseUtil objDB = MySQLDB_DALC.GetDatabaseUtils(pDatabaseName);
-								if (clsMySQLDatabaseUtil.DBConnect(objDB) == true)
+								clsMySQLDatabaseUtil objDB = new clsMySQLDatabaseUtil(pDatabaseName);
+								if (objDB.mysqlConnectionOpen() == true)
 								{
 									// This is set as soon as the connection opens. The result
 									// therefore reports that a connection was made, not that every
@@ -540,7 +540,7 @@ namespace GSTDALC
 													MySqlCommand objSqlCmd = new MySqlCommand();
 													objSqlCmd.CommandText = strScript;
 													objSqlCmd.CommandType = CommandType.Text;
-													Int32 _NoofRecordsUpdated = MySQLDB.ExecuteNonQuery(objDB, objSqlCmd);
+													Int32 _NoofRecordsUpdated = objDB.ExecuteNonQuery(objSqlCmd);
 												}
 												catch (Exception) { } //End try-catch
 											}
@@ -599,8 +599,8 @@ namespace GSTDALC
 										xmlDoc.XmlResolver = null;
 										xmlDoc.LoadXml(strScript);
 										System.Xml.XmlNodeList xmlNodeList = xmlDoc.SelectNodes(StringTable.zn(149363));
-										clsDatabaseUtil objDB = MSSQLDB_DALC.GetDatabaseUtils(pDatabaseName);
-										if (clsDatabaseUtil.DBConnect(objDB) == true)
+										clsDatabaseUtil objDB = new clsDatabaseUtil(pDatabaseName);
+										if (objDB.Open() == true)
 										{
 											blnRetValue = true;
 											IEnumerator ienum = xmlNodeList.GetEnumerator();
@@ -616,7 +616,7 @@ namespace GSTDALC
 															SqlCommand objSqlCmd = new SqlCommand();
 															objSqlCmd.CommandText = strScript;
 															objSqlCmd.CommandType = CommandType.Text;
-															Int32 _NoofRecordsUpdated = MSSQLDB.ExecuteNonQuery(objDB, objSqlCmd);
+															Int32 _NoofRecordsUpdated = objDB.ExecuteNonQuery(objSqlCmd);
 														}
 														catch (Exception) { } //End try-catch
 													}
@@ -658,13 +658,13 @@ namespace GSTDALC
 				// pVersion.ToString() uses the current culture. It yields plain digits for
 				// non-negative values and a leading minus sign for negative ones.
 				String sSQL = StringTable.zn(149167) + scriptPrefix + pVersion.ToString();
-				clsMySQLDatabaseUtil objDB1 = MySQLDB_DALC.GetDatabaseUtils(StringTable.zn(149143));
-				if (clsMySQLDatabaseUtil.DBConnect(objDB1) == true)
+				clsMySQLDatabaseUtil objDB1 = new clsMySQLDatabaseUtil(StringTable.zn(149143));
+				if (objDB1.mysqlConnectionOpen() == true)
 				{
 					MySqlCommand objSqlCmd = new MySqlCommand();
 					objSqlCmd.CommandText = sSQL;
 					objSqlCmd.CommandType = CommandType.Text;
-					Int32 _NoofRecordsUpdated = MySQLDB.ExecuteNonQuery(objDB1, objSqlCmd);
+					Int32 _NoofRecordsUpdated = objDB1.ExecuteNonQuery(objSqlCmd);
 					blnRetValue = CheckDatabaseExists(scriptPrefix + pVersion.ToString());
 				}
 			}

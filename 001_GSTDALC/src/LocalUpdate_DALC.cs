@@ -12,6 +12,7 @@ namespace GSTDALC
 
     using GSTUtility;
     using BrasatiaException;
+    using BrasatiaException = BrasatiaException.BrasatiaException;
     #endregion
     /// <summary>
     /// Serves and stores local update files under the application folder and restarts the server

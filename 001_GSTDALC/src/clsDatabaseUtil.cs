@@ -221,7 +221,7 @@ namespace GSTDALC
             return b;
         }
 
-        public bool Commit()
+        public bool CommitTransaction()
         {
             bool b = false;
             try

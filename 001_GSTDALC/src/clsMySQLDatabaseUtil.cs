@@ -102,7 +102,7 @@ namespace GSTDALC
         
         #region "Open/Begin Transaction Command"
 
-        public bool Open()
+        public bool mysqlConnectionOpen()
         {
             bool flag = false;
 
@@ -127,7 +127,7 @@ namespace GSTDALC
             return flag;
         }
 
-        public bool BeginTransaction()
+        public bool mysqlBeginTransaction()
         {
             bool flag = false;
             try
@@ -160,7 +160,7 @@ namespace GSTDALC
         /// Returns false when no transaction is active, so a false result does not always mean the
         /// commit failed.
         /// </summary>
-        public bool Commit()
+        public bool mysqlCommit()
         {
             bool flag = false;
             try
@@ -196,7 +196,7 @@ namespace GSTDALC
             return flag;
         }
 
-        public bool RollBack()
+        public bool mysqlRollback()
         {
             bool flag = false;
             try
@@ -233,7 +233,7 @@ namespace GSTDALC
         /// Only closes a connection this instance marked as open. Open transactions are not
         /// committed here.
         /// </summary>
-        public bool Close()
+        public bool mysqlConnectionClose()
         {
             bool flag = false;
             if (ConOpened)

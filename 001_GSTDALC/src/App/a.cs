@@ -27,7 +27,7 @@ namespace App
     /// </summary>
     internal interface IEntityInserter
     {
-        object Insert(List<EntityPChild> objEntity, ref WebtelException.WebtelException webexception);
+        object Insert(List<EntityPChild> objEntity, ref BrasatiaException.BrasatiaException webexception);
     }
 }
 

@@ -1,0 +1,59 @@
+namespace GSTUtility
+{
+    /// <summary>
+    /// The database engine the data layer talks to. The files spell each engine several ways; every
+    /// spelling of one engine has the same value, so a type set under one name compares equal under
+    /// the others.
+    /// </summary>
+    public enum DatabaseType
+    {
+        mssql = 1,
+        MSSQL = 1,
+        MSSqlServer = 1,
+        MsSql2005 = 1,
+        mysql = 2,
+        MySql = 2,
+        MYSQL = 2,
+        MySQL = 2,
+        SYBASE = 3
+    }
+
+    /// <summary>Which party list the server keeps; set by the server program from its party settings.</summary>
+    public enum PartyMasterType
+    {
+        SW_SERVER,
+        PartyMaster,
+        Normal,
+        IGST,
+        R2A,
+        SolriTix,
+        Vendor
+    }
+
+    /// <summary>The level parties are listed at; the settings give it as a number (1 head office, 2 branch, else unit).</summary>
+    public enum PartyMasterLavel
+    {
+        LOCAL
+    }
+
+    public enum DealerType
+    {
+        CentralSupplies,
+        ISD
+    }
+
+    /// <summary>Return forms; the callers pass them as numbers.</summary>
+    public enum ReturnType
+    {
+    }
+
+    public enum ReturnAction
+    {
+    }
+
+    public enum sqlactionHandler
+    {
+        e_Dele,
+        e_Delt
+    }
+}
