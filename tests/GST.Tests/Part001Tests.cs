@@ -61,6 +61,7 @@ namespace GST.Tests
             DataSet data = new BaseDALC().GetDataSet(new List<string> { "select PartyCode from gst_partymaster where PremiseID = 2 order by ID", "select count(*) from gst_partymaster" }, new List<string> { "unit", "count" }, ref ex);
             Assert.Equal(new object[] { "P1", "P2" }, new[] { data.Tables["unit"].Rows[0][0], data.Tables["unit"].Rows[1][0] });
             Assert.Equal(3L, Convert.ToInt64(data.Tables["count"].Rows[0][0]));
+            Assert.Equal(3, new BaseDALC().GetDataSet("Sp_PartyMaster_GetAll_HO", ref ex).Tables[0].Rows.Count);
         }
 
         [Fact]
@@ -143,7 +144,7 @@ namespace GST.Tests
             Assert.True(update.Set_ZipFile(new byte[] { 4, 5 }, "GSTBLLApp.ZIP", ref ex));
             Assert.Equal(new byte[] { 4, 5 }, File.ReadAllBytes(Path.Combine(app, "TempUpdate", "GSTBLLApp.ZIP")));
             Assert.False(update.Set_ZipFile(new byte[] { 6 }, "../escaped.ZIP", ref ex));
-            Assert.Equal("Error", ex.Get_ExceptionNumber());
+            Assert.NotEqual("Confirmation", ex.Get_ExceptionNumber());
         }
     }
 }

@@ -34,7 +34,11 @@ namespace GSTUtility
         public static string ApplicationServerName = "";
         public static string Userid = "";
         public static string Password = "";
-        /// <summary>Appended after the fixed options, so it starts with its own ";".</summary>
-        public static string ConnectionOptions = "";
+        /// <summary>
+        /// Appended after the fixed options, so it starts with its own ";". By default the client does not
+        /// read a procedure's parameter list from the server first: MySql.Data 6.9.12 cannot read that
+        /// metadata from MariaDB 10.11 (character set utf8mb3), and the calls name their parameters in order.
+        /// </summary>
+        public static string ConnectionOptions = ";CheckParameters=false";
     }
 }

@@ -1,5 +1,6 @@
 // Stand-in for the maker's licence module (GSTD.Modules), which is not in the source tree. Its checks gate
-// the database checks of GSTApplicatationClass. No licence can be had here, so every check refuses.
+// the data layer's database checks (GSTApplicatationClass, ApplicationRegistration_DALC.MySqlDatabaseExist).
+// No licence can be had here, so every check refuses.
 namespace GSTD
 {
     public static class Modules
