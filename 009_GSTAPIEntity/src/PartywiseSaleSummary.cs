@@ -1,3 +1,5 @@
+using System.ComponentModel.DataAnnotations;
+
 namespace GSTAPI.Entity
 {
     /// <summary>
@@ -39,8 +41,9 @@ namespace GSTAPI.Entity
         public double PartyMasterId { get; set; }
 
         /// <summary>
-        /// rowidx is the only int column. Callers fill it in.
+        /// rowidx is the only int column. Callers fill it in; it tells the rows apart, so it is the key.
         /// </summary>
+        [Key]
         public int rowidx { get; set; }
 
         public string State { get; set; }

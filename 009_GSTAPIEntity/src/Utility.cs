@@ -1,4 +1,5 @@
 using System;
+using System.Configuration;
 using System.Data.SqlClient;
 using System.Data.Entity.Core.EntityClient;
 namespace GSTAPI.Entity
@@ -6,6 +7,11 @@ namespace GSTAPI.Entity
 
     public class Utility
     {
+        /// <summary>
+        /// The SQL Server that holds the databases: appSettings "DataSource" of the program that uses
+        /// this library, else the address the library was built for.
+        /// </summary>
+        static string DataSource => ConfigurationManager.AppSettings["DataSource"] ?? "203.0.113.10";
 
 
         /// <summary>
@@ -15,7 +21,7 @@ namespace GSTAPI.Entity
         public static string getconstr(string compid)
         {
             SqlConnectionStringBuilder sqlb = new SqlConnectionStringBuilder();
-            sqlb.DataSource = "203.0.113.10";
+            sqlb.DataSource = DataSource;
             sqlb.InitialCatalog = "comp" + compid;
             sqlb.IntegratedSecurity = false;
             sqlb.UserID = "sa";
@@ -37,7 +43,7 @@ namespace GSTAPI.Entity
         public static string getconstring(string compid)
         {
             SqlConnectionStringBuilder sqlb = new SqlConnectionStringBuilder();
-            sqlb.DataSource = "203.0.113.10";
+            sqlb.DataSource = DataSource;
             sqlb.InitialCatalog = "comp" + compid;
             sqlb.IntegratedSecurity = false;
             sqlb.UserID = "sa";
@@ -52,7 +58,7 @@ namespace GSTAPI.Entity
         public static string getconstringmaster()
         {
             SqlConnectionStringBuilder sqlb = new SqlConnectionStringBuilder();
-            sqlb.DataSource = "203.0.113.10";
+            sqlb.DataSource = DataSource;
 
             sqlb.InitialCatalog = "gstmaster";
 

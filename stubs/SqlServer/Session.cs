@@ -100,7 +100,6 @@ namespace SqlServerStandIn
         void Send()
         {
             byte[] data = output.ToArray();
-            if (Environment.GetEnvironmentVariable("TDSDUMP") != null) Console.WriteLine("out: " + BitConverter.ToString(data));
             output.SetLength(0);
             const int size = 4096 - 8;
             byte packet = 1;

@@ -2,7 +2,7 @@
 // statements and the SQL of Entity Framework's SQL Server providers need: [names] and "names", dbo. and
 // db.dbo. prefixes, TOP n, N'..', GETDATE(), ISNULL, LEN, CHARINDEX, SCOPE_IDENTITY(), @@IDENTITY,
 // @@ROWCOUNT, CAST/CONVERT types, string + concatenation, INFORMATION_SCHEMA.TABLES and sys.databases,
-// statements without semicolons, and EXEC (or a bare procedure name) as CALL.
+// statements without semicolons, IF .. ELSE, DB_ID, and EXEC (or a bare procedure name) as CALL.
 // Rule for names: table and database names (the name after FROM, JOIN, INTO, UPDATE, DELETE, INSERT,
 // TABLE, EXEC, USE) are lower-cased, so the MariaDB schemas name their tables in lower case; other names
 // keep their spelling (MariaDB matches column names in any case).
@@ -51,15 +51,31 @@ namespace SqlServerStandIn
         public static List<string> Rewrite(string sql)
         {
             var statements = new List<string>();
-            foreach (List<Node> statement in Split(Group(Map(Tokenize(sql)))))
+            List<List<Node>> parts = Split(Group(Map(Tokenize(sql))));
+            for (int k = 0; k < parts.Count; k++)
             {
+                List<Node> statement = parts[k];
                 if (statements.Count == 0 && statement[0].Name && !StatementStart.Contains(statement[0].Text))
                     statement.Insert(0, new Node { Kind = 'w', Text = "exec" });
                 if (statement[0].Is("exec") || statement[0].Is("execute")) Call(statement);
-                Transform(statement);
-                statements.Add(Print(statement).Trim());
+                if (statement[0].Is("if") && k + 1 < parts.Count)
+                {
+                    // IF condition statement [ELSE statement] as one MariaDB compound statement.
+                    List<Node> then = parts[++k];
+                    bool otherwise = then.Last().Is("else") && k + 1 < parts.Count;
+                    if (otherwise) then.RemoveAt(then.Count - 1);
+                    statement.RemoveAt(0);
+                    statements.Add("begin not atomic if " + Text(statement) + " then " + Text(then) + "; " + (otherwise ? "else " + Text(parts[++k]) + "; " : "") + "end if; end");
+                }
+                else statements.Add(Text(statement));
             }
             return statements;
+        }
+
+        static string Text(List<Node> statement)
+        {
+            Transform(statement);
+            return Print(statement).Trim();
         }
 
         /// <summary>A procedure name as SqlClient sends it in an RPC call, without brackets and dbo.</summary>
@@ -149,7 +165,7 @@ namespace SqlServerStandIn
                 {
                     Node next = i + 3 < t.Count ? t[i + 3] : null;
                     bool aliased = next != null && (next.Is("as") || next.Kind == 'q' || next.Kind == 'w' && !NotAlias.Contains(next.Text));
-                    o.Add(new Node { Kind = 'r', Text = view + (aliased ? "" : " as " + t[i + 2].Text), Space = n.Space });
+                    o.Add(new Node { Kind = 'r', Text = view + (aliased ? "" : " as `" + t[i + 2].Text + "`"), Space = n.Space });
                     i += 2;
                     tableName = false;
                     continue;
@@ -249,6 +265,11 @@ namespace SqlServerStandIn
                     Node count = s[i + 1];
                     s.RemoveRange(i, 2);
                     s.Add(new Node { Kind = 'r', Text = "limit " + (count.Kind == 'g' ? Print(count.Kids) : count.Text), Space = true });
+                }
+                if (s[i].Is("db_id") && i + 1 < s.Count && s[i + 1].Kind == 'g')
+                {
+                    s[i] = new Node { Kind = 'r', Text = "(select 1 from information_schema.schemata where schema_name = " + Print(s[i + 1].Kids).Trim() + ")", Space = s[i].Space };
+                    s.RemoveAt(i + 1);
                 }
                 if (i + 1 < s.Count && s[i + 1].Kind == 'g' && (s[i].Is("cast") || s[i].Is("convert")))
                 {
