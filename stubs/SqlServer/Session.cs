@@ -16,7 +16,7 @@ namespace SqlServerStandIn
     class Session
     {
         const byte Batch = 0x01, Rpc = 0x03, Attention = 0x06, Login7 = 0x10, TransactionManager = 0x0E, PreLogin = 0x12;
-        const ushort DoneMore = 0x01, DoneError = 0x02, DoneCount = 0x10, DoneAttention = 0x20;
+        const ushort SelectCommand = 0xC1, DoneMore = 0x01, DoneError = 0x02, DoneCount = 0x10, DoneAttention = 0x20;
         // What SQL Server answers with these MariaDB errors, so that callers see the numbers they know.
         static readonly Dictionary<int, int> ErrorNumbers = new Dictionary<int, int>
         {
@@ -347,7 +347,7 @@ namespace SqlServerStandIn
                         w.Write((byte)0xD1);
                         for (int c = 0; c < types.Length; c++) types[c].WriteValue(w, row[c]);
                     }
-                    Done(doneToken, (ushort)(DoneMore | (noCount ? 0 : DoneCount)), rows.Count);
+                    Done(doneToken, (ushort)(DoneMore | (noCount ? 0 : DoneCount)), rows.Count, SelectCommand);
                     results = true;
                 }
                 while (reader.NextResult());
@@ -383,9 +383,10 @@ namespace SqlServerStandIn
             });
         }
 
-        void Done(byte token, ushort status, long count)
+        /// <summary>DONE, DONEINPROC or DONEPROC; SqlClient counts the rows of a statement that is not a SELECT as affected.</summary>
+        void Done(byte token, ushort status, long count, ushort command = 0)
         {
-            w.Write(token); w.Write(status); w.Write((ushort)0xC1); w.Write(count);
+            w.Write(token); w.Write(status); w.Write(command); w.Write(count);
         }
 
         static void BVarChar(BinaryWriter b, string s)

@@ -221,8 +221,8 @@ namespace SqlServerStandIn
                 bool starts = cur.Count > 0 && n.Kind == 'w' && (
                     n.Is("select") ? !(prev.Is("union") || prev.Is("all") || prev.Is("except") || prev.Is("intersect")) && !(first.Is("insert") && !cur.Any(x => x.Is("values")))
                     : n.Is("set") ? !(first.Is("update") && !cur.Any(x => x.Is("set")))
-                    : n.Is("update") ? !prev.Is("on")
-                    : (n.Is("insert") || n.Is("delete") || n.Is("declare") || n.Is("exec") || n.Is("execute") || n.Is("use")) && !prev.Is("on"));
+                    : n.Is("update") || n.Is("delete") ? !(prev.Is("on") && (first.Is("create") || first.Is("alter")))
+                    : n.Is("insert") || n.Is("declare") || n.Is("exec") || n.Is("execute") || n.Is("use"));
                 if (n.Is(";") || starts)
                 {
                     if (cur.Count > 0) all.Add(cur);

@@ -71,13 +71,14 @@ CREATE PROCEDURE addup(IN a INT, IN b INT, OUT total INT) BEGIN SET total = a + 
         }
 
         [Fact]
-        public void AFailingStatementGivesASqlExceptionAndTheConnectionGoesOn()
+        public void AFailingStatementGivesASqlExceptionAndTheConnectionGoesOnCounting()
         {
             using (var c = Open())
             {
                 var e = Assert.Throws<SqlException>(() => new SqlCommand("SELECT * FROM [dbo].[NoSuchTable]", c).ExecuteNonQuery());
                 Assert.Equal(208, e.Number);
                 Assert.Equal(3, new SqlCommand("SELECT COUNT(*) FROM items", c).ExecuteScalar());
+                Assert.Equal(2, new SqlCommand("UPDATE items SET Price = Price WHERE ID < 3", c).ExecuteNonQuery());
             }
         }
 
