@@ -145,4 +145,61 @@ Public Class frmCalculator
             txtData.Text = ""
         End If
     End Sub
+
+    ''' <summary>
+    ''' A button does what its key does in KeyPressing; its name (c0 to c9, cDot, cDiv, cMul, cSub,
+    ''' cPlus, cPer) tells which key, as the captions are blank.
+    ''' </summary>
+    Private Sub calculatorButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim key As Keys
+        Select Case CType(sender, Button).Name
+            Case "cDot" : key = Keys.Decimal
+            Case "cDiv" : key = Keys.Divide
+            Case "cMul" : key = Keys.Multiply
+            Case "cSub" : key = Keys.Subtract
+            Case "cPlus" : key = Keys.Add
+            Case "cPer" : key = Keys.P
+            Case Else : key = CType(Keys.NumPad0 + CInt(CType(sender, Button).Name.Substring(1)), Keys)
+        End Select
+        KeyPressing(sender, New KeyEventArgs(key))
+    End Sub
+
+    ''' <summary>
+    ''' Adds a digit or the point to the entry ("0" is replaced, a second point is ignored) and keeps
+    ''' result2, the total that Enter returns, up to date with the entry.
+    ''' </summary>
+    Private Sub getDataValue(ByVal c As Char)
+        If txtData.Text = "0" Then txtData.Text = ""
+        If c = "."c AndAlso txtData.Text.Contains(".") Then Return
+        txtData.Text &= c
+        result2 = Compute(oldValue, msgString, CDec(Val(txtData.Text)))
+    End Sub
+
+    ''' <summary>
+    ''' An operator key: the pending operator joins the total num1 and the entry num2, the total is
+    ''' kept as the answer, and oper becomes the pending operator.
+    ''' </summary>
+    Private Sub calculate1(ByVal num1 As Decimal, ByVal num2 As Decimal, ByVal oper As Char)
+        result2 = Compute(num1, msgString, num2, oper)
+        oldValue = result2
+        msgString = oper
+        drs = result2.ToString()
+    End Sub
+
+    ''' <summary>
+    ''' The calculators' arithmetic, left to right: the pending operator (+, -, * or /) joins the
+    ''' total and the entry; with none pending the entry is the new total. When the key pressed is
+    ''' "%", the entry is first taken as that percent of the total, so 200 + 10 % gives 220.
+    ''' Division by zero leaves the total as it was.
+    ''' </summary>
+    Public Shared Function Compute(ByVal total As Decimal, ByVal pending As String, ByVal entry As Decimal, Optional ByVal pressed As Char = Nothing) As Decimal
+        If pressed = "%"c Then entry = total * entry / 100
+        Select Case pending
+            Case "+" : Return total + entry
+            Case "-" : Return total - entry
+            Case "*" : Return total * entry
+            Case "/" : Return If(entry = 0, total, total / entry)
+            Case Else : Return entry
+        End Select
+    End Function
 End Class
