@@ -126,4 +126,49 @@ Partial Public Class frmCalculator
             txtData.Text = "0"
         End If
     End Sub
+
+    ''' <summary>
+    ''' A button does what its caption's key does in frmCalculator_KeyDown; "%", which has no key,
+    ''' takes the entry as a percent of the total and ends like "=".
+    ''' </summary>
+    Private Sub Button_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Select Case CType(sender, Button).Text
+            Case "/" : frmCalculator_KeyDown(sender, New KeyEventArgs(Keys.Divide))
+            Case "*" : frmCalculator_KeyDown(sender, New KeyEventArgs(Keys.Multiply))
+            Case "-" : frmCalculator_KeyDown(sender, New KeyEventArgs(Keys.Subtract))
+            Case "+" : frmCalculator_KeyDown(sender, New KeyEventArgs(Keys.Add))
+            Case "%"
+                Calculate(cNum, CDec(Val(txtData.Text)), "%"c)
+                If Not IsWFBuild Then Me.Close()
+            Case Else : AddChar(CChar(CType(sender, Button).Text))
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Adds a digit or the point to the entry ("0" is replaced, a second point is ignored) and keeps
+    ''' tNum, the total that Enter returns, up to date with the entry.
+    ''' </summary>
+    Private Sub AddChar(ByVal c As Char)
+        If c = "."c Then
+            If IsDoted Then Exit Sub
+            IsDoted = True
+        ElseIf txtData.Text = "0" Then
+            txtData.Text = ""
+        End If
+        txtData.Text &= c
+        tNum = WebControl.frmCalculator.Compute(cNum, op, CDec(Val(txtData.Text)))
+    End Sub
+
+    ''' <summary>
+    ''' An operator key: the pending operator op joins the total num1 and the entry num2 (the rules
+    ''' are WebControl.frmCalculator.Compute), the total is shown and kept as the answer, and oper
+    ''' becomes the pending operator.
+    ''' </summary>
+    Private Sub Calculate(ByVal num1 As Decimal, ByVal num2 As Decimal, ByVal oper As Char)
+        tNum = WebControl.frmCalculator.Compute(num1, op, num2, oper)
+        cNum = tNum
+        op = oper
+        Ops = CStr(tNum)
+        txtData.Text = CStr(tNum)
+    End Sub
 End Class

@@ -31,6 +31,19 @@ Public Class frm_RegistrationMU
     End Sub
 
     ''' <summary>
+    ''' How ClsMain opens the form (0 at the start, 1 from the menu, 2 from a client): the option
+    ''' that SendOption takes.
+    ''' </summary>
+    Public Property OpenMode() As Integer
+        Get
+            Return censorScreen
+        End Get
+        Set(ByVal value As Integer)
+            SendOption(value)
+        End Set
+    End Property
+
+    ''' <summary>
     ''' An empty cdkey.dat is created first so the block below always runs. If deriving the machine
     ''' ID fails, txt_RegID is left empty without a message.
     ''' </summary>
@@ -411,8 +424,8 @@ Public Class frm_RegistrationMU
                 End Try
             End If
         Else
-            strValue = System.IO.File.ReadAllText(Application.StartupPath & "\expiry.dat")
             Try
+                strValue = System.IO.File.ReadAllText(Application.StartupPath & "\expiry.dat")
                 strDays = Mid(Mid(strValue, 12, 10), 1, 4)
             Catch vEx As Exception
             End Try
@@ -612,7 +625,7 @@ Public Class frm_RegistrationMU
         Try
             Dim strArray(0) As String
             strArray(0) = """.dat"""
-            macAddress = gettString16(funGetMacAddress(strArray))
+            macAddress = makeString16Charlong(funGetMacAddress(strArray))
         Catch vEx As Exception
         End Try
         Try
