@@ -46,8 +46,8 @@ Partial Public Class frmCalculator
         tts.StartPosition = FormStartPosition.CenterScreen
         tts.txtData.Text = CStr(value)
         tts.ShowDialog()
-        ' Ops is Shared and is not cleared here, so closing without Enter returns whatever an
-        ' earlier call left in it.
+        ' Ops is Shared and is not cleared here, so closing without Enter or an operator key
+        ' (Calculate) returns whatever an earlier call left in it.
         Return Ops
     End Function
 

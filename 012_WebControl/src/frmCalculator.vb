@@ -55,8 +55,8 @@ Public Class frmCalculator
         calFrom.txtData.Text = value.ToString()
 
         Dim dialog As DialogResult = calFrom.ShowDialog()
-        ' drs is assigned only on Enter; closing any other way returns whatever the last Enter
-        ' stored.
+        ' drs is assigned on Enter and by each operator key (calculate1); closing any other way
+        ' returns whatever the last of them stored.
         Return drs
 
     End Function
