@@ -52,7 +52,7 @@ namespace GST_API_WindowsService
                     var xmlNode = xmlDoc.SelectSingleNode("ServerConfig/DatabaseType");
                     if (xmlNode != null)
                     {
-                        if (GSTUtility.UtilityFunction.DBNullToStr(xmlNode.InnerText) == "1")
+                        if (UtilityFunction.DBNullToStr(xmlNode.InnerText) == "1")
                         {
                             var XmlNodeSQL = xmlDoc.SelectSingleNode("ServerConfig/SQLString");
                             // If the SQLString node is missing, the string is still built from the
@@ -69,7 +69,7 @@ namespace GST_API_WindowsService
                             // minutes to accept the login before Open fails.
                             applicationString = "Data Source=" + Server + ";Initial Catalog=" + Database + ";User Id=" + UserID + ";Password=" + Password + ";Integrated Security=False;Connection Timeout=180;";
                         }
-                        if (GSTUtility.UtilityFunction.DBNullToStr(xmlNode.InnerText) == "2")
+                        if (UtilityFunction.DBNullToStr(xmlNode.InnerText) == "2")
                         {
                             var XmlNodeMySQL = xmlDoc.SelectSingleNode("ServerConfig/MYSQLString");
                             if (XmlNodeMySQL != null)
@@ -88,7 +88,7 @@ namespace GST_API_WindowsService
                             // this string, so the pool is what keeps them cheap.
                             applicationString = "Server=" + Server + ";Database=" + Database + ";User ID=" + UserID + ";Password=" + Password + ";Pooling=true;Max Pool Size=30;Min Pool Size=5;Port=" + Port;
                         }
-                        if (GSTUtility.UtilityFunction.DBNullToStr(xmlNode.InnerText) == "4")
+                        if (UtilityFunction.DBNullToStr(xmlNode.InnerText) == "4")
                         {
                             var XmlNodeORACLE = xmlDoc.SelectSingleNode("ServerConfig/ORACLEString");
                             if (XmlNodeORACLE != null)
@@ -188,8 +188,8 @@ namespace GST_API_WindowsService
                 {
                     // Only DataSource is logged, not the full string, so the password in the
                     // connection string does not reach the log.
-                    GSTUtility.UtilityFunction.WriteErrorLog("ConStr : " + con.DataSource);
-                    GSTUtility.UtilityFunction.WriteErrorLog("GetDataSet Exception : " + ex.Message);
+                    UtilityFunction.WriteErrorLog("ConStr : " + con.DataSource);
+                    UtilityFunction.WriteErrorLog("GetDataSet Exception : " + ex.Message);
                 }
                 finally
                 {
@@ -597,7 +597,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdatePartyMasterResult Exception: " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdatePartyMasterResult Exception: " + ex.Message);
                 }
                 finally
                 {
@@ -624,7 +624,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdatePartyMasterResult Exception: " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdatePartyMasterResult Exception: " + ex.Message);
                 }
                 finally
                 {
@@ -956,7 +956,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdateSaleResult Exception: " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdateSaleResult Exception: " + ex.Message);
                 }
                 finally
                 {
@@ -986,7 +986,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdateSaleResult Exception: " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdateSaleResult Exception: " + ex.Message);
                 }
                 finally
                 {
@@ -1014,7 +1014,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdateSaleResult Exception: " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdateSaleResult Exception: " + ex.Message);
                 }
                 finally
                 {
@@ -1304,7 +1304,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdatePurchaseResult Exception : " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdatePurchaseResult Exception : " + ex.Message);
                 }
                 finally
                 {
@@ -1335,7 +1335,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdatePurchaseResult Exception : " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdatePurchaseResult Exception : " + ex.Message);
                 }
                 finally
                 {
@@ -1369,7 +1369,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdatePurchaseResult Exception : " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdatePurchaseResult Exception : " + ex.Message);
                 }
                 finally
                 {
@@ -1645,7 +1645,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdateDrCrNoteResult Exception: " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdateDrCrNoteResult Exception: " + ex.Message);
                 }
                 finally
                 {
@@ -1672,7 +1672,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdateDrCrNoteResult Exception: " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdateDrCrNoteResult Exception: " + ex.Message);
                 }
                 finally
                 {
@@ -1700,7 +1700,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdateDrCrNoteResult Exception: " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdateDrCrNoteResult Exception: " + ex.Message);
                 }
                 finally
                 {
@@ -1972,7 +1972,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdateAdvanceTaxResult Exception: " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdateAdvanceTaxResult Exception: " + ex.Message);
                 }
                 finally
                 {
@@ -1999,7 +1999,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdateAdvanceTaxResult Exception: " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdateAdvanceTaxResult Exception: " + ex.Message);
                 }
                 finally
                 {
@@ -2027,7 +2027,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdateAdvanceTaxResult Exception: " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdateAdvanceTaxResult Exception: " + ex.Message);
                 }
                 finally
                 {
@@ -2305,7 +2305,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdateDrCrNotePurchaseResult Exception: " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdateDrCrNotePurchaseResult Exception: " + ex.Message);
                 }
                 finally
                 {
@@ -2334,7 +2334,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdateDrCrNotePurchaseResult Exception: " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdateDrCrNotePurchaseResult Exception: " + ex.Message);
                 }
                 finally
                 {
@@ -2364,7 +2364,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdateDrCrNotePurchaseResult Exception: " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdateDrCrNotePurchaseResult Exception: " + ex.Message);
                 }
                 finally
                 {
@@ -2636,7 +2636,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdateAdvanceTaxPurchaseResult Exception: " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdateAdvanceTaxPurchaseResult Exception: " + ex.Message);
                 }
                 finally
                 {
@@ -2663,7 +2663,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdateAdvanceTaxPurchaseResult Exception: " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdateAdvanceTaxPurchaseResult Exception: " + ex.Message);
                 }
                 finally
                 {
@@ -2691,7 +2691,7 @@ namespace GST_API_WindowsService
                 }
                 catch (Exception ex)
                 {
-                    GSTUtility.UtilityFunction.WriteErrorLog("BaseDALC => UpdateAdvanceTaxPurchaseResult Exception: " + ex.Message);
+                    UtilityFunction.WriteErrorLog("BaseDALC => UpdateAdvanceTaxPurchaseResult Exception: " + ex.Message);
                 }
                 finally
                 {

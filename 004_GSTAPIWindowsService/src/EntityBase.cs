@@ -1,7 +1,7 @@
 using System;
 using System.Data;
 
-namespace GST_API_WindowsService
+namespace GSTEntity
 {
     /// <summary>
     /// Base for list-like entities that walk their items with a cursor; Position -1 means before

@@ -14,7 +14,7 @@ using BrasatiaException;
 using System.IO;
 using System.Runtime.Serialization;
 using System.Runtime.Serialization.Formatters.Binary;
-using Web.Ziper.BZip2;
+using static Web.Ziper.BZip2;
 using Web.Ziper;
 using Newtonsoft.Json;
 using System.Net.Http;
@@ -292,7 +292,7 @@ namespace GST_API_WindowsService
             DataSet dsAdvancepurchaseerrorlist = new DataSet();
             try
             {
-                string query = "Select Id as ID,LineItemCode as RowId,ErrorMsg AS Reason,ModifyDate AS SyncOn,IsSuccess AS Status from gst_advancetaxpurchase where IsRead=0 ";
+                string query = "Select Id as ID,LineItemCode as RowId,ErrorMsg AS Reason,ModifyDate AS SyncOn,IsSuccess AS Status from gst_advancetaxPurchase where IsRead=0 ";
                 dsAdvancepurchaseerrorlist = GetDataSet(query);
             }
             catch (Exception ex)
@@ -306,6 +306,12 @@ namespace GST_API_WindowsService
         public List<Push_ErrorList> ErrorList { get; set; }
         public string Error { get; set; }
     }
+}
+
+namespace GSTEntity
+{
+    using GST_API_WindowsService;
+
     public class Push_ErrorList
     {
         public string InvoiceNo { get; set; }

@@ -11,6 +11,7 @@ using System.Net.Http;
 using System.Net.Http.Headers;
 using System.Threading.Tasks;
 using BrasatiaException;
+using GSTEntity;
 
 namespace GST_API_WindowsService
 {
@@ -1266,7 +1267,7 @@ namespace GST_API_WindowsService
                 System.Xml.XmlNode nodeTemp = xmlSettingdoc.SelectSingleNode("ServerConfig/BaseAddress");
                 if (nodeTemp != null)
                 {
-                    BaseAddress = GSTUtility.UtilityFunction.DBNullToStr(nodeTemp.InnerText);
+                    BaseAddress = UtilityFunction.DBNullToStr(nodeTemp.InnerText);
                 }
             }
             return BaseAddress;
@@ -1287,7 +1288,7 @@ namespace GST_API_WindowsService
                 System.Xml.XmlNode nodeTemp = xmlSettingdoc.SelectSingleNode("ServerConfig/Authorization");
                 if (nodeTemp != null)
                 {
-                    Authorization = GSTUtility.UtilityFunction.DBNullToStr(nodeTemp.InnerText);
+                    Authorization = UtilityFunction.DBNullToStr(nodeTemp.InnerText);
                 }
             }
             return Authorization;

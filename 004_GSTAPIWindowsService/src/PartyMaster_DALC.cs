@@ -49,7 +49,7 @@ namespace GST_API_WindowsService
         /// Writes through a new instance rather than this one. Errors come back through the
         /// webexception reference.
         /// </summary>
-        public bool InsertPartyMaster_DALC(byte[] bData, ref WebtelException.WebtelException webexception)
+        public bool InsertPartyMaster_DALC(byte[] bData, ref BrasatiaException.BrasatiaException webexception)
         {
             bool result = false;
             List<EntityPChild> lstUpdate = EntityPChild.GetByteList(bData);

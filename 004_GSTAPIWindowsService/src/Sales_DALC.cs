@@ -55,7 +55,7 @@ namespace GST_API_WindowsService
         /// Decodes the byte payload into entities and writes them through a new instance. Failure
         /// details are passed back through webexception.
         /// </summary>
-        public bool InsertSaleRegister_DALC(byte[] bData, ref WebtelException.WebtelException webexception)
+        public bool InsertSaleRegister_DALC(byte[] bData, ref BrasatiaException.BrasatiaException webexception)
         {
             bool result = false;
             List<EntityPChild> lstUpdate = EntityPChild.GetByteList(bData);

@@ -68,5 +68,14 @@ namespace GST_API_WindowsService
             return strRet;
         }
 
+        /// <summary>
+        /// Returns 0 for null or DBNull, otherwise the value as a double.
+        /// </summary>
+        public static double DBNullTodouble(object Value)
+        {
+            if (Value == null || Information.IsDBNull(Value)) return 0;
+            return Convert.ToDouble(Value);
+        }
+
     }
 }

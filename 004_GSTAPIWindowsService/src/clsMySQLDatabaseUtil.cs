@@ -259,7 +259,7 @@ namespace GST_API_WindowsService
                     XmlNode Type = doc.SelectSingleNode("ServerConfig/DatabaseType");
                     if (Type != null)
                     {
-                        if (GSTUtility.UtilityFunction.DBNullToStr(Type.InnerText) == "1")
+                        if (UtilityFunction.DBNullToStr(Type.InnerText) == "1")
                         {
                             XmlNode Node = doc.SelectSingleNode("ServerConfig/SQLString");
                             if (Node != null)
@@ -274,7 +274,7 @@ namespace GST_API_WindowsService
                             // every field empty.
                             retvalue = "Data Source=" + SystemIP + ";Initial Catalog=" + DataBaseName + ";User Id=" + UserName + ";Password=" + Password + ";Integrated Security=False;Connection Timeout=180;";
                         }
-                        else if (GSTUtility.UtilityFunction.DBNullToStr(Type.InnerText) == "2")
+                        else if (UtilityFunction.DBNullToStr(Type.InnerText) == "2")
                         {
                             XmlNode Node = doc.SelectSingleNode("ServerConfig/MYSQLString");
                             if (Node != null)

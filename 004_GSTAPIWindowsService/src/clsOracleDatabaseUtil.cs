@@ -253,7 +253,7 @@ namespace GST_API_WindowsService
                     XmlNode Type = doc.SelectSingleNode("ServerConfig/DatabaseType");
                     if (Type != null)
                     {
-                        if (GSTUtility.UtilityFunction.DBNullToStr(Type.InnerText) == "1")
+                        if (UtilityFunction.DBNullToStr(Type.InnerText) == "1")
                         {
                             XmlNode Node = doc.SelectSingleNode("ServerConfig/SQLString");
                             if (Node != null)
@@ -266,7 +266,7 @@ namespace GST_API_WindowsService
 
                             retvalue = "Data Source=" + SystemIP + ";Initial Catalog=" + DataBaseName + ";User Id=" + UserName + ";Password=" + Password + ";Integrated Security=False;Connection Timeout=180;";
                         }
-                        else if (GSTUtility.UtilityFunction.DBNullToStr(Type.InnerText) == "2")
+                        else if (UtilityFunction.DBNullToStr(Type.InnerText) == "2")
                         {
                             XmlNode Node = doc.SelectSingleNode("ServerConfig/MYSQLString");
                             if (Node != null)
@@ -279,7 +279,7 @@ namespace GST_API_WindowsService
                             }
                             retvalue = "Server=" + SystemIP + ";Database=" + DataBaseName + ";User ID=" + UserName + ";Password=" + Password + ";Pooling=true;Max Pool Size=30;Min Pool Size=5;Port=" + Port;
                         }
-                        else if (GSTUtility.UtilityFunction.DBNullToStr(Type.InnerText) == "4") //Oracle
+                        else if (UtilityFunction.DBNullToStr(Type.InnerText) == "4") //Oracle
                         {
                             XmlNode Node = doc.SelectSingleNode("ServerConfig/ORACLEString");
                             if (Node != null)
