@@ -9,7 +9,7 @@ namespace GST.Tests
     {
         const string Project = "003_GSTSETUPIIS/example";
 
-        static string Mysql(string sql)
+        internal static string Mysql(string sql)
         {
             var p = Process.Start(new ProcessStartInfo("mysql", "-h 127.0.0.1 -u root -pgst -N -e \"" + sql + "\"") { UseShellExecute = false, RedirectStandardOutput = true });
             string output = p.StandardOutput.ReadToEnd();

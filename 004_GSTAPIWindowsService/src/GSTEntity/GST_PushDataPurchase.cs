@@ -1,61 +1,16 @@
 using System;
-using MySql.Data.MySqlClient;
 using Newtonsoft.Json;
 
 namespace GSTEntity
 {
     /// <summary>
-    /// A line of a purchase invoice in the purchase register: a row of gst_purchaseregistermaster
-    /// as the source API serves it. The properties are its JSON names and the table's columns;
-    /// JsonObject opts them in, since the base's DataContract would leave Json.NET filling none. ID
-    /// is the table's key, 0 for a row not yet stored.
+    /// A line of a purchase invoice: a row of gst_purchaseregistermaster as the source API serves it,
+    /// the columns of a sale line and the supplier's and input tax credit's.
     /// </summary>
     [Serializable]
     [JsonObject(MemberSerialization.OptOut)]
-    public class GST_PushDataPurchase : EntityBaseNew
+    public class GST_PushDataPurchase : GST_PushDataSale
     {
-        public long ID { get; set; }
-        public string PartyCode { get; set; }
-        public string InvoiceNo { get; set; }
-        public DateTime? Date { get; set; }
-        public decimal Value { get; set; }
-        public string HSNCode { get; set; }
-        public decimal TaxableValue { get; set; }
-        public decimal IGSTRate { get; set; }
-        public decimal IGSTValue { get; set; }
-        public decimal CGSTRate { get; set; }
-        public decimal CGSTValue { get; set; }
-        public decimal SGSTRate { get; set; }
-        public decimal SGSTValue { get; set; }
-        public decimal CESSRate { get; set; }
-        public decimal CESSValue { get; set; }
-        public string ItemType { get; set; }
-        public string SupplyType { get; set; }
-        public string POS { get; set; }
-        public string ReverseCharge { get; set; }
-        public string ProvisionalAssessment { get; set; }
-        public string ShippingBillNo { get; set; }
-        public DateTime? ShippingBillDate { get; set; }
-        public string State { get; set; }
-        public string GSTIN { get; set; }
-        public string BusVerticalCode { get; set; }
-        public string UnitCode { get; set; }
-        public int Year { get; set; }
-        public int Month { get; set; }
-        public string LineItemCode { get; set; }
-        public string EcomGSTIN { get; set; }
-        public decimal ItemQuantity { get; set; }
-        public string UQC { get; set; }
-        public string PortCode { get; set; }
-        public string VoucherNo { get; set; }
-        public DateTime? VoucherDate { get; set; }
-        public string VoucherType { get; set; }
-        public string ItemName { get; set; }
-        public int MismatchFlag { get; set; }
-        public string ItemHead { get; set; }
-        public string PartyUnitCode { get; set; }
-        public string PartyGSTIN { get; set; }
-        public int IsModified { get; set; }
         public int IsImplaneded { get; set; }
         public string PartyName { get; set; }
         public string PartyUIN { get; set; }
@@ -66,16 +21,6 @@ namespace GSTEntity
         public override string GetTableName()
         {
             return "gst_purchaseregistermaster";
-        }
-
-        public override long GetId()
-        {
-            return ID;
-        }
-
-        public override MySqlDbType CurrObjMySqlDbType(string PropertyName)
-        {
-            return PushColumnType.Of(this, PropertyName);
         }
     }
 }
