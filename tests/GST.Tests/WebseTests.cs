@@ -36,7 +36,7 @@ namespace GST.Tests
             {
                 // The user answers "Unpack Complete" and the list of failed entries with OK.
                 bool started = Repo.WaitFor(() => File.Exists(Path.Combine(app, "started.txt")), 60, () => Screen.Click("OK"));
-                p.Kill();
+                if (!p.HasExited) p.Kill();
                 Assert.True(started, "the configured program was not started");
             }
             Assert.Equal("first", File.ReadAllText(Path.Combine(app, "one.txt")));

@@ -441,6 +441,8 @@ public partial class Frm_ProgressBar : Form
     #endregion
     public void ShowPBar(int MinVal, int MaxVal)
     {
+        // The unpack runs on a worker thread; the bar belongs to the form's thread.
+        if (InvokeRequired) { Invoke(new Action(() => ShowPBar(MinVal, MaxVal))); return; }
         ProgressBar1.Minimum = MinVal;
         ProgressBar1.Maximum = MaxVal;
     }
@@ -453,6 +455,7 @@ public partial class Frm_ProgressBar : Form
     /// </summary>
     public void IncrementPBar(string Msg, int IncBy, int PbarValue = 0)
     {
+        if (InvokeRequired) { Invoke(new Action(() => IncrementPBar(Msg, IncBy, PbarValue))); return; }
         Msglbl.Text = Msg;
         if (PbarValue != 0)
         {
