@@ -154,6 +154,7 @@ namespace IxbeVik
             // Each Append returns the same builder, so these locals all refer to strSQL. The
             // document is built in that one buffer.
             StringBuilder TallyDataXML = strSQL.Append("<?xml version=\"1.0\" standalone='no' ?>" + "\r\n");
+            strSQL.Append("<TallyConfiguration>" + "\r\n");
             StringBuilder serverName = strSQL.Append("<TallyServerName>" + txt_ServerNameFirst.Text + "</TallyServerName>" + "\r\n");
             StringBuilder Port1 = strSQL.Append("<TallyPort1>" + txt_PortFirst.Text + "</TallyPort1>" + "\r\n");
             strSQL.Append("<TallyPath>" + txt_Path.Text + "</TallyPath>" + "\r\n");
