@@ -70,7 +70,7 @@ namespace GSTWebApp
         {
             SqlConnectionStringBuilder builder = new SqlConnectionStringBuilder();
             string compid = System.Configuration.ConfigurationManager.AppSettings["compid"];
-            builder.DataSource = "203.0.113.10";
+            builder.DataSource = ConfigurationManager.AppSettings["DataSource"];
             builder.InitialCatalog = "comp" + compid;
             builder.IntegratedSecurity = false;
             builder.UserID = "sa";
@@ -92,7 +92,7 @@ namespace GSTWebApp
         {
             SqlConnectionStringBuilder builder = new SqlConnectionStringBuilder();
             string compid = System.Configuration.ConfigurationManager.AppSettings["compid"];
-            builder.DataSource = "203.0.113.10";
+            builder.DataSource = ConfigurationManager.AppSettings["DataSource"];
             builder.InitialCatalog = "comp" + compid;
             builder.IntegratedSecurity = false;
             builder.UserID = "sa";
@@ -105,7 +105,7 @@ namespace GSTWebApp
         public static string getconstringmaster()
         {
             SqlConnectionStringBuilder builder = new SqlConnectionStringBuilder();
-            builder.DataSource = "203.0.113.10";
+            builder.DataSource = ConfigurationManager.AppSettings["DataSource"];
             builder.InitialCatalog = "gstmaster";
             builder.IntegratedSecurity = false;
             builder.UserID = "sa";

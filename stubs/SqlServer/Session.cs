@@ -267,7 +267,9 @@ namespace SqlServerStandIn
                     else
                         using (var command = new MySqlCommand(sql, db))
                         {
-                            foreach (var p in parameters) command.Parameters.Add(new MySqlParameter(p.ParameterName, p.Value));
+                            // A decimal keeps its type when it stands as a value of the result (EF's "@p AS [C1]"): with a
+                            // decimal point, MariaDB reads it as DECIMAL, not as an integer.
+                            foreach (var p in parameters) command.Parameters.Add(new MySqlParameter(p.ParameterName, p.Value is decimal d ? d + 0.0m : p.Value));
                             Results(command, doneToken, more);
                         }
                 });

@@ -2,7 +2,7 @@
 // statements and the SQL of Entity Framework's SQL Server providers need: [names] and "names", dbo. and
 // db.dbo. prefixes, TOP n, N'..', GETDATE(), ISNULL, LEN, CHARINDEX, SCOPE_IDENTITY(), @@IDENTITY,
 // @@ROWCOUNT, CAST/CONVERT types, string + concatenation, INFORMATION_SCHEMA.TABLES and sys.databases,
-// statements without semicolons, IF .. ELSE, DB_ID, and EXEC (or a bare procedure name) as CALL.
+// DATEPART, SYSDATETIME, statements without semicolons, IF .. ELSE, DB_ID, and EXEC (or a bare procedure name) as CALL.
 // Rule for names: table and database names (the name after FROM, JOIN, INTO, UPDATE, DELETE, INSERT,
 // TABLE, EXEC, USE) are lower-cased, so the MariaDB schemas name their tables in lower case; other names
 // keep their spelling (MariaDB matches column names in any case).
@@ -28,7 +28,7 @@ namespace SqlServerStandIn
         static readonly Dictionary<string, string> Functions = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase)
         {
             { "getdate", "now" }, { "getutcdate", "utc_timestamp" }, { "isnull", "ifnull" }, { "len", "char_length" },
-            { "charindex", "locate" }, { "newid", "uuid" }, { "scope_identity", "last_insert_id" },
+            { "charindex", "locate" }, { "newid", "uuid" }, { "scope_identity", "last_insert_id" }, { "sysdatetime", "now" },
         };
         static readonly Dictionary<string, string> Variables = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase)
         {
@@ -271,6 +271,14 @@ namespace SqlServerStandIn
                     s[i] = new Node { Kind = 'r', Text = "(select 1 from information_schema.schemata where schema_name = " + Print(s[i + 1].Kids).Trim() + ")", Space = s[i].Space };
                     s.RemoveAt(i + 1);
                 }
+                if (s[i].Is("datepart") && i + 1 < s.Count && s[i + 1].Kind == 'g')
+                {
+                    // DATEPART(part, date) as EXTRACT(part FROM date): year, month, day, hour, minute and second are named alike.
+                    List<Node> k = s[i + 1].Kids;
+                    s[i].Text = "extract";
+                    s[i + 1].Space = false;
+                    s[i + 1].Kids = new[] { k[0], new Node { Kind = 'r', Text = "from", Space = true } }.Concat(k.Skip(2)).ToList();
+                }
                 if (i + 1 < s.Count && s[i + 1].Kind == 'g' && (s[i].Is("cast") || s[i].Is("convert")))
                 {
                     List<Node> k = s[i + 1].Kids;
@@ -302,7 +310,7 @@ namespace SqlServerStandIn
             }
         }
 
-        /// <summary>a + 'b' + c, where any operand is a string literal, becomes concat(a, 'b', c).</summary>
+        /// <summary>a + 'b' + c, where any operand (a name, value, group or CASE .. END) is a string literal, becomes concat(a, 'b', c).</summary>
         static void Concatenate(List<Node> s)
         {
             for (int i = 0; i < s.Count; i++)
@@ -338,7 +346,13 @@ namespace SqlServerStandIn
             if (i >= s.Count) return i;
             Node n = s[i];
             if (n.Kind == 'g' || n.Kind == 's' || n.Kind == 'n' || n.Kind == 'v' || n.Kind == 'r') return i + 1;
-            if (!n.Name) return i;
+            if (n.Is("case"))
+                for (int depth = 0, k = i; k < s.Count; k++)
+                {
+                    if (s[k].Is("case")) depth++;
+                    else if (s[k].Is("end") && --depth == 0) return k + 1;
+                }
+            if (!n.Name || n.Is("case") || n.Is("end")) return i;
             int j = i + 1;
             while (j + 1 < s.Count && s[j].Is(".") && s[j + 1].Name) j += 2;
             if (j < s.Count && s[j].Kind == 'g' && !s[j].Space) j++;

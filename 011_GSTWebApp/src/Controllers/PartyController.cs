@@ -16,6 +16,24 @@ namespace GSTWebApp.Controllers
         GSTContext dbContext;
         string CompId = System.Web.Configuration.WebConfigurationManager.AppSettings["CompId"];
 
+        /// <summary>The clients' premises with their dealer type, where a saved client leads back to.</summary>
+        public ActionResult Index()
+        {
+            dbContext = new GSTContext();
+            List<PartyShow> parties = (from p in dbContext.entPartyMaster.Where(x => x.Delflag == 0)
+                                       join pr in dbContext.entPartyPremise.Where(x => x.Delflag == 0) on p.ID equals pr.PartyMasterID
+                                       join d in dbContext.entPartyDealerTypeMap.Where(x => x.DelFlag == 0) on new { a = pr.PartyMasterID, b = pr.ID } equals new { a = d.PartyId, b = d.PremiseId } into dm
+                                       from d in dm.DefaultIfEmpty()
+                                       join t in dbContext.entDealerTypeMaster on d.DealerTypeId equals t.Id into tm
+                                       from t in tm.DefaultIfEmpty()
+                                       select new { p.ID, PremiseId = pr.ID, p.PartyName, pr.PremiseName, pr.ProvisinalNumber, pr.IsApplicable, pr.ApplicableFrom, t.DealerTypeText })
+                                      .AsEnumerable()
+                                      .Select(s => new PartyShow { PartyId = s.ID, PremiseId = s.PremiseId, PartyName = s.PartyName, PremiseName = s.PremiseName, GSTIN = s.ProvisinalNumber, IsApplicable = s.IsApplicable, ApplicableFrom = s.ApplicableFrom, DealerTypeText = s.DealerTypeText })
+                                      .OrderBy(x => x.PartyName).ToList();
+            ViewBag.Heading = "Client List";
+            return View(parties);
+        }
+
         public ActionResult PartyReturnTypeMap(decimal PartyId, decimal PremiseId)
         {
             List<PartyDealerTypeMap> map = new List<PartyDealerTypeMap>();
