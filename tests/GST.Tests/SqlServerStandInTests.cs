@@ -83,6 +83,21 @@ CREATE PROCEDURE addup(IN a INT, IN b INT, OUT total INT) BEGIN SET total = a + 
         }
 
         [Fact]
+        public void DatePartCaseOperandsOfConcatenationAndDecimalParametersRunAsEntityFrameworkSendsThem()
+        {
+            using (var c = Open())
+            {
+                var command = new SqlCommand("SELECT DATEPART (month, SysDateTime()) AS [C1], [Name] + N' ' + CASE WHEN (Price > 5) THEN N'dear' ELSE N'cheap' END AS [C2], @p AS [C3] FROM [dbo].[Items] WHERE ID = 2", c);
+                command.Parameters.Add("@p", SqlDbType.Decimal).Value = 1m;
+                using (var r = command.ExecuteReader())
+                {
+                    Assert.True(r.Read());
+                    Assert.Equal((DateTime.Now.Month, "pencil cheap", 1m), (r.GetInt32(0), r.GetString(1), r.GetDecimal(2)));
+                }
+            }
+        }
+
+        [Fact]
         public void ADbContextQueryRunsThroughEntityFramework()
         {
             string start = "pen";
