@@ -1,5 +1,7 @@
 using System;
 using System.Collections;
+using System.Data;
+using System.Linq;
 using BrasatiaException;
 using GSTUtility;
 
@@ -43,6 +45,25 @@ namespace GSTDALC
         public static bool CreateMsSqlDatabase(string DatabaseName)
         {
             return GSTD.Modules.CheckLicenseModules_MSSQL(DatabaseName);
+        }
+
+        /// <summary>
+        /// A data class's result as one row whose columns are its tables, each cell the table itself
+        /// (the shape the record reads check: FormartDT(FormartDS(ds).Rows[0][name])).
+        /// </summary>
+        public static DataTable FormartDS(DataSet data)
+        {
+            var formatted = new DataTable();
+            if (data.Tables.Count == 0) return formatted;
+            foreach (DataTable table in data.Tables) formatted.Columns.Add(table.TableName, typeof(DataTable));
+            formatted.Rows.Add(data.Tables.Cast<DataTable>().ToArray<object>());
+            return formatted;
+        }
+
+        /// <summary>A cell of FormartDS's row as its table; an empty table for anything else.</summary>
+        public static DataTable FormartDT(object cell)
+        {
+            return cell as DataTable ?? new DataTable();
         }
 
         public static void SetMasterAndLavel(PartyMasterType MasterType, PartyMasterLavel PartyLevel)

@@ -14,5 +14,11 @@ namespace GSTDALC
 			}
 		    public AssesseeMaster_DALC(int CompID):base(CompID)
 		    {}
+
+		    /// <summary>Saves the organisation's assessees in its own (company) database.</summary>
+		    public bool AddListOfAssessee(System.Collections.Generic.List<GSTEntity.EntityPChild> AssesseeList, ref BrasatiaException.BrasatiaException webexception)
+		    {
+		        return Insert_New(AssesseeList, ref webexception);
+		    }
 		}
 }

@@ -19,6 +19,19 @@ namespace GSTDALC
             return dalc.GetDataSet(new List<string> { CallText(procedure) }, new List<string> { procedure.Split('!')[0] }, ref webexception);
         }
 
+        /// <summary>A report procedure's result sets, its parameters matched by name.</summary>
+        public static DataSet GetDataSet(BaseDALC dalc, string procedure, List<MySql.Data.MySqlClient.MySqlParameter> parameters, ref BrasatiaException.BrasatiaException webexception)
+        {
+            dalc.Renew();
+            return dalc.ExecuteProcedure(procedure, parameters, ref webexception);
+        }
+
+        public static DataSet GetDataSet(BaseDALC dalc, string procedure, List<System.Data.SqlClient.SqlParameter> parameters, ref BrasatiaException.BrasatiaException webexception)
+        {
+            dalc.Renew();
+            return dalc.ExecuteProcedureMsSql(procedure, parameters, ref webexception);
+        }
+
         public static bool Delete(BaseDALC dalc, string procedure, ref BrasatiaException.BrasatiaException webexception)
         {
             return dalc.Delete(CallText(procedure), ref webexception);

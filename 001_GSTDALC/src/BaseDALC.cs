@@ -21,10 +21,10 @@ namespace GSTDALC
     /// WFlag 92 marks success and 1 marks failure.
     /// </summary>
     [Serializable]
-    public class BaseDALC:ICloneable, IEntityInserter
+    public partial class BaseDALC:ICloneable, IEntityInserter
     {
         #region Variable
-        protected WebtelException.WebtelException webex;
+        protected BrasatiaException.BrasatiaException webex;
         protected string mdl_dbname;
         protected clsDatabaseUtil con;
         protected clsMySQLDatabaseUtil mysqlcon;

@@ -2,7 +2,10 @@ using System;
 
 namespace GSTDALC
 {
-    /// <summary>Records outcomes on an error holder for the statement builders.</summary>
+    /// <summary>
+    /// Records outcomes on an error holder for the statement builders and the organisation save: its
+    /// message (pOne after a step that succeeded), the id of the row just saved, and the errors.
+    /// </summary>
     public static class GLOBALFUNCTIONS
     {
         public static void AddException(WebtelException.WebtelException holder, string message)
@@ -14,12 +17,51 @@ namespace GSTDALC
         {
             holder.Message = message;
         }
+
+        public static string pMessage(WebtelException.WebtelException holder)
+        {
+            return holder.Message;
+        }
+
+        /// <summary>Keeps the id of the row just saved (0 after a rollback).</summary>
+        public static void SetException(WebtelException.WebtelException holder, long id)
+        {
+            holder.InsertedId = id;
+        }
+
+        public static long GetExceptionTypeID(WebtelException.WebtelException holder)
+        {
+            return holder.InsertedId;
+        }
+
+        public static void SetExceptionCaption(WebtelException.WebtelException holder, string caption)
+        {
+            holder.funname = caption;
+        }
+
+        /// <summary>A count read with ExecuteScalar; 0 for no value.</summary>
+        public static int pReturnReadMethod(object value)
+        {
+            return GSTUtility.UtilityFunction.DBNullToint(value);
+        }
+
+        /// <summary>The data class of an application's (company's) own database.</summary>
+        public static BaseDALC pReturnTransactionStatusUsingApplication(int applicationId)
+        {
+            return new AssesseeMaster_DALC(applicationId);
+        }
     }
 
     public static class GlobalVariableNew
     {
         /// <summary>Stored in place of a blank text value.</summary>
         public static readonly object pFlagNull = DBNull.Value;
+        /// <summary>The message of a step that succeeded.</summary>
+        public const string pOne = "1";
+        public const string pDefaultExceptionMessage = ValidationsNew.pDefaultExceptionMessage;
+        public const GSTUtility.DatabaseType MySql = GSTUtility.DatabaseType.mysql;
+        /// <summary>The other engine, which the data layer reaches through SqlClient.</summary>
+        public const GSTUtility.DatabaseType OLEDb = GSTUtility.DatabaseType.mssql;
     }
 
     public static class ValidationsNew

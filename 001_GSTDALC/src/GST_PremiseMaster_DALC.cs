@@ -218,7 +218,7 @@ namespace GSTDALC
                 clsMySQLDatabaseUtil mySQLDatabaseUtil = DatabaseConnection.DBase(Queryhelper.GetConnectionString());
                 try
                 {
-                    if (mySQLDatabaseUtil.OpenDB())
+                    if (mySQLDatabaseUtil.mysqlConnectionOpen())
                     {                        
                         MySqlCommand sqlCommand = Queryhelper.GetMySQLCommand();
                         sqlCommand.CommandType = CommandType.StoredProcedure;
@@ -228,7 +228,7 @@ namespace GSTDALC
                         int count = Convert.ToInt32(mySQLDatabaseUtil.ExecuteScalar(sqlCommand));
                         // The connection is closed only on the success path. If ExecuteScalar
                         // throws, CloseDB is not reached.
-                        mySQLDatabaseUtil.CloseDB();
+                        mySQLDatabaseUtil.mysqlConnectionClose();
                         sqlCommand = null;
                         if (count > Constants.Zero_Value)
                         {
@@ -245,7 +245,7 @@ namespace GSTDALC
                 clsDatabaseUtil sqlDatabaseUtil = DBUtilConnecton.DBase(Queryhelper.GetConnectionString());
                 try
                 {
-                    if (sqlDatabaseUtil.OpenDB())
+                    if (sqlDatabaseUtil.Open())
                     {
                         SqlCommand sqlCommand = Queryhelper.GetNpOracleCommand();
                         sqlCommand.CommandType = CommandType.StoredProcedure;
@@ -254,7 +254,7 @@ namespace GSTDALC
                         // here.
                         sqlCommand.Parameters.AddWithValue(Constants.MySql_Param_Q_Type, Queries.CheckPremiseExistForAuditor);
                         int count = Convert.ToInt32(sqlDatabaseUtil.ExecuteScalar(sqlCommand));
-                        sqlDatabaseUtil.CloseDB();
+                        sqlDatabaseUtil.Close();
                         sqlCommand = null;
                         if (count > Constants.Zero_Value)
                         {
@@ -280,7 +280,7 @@ namespace GSTDALC
                 clsMySQLDatabaseUtil mySQLDatabaseUtil = DatabaseConnection.DBase(Queryhelper.GetConnectionString());
                 try
                 {
-                    if (mySQLDatabaseUtil.OpenDB())
+                    if (mySQLDatabaseUtil.mysqlConnectionOpen())
                     {
                         MySqlCommand sqlCommand = Queryhelper.GetMySQLCommand();
                         sqlCommand.CommandType = CommandType.StoredProcedure;
@@ -288,7 +288,7 @@ namespace GSTDALC
                         int count = Convert.ToInt32(mySQLDatabaseUtil.ExecuteScalar(sqlCommand));
                         // The CloseDB result is stored but never read, so a failed close has no
                         // effect on the outcome.
-                        bool flag = mySQLDatabaseUtil.CloseDB();
+                        bool flag = mySQLDatabaseUtil.mysqlConnectionClose();
                         sqlCommand = null;
                         if (count > Constants.Zero_Value)
                         {
@@ -305,13 +305,13 @@ namespace GSTDALC
                 clsDatabaseUtil sqlDatabaseUtil = DBUtilConnecton.DBase(Queryhelper.GetConnectionString());
                 try
                 {
-                    if (sqlDatabaseUtil.OpenDB())
+                    if (sqlDatabaseUtil.Open())
                     {
                         SqlCommand sqlCommand = Queryhelper.GetNpOracleCommand();
                         sqlCommand.CommandType = CommandType.StoredProcedure;
                         sqlCommand.Parameters.AddWithValue(Constants.MySql_Param_Q_Type, Queries.CheckPremiseExistForAuditor);
                         int count = Convert.ToInt32(sqlDatabaseUtil.ExecuteScalar(sqlCommand));
-                        bool flag = sqlDatabaseUtil.CloseDB();
+                        bool flag = sqlDatabaseUtil.Close();
                         sqlCommand = null;
                         if (count > Constants.Zero_Value)
                         {

@@ -309,6 +309,16 @@ namespace GSTDALC
             return IsClose;
         }
 
+        // The organisation check's way of driving a connection helper: the helper is the first argument.
+        public static bool OpenSqlConn(clsDatabaseUtil util) { return util.Open(); }
+        public static bool CloseSqlConn(clsDatabaseUtil util) { return util.Close(); }
+
+        /// <summary>Runs the command as the named method does: ExecuteNonQuery (rows affected) or ExecuteScalar.</summary>
+        public static object ExecSqlCommand(clsDatabaseUtil util, SqlCommand command, string method)
+        {
+            return method == "ExecuteScalar" ? util.ExecuteScalar(command) : util.ExecuteNonQuery(command);
+        }
+
         public static bool CreateSQLConnection(string DatabaseName)
         {
             return CreateSQLConnection(GetConnectionString(DatabaseName), DatabaseName);

@@ -262,6 +262,19 @@ namespace GSTDALC
         /// Registration test-opens the connection once, so this returns false when the server is
         /// unreachable or the credentials are rejected.
         /// </summary>
+        // The organisation save's way of driving a connection helper: the helper is the first argument.
+        public static bool OpenMySqlConn(clsMySQLDatabaseUtil util) { return util.mysqlConnectionOpen(); }
+        public static bool BeginMySqlTran(clsMySQLDatabaseUtil util) { return util.mysqlBeginTransaction(); }
+        public static bool CommitMySqlTran(clsMySQLDatabaseUtil util) { return util.mysqlCommit(); }
+        public static bool RollbackMySqlTran(clsMySQLDatabaseUtil util) { return util.mysqlRollback(); }
+        public static bool CloseMySqlConn(clsMySQLDatabaseUtil util) { return util.mysqlConnectionClose(); }
+
+        /// <summary>Runs the command as the named method does: ExecuteNonQuery (rows affected) or ExecuteScalar.</summary>
+        public static object ExecMySqlCommand(clsMySQLDatabaseUtil util, MySqlCommand command, string method)
+        {
+            return method == "ExecuteScalar" ? util.ExecuteScalar(command) : util.ExecuteNonQuery(command);
+        }
+
         public static bool CreateMySQLConnection(string DatabaseName)
         {
             return AddMSSQLConnectionData(GetMySqlConnectionString(DatabaseName), DatabaseName);

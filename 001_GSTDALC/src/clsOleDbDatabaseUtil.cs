@@ -252,7 +252,7 @@ namespace GSTDALC
 
         #region "Open/Begin Transaction Command"
 
-        public bool OpenConnection()
+        public bool Open()
         {
             bool flag = false;
 
@@ -376,7 +376,7 @@ namespace GSTDALC
         /// Closing does not end a pending transaction. The provider rolls it back when the
         /// connection is disposed.
         /// </summary>
-        public bool CloseConnection()
+        public bool Close()
         {
             bool flag = false;
             if (ConOpened)
@@ -435,6 +435,12 @@ namespace GSTDALC
                 ConnectionTable.Clear();
             }
             return AddMSSQLConnectionData(localConnectionString, DatabaseName);
+        }
+
+        /// <summary>Registers an Access (Jet) file under its name, test-opening it first.</summary>
+        public static bool CreateAccessConnection(string Path, string UserName, string Password, string DatabaseName)
+        {
+            return AddMSSQLConnectionData("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Path + "\\" + DatabaseName + ";User ID=" + UserName + ";Password=" + Password + ";", DatabaseName);
         }
 
         private static bool AddMSSQLConnectionData(string localconnstr, string name)
@@ -521,7 +527,7 @@ namespace GSTDALC
             return ds;
         }
 
-        public DataSet GetDataSetByQueries(OleDbCommand Command, List<string> Querylist, List<string> QueryTableName)
+        public DataSet GetDataSet(OleDbCommand Command, List<string> Querylist, List<string> QueryTableName)
         {
             DataSet ds = new DataSet();
             if (ConOpened)

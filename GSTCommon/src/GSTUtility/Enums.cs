@@ -3,18 +3,18 @@ namespace GSTUtility
     /// <summary>
     /// The database engine the data layer talks to. The files spell each engine several ways; every
     /// spelling of one engine has the same value, so a type set under one name compares equal under
-    /// the others.
+    /// the others. The data classes that test the number take 1 for MySQL and 2 for SQL Server.
     /// </summary>
     public enum DatabaseType
     {
-        mssql = 1,
-        MSSQL = 1,
-        MSSqlServer = 1,
-        MsSql2005 = 1,
-        mysql = 2,
-        MySql = 2,
-        MYSQL = 2,
-        MySQL = 2,
+        mysql = 1,
+        MySql = 1,
+        MYSQL = 1,
+        MySQL = 1,
+        mssql = 2,
+        MSSQL = 2,
+        MSSqlServer = 2,
+        MsSql2005 = 2,
         SYBASE = 3
     }
 
