@@ -216,7 +216,7 @@ namespace GSTDALC
             return ds;
         }
         /// <summary>
-        /// Always returns false: the rows the query finds are never read into result.
+        /// True when the assessee and premise hold an advance other than Id.
         /// </summary>
         public bool CheckIfAdvanceExists(double AssesseeId, double PremiseId, int Fyear, int MonthId, double Id, ref BrasatiaException.BrasatiaException webexception)
         {
@@ -230,6 +230,7 @@ namespace GSTDALC
                 this.dictWhereParams.Add("@whereparam1", "Where  A.Id <>" + Id + " and A.AssesseeId=" + AssesseeId + " and A.PremiseId=" + PremiseId + "");
                 this.dictWhereParams.Add("@whereparam2", "Where  A.Id <>" + Id + " and A.AssesseeId=" + AssesseeId + " and A.PremiseId=" + PremiseId + "");
                 ds = base.SelectQueryDataSet(this.dictWhereParams, "[SP_GetAdvanceTaxImp]", ref webexception);
+                result = ds.Tables.Count > 0 && ds.Tables[0].Rows.Count > 0;
                 webex.funname = Global.FILE_FUNCTION_SUCC;
             }
             catch (Exception ex)

@@ -16,10 +16,14 @@ namespace GST.Tests
     /// database checks are behind it, against the MariaDB that .ci/run starts. Each test uses a database of
     /// its own, with the part's schema (001_GSTDALC/db/gst.sql).
     /// </summary>
+    [Collection("001 data layer")]
     public class Part001Tests
     {
-        /// <summary>Creates the database afresh with the schema, registers its connection and makes it the application's.</summary>
-        static void UseDatabase(string database)
+        /// <summary>
+        /// Creates the database afresh with the part's schema (001_GSTDALC/db), registers its connection and makes
+        /// it the application's, as the server program does. The 001 tests share that setting, so they run one at a time.
+        /// </summary>
+        internal static void CreateDatabase(string database)
         {
             clsSQLServer.ApplicationServerName = "127.0.0.1";
             clsSQLServer.Userid = "root";
@@ -29,12 +33,20 @@ namespace GST.Tests
                 connection.Open();
                 new MySqlCommand("DROP DATABASE IF EXISTS " + database + "; CREATE DATABASE " + database, connection).ExecuteNonQuery();
                 connection.ChangeDatabase(database);
-                new MySqlScript(connection, File.ReadAllText(Path.Combine(Repo.Root, "001_GSTDALC/db/gst.sql"))).Execute();
-                new MySqlCommand("insert into gst_partymaster (AssesseeID, PremiseID, PartyCode, DealerName) values (1, 2, 'P1', 'Asha'), (1, 2, 'P2', 'Bharat'), (1, 3, 'P3', 'Chetan')", connection).ExecuteNonQuery();
+                foreach (string schema in new[] { "gst.sql", "registers.sql" })
+                    new MySqlScript(connection, File.ReadAllText(Path.Combine(Repo.Root, "001_GSTDALC/db", schema))).Execute();
             }
             Assert.True(clsMySQLDatabaseUtil.CreateMySQLConnection(database));
             Commonvariables.MYSQLDBNAME = database;
             ApplicationRegistration_DALC.SetDBType(DatabaseType.MySQL);
+        }
+
+        static void UseDatabase(string database)
+        {
+            CreateDatabase(database);
+            Part001Registers.Put("gst_partymaster", new { AssesseeID = 1, PremiseID = 2, PartyCode = "P1", DealerName = "Asha" });
+            Part001Registers.Put("gst_partymaster", new { AssesseeID = 1, PremiseID = 2, PartyCode = "P2", DealerName = "Bharat" });
+            Part001Registers.Put("gst_partymaster", new { AssesseeID = 1, PremiseID = 3, PartyCode = "P3", DealerName = "Chetan" });
         }
 
         static DataTable Parties(ref BrasatiaException.BrasatiaException ex)
