@@ -47,7 +47,8 @@ namespace GSTDALC.Example
             new BaseDALC().Insert_New(new List<EntityPChild> { party }, ref ex);
             Console.WriteLine("entity save: flag " + ex.WFlag + ", " + ex.Message + " (its statement text rests on the hidden string table, README.md)");
 
-            Console.WriteLine("parties put in directly: " + PutParty("P1", "Asha Traders") + ", " + PutParty("P2", "Bharat Steels"));
+            Console.WriteLine("parties put in directly: " + Registers.Put("gst_partymaster", new { AssesseeID = 1, PremiseID = 2, PartyCode = "P1", DealerName = "Asha Traders" })
+                + ", " + Registers.Put("gst_partymaster", new { AssesseeID = 1, PremiseID = 2, PartyCode = "P2", DealerName = "Bharat Steels" }));
             Print("read back with GetDataSet", new BaseDALC().GetDataSet(new List<string> { "select ID, PartyCode, DealerName from gst_partymaster order by ID" }, new List<string> { "gst_partymaster" }, ref ex));
 
             long id = Convert.ToInt64(new PartyMaster_DALC().CheckPartyExist("P1", ref ex).Tables[0].Rows[0]["ID"]);
@@ -74,6 +75,8 @@ namespace GSTDALC.Example
             byte[] zip = update.Get_ZipFile("GSTBLLApp.ZIP", ref lu);
             update.CreateTempFolder(ref lu);
             Console.WriteLine("live update: served " + zip.Length + " bytes (" + lu.Get_ExceptionNumber() + "), stored back: " + update.Set_ZipFile(zip, "GSTBLLApp.ZIP", ref lu));
+
+            Registers.Run();
         }
 
         static void CreateDatabase(string database)
@@ -81,22 +84,10 @@ namespace GSTDALC.Example
             using (var connection = new MySqlConnection(MySqlConnectionString("")))
             {
                 connection.Open();
-                new MySqlCommand("CREATE DATABASE IF NOT EXISTS `" + database + "`", connection).ExecuteNonQuery();
+                new MySqlCommand("DROP DATABASE IF EXISTS `" + database + "`; CREATE DATABASE `" + database + "`", connection).ExecuteNonQuery();
                 connection.ChangeDatabase(database);
-                new MySqlScript(connection, File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "db", "gst.sql"))).Execute();
-            }
-        }
-
-        static int PutParty(string code, string name)
-        {
-            using (var connection = new MySqlConnection(clsMySQLDatabaseUtil.GetMySqlConnectionString(clconstException.Commonvariables.MYSQLDBNAME)))
-            {
-                connection.Open();
-                var command = new MySqlCommand("insert into gst_partymaster (AssesseeID, PremiseID, PartyCode, DealerName) values (1, 2, @code, @name)", connection);
-                command.Parameters.AddWithValue("@code", code);
-                command.Parameters.AddWithValue("@name", name);
-                command.ExecuteNonQuery();
-                return (int)command.LastInsertedId;
+                foreach (string schema in new[] { "gst.sql", "registers.sql" })
+                    new MySqlScript(connection, File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "db", schema))).Execute();
             }
         }
 
