@@ -786,6 +786,10 @@ END$$
 CREATE PROCEDURE Print_GSTR1Report(IN Month2 INT, IN Year1 INT, IN state VARCHAR(10), IN iAssessmentID BIGINT, IN iPremiseID BIGINT)
   CALL GSTR1_Invoices(iAssessmentID, iPremiseID, Year1, Month2, 1, 0)$$
 
+-- The entry date of an issued invoice as the invoice lists show it (GST_InvoicesIssued_DALC).
+CREATE FUNCTION DocDtFormat(pDate VARCHAR(20)) RETURNS VARCHAR(20) DETERMINISTIC
+  RETURN DATE_FORMAT(STR_TO_DATE(pDate, '%Y%m%d'), '%d-%m-%Y')$$
+
 CREATE PROCEDURE Insertgst_3boutsuptoreverse(
   IN pi_month INT, IN pi_year INT, IN pi_statecode VARCHAR(10), IN pi_gstassessee_id BIGINT, IN pi_gstpremise_id
   BIGINT, IN pi_a_totaltaxval DECIMAL(18,2), IN pi_a_inttax DECIMAL(18,2), IN pi_a_centax DECIMAL(18,2), IN

@@ -283,11 +283,8 @@ namespace GSTDALC
         /// <summary>A statement of a class that holds a WebtelException; true when it changed rows.</summary>
         protected bool PostMySql(string Query, ref WebtelException.WebtelException webexception)
         {
-            BrasatiaException.BrasatiaException holder = DALCHolder.Of(webexception);
             Renew();
-            bool result = Delete(Query, ref holder);
-            webexception = holder;
-            return result;
+            return DALCHolder.With(ref webexception, (ref BrasatiaException.BrasatiaException holder) => Delete(Query, ref holder));
         }
 
         #region named queries (challans, company, distribution, computation list)

@@ -292,6 +292,7 @@ namespace GSTDALC
     /// The data classes' utility objects: empty results and query lists, SQL literals, outcome
     /// messages, and the reads of the classes that hold a WebtelException.
     /// </summary>
+    [Serializable]
     public class DALCUtility
     {
         public static readonly DALCUtility Instance = new DALCUtility();
@@ -335,20 +336,25 @@ namespace GSTDALC
         /// <summary>The named queries of a class that holds a WebtelException.</summary>
         public DataSet getDataSet(BaseDALC dalc, Dictionary<string, string> queries, ref WebtelException.WebtelException webexception)
         {
-            BrasatiaException.BrasatiaException holder = DALCHolder.Of(webexception);
             dalc.Renew();
-            DataSet result = dalc.GetDataSet(queries, ref holder);
-            webexception = holder;
-            return result;
+            return DALCHolder.With(ref webexception, (ref BrasatiaException.BrasatiaException holder) => dalc.GetDataSet(queries, ref holder));
         }
     }
 
     static class DALCHolder
     {
-        /// <summary>The holder as the base operations take it: itself, or a new one that takes its place.</summary>
-        internal static BrasatiaException.BrasatiaException Of(WebtelException.WebtelException holder)
+        internal delegate T Operation<T>(ref BrasatiaException.BrasatiaException holder);
+
+        /// <summary>
+        /// Runs a base operation for a class that holds a WebtelException: with the holder itself, or with a
+        /// new one that then takes its place.
+        /// </summary>
+        internal static T With<T>(ref WebtelException.WebtelException webexception, Operation<T> operation)
         {
-            return holder as BrasatiaException.BrasatiaException ?? new BrasatiaException.BrasatiaException();
+            BrasatiaException.BrasatiaException holder = webexception as BrasatiaException.BrasatiaException ?? new BrasatiaException.BrasatiaException();
+            T result = operation(ref holder);
+            webexception = holder;
+            return result;
         }
     }
 
@@ -398,10 +404,7 @@ namespace GSTDALC
 
         public static DataSet GetDataset(BaseDALC dalc, string procedure, List<MySqlParameter> parameters, ref WebtelException.WebtelException webexception)
         {
-            BrasatiaException.BrasatiaException holder = DALCHolder.Of(webexception);
-            DataSet result = BaseDAC.GetDataSet(dalc, procedure, parameters, ref holder);
-            webexception = holder;
-            return result;
+            return DALCHolder.With(ref webexception, (ref BrasatiaException.BrasatiaException holder) => BaseDAC.GetDataSet(dalc, procedure, parameters, ref holder));
         }
     }
 
@@ -414,10 +417,7 @@ namespace GSTDALC
 
         public static DataSet GetDataset(BaseDALC dalc, string procedure, List<SqlParameter> parameters, ref WebtelException.WebtelException webexception)
         {
-            BrasatiaException.BrasatiaException holder = DALCHolder.Of(webexception);
-            DataSet result = BaseDAC.GetDataSet(dalc, procedure, parameters, ref holder);
-            webexception = holder;
-            return result;
+            return DALCHolder.With(ref webexception, (ref BrasatiaException.BrasatiaException holder) => BaseDAC.GetDataSet(dalc, procedure, parameters, ref holder));
         }
     }
 
