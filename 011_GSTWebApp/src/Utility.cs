@@ -23,6 +23,7 @@ namespace GSTWebApp
         
         #region GlobalVariables
         public const string Encriptdecriptkey = "CHANGEME";
+        public static string serverIP = ConfigurationManager.AppSettings["DataSource"];
         #endregion
 
         public string Decrypt(string stringToDecrypt, string sEncryptionKey)
@@ -220,7 +221,7 @@ namespace GSTWebApp
 
             try
             {
-                SmtpClient smtp = new SmtpClient("mail.brasatia.example");
+                SmtpClient smtp = new SmtpClient(ConfigurationManager.AppSettings["MailHost"], Convert.ToInt32(ConfigurationManager.AppSettings["MailPort"] ?? "25"));
                 string fromMail = System.Configuration.ConfigurationManager.AppSettings["fromMail"];
                 string pass = System.Configuration.ConfigurationManager.AppSettings["pass"];
                 NetworkCredential credentials = new NetworkCredential(fromMail, pass);
@@ -499,6 +500,35 @@ namespace GSTWebApp
 
         }
             #endregion
+
+        #region page helpers
+
+        /// <summary>The text with each run of white space made one space, trimmed.</summary>
+        public static string RemoveWhiteSpace(string text)
+        {
+            return text == null ? null : System.Text.RegularExpressions.Regex.Replace(text, @"\s+", " ").Trim();
+        }
+
+        /// <summary>A script that shows the message, then opens the page at url.</summary>
+        public static string AlertAndGo(string msg, string url)
+        {
+            return "alert(" + JsonConvert.ToString(msg) + "); window.location.href = " + JsonConvert.ToString(url) + ";";
+        }
+
+        /// <summary>The IsVerified flag of the party premises' verification (VerificationGST), 0 when it has none.</summary>
+        public static int IsVerified(decimal partyId, decimal premiseId)
+        {
+            using (SqlConnection con = new SqlConnection(getconstring()))
+            {
+                SqlCommand cmd = new SqlCommand("SELECT IsVerified FROM VerificationGST WHERE PartyMasterID = @PartyId AND PremiseID = @PremiseId", con);
+                cmd.Parameters.AddWithValue("@PartyId", partyId);
+                cmd.Parameters.AddWithValue("@PremiseId", premiseId);
+                con.Open();
+                return Convert.ToInt32(cmd.ExecuteScalar() ?? 0);
+            }
+        }
+
+        #endregion
 
         #region dealer
 

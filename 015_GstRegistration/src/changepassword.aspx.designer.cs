@@ -1,0 +1,10 @@
+// The controls of the page's markup that its code uses (the designer declarations no file held).
+namespace GstRegistration
+{
+    public partial class changepassword
+    {
+        protected global::System.Web.UI.HtmlControls.HtmlGenericControl header;
+        protected global::System.Web.UI.HtmlControls.HtmlGenericControl msg;
+        protected global::System.Web.UI.HtmlControls.HtmlInputText txtUserId;
+    }
+}
