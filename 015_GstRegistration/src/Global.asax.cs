@@ -12,6 +12,7 @@ namespace GstRegistration
         {
             // TLS 1.2
             System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12;
+            EntityResources.Register();
         }
 
         void Application_End(object sender, EventArgs e)

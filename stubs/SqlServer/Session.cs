@@ -279,14 +279,31 @@ namespace SqlServerStandIn
             return true;
         }
 
+        /// <summary>Calls a procedure, its parameters bound by name as SQL Server binds them: @X or @args_X is the
+        /// procedure's X or a_X; one not sent is NULL (a SQL Server default).</summary>
         bool CallProcedure(string name, List<MySqlParameter> parameters) => Guarded(0xFF, () =>
         {
+            var declared = new List<string>();
+            using (var list = new MySqlCommand("SELECT PARAMETER_NAME FROM information_schema.PARAMETERS WHERE SPECIFIC_SCHEMA = DATABASE() AND SPECIFIC_NAME = @name AND ORDINAL_POSITION > 0 ORDER BY ORDINAL_POSITION", db))
+            {
+                list.Parameters.AddWithValue("@name", name);
+                using (var reader = list.ExecuteReader()) while (reader.Read()) declared.Add(reader.GetString(0));
+            }
+            string Plain(string n) => Regex.Replace(n.TrimStart('@'), "^(args_|a_)", "", RegexOptions.IgnoreCase);
+            var sent = parameters.Select(q => q.ParameterName).ToList();
             using (var command = new MySqlCommand(name, db) { CommandType = CommandType.StoredProcedure })
             {
-                foreach (var p in parameters) command.Parameters.Add(p);
+                foreach (string d in declared)
+                {
+                    var p = parameters.FirstOrDefault(q => q.ParameterName.TrimStart('@').Equals(d, StringComparison.OrdinalIgnoreCase))
+                            ?? parameters.FirstOrDefault(q => Plain(q.ParameterName).Equals(Plain(d), StringComparison.OrdinalIgnoreCase));
+                    if (p != null) p.ParameterName = d;
+                    command.Parameters.Add(p ?? new MySqlParameter(d, DBNull.Value));
+                }
                 Results(command, 0xFF, DoneMore);
                 command.Parameters.Clear();
             }
+            for (int i = 0; i < sent.Count; i++) parameters[i].ParameterName = sent[i];
         });
 
         /// <summary>Runs a statement; a failure answers an error token in place of what it had written.</summary>
