@@ -225,7 +225,6 @@ namespace GSTWebApp
                 string fromMail = System.Configuration.ConfigurationManager.AppSettings["fromMail"];
                 string pass = System.Configuration.ConfigurationManager.AppSettings["pass"];
                 NetworkCredential credentials = new NetworkCredential(fromMail, pass);
-                smtp.UseDefaultCredentials = true;
                 smtp.Credentials = credentials;
                 string emailTo = email;
 

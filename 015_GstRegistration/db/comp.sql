@@ -159,13 +159,13 @@ BEGIN
   REPLACE INTO tempemail (partyidloginid, email) VALUES (a_partyidloginid, a_email);
 END//
 
--- Adds a premises to the client (an approval): its name, state and contacts are the client's; answers its ID.
+-- Adds a premises to the client (an approval): its name and contacts are the client's; answers its ID.
 CREATE OR REPLACE PROCEDURE usp_PartyPremiseInsert(a_ID DECIMAL(18,0), a_PartyMasterID DECIMAL(18,0))
 BEGIN
   DECLARE v_premise DECIMAL(18,0);
   SELECT IFNULL(MAX(ID), 0) + 1 INTO v_premise FROM partypremise;
-  INSERT INTO partypremise (ID, PartyMasterID, LegalName, StateCode, Email, Mobile, ProvisinalNumber, PremiseName, Delflag)
-  SELECT v_premise, ID, PartyName, statecode, email, mobileno, ProvisinalNumber, PartyName, 0 FROM partymaster WHERE ID = a_PartyMasterID;
+  INSERT INTO partypremise (ID, PartyMasterID, LegalName, Email, Mobile, PremiseName, Delflag)
+  SELECT v_premise, ID, PartyName, email, mobileno, PartyName, 0 FROM partymaster WHERE ID = a_PartyMasterID;
   SELECT v_premise AS Column1;
 END//
 

@@ -36,7 +36,7 @@ namespace GstRegistration
                         {
 
                             Encryption64 ob1 = new Encryption64();
-                            string forgotLink = "http://" + Request.Url.Host + "/partyregistration.aspx?uname=" + ob1.Encrypt(Request.Form["uid"].ToString(), "KEY_HERE") + "&type=" + ob1.Encrypt(obj.type.ToString(), "KEY_HERE");
+                            string forgotLink = "http://" + Request.Url.Host + "/partyregistration.aspx?uname=" + ob1.Encrypt(Request.Form["uid"].ToString(), "!#$a54?3") + "&type=" + ob1.Encrypt(obj.type.ToString(), "!#$a54?3");
                             if (Utility.SendMailtoContact( "<div width='600' ><h3>Forgot Password</h3><p> Hi " + Request.Form["uid"] + ",<br/>You requested a password reset for your account at " + Request.Url.Host + " .</p><p> You can do this by clicking the Link below.</p><p> <a href='" + forgotLink + "' >Click Here To Reset Password </a> </p> </div>", tome, "Reset Password Link "))
                             {
                                 msgSuccess.InnerText = "Reset Password link succesfully sent to your Registered Email ID...";

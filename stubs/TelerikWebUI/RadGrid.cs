@@ -31,7 +31,7 @@ namespace Telerik.Web.UI
         internal override void InitializeCell(TableCell cell, GridDataItem item, object data)
         {
             if (data == null) return;
-            object value = DataBinder.GetPropertyValue(data, DataField);
+            object value = RadGrid.Field(data, DataField);
             cell.Text = value == null || value is DBNull ? "&nbsp;" : System.Web.HttpUtility.HtmlEncode(string.Format(DataFormatString, value));
         }
     }
@@ -159,6 +159,9 @@ namespace Telerik.Web.UI
 
         public IList<GridDataItem> Items { get { EnsureChildControls(); return items; } }
 
+        /// <summary>A field of a row; null when the row has none of that name (the grid then shows it empty).</summary>
+        internal static object Field(object data, string name) => TypeDescriptor.GetProperties(data).Find(name, true)?.GetValue(data);
+
         /// <summary>Asks the page for the data again (NeedDataSource) and binds it.</summary>
         public void Rebind()
         {
@@ -194,7 +197,7 @@ namespace Telerik.Web.UI
                 if (dataBinding)
                 {
                     var keys = new Hashtable();
-                    foreach (string key in master.DataKeyNames) keys[key] = DataBinder.GetPropertyValue(data, key);
+                    foreach (string key in master.DataKeyNames) keys[key] = Field(data, key);
                     KeyValues.Add(keys);
                     item.DataBind();
                     ItemDataBound?.Invoke(this, new GridItemEventArgs(item));
