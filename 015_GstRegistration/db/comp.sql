@@ -140,8 +140,8 @@ BEGIN
   SELECT v_count AS countuser;
 END//
 
--- Who has this login name (type 1 admin, 2 client, 3 employee) and the e-mail address they gave; a row only
--- when one has it.
+-- Who has this login name (type 1 admin, 2 client, 3 employee) and the e-mail address they gave; no row when
+-- nobody has it.
 CREATE OR REPLACE PROCEDURE checkavailabilityofuseridgst(a_CompanyID DECIMAL(18,0), a_Loginname VARCHAR(100))
 BEGIN
   DECLARE v_type INT;
@@ -150,7 +150,7 @@ BEGIN
     UNION ALL SELECT e.CorEMail, 3 FROM employeemaster e WHERE e.UserName = a_Loginname AND e.CompanyID = a_CompanyID AND e.delflag = 0
     UNION ALL SELECT p.email, 2 FROM partymasterlogin l LEFT JOIN partymaster p ON p.ID = l.partyid WHERE l.username = a_Loginname
   ) AS users LIMIT 1 INTO @email, v_type;
-  IF v_type IS NOT NULL THEN SELECT @email AS email, v_type AS type; END IF;
+  SELECT @email AS email, v_type AS type FROM DUAL WHERE v_type IS NOT NULL;
 END//
 
 -- Keeps the e-mail address given at sign-up for a login that has no party yet.

@@ -1,6 +1,6 @@
 // Stand-in for the mail server of the sites (SMTP), which can't be had here: it listens on 127.0.0.1, takes
 // every message it is given (any sender, recipient or login) and keeps it in the folder of its setting as
-// <n>.eml, the message as sent, its envelope recipients first as "X-Rcpt-To:" lines.
+// <time>-<n>.eml, the message as sent, its envelope recipients first as "X-Rcpt-To:" lines.
 using System;
 using System.Configuration;
 using System.IO;
@@ -20,13 +20,16 @@ namespace SmtpStandIn
         {
             folder = ConfigurationManager.AppSettings["Folder"];
             Directory.CreateDirectory(folder);
-            count = Directory.GetFiles(folder, "*.eml").Length;
             var listener = new TcpListener(IPAddress.Loopback, int.Parse(ConfigurationManager.AppSettings["Port"]));
             listener.Start();
             while (true)
             {
                 TcpClient client = listener.AcceptTcpClient();
-                new Thread(() => Serve(client)) { IsBackground = true }.Start();
+                new Thread(() =>
+                {
+                    try { Serve(client); }
+                    catch (IOException) { }     // the sender hung up
+                }) { IsBackground = true }.Start();
             }
         }
 
@@ -51,7 +54,7 @@ namespace SmtpStandIn
                         writer.WriteLine("354 End data with <CR><LF>.<CR><LF>");
                         var message = new StringBuilder(recipients.ToString());
                         while ((line = reader.ReadLine()) != null && line != ".") message.Append((line.StartsWith("..") ? line.Substring(1) : line) + "\r\n");
-                        File.WriteAllText(Path.Combine(folder, Interlocked.Increment(ref count) + ".eml"), message.ToString());
+                        File.WriteAllText(Path.Combine(folder, DateTime.Now.Ticks + "-" + Interlocked.Increment(ref count) + ".eml"), message.ToString());
                         recipients.Clear();
                         writer.WriteLine("250 OK queued");
                     }

@@ -2,7 +2,8 @@
 // statements and the SQL of Entity Framework's SQL Server providers need: [names] and "names", dbo. and
 // db.dbo. prefixes, TOP n, N'..', GETDATE(), ISNULL, LEN, CHARINDEX, SCOPE_IDENTITY(), @@IDENTITY,
 // @@ROWCOUNT, CAST/CONVERT types, string + concatenation, INFORMATION_SCHEMA.TABLES and sys.databases,
-// DATEPART, SYSDATETIME, statements without semicolons, IF .. ELSE, DB_ID, and EXEC (or a bare procedure name) as CALL.
+// DATEPART, SYSDATETIME, statements without semicolons, IF .. ELSE, DB_ID, DELETE without FROM, and EXEC (or a bare
+// procedure name) as CALL.
 // Rule for names: table and database names (the name after FROM, JOIN, INTO, UPDATE, DELETE, INSERT,
 // TABLE, EXEC, USE) are lower-cased, so the MariaDB schemas name their tables in lower case; other names
 // keep their spelling (MariaDB matches column names in any case).
@@ -58,6 +59,9 @@ namespace SqlServerStandIn
                 if (statements.Count == 0 && statement[0].Name && !StatementStart.Contains(statement[0].Text))
                     statement.Insert(0, new Node { Kind = 'w', Text = "exec" });
                 if (statement[0].Is("exec") || statement[0].Is("execute")) Call(statement);
+                // DELETE table (T-SQL's FROM is optional) as DELETE FROM table.
+                if (statement[0].Is("delete") && statement.Count > 2 && statement[1].Name && !statement[1].Is("from") && !statement[2].Is("from"))
+                    statement.Insert(1, new Node { Kind = 'w', Text = "from", Space = true });
                 if (statement[0].Is("if") && k + 1 < parts.Count)
                 {
                     // IF condition statement [ELSE statement] as one MariaDB compound statement.
