@@ -1,0 +1,25 @@
+<%@ Page Language="C#" AutoEventWireup="true" CodeBehind="BankAccountDetail.aspx.cs" Inherits="GstRegistration.WebForm8" %>
+<asp:Content ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
+    <telerik:RadPanelBar ID="RadPanelBar1" runat="server"><Items><telerik:RadPanelItem Text="" /></Items></telerik:RadPanelBar>
+    <asp:Button ID="btnAddNew" runat="server" />
+    <asp:Button ID="btnPrevious" runat="server" OnClick="btnPrevious_Click" />
+    <asp:Button ID="btnSaveContinue" runat="server" />
+    <asp:Button ID="btnShowList" runat="server" OnClick="btnShowList_Click" />
+    <select id="ddlDocumentType" runat="server"></select>
+    <select id="ddl_AccType" runat="server"></select>
+    <div id="divBankDetails" runat="server"></div>
+    <div id="dvFile" runat="server"></div>
+    <input type="file" id="fluplddoc" runat="server" />
+    <telerik:RadGrid ID="gridBankDetails" runat="server" OnItemDataBound="gridBankDetails_ItemDataBound" />
+    <asp:HyperLink ID="hlFile" runat="server" />
+    <asp:Label ID="lblBankDetailsId" runat="server" />
+    <div id="msg" runat="server"></div>
+    <input type="text" id="txtAccNo" runat="server" />
+    <textarea id="txtBankAddress" runat="server"></textarea>
+    <input type="text" id="txtBankName" runat="server" />
+    <input type="text" id="txtIFSCCode" runat="server" />
+    <input type="text" id="txtOthersType" runat="server" />
+    <asp:Button ID="btnBack" runat="server" Text="btnBack" OnClick="btnBack_Click" />
+    <asp:Button ID="btnSave" runat="server" Text="btnSave" OnClick="btnSave_Click" />
+    <asp:Button ID="btnGetAddress" runat="server" Text="btnGetAddress" OnClick="btnGetAddress_Click" />
+</asp:Content>

@@ -1,0 +1,10 @@
+<%@ Page Language="C#" AutoEventWireup="true" CodeBehind="EmailConfig.aspx.cs" Inherits="GstRegistration.EmailConfig" %>
+<!DOCTYPE html>
+<html>
+<head><title>GST Registration</title></head>
+<body>
+  <form id="form1" runat="server" enctype="multipart/form-data">
+
+  </form>
+</body>
+</html>

@@ -1,0 +1,57 @@
+<%@ Page Language="C#" AutoEventWireup="true" CodeBehind="WebForm10.aspx.cs" Inherits="GstRegistration.WebForm10" %>
+<asp:Content ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
+    <input type="hidden" id="hdn1" runat="server" />
+    <telerik:RadPanelBar ID="RadPanelBar1" runat="server"><Items><telerik:RadPanelItem Text="" /></Items></telerik:RadPanelBar>
+    <div id="div_Show" runat="server"></div>
+    <div id="msgShow" runat="server"></div>
+    <telerik:RadGrid ID="RadGrid1" runat="server" OnItemCommand="RadGrid1_ItemCommand" OnItemDataBound="RadGrid1_ItemDataBound" />
+    <div id="div_Add" runat="server"></div>
+    <div id="msg" runat="server"></div>
+    <div id="div_image" runat="server"></div>
+    <asp:Image ID="Image1" runat="server" />
+    <asp:FileUpload ID="FileUpload1" runat="server" />
+    <asp:CheckBox ID="chk_Primary" runat="server" />
+    <input type="text" id="txt_FirstName" runat="server" />
+    <input type="text" id="txt_MiddleName" runat="server" />
+    <input type="text" id="txt_LastName" runat="server" />
+    <input type="text" id="txt_FH_FN" runat="server" />
+    <input type="text" id="txt_FH_MN" runat="server" />
+    <input type="text" id="txt_FH_LN" runat="server" />
+    <input type="text" id="txt_DOB" runat="server" />
+    <telerik:RadioButton ID="rdo_Male" runat="server" />
+    <telerik:RadioButton ID="rdo_FeMale" runat="server" />
+    <telerik:RadioButton ID="rdo_Other" runat="server" />
+    <input type="text" id="txt_Mobile" runat="server" />
+    <input type="text" id="txt_Email" runat="server" />
+    <input type="text" id="txt_Telephone" runat="server" />
+    <input type="text" id="txt_Designation" runat="server" />
+    <input type="text" id="txt_PAN" runat="server" />
+    <input type="text" id="txt_DIN" runat="server" />
+    <input type="text" id="txt_Passport" runat="server" />
+    <telerik:RadioButton ID="rdo_Yes" runat="server" />
+    <telerik:RadioButton ID="rdo_No" runat="server" />
+    <input type="text" id="txt_Aadhar" runat="server" />
+    <input type="text" id="txt_Flat" runat="server" />
+    <input type="text" id="txt_Floor" runat="server" />
+    <input type="text" id="txt_Building" runat="server" />
+    <input type="text" id="txt_Road" runat="server" />
+    <input type="text" id="txt_Village" runat="server" />
+    <input type="text" id="txt_Pincode" runat="server" />
+    <select id="drp_state" runat="server"></select>
+    <select id="drp_Dis" runat="server"></select>
+    <div id="divpropmsg" runat="server"></div>
+    <div id="divprop" runat="server"></div>
+    <select id="drp_docType" runat="server"></select>
+    <asp:FileUpload ID="FileUpload2" runat="server" />
+    <div id="dvFile" runat="server"></div>
+    <asp:HyperLink ID="hlFile" runat="server" />
+    <asp:Button ID="btnPrevious" runat="server" OnClick="btnPrevious_Click" />
+    <asp:Button ID="btnShowList" runat="server" OnClick="btnShowList_Click" />
+    <asp:Button ID="btnAdd" runat="server" OnClick="btnAdd_Click" />
+    <asp:Button ID="btnNext" runat="server" OnClick="btnNext_Click" />
+    <asp:Label ID="lbl_KMPID" runat="server" />
+    <asp:Label ID="lbl_ImagePath" runat="server" />
+    <asp:Label ID="lbl_DocName" runat="server" />
+    <telerik:RadWindowManager ID="RadWindowManager2" runat="server" />
+    <asp:Button ID="btnBack" runat="server" Text="btnBack" OnClick="btnBack_Click" />
+</asp:Content>

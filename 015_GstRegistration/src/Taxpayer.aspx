@@ -1,0 +1,27 @@
+<%@ Page Language="C#" AutoEventWireup="true" CodeBehind="Taxpayer.aspx.cs" Inherits="GstRegistration.WebForm1" %>
+<asp:Content ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
+    <input type="text" id="txt_legalname" runat="server" />
+    <input type="text" id="txt_legalname1" runat="server" />
+    <input type="text" id="txt_tradename" runat="server" />
+    <input type="text" id="txt_pan" runat="server" />
+    <select id="drp_constitution" runat="server"></select>
+    <input type="text" id="txt_otherConst" runat="server" />
+    <select id="drp_state" runat="server"></select>
+    <div id="dvWard" runat="server"></div>
+    <select id="drp_Ward" runat="server"></select>
+    <input type="text" id="txt_jurisdiction" runat="server" />
+    <div id="dvJuris" runat="server"></div>
+    <select id="drp_CommCode" runat="server"></select>
+    <select id="drp_Division" runat="server"></select>
+    <select id="drp_Range" runat="server"></select>
+    <div id="dvRow1" runat="server"></div>
+    <div id="dvRow" runat="server"></div>
+    <select id="drp_Proof" runat="server"></select>
+    <asp:FileUpload ID="file_Proof" runat="server" />
+    <div id="dvFile" runat="server"></div>
+    <asp:Label ID="lbl_DocName" runat="server" />
+    <asp:HyperLink ID="hlFile" runat="server" />
+    <div id="msg" runat="server"></div>
+    <asp:Button ID="btnNext" runat="server" OnClick="btnNext_Click" />
+    <telerik:RadWindowManager ID="RadWindowManager2" runat="server" />
+</asp:Content>
