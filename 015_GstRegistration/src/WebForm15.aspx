@@ -4,7 +4,7 @@
   <telerik:RadScriptBlock ID="RadScriptBlock1" runat="server" />
   <h3>Party status</h3>
   <p id="msg" runat="server"></p>
-  <telerik:RadGrid ID="rg_party" runat="server" AllowPaging="true" PageSize="20" OnNeedDataSource="rg_party_NeedDataSource" OnItemDataBound="rg_party_ItemDataBound">
+  <telerik:RadGrid ID="rg_party" runat="server" OnNeedDataSource="rg_party_NeedDataSource" OnItemDataBound="rg_party_ItemDataBound">
     <MasterTableView DataKeyNames="ID,premiseid">
       <Columns>
         <telerik:GridBoundColumn DataField="PartyName" HeaderText="Party" />

@@ -54,14 +54,10 @@ namespace GstRegistration
 
         }
 
-        /// <summary>Lists every client's premises with the cliobj.</summary>
+        /// <summary>Lists every client's premises with the client.</summary>
         private void bindgrid()
         {
-            rg_party.DataSource = (from p in obj.PartyMasters
-                                   join pr in obj.PartyPremises on p.ID equals pr.PartyMasterID
-                                   where p.Delflag == 0 && pr.Delflag == 0
-                                   orderby p.PartyName
-                                   select new { p.ID, p.PartyName, p.PANNo, p.email, p.mobileno, premiseid = pr.ID, pr.PremiseName, pr.ProvisinalNumber }).ToList();
+            rg_party.DataSource = Dashboard.Premises(obj);
             rg_party.DataBind();
         }
 

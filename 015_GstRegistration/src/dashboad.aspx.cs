@@ -44,12 +44,18 @@ namespace GstRegistration
         /// <summary>Lists every client's premises with the client.</summary>
         private void bindgrid()
         {
-            rg_party.DataSource = (from p in ent.PartyMasters
-                                   join pr in ent.PartyPremises on p.ID equals pr.PartyMasterID
-                                   where p.Delflag == 0 && pr.Delflag == 0
-                                   orderby p.PartyName
-                                   select new { p.ID, p.PartyName, p.PANNo, p.email, p.mobileno, premiseid = pr.ID, pr.PremiseName, pr.ProvisinalNumber }).ToList();
+            rg_party.DataSource = Premises(ent);
             rg_party.DataBind();
+        }
+
+        /// <summary>Every client's premises with the client (ID the client's, premiseid the premises').</summary>
+        internal static System.Collections.IList Premises(gstrcomp2Entities1 ent)
+        {
+            return (from p in ent.PartyMasters
+                    join pr in ent.PartyPremises on p.ID equals pr.PartyMasterID
+                    where p.Delflag == 0 && pr.Delflag == 0
+                    orderby p.PartyName
+                    select new { p.ID, p.PartyName, p.PANNo, p.email, p.mobileno, premiseid = pr.ID, pr.PremiseName, pr.ProvisinalNumber }).ToList();
         }
 
         protected void rg_party_NeedDataSource(object source, GridNeedDataSourceEventArgs e)
