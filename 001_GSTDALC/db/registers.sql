@@ -980,4 +980,15 @@ BEGIN
     AND gstassessee_id = pi_gstassessee_id AND gstpremise_id = pi_gstpremise_id;
 END$$
 
+-- Clears one section of the inter-state supplies of a period (the facade's three section deletes).
+CREATE PROCEDURE Deletegst_3bdetailsofinterstatesupofunper(IN pi_month INT, IN pi_year INT, IN pi_statecode VARCHAR(10), IN pi_gstassessee_id BIGINT, IN pi_gstpremise_id BIGINT)
+  DELETE FROM gst_3b_detailsofinterstatesupofunper WHERE month = pi_month AND year = pi_year AND statecode = pi_statecode
+    AND gstassessee_id = pi_gstassessee_id AND gstpremise_id = pi_gstpremise_id$$
+CREATE PROCEDURE Deletegst_3bdetailsofinterstatesupofcompo(IN pi_month INT, IN pi_year INT, IN pi_statecode VARCHAR(10), IN pi_gstassessee_id BIGINT, IN pi_gstpremise_id BIGINT)
+  DELETE FROM gst_3b_detailsofinterstatesupofcompo WHERE month = pi_month AND year = pi_year AND statecode = pi_statecode
+    AND gstassessee_id = pi_gstassessee_id AND gstpremise_id = pi_gstpremise_id$$
+CREATE PROCEDURE Deletegst_3bdetailsofinterstatesupofuinholder(IN pi_month INT, IN pi_year INT, IN pi_statecode VARCHAR(10), IN pi_gstassessee_id BIGINT, IN pi_gstpremise_id BIGINT)
+  DELETE FROM gst_3b_detailsofinterstatesupofuinholder WHERE month = pi_month AND year = pi_year AND statecode = pi_statecode
+    AND gstassessee_id = pi_gstassessee_id AND gstpremise_id = pi_gstpremise_id$$
+
 DELIMITER ;

@@ -404,6 +404,38 @@ namespace GSTDALC
 
         #endregion
 
+        #region statements with their values as parameters (the remoting facade's reads without a data class)
+
+        /// <summary>A select whose values go as @p0, @p1, ... in order; its rows come back as table tableName.</summary>
+        public DataSet SelectRows(string tableName, string query, ref BrasatiaException.BrasatiaException webexception, params object[] values)
+        {
+            DataSet rows = Run(ref webexception, () => mysqlcon.GetDataSet(Parameterised(new MySqlCommand(query), values)),
+                () => con.GetDataSet(Parameterised(new SqlCommand(query), values)), new DataSet());
+            if (rows.Tables.Count > 0) rows.Tables[0].TableName = tableName;
+            return rows;
+        }
+
+        /// <summary>A statement whose values go as @p0, @p1, ... in order; true when it changed rows.</summary>
+        public bool ChangeRows(string query, ref BrasatiaException.BrasatiaException webexception, params object[] values)
+        {
+            return Run(ref webexception, () => mysqlcon.ExecuteNonQuery(Parameterised(new MySqlCommand(query), values)) > 0,
+                () => con.ExecuteNonQuery(Parameterised(new SqlCommand(query), values)) > 0, false);
+        }
+
+        static T Parameterised<T>(T command, object[] values) where T : System.Data.Common.DbCommand
+        {
+            for (int i = 0; i < values.Length; i++)
+            {
+                var parameter = command.CreateParameter();
+                parameter.ParameterName = "@p" + i;
+                parameter.Value = values[i] ?? DBNull.Value;
+                command.Parameters.Add(parameter);
+            }
+            return command;
+        }
+
+        #endregion
+
         /// <summary>Calls a method of this data class by name with the arguments and the caller's error holder.</summary>
         public object ExecuteOrmanageMethods(string MethodName, object Argument, ref BrasatiaException.BrasatiaException webexception)
         {

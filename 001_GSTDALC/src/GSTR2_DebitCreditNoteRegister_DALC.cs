@@ -154,5 +154,26 @@ namespace GSTDALC
             }
             return ds;
         }
+
+        /// <summary>The notes of a year: the masters of every month, with GetDbCrList's columns.</summary>
+        public DataSet GetDbCrListYearly(double Assesseeid, double PremiseId, int Fyear, ref BrasatiaException.BrasatiaException webexception)
+        {
+            return SelectRows("gst_2dbcrpurchasemaster", "Select Id, PartyMasterID, MonthID, NoteNum, SupplyType, IsAmmended, org_NoteId, NoteType from gst_2dbcrpurchasemaster"
+                + " where Assesseeid = @p0 and PremiseForFyearId = @p1 and Fyear = @p2", ref webexception, Assesseeid, PremiseId, Fyear);
+        }
+
+        /// <summary>Whether another note of the party (not Id) has this number, as the outward notes check it.</summary>
+        public bool IfNoteExist(long Id, string NoteNo, double PartyId, double AssesseeId, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
+        {
+            DataSet found = SelectRows("gst_2dbcrpurchasedetails", "Select Id from gst_2dbcrpurchasedetails where NoteNum = @p0 and PartyMasterId = @p1"
+                + " and Assesseeid = @p2 and PremisemasterId = @p3 and Id <> @p4", ref webexception, NoteNo ?? "", PartyId, AssesseeId, PremiseId, Id);
+            return found.Tables.Count > 0 && found.Tables[0].Rows.Count > 0;
+        }
+
+        /// <summary>Removes a note and its detail lines.</summary>
+        public bool DeleteGSTR2DrCrNoteByNoteId(long NoteId, ref BrasatiaException.BrasatiaException webexception)
+        {
+            return ChangeRows("Delete from gst_2dbcrpurchasemaster where Id = @p0; Delete from gst_2dbcrpurchasedetails where DebitCreditNoteMasterId = @p0", ref webexception, NoteId);
+        }
     }
 }

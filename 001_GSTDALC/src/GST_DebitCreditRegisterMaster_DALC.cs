@@ -167,5 +167,12 @@ namespace GSTDALC
             }
             return DbCrList;
         }
+
+        /// <summary>The notes of a year: the masters of every month, with GetDbCrList's columns.</summary>
+        public DataSet GetDbCrListYearly(double Assesseeid, double PremiseId, int Fyear, ref BrasatiaException.BrasatiaException webexception)
+        {
+            return SelectRows("gst_debitcreditnotemaster", "Select Id, PartyMasterID, MonthID, NoteNum, SupplyType, IsAmmended, org_NoteId, NoteType from gst_debitcreditnotemaster"
+                + " where Assesseeid = @p0 and PremiseForFyearId = @p1 and Fyear = @p2", ref webexception, Assesseeid, PremiseId, Fyear);
+        }
     }
 }

@@ -233,5 +233,52 @@ namespace GSTDALC
             return DSDateyear;
         }
 
+        /// <summary>The document types of a category (DocType).</summary>
+        public DataSet GetDocType(string CategoryId, ref BrasatiaException.BrasatiaException webexception)
+        {
+            return ReadTable("Select * From DocType where CategoryId = ?", "DocType", ref webexception, CategoryId);
+        }
+
+        /// <summary>The registration types (RegType).</summary>
+        public DataSet GetRegTypeData(ref BrasatiaException.BrasatiaException webexception)
+        {
+            return ReadTable("Select * From RegType order by Id", "RegType", ref webexception);
+        }
+
+        /// <summary>The banks (BankMaster).</summary>
+        public DataSet GetBankMasterData(ref BrasatiaException.BrasatiaException webexception)
+        {
+            return ReadTable("Select * From BankMaster order by Id", "BankMaster", ref webexception);
+        }
+
+        /// <summary>The HSN codes of the goods and services (ProductMaster, as GetGlobalData reads it).</summary>
+        public DataSet GetHSNlist(ref BrasatiaException.BrasatiaException webexception)
+        {
+            return ReadTable("Select Id,HSNCode,ItemName,HSNCodeHeading,HSNSubHeading,ItemServiceType From ProductMaster order by ID", "ProductMaster", ref webexception);
+        }
+
+        /// <summary>One table of the Access file, as GetStateData reads StateMas; the values go as parameters.</summary>
+        DataSet ReadTable(string query, string table, ref BrasatiaException.BrasatiaException webexception, params object[] values)
+        {
+            DataSet rows = new DataSet();
+            con = new clsOledbDatabaseUtil(GSTApplicatationClass.Accessdbcomp);
+            OleDbCommand cmd = new OleDbCommand();
+            foreach (object value in values) cmd.Parameters.AddWithValue("?", value);
+            try
+            {
+                if (con.Open())
+                    rows = con.GetDataSet(cmd, new List<String> { query }, new List<String> { table });
+            }
+            catch (Exception e)
+            {
+                webexception.DatabaseError = e.Message;
+            }
+            finally
+            {
+                con.Close();
+                con = null;
+            }
+            return rows;
+        }
     }
 }
