@@ -29,7 +29,7 @@ namespace GSTDALC
 
         public override object InitializeLifetimeService()
         {
-            var lease = (ILease)GetLifetimeService();
+            var lease = (ILease)base.InitializeLifetimeService();
             if (lease.CurrentState == LeaseState.Initial)
             {
                 lease.InitialLeaseTime = TimeSpan.FromSeconds(50);

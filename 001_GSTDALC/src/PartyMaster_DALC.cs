@@ -84,7 +84,7 @@ namespace GSTDALC
             dctprms = new Dictionary<string, string>();
             try
             {
-                string strProc = Convert.ToString(string.Concat("Sp_PartyMaster_ID!", prmPartyId));
+                string strProc = Convert.ToString(string.Concat("Sp_PartyMaster_ID!@ID!", prmPartyId));
                 AddParameter(dctprms, "@ProcName", strProc);
                 ds = BaseDAC.GetAll(this, dctprms, ref webexception);
                 webex.BrasatiaInformation(MessageInfo.GS00024.ToString());

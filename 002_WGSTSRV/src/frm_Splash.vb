@@ -860,7 +860,7 @@ Public Class frm_Splash
         Try
             Dim urlAddress As String = ""
             Dim LocalDefaultPath As String = ""
-            urlAddress = "http://liveupdate.gstvendor.example/liveupdate/GSTCorporate/APILiveUpdate.xml"
+            urlAddress = My.Settings.APILiveUpdatePath
 
             Try
                 If Directory.Exists(Application.StartupPath + "\APItemp") = True Then
