@@ -17,11 +17,11 @@ Imports Xunit
 Public Class Part002Tests
     Const Project As String = "002_WGSTSRV/src"
 
-    ''' <summary>Starts a copy of the server with a registry of its own (Mono keeps the user's in a folder).</summary>
+    ''' <summary>Starts a copy of the server with a home of its own: Mono keeps the user's registry there.</summary>
     Private Shared Function StartServer(app As String) As Process
         Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(app, "WGSTSRV.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = app}
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
-        psi.EnvironmentVariables("MONO_REGISTRY_PATH") = Path.Combine(app, "registry")
+        psi.EnvironmentVariables("HOME") = app
         Return Process.Start(psi)
     End Function
 
@@ -32,6 +32,18 @@ Public Class Part002Tests
         p.WaitForExit()
         Return found.Trim() <> ""
     End Function
+
+    ''' <summary>Runs a copy of the server up to its registration form, then the user's part, and ends it.</summary>
+    Private Shared Sub UntilTheRegistrationForm(app As String, user As Action(Of Process))
+        Using server As Process = StartServer(app)
+            Try
+                Assert.True(Repo.WaitFor(Function() Shown("Data Import System"), 60), "the registration form did not open")
+                user(server)
+            Finally
+                If Not server.HasExited Then server.Kill()
+            End Try
+        End Using
+    End Sub
 
     Private Shared Function FreePort() As Integer
         Dim probe As New TcpListener(IPAddress.Loopback, 0)
@@ -44,35 +56,25 @@ Public Class Part002Tests
     <Fact>
     Public Sub TheServerStartsWithItsVersionAndOpensTheRegistrationForm()
         Dim app As String = Repo.CopyOutput(Project)
-        Using server As Process = StartServer(app)
-            Try
-                Assert.True(Repo.WaitFor(Function() Shown("Data Import System"), 60), "the registration form did not open")
-                ' The splash's version, kept for the clients (001's LocalUpdate_DALC reads it).
-                Dim version As XElement = XElement.Load(Path.Combine(app, "Config", "Major_Minor_Bug_Version.xml"))
-                Assert.Equal("1.4", version.<Major>.Value & "." & version.<Minor>.Value)
-                Assert.False(server.HasExited)
-            Finally
-                If Not server.HasExited Then server.Kill()
-            End Try
-        End Using
+        UntilTheRegistrationForm(app, Sub(server)
+                                          ' The splash's version, kept for the clients (001's LocalUpdate_DALC reads it).
+                                          Dim version As XElement = XElement.Load(Path.Combine(app, "Config", "Major_Minor_Bug_Version.xml"))
+                                          Assert.Equal("1.4", version.<Major>.Value & "." & version.<Minor>.Value)
+                                          Assert.False(server.HasExited)
+                                      End Sub)
     End Sub
 
     <Fact>
     Public Sub TheLicenceCheckEndsTheServerWhenTheRegistrationFails()
         Dim app As String = Repo.CopyOutput(Project)
-        Using server As Process = StartServer(app)
-            Try
-                Assert.True(Repo.WaitFor(Function() Shown("Data Import System"), 60), "the registration form did not open")
-                Screen.Click("&Close")
-                ' "Problem in registration", then the server ends before its folders, config and channel.
-                Assert.True(Repo.WaitFor(Function() Screen.Click("OK"), 20), "no message that the registration failed")
-                Assert.True(server.WaitForExit(20000), "the server stayed open")
-                Assert.False(File.Exists(Path.Combine(app, "Config", "portset.xml")))
-                Assert.False(Directory.Exists(Path.Combine(app, "LocalUpdate")))
-            Finally
-                If Not server.HasExited Then server.Kill()
-            End Try
-        End Using
+        UntilTheRegistrationForm(app, Sub(server)
+                                          Screen.Click("&Close")
+                                          ' "Problem in registration", then the server ends before its folders, config and channel.
+                                          Assert.True(Repo.WaitFor(Function() Screen.Click("OK"), 20), "no message that the registration failed")
+                                          Assert.True(server.WaitForExit(20000), "the server stayed open")
+                                      End Sub)
+        Assert.False(File.Exists(Path.Combine(app, "Config", "portset.xml")))
+        Assert.False(Directory.Exists(Path.Combine(app, "LocalUpdate")))
     End Sub
 
     <Fact>
