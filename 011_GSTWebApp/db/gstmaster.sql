@@ -17,3 +17,12 @@ CREATE TABLE IF NOT EXISTS rangemaster (RangeValue VARCHAR(20) NOT NULL PRIMARY 
 
 INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES
   ('DL001', 'Ward 1', '07'), ('DL002', 'Ward 2', '07'), ('UP001', 'Ward 1', '09'), ('MH001', 'Ward 1', '27');
+-- Districts, central jurisdictions and HSN codes that 015's registration wizard offers.
+INSERT IGNORE INTO districtmaster (DistrictCode, DistrictName, StateCode) VALUES
+  ('DLND', 'New Delhi', '07'), ('DLSD', 'South Delhi', '07'), ('UPLK', 'Lucknow', '09'), ('MHMU', 'Mumbai', '27');
+INSERT IGNORE INTO commissioneratemaster (CommValue, CommText) VALUES ('DLN', 'Delhi North');
+INSERT IGNORE INTO divisionmaster (DivValue, DivText, CommValue) VALUES ('DLN1', 'Division I', 'DLN');
+INSERT IGNORE INTO rangemaster (RangeValue, RangeText, DivValue) VALUES ('DLN1A', 'Range A', 'DLN1');
+INSERT IGNORE INTO hsnproductlist (ProductCode, ShortDescription) VALUES ('8471', 'Computers and their units'), ('6109', 'T-shirts and vests');
+INSERT IGNORE INTO hsnmaster (HSN_Code, Description, Product_Group) VALUES
+  ('84713010', 'Personal computers', '8471'), ('84716020', 'Keyboards', '8471'), ('61091000', 'T-shirts of cotton', '6109');

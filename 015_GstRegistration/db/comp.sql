@@ -47,7 +47,7 @@ CREATE TABLE IF NOT EXISTS partymasterlogin (
   Id DECIMAL(18,0) NOT NULL, username VARCHAR(255), password VARCHAR(255), partyid DECIMAL(18,0), premiseid DECIMAL(18,0), dateofcreation VARCHAR(255),
   PRIMARY KEY (Id));
 CREATE TABLE IF NOT EXISTS additionalplacebusiness (
-  Id DECIMAL(18,0) NOT NULL, AdditionalPlaceID DECIMAL(18,0), NatureBusinessID DECIMAL(18,0), delflag INT,
+  Id BIGINT NOT NULL AUTO_INCREMENT, AdditionalPlaceID DECIMAL(18,0), NatureBusinessID DECIMAL(18,0), delflag INT,
   PRIMARY KEY (Id));
 CREATE TABLE IF NOT EXISTS bankaccountdetail (
   ID DECIMAL(18,0) NOT NULL, PartyID DECIMAL(18,0), PartyPremiseID DECIMAL(18,0), AccountNumber VARCHAR(255), AccountType VARCHAR(255), OthersType VARCHAR(255), IFSCCode VARCHAR(255), BankName VARCHAR(255), BankAddress VARCHAR(255), DocumentPath VARCHAR(255), DocumentType VARCHAR(255), delflag INT, IsVerified INT NOT NULL DEFAULT 0,
@@ -68,8 +68,8 @@ CREATE TABLE IF NOT EXISTS partymaster (
   ID DECIMAL(18,0) NOT NULL, PartyName VARCHAR(255), PANNo VARCHAR(255), ProprietorName VARCHAR(255), TradeName VARCHAR(255), Delflag INT, ConstitutionMasterID INT, ConstitutionOther VARCHAR(255), statecode VARCHAR(255), ProvisinalNumber VARCHAR(255), LegalNameasperState VARCHAR(255), CenterJurisdiction VARCHAR(255), Reason VARCHAR(255), email VARCHAR(255), mobileno VARCHAR(255), TypeOfDocument VARCHAR(255), DocumentPath VARCHAR(255), ward VARCHAR(255), GSTLogin VARCHAR(255), GSTPassword VARCHAR(255), IsVerified INT,
   PRIMARY KEY (ID));
 CREATE TABLE IF NOT EXISTS partypremisenaturebusiness (
-  PartyPremiseId DECIMAL(18,0) NOT NULL, NatureofBusinessId VARCHAR(255) NOT NULL, delflag INT NOT NULL DEFAULT 0,
-  PRIMARY KEY (PartyPremiseId, NatureofBusinessId));
+  Id BIGINT NOT NULL AUTO_INCREMENT, PartyPremiseId DECIMAL(18,0) NOT NULL, NatureofBusinessId VARCHAR(255) NOT NULL, delflag INT NOT NULL DEFAULT 0,
+  PRIMARY KEY (Id));
 CREATE TABLE IF NOT EXISTS partypostinfo (
   Id DECIMAL(18,0) NOT NULL, PartyId DECIMAL(18,0), PremiseId DECIMAL(18,0), PostedDate BIGINT, IsSuccess BOOLEAN,
   PRIMARY KEY (Id));
@@ -105,7 +105,36 @@ CREATE TABLE IF NOT EXISTS partypremise (
   PRIMARY KEY (ID));
 CREATE TABLE IF NOT EXISTS guidgenerator (Id INT AUTO_INCREMENT PRIMARY KEY, uniqcode VARCHAR(100));
 
+-- The masters the registration wizard chooses from (before 011's comp.sql, whose constitutions these replace in
+-- comp15: the wizard's rules name constitutions 7 others, 8 proprietorship, 9 and 15 companies, 14 partnership).
+REPLACE INTO constitution (Id, Name, cosncode, Value) VALUES
+  (1, 'Hindu Undivided Family', 'HUF', 'HUF'), (2, 'Public Sector Undertaking', 'PSU', 'PSU'), (3, 'Unlimited Company', 'ULC', 'ULC'),
+  (4, 'Limited Liability Partnership', 'LLP', 'LLP'), (5, 'Society/ Club/ Trust/ AOP', 'STA', 'STA'), (6, 'Government Department', 'GOV', 'GOV'),
+  (7, 'Others', 'OTH', 'OTH'), (8, 'Proprietorship', 'PRO', 'PRO'), (9, 'Private Limited Company', 'PVT', 'PVT'),
+  (14, 'Partnership', 'PAR', 'PAR'), (15, 'Public Limited Company', 'PUB', 'PUB');
+-- Category 1 proves the constitution, 2 the signatory's authority, 3 the premises or the bank account (4 and 15).
+REPLACE INTO documenttype (Id, TypeOfDocument, DocumentCategory, DocValue) VALUES
+  (1, 'Certificate of Incorporation', 1, 'REGC'), (2, 'Memorandum / Articles of Association', 1, 'MAAA'), (3, 'Others', 1, 'OTHD'),
+  (4, 'Bank Statement', 3, 'BANS'), (5, 'Letter of Authorisation', 2, 'LOAU'), (6, 'Electricity Bill', 3, 'ELCB'),
+  (7, 'Rent / Lease Agreement', 3, 'RLAT'), (8, 'Property Tax Receipt', 3, 'TAXR'), (15, 'Bank Passbook', 3, 'PASB');
+REPLACE INTO natureofpossession (ID, Name, IsActive, Value) VALUES
+  (1, 'Own', 1, 'OWN'), (2, 'Leased', 1, 'LES'), (3, 'Rented', 1, 'REN'), (4, 'Consent', 1, 'CON'), (5, 'Shared', 1, 'SHA'), (6, 'Others', 1, 'OTH');
+REPLACE INTO natureofbusinessmaster (ID, Name, IsActive, Value) VALUES
+  (1, 'Factory / Manufacturing', 1, 'FMA'), (2, 'Wholesale Business', 1, 'WHO'), (3, 'Retail Business', 1, 'RET'),
+  (4, 'Warehouse / Depot', 1, 'WAR'), (5, 'Office / Sale Office', 1, 'OFF'), (6, 'Supplier of Services', 1, 'SOS');
+REPLACE INTO accounttype (ID, AccountTypeCode, TypeName, IsActive) VALUES
+  (1, 'SAV', 'Savings', 1), (2, 'CUR', 'Current', 1), (3, 'CC', 'Cash Credit', 1), (4, 'Others', 'Others', 1);
+
 DELIMITER //
+
+-- SQL Server identities (BIGINT AUTO_INCREMENT here: the SQL Server stand-in sends it back as DECIMAL), also in a
+-- database made before they were.
+BEGIN NOT ATOMIC
+  IF NOT EXISTS (SELECT 1 FROM information_schema.columns WHERE table_schema = DATABASE() AND table_name = 'partypremisenaturebusiness' AND column_name = 'Id') THEN
+    ALTER TABLE partypremisenaturebusiness DROP PRIMARY KEY, ADD Id BIGINT NOT NULL AUTO_INCREMENT PRIMARY KEY FIRST;
+  END IF;
+  ALTER TABLE additionalplacebusiness MODIFY Id BIGINT NOT NULL AUTO_INCREMENT;
+END//
 
 -- A login's Id is an identity of SQL Server: a row put in with Id 0 gets the next one.
 CREATE OR REPLACE TRIGGER partymasterlogin_id BEFORE INSERT ON partymasterlogin FOR EACH ROW
@@ -169,22 +198,22 @@ BEGIN
   SELECT v_premise AS Column1;
 END//
 
--- Which sections of the premises' registration are verified (1) and whether it was validated.
+-- Which sections of the premises' registration are verified (1), and whether all are (IsValidated; having no
+-- additional place of business is no gap).
 CREATE OR REPLACE PROCEDURE usp_GetIsValidated(a_PartyID DECIMAL(18,0), a_PartyPremiseID DECIMAL(18,0))
 BEGIN
-  DECLARE v_party, v_premise, v_additional, v_goods, v_bank, v_kmp0, v_kmp1, v_verification, v_validated INT;
+  DECLARE v_party, v_premise, v_additional, v_places, v_goods, v_bank, v_kmp0, v_kmp1, v_verification INT;
   SELECT IFNULL(MAX(IsVerified), 0) INTO v_party FROM partymaster WHERE ID = a_PartyID;
   SELECT IFNULL(MAX(IsVerified), 0) INTO v_premise FROM partypremise WHERE ID = a_PartyPremiseID;
-  SELECT IFNULL(MIN(IsVerified), 0) INTO v_additional FROM partyadditionalplace WHERE PartyID = a_PartyID AND PartyPremiseID = a_PartyPremiseID AND delflag = 0;
+  SELECT IFNULL(MIN(IsVerified), 0), COUNT(*) INTO v_additional, v_places FROM partyadditionalplace WHERE PartyID = a_PartyID AND PartyPremiseID = a_PartyPremiseID AND delflag = 0;
   SELECT IFNULL(MIN(IsVerified), 0) INTO v_goods FROM goodsservicemaster WHERE PartyId = a_PartyID AND PartyPremiseId = a_PartyPremiseID;
   SELECT IFNULL(MIN(IsVerified), 0) INTO v_bank FROM bankaccountdetail WHERE PartyID = a_PartyID AND PartyPremiseID = a_PartyPremiseID AND delflag = 0;
   SELECT IFNULL(MIN(IsVerified), 0) INTO v_kmp0 FROM kmp WHERE PartyMasterID = a_PartyID AND PremiseID = a_PartyPremiseID AND KMPType = 0 AND delflag = 0;
   SELECT IFNULL(MIN(IsVerified), 0) INTO v_kmp1 FROM kmp WHERE PartyMasterID = a_PartyID AND PremiseID = a_PartyPremiseID AND KMPType = 1 AND delflag = 0;
-  SELECT IFNULL(MAX(IsVerified), 0), IFNULL(MAX(IsValidated), 0) INTO v_verification, v_validated FROM verificationgst
-   WHERE PartyMasterID = a_PartyID AND PremiseID = a_PartyPremiseID;
+  SELECT IFNULL(MAX(IsVerified), 0) INTO v_verification FROM verificationgst WHERE PartyMasterID = a_PartyID AND PremiseID = a_PartyPremiseID;
   SELECT v_party AS PARTY_IsVerified, v_premise AS Premise_IsVerified, v_additional AS Additional_IsVerified, v_goods AS Goods_IsVerified,
          v_bank AS Bank_IsVerified, v_kmp0 AS KMP0_IsVerified, v_kmp1 AS KMP1_IsVerified, v_verification AS Verification_IsVerified,
-         v_validated AS IsValidated;
+         v_party AND v_premise AND (v_places = 0 OR v_additional) AND v_goods AND v_bank AND v_kmp0 AND v_kmp1 AND v_verification AS IsValidated;
 END//
 
 -- A count above 0 when the code is one the company gave out (the web service's validateuser).

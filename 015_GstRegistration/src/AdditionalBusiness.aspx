@@ -3,7 +3,19 @@
     <telerik:RadScriptManager ID="RadScriptManager1" runat="server" />
     <telerik:RadPanelBar ID="RadPanelBar1" runat="server"><Items><telerik:RadPanelItem Text="" /></Items></telerik:RadPanelBar>
     <div id="divGridPart2" runat="server"></div>
-    <telerik:RadGrid ID="gridPossession" runat="server" OnItemCommand="gridPossession_ItemCommand" OnItemDataBound="gridPossession_ItemDataBound" />
+    <telerik:RadGrid ID="gridPossession" runat="server" OnItemCommand="gridPossession_ItemCommand" OnItemDataBound="gridPossession_ItemDataBound">
+      <MasterTableView DataKeyNames="ID">
+        <Columns>
+          <telerik:GridTemplateColumn HeaderText="" UniqueName="id"><ItemTemplate><asp:Label ID="lblId" runat="server" Text='<%# Eval("ID") %>' Visible="false" /></ItemTemplate></telerik:GridTemplateColumn>
+          <telerik:GridBoundColumn DataField="BuildingNo" HeaderText="Building No." />
+          <telerik:GridBoundColumn DataField="StreetRoad" HeaderText="Road / Street" />
+          <telerik:GridBoundColumn DataField="Area" HeaderText="Locality" />
+          <telerik:GridBoundColumn DataField="PIN" HeaderText="PIN" />
+          <telerik:GridButtonColumn CommandName="EditRec" Text="Edit" />
+          <telerik:GridButtonColumn CommandName="DeleteRec" Text="Delete" ConfirmText="Delete this place?" />
+        </Columns>
+      </MasterTableView>
+    </telerik:RadGrid>
     <div id="divPart1" runat="server"></div>
     <div id="msg" runat="server"></div>
     <input type="text" id="txtBuildingNo" runat="server" />
@@ -21,10 +33,9 @@
     <input type="text" id="txtFax" runat="server" />
     <select id="ddlPossession" runat="server"></select>
     <asp:CheckBoxList ID="chklstBusiness" runat="server" />
-    <asp:Button ID="btnPrevious" runat="server" OnClick="btnPrevious_Click" />
-    <asp:Button ID="btnShowList" runat="server" OnClick="btnShowList_Click" />
-    <asp:Button ID="btnAddNew" runat="server" />
-    <asp:Button ID="btnSaveContinue" runat="server" />
+    <asp:Button ID="btnPrevious" runat="server" Text="Previous" OnClick="btnPrevious_Click" />
+    <asp:Button ID="btnShowList" runat="server" Text="Show list" OnClick="btnShowList_Click" />
+    <asp:Button ID="btnAddNew" runat="server" Text="Save and add another" CommandName="AddNew" OnClick="btnSave_Click" />
+    <asp:Button ID="btnSaveContinue" runat="server" Text="Save and continue" CommandName="SAVECONTINUE" OnClick="btnSave_Click" />
     <telerik:RadWindowManager ID="RadWindowManager2" runat="server" />
-    <asp:Button ID="btnSave" runat="server" Text="btnSave" OnClick="btnSave_Click" />
 </asp:Content>

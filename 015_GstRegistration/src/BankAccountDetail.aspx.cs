@@ -511,7 +511,7 @@ namespace GstRegistration
             try
             {
                 WebClient client = new WebClient();
-                dynamic dynObj = JsonConvert.DeserializeObject(client.DownloadString("https://reg.gst.gov.in/master/registration/ifsc/" + ifsc.ToUpper()));
+                dynamic dynObj = JsonConvert.DeserializeObject(client.DownloadString(System.Configuration.ConfigurationManager.AppSettings["GstPortal"] + "master/registration/ifsc/" + ifsc.ToUpper()));
                 return dynObj.data[0].n + " ++++ " + dynObj.data[0].b;
             }
             catch (Exception ex)
@@ -526,7 +526,7 @@ namespace GstRegistration
             {
                 WebClient client = new WebClient();
                 ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12;
-                dynamic dynObj = JsonConvert.DeserializeObject(client.DownloadString("https://reg.gst.gov.in/master/registration/ifsc/" + ifsc.ToUpper()));
+                dynamic dynObj = JsonConvert.DeserializeObject(client.DownloadString(System.Configuration.ConfigurationManager.AppSettings["GstPortal"] + "master/registration/ifsc/" + ifsc.ToUpper()));
                 txtBankAddress.Value = dynObj.data[0].n;
                 txtBankName.Value = dynObj.data[0].b;
             }

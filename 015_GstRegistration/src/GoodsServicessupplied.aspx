@@ -7,8 +7,7 @@
     <div id="dvServiceHeader" runat="server"></div>
     <div id="dvService" runat="server"></div>
     <div id="msg" runat="server"></div>
-    <asp:Button ID="btnPrevious" runat="server" OnClick="btnPrevious_Click" />
-    <asp:Button ID="btnSaveContinue" runat="server" />
+    <asp:Button ID="btnPrevious" runat="server" Text="Previous" OnClick="btnPrevious_Click" />
+    <asp:Button ID="btnSaveContinue" runat="server" Text="Save and continue" OnClick="btnSave_Click" />
     <telerik:RadWindowManager ID="RadWindowManager2" runat="server" />
-    <asp:Button ID="btnSave" runat="server" Text="btnSave" OnClick="btnSave_Click" />
 </asp:Content>

@@ -7,7 +7,7 @@
     <telerik:RadScriptManager ID="RadScriptManager1" runat="server" />
     <div id="msg" runat="server"></div>
     <select id="drp_state" runat="server"></select>
-    <asp:CheckBox ID="chkIsCenter" runat="server" OnCheckedChanged="chkIsCenter_CheckedChanged" />
+    <asp:CheckBox ID="chkIsCenter" runat="server" Text="Under central jurisdiction" OnCheckedChanged="chkIsCenter_CheckedChanged" />
     <div id="dvWard" runat="server"></div>
     <select id="drp_ward" runat="server"></select>
     <div id="dvJuris" runat="server"></div>
@@ -17,7 +17,7 @@
     <input type="text" id="txt_ProvisinalNumber" runat="server" />
     <input type="text" id="txt_GstLogin" runat="server" />
     <input type="password" id="txt_GstPwd" runat="server" />
-    <asp:Button ID="btnSave" runat="server" OnClick="btnSave_Click" />
+    <asp:Button ID="btnSave" runat="server" Text="Save" OnClick="btnSave_Click" />
     <asp:Button ID="btnBack" runat="server" />
     <telerik:RadWindowManager ID="RadWindowManager1" runat="server" />
     <telerik:RadWindow ID="RW_ConfirmMsg" runat="server" />

@@ -168,7 +168,7 @@ namespace GstRegistration
                 {
                     drp_ward.Items.Clear();
                     WebClient wc = new WebClient();
-                    dynamic data = JsonConvert.DeserializeObject(wc.DownloadString("https://reg.gst.gov.in/master/jursd/state/" + state));
+                    dynamic data = JsonConvert.DeserializeObject(wc.DownloadString(System.Configuration.ConfigurationManager.AppSettings["GstPortal"] + "master/jursd/state/" + state));
                     if (data != null && data.data[0].n != null)
                     {
                         foreach (string wrdCircle in data.data[0].n)
@@ -188,7 +188,7 @@ namespace GstRegistration
         }
 
         private int CheckState() {
-            var result = ent.PartyPremises.Where(p => p.StateCode == drp_state.Value && p.PartyMasterID == Convert.ToDecimal(partyid) && p.Delflag == 0).Count();
+            var result = ent.PartyPremises.Where(p => p.StateCode == drp_state.Value && p.PartyMasterID == partyid && p.Delflag == 0).Count();
             return result;
         }
 

@@ -1,10 +1,22 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeBehind="WebForm10.aspx.cs" Inherits="GstRegistration.WebForm10" %>
+<%@ Page Language="C#" AutoEventWireup="true" EnableEventValidation="false" CodeBehind="WebForm10.aspx.cs" Inherits="GstRegistration.WebForm10" %>
+<%-- Event validation off: Mono refuses a RadioButton group posted unchanged (an "Invalid postback" error). --%>
 <asp:Content ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
     <input type="hidden" id="hdn1" runat="server" />
     <telerik:RadPanelBar ID="RadPanelBar1" runat="server"><Items><telerik:RadPanelItem Text="" /></Items></telerik:RadPanelBar>
     <div id="div_Show" runat="server"></div>
     <div id="msgShow" runat="server"></div>
-    <telerik:RadGrid ID="RadGrid1" runat="server" OnItemCommand="RadGrid1_ItemCommand" OnItemDataBound="RadGrid1_ItemDataBound" />
+    <telerik:RadGrid ID="RadGrid1" runat="server" OnItemCommand="RadGrid1_ItemCommand" OnItemDataBound="RadGrid1_ItemDataBound">
+      <MasterTableView DataKeyNames="ID">
+        <Columns>
+          <telerik:GridBoundColumn DataField="FirstName" HeaderText="First name" />
+          <telerik:GridBoundColumn DataField="LastName" HeaderText="Last name" />
+          <telerik:GridBoundColumn DataField="PAN" HeaderText="PAN" />
+          <telerik:GridBoundColumn DataField="desig" HeaderText="Designation" />
+          <telerik:GridButtonColumn CommandName="EditPartners" Text="Edit" />
+          <telerik:GridButtonColumn CommandName="DeletePartners" Text="Delete" ConfirmText="Delete this person?" />
+        </Columns>
+      </MasterTableView>
+    </telerik:RadGrid>
     <div id="div_Add" runat="server"></div>
     <div id="msg" runat="server"></div>
     <div id="div_image" runat="server"></div>
@@ -18,9 +30,9 @@
     <input type="text" id="txt_FH_MN" runat="server" />
     <input type="text" id="txt_FH_LN" runat="server" />
     <input type="text" id="txt_DOB" runat="server" />
-    <telerik:RadioButton ID="rdo_Male" runat="server" />
-    <telerik:RadioButton ID="rdo_FeMale" runat="server" />
-    <telerik:RadioButton ID="rdo_Other" runat="server" />
+    <asp:RadioButton ID="rdo_Male" GroupName="gender" runat="server" />
+    <asp:RadioButton ID="rdo_FeMale" GroupName="gender" runat="server" />
+    <asp:RadioButton ID="rdo_Other" GroupName="gender" runat="server" />
     <input type="text" id="txt_Mobile" runat="server" />
     <input type="text" id="txt_Email" runat="server" />
     <input type="text" id="txt_Telephone" runat="server" />
@@ -28,8 +40,8 @@
     <input type="text" id="txt_PAN" runat="server" />
     <input type="text" id="txt_DIN" runat="server" />
     <input type="text" id="txt_Passport" runat="server" />
-    <telerik:RadioButton ID="rdo_Yes" runat="server" />
-    <telerik:RadioButton ID="rdo_No" runat="server" />
+    <asp:RadioButton ID="rdo_Yes" GroupName="citizen" Checked="true" runat="server" />
+    <asp:RadioButton ID="rdo_No" GroupName="citizen" runat="server" />
     <input type="text" id="txt_Aadhar" runat="server" />
     <input type="text" id="txt_Flat" runat="server" />
     <input type="text" id="txt_Floor" runat="server" />
@@ -45,10 +57,10 @@
     <asp:FileUpload ID="FileUpload2" runat="server" />
     <div id="dvFile" runat="server"></div>
     <asp:HyperLink ID="hlFile" runat="server" />
-    <asp:Button ID="btnPrevious" runat="server" OnClick="btnPrevious_Click" />
-    <asp:Button ID="btnShowList" runat="server" OnClick="btnShowList_Click" />
-    <asp:Button ID="btnAdd" runat="server" OnClick="btnAdd_Click" />
-    <asp:Button ID="btnNext" runat="server" OnClick="btnNext_Click" />
+    <asp:Button ID="btnPrevious" runat="server" Text="Previous" OnClick="btnPrevious_Click" />
+    <asp:Button ID="btnShowList" runat="server" Text="Show list" OnClick="btnShowList_Click" />
+    <asp:Button ID="btnAdd" runat="server" Text="Save and add another" OnClick="btnAdd_Click" />
+    <asp:Button ID="btnNext" runat="server" Text="Save and continue" OnClick="btnNext_Click" />
     <asp:Label ID="lbl_KMPID" runat="server" />
     <asp:Label ID="lbl_ImagePath" runat="server" />
     <asp:Label ID="lbl_DocName" runat="server" />

@@ -22,6 +22,6 @@
     <asp:Label ID="lbl_DocName" runat="server" />
     <asp:HyperLink ID="hlFile" runat="server" />
     <div id="msg" runat="server"></div>
-    <asp:Button ID="btnNext" runat="server" OnClick="btnNext_Click" />
+    <asp:Button ID="btnNext" runat="server" Text="Save and continue" OnClick="btnNext_Click" />
     <telerik:RadWindowManager ID="RadWindowManager2" runat="server" />
 </asp:Content>

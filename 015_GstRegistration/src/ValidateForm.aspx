@@ -7,8 +7,18 @@
     <telerik:RadScriptManager ID="RadScriptManager1" runat="server" />
     <telerik:RadWindowManager ID="RadWindowManager1" runat="server" />
     <telerik:RadWindow ID="RadWindow1" runat="server" />
-    <asp:Button ID="btn_Verify" runat="server" />
-    <telerik:RadGrid ID="rg_party" runat="server" />
+    <h3>What is still missing</h3>
+    <telerik:RadGrid ID="rg_party" runat="server" OnItemCommand="rg_party_ItemCommand">
+      <MasterTableView>
+        <Columns>
+          <telerik:GridBoundColumn DataField="FormName" HeaderText="Section" />
+          <telerik:GridBoundColumn DataField="FieldName" HeaderText="Missing" />
+          <telerik:GridBoundColumn DataField="navigate" HeaderText="Page" UniqueName="navigate" />
+          <telerik:GridButtonColumn CommandName="radwindow" Text="Open" />
+        </Columns>
+      </MasterTableView>
+    </telerik:RadGrid>
+    <asp:Button ID="btn_Verify" runat="server" Text="Check again" />
   </form>
 </body>
 </html>

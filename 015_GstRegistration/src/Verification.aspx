@@ -7,7 +7,7 @@
     <input type="text" id="txt_Place" runat="server" />
     <input type="text" id="txt_Designation" runat="server" />
     <input type="text" id="txt_Date" runat="server" />
-    <asp:Button ID="btnPrevious" runat="server" OnClick="btnPrevious_Click" />
-    <asp:Button ID="btnAdd" runat="server" OnClick="btnAdd_Click" />
+    <asp:Button ID="btnPrevious" runat="server" Text="Previous" OnClick="btnPrevious_Click" />
+    <asp:Button ID="btnAdd" runat="server" Text="Save" OnClick="btnAdd_Click" />
     <telerik:RadWindowManager ID="RadWindowManager2" runat="server" />
 </asp:Content>

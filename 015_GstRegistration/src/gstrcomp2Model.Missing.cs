@@ -60,10 +60,14 @@ namespace GstRegistration
     [Serializable(), DataContractAttribute(IsReference=true)]
     public partial class PartyPremiseNatureBusiness : EntityObject
     {
+        // The row's identity: a premises keeps the activities it had (delflag 1) beside the ones it has now.
         [EdmScalarPropertyAttribute(EntityKeyProperty=true, IsNullable=false), DataMemberAttribute()]
+        public decimal Id { get { return _Id; } set { ReportPropertyChanging("Id"); _Id = value; ReportPropertyChanged("Id"); } }
+        private decimal _Id;
+        [EdmScalarPropertyAttribute(EntityKeyProperty=false, IsNullable=false), DataMemberAttribute()]
         public decimal PartyPremiseId { get { return _PartyPremiseId; } set { ReportPropertyChanging("PartyPremiseId"); _PartyPremiseId = value; ReportPropertyChanged("PartyPremiseId"); } }
         private decimal _PartyPremiseId;
-        [EdmScalarPropertyAttribute(EntityKeyProperty=true, IsNullable=false), DataMemberAttribute()]
+        [EdmScalarPropertyAttribute(EntityKeyProperty=false, IsNullable=false), DataMemberAttribute()]
         public string NatureofBusinessId { get { return _NatureofBusinessId; } set { ReportPropertyChanging("NatureofBusinessId"); _NatureofBusinessId = value; ReportPropertyChanged("NatureofBusinessId"); } }
         private string _NatureofBusinessId;
         [EdmScalarPropertyAttribute(EntityKeyProperty=false, IsNullable=false), DataMemberAttribute()]

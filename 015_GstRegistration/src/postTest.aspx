@@ -1,13 +1,7 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeBehind="postTest.aspx.cs" Inherits="GstRegistration.postTest" %>
-<!DOCTYPE html>
-<html>
-<head><title>GST Registration</title></head>
-<body>
-  <form id="form1" runat="server" enctype="multipart/form-data">
-    <img id="captchaImg" runat="server" alt="" />
+<%@ Page Language="C#" AutoEventWireup="true" MasterPageFile="~/main.master" CodeBehind="postTest.aspx.cs" Inherits="GstRegistration.postTest" %>
+<asp:Content ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
+    <img id="captchaImg" runat="server" alt="captcha" />
     <asp:TextBox ID="txtCaptcha" runat="server" />
-    <asp:Button ID="btnPost" runat="server" OnClick="btnPost_Click" />
+    <asp:Button ID="btnPost" runat="server" Text="Post the registration" OnClick="btnPost_Click" />
     <asp:Label ID="lblMsg" runat="server" />
-  </form>
-</body>
-</html>
+</asp:Content>

@@ -20,7 +20,7 @@
     <asp:Label ID="lbl_DocName" runat="server" />
     <asp:HyperLink ID="hlFile" runat="server" />
     <asp:CheckBoxList ID="chkNature" runat="server" />
-    <asp:Button ID="btnPrevious" runat="server" OnClick="btnPrevious_Click" />
-    <asp:Button ID="btnNext" runat="server" OnClick="btnNext_Click" />
+    <asp:Button ID="btnPrevious" runat="server" Text="Previous" OnClick="btnPrevious_Click" />
+    <asp:Button ID="btnNext" runat="server" Text="Save and continue" OnClick="btnNext_Click" />
     <telerik:RadWindowManager ID="RadWindowManager2" runat="server" />
 </asp:Content>

@@ -353,7 +353,9 @@ namespace SqlServerStandIn
                         bool fitsInt = rows.All(row => !(row[c] is long || row[c] is ulong || row[c] is uint) || Convert.ToDecimal(row[c]) >= int.MinValue && Convert.ToDecimal(row[c]) <= int.MaxValue);
                         bool longValues = rows.Any(row => (row[c] as string)?.Length > 4000 || (row[c] as byte[])?.Length > 8000);
                         int scale = column["NumericScale"] is DBNull ? 0 : Convert.ToInt32(column["NumericScale"]);
-                        types[c] = TdsType.ForColumn(reader.GetFieldType(c), scale, computed && fitsInt, longValues);
+                        // MariaDB takes AUTO_INCREMENT on integers only: a BIGINT one stands for SQL Server's DECIMAL(18,0) IDENTITY.
+                        bool decimalIdentity = column["IsAutoIncrement"] is true && reader.GetFieldType(c) == typeof(long);
+                        types[c] = TdsType.ForColumn(decimalIdentity ? typeof(decimal) : reader.GetFieldType(c), scale, computed && fitsInt, longValues);
                         w.Write(0);
                         w.Write((ushort)1);                    // nullable: SqlClient reads the nullable (N) types only so
                         types[c].WriteInfo(w);

@@ -341,6 +341,7 @@ namespace SqlServerStandIn
                 s.RemoveRange(i, end - i);
                 s.Insert(i, new Node { Kind = 'w', Text = "concat", Space = space });
                 s.Insert(i + 1, new Node { Kind = 'g', Text = "(", Kids = args });
+                Concatenate(args);      // concatenations inside an operand's CASE .. END
                 i++;
             }
         }
