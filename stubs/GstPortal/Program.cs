@@ -105,7 +105,7 @@ namespace GstPortal
                 case "/services/search/status" when posted != null:
                     if (!CaptchaMatches(session, posted)) return Refuse(response, 400, "Enter the characters shown in the image.");
                     string pan = ((string)posted["value"] ?? "").ToUpperInvariant();
-                    JObject found = Directory.GetFiles(kept, "*.json").Select(f => JObject.Parse(File.ReadAllText(f)))
+                    JObject found = Directory.GetFiles(kept, "*.json").OrderBy(f => int.Parse(Path.GetFileNameWithoutExtension(f))).Select(f => JObject.Parse(File.ReadAllText(f)))
                         .LastOrDefault(r => ((string)r["pan"] ?? "").ToUpperInvariant() == pan && (string)posted["type"] == "pan");
                     if (found == null) return Refuse(response, 404, "No registration application found for this PAN.");
                     return Json(new { status = "ARN " + found["arn"] + ": Pending for Processing" });

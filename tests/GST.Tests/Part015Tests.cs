@@ -15,7 +15,7 @@ namespace GST.Tests
     /// fastcgi-mono-server4 on 127.0.0.1:8081), its data in comp15 behind the SQL Server stand-in, its mails in the SMTP
     /// stand-in's folder.
     /// </summary>
-    public class Part015Tests
+    public partial class Part015Tests
     {
         const string MailFolder = "/tmp/gst-mail";
 
@@ -29,6 +29,7 @@ namespace GST.Tests
 DELETE FROM adminmaster; DELETE FROM employeemaster; DELETE FROM employeetype; DELETE FROM partymaster; DELETE FROM partypremise;
 DELETE FROM partymasterlogin; DELETE FROM tempemail; DELETE FROM gstpartyregistred; DELETE FROM verificationgst; DELETE FROM guidgenerator;
 DELETE FROM kmp; DELETE FROM bankaccountdetail; DELETE FROM goodsservicemaster;
+DELETE FROM documentmaster; DELETE FROM existingregistration; DELETE FROM partypremisenaturebusiness; DELETE FROM partyadditionalplace; DELETE FROM additionalplacebusiness;
 INSERT INTO adminmaster (AdminID, CompanyID, Name, Designation, Username, AdminPassword, email) VALUES
  (1, 15, 'Asha Rao', 'Partner', 'asha', 'secret', 'asha@example.com'), (2, 15, 'Kiran Mehta', 'Manager', 'kiran', 'old-pass', 'kiran@example.com');
 INSERT INTO employeetype (EmployeeTypeId, EmoloyeeType, CompanyID) VALUES (15, 'Accountant', 15);
@@ -84,7 +85,10 @@ INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES ('DL015', '
 
             /// <summary>Posts the form of the page last read back to it as a browser does: its fields as the page has them,
             /// these (name, value pairs; a name without "$" is a field of the page's content) set.</summary>
-            public HttpResponseMessage PostBack(string path, params string[] fields)
+            public HttpResponseMessage PostBack(string path, params string[] fields) => PostFiles(path, new string[0], fields);
+
+            /// <summary>PostBack with files chosen in the page's file inputs (input, file name pairs; a file holds its name).</summary>
+            public HttpResponseMessage PostFiles(string path, string[] files, params string[] fields)
             {
                 string page = lastPage;
                 var form = new Dictionary<string, string>();
@@ -94,9 +98,11 @@ INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES ('DL015', '
                     var a = Regex.Matches(input.Groups[1].Value, "(\\w+)=\"([^\"]*)\"").Cast<Match>().GroupBy(m => m.Groups[1].Value).ToDictionary(g => g.Key, g => WebUtility.HtmlDecode(g.First().Groups[2].Value));
                     string type = a.TryGetValue("type", out string t) ? t : "text";
                     if (a.ContainsKey("name")) names.Add(a["name"]);
-                    if (a.ContainsKey("name") && (type == "text" || type == "password" || type == "hidden" || type == "checkbox" && a.ContainsKey("checked")))
-                        form[a["name"]] = type == "checkbox" ? "on" : a.TryGetValue("value", out string v) ? v : "";
+                    if (a.ContainsKey("name") && (type == "text" || type == "password" || type == "hidden" || (type == "checkbox" || type == "radio") && a.ContainsKey("checked")))
+                        form[a["name"]] = a.TryGetValue("value", out string v) ? v : type == "checkbox" ? "on" : "";
                 }
+                foreach (Match area in Regex.Matches(page, "<textarea name=\"([^\"]*)\"[^>]*>(.*?)</textarea>", RegexOptions.Singleline))
+                    form[area.Groups[1].Value] = WebUtility.HtmlDecode(area.Groups[2].Value.TrimStart('\r', '\n'));
                 foreach (Match select in Regex.Matches(page, "<select name=\"([^\"]*)\"[^>]*>(.*?)</select>", RegexOptions.Singleline))
                 {
                     var option = Regex.Match(select.Groups[2].Value, "<option selected=\"selected\" value=\"([^\"]*)\"");
@@ -104,9 +110,19 @@ INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES ('DL015', '
                     if (option.Success) form[select.Groups[1].Value] = WebUtility.HtmlDecode(option.Groups[1].Value);
                 }
                 names.AddRange(form.Keys);
+                string Name(string field) => names.FirstOrDefault(k => k == field || k.EndsWith("$" + field)) ?? field;
                 for (int i = 0; i < fields.Length; i += 2)
-                    form[names.FirstOrDefault(k => k == fields[i] || k.EndsWith("$" + fields[i])) ?? fields[i]] = fields[i + 1];
-                var r = http.PostAsync(path, new FormUrlEncodedContent(form)).Result;
+                    form[Name(fields[i])] = fields[i + 1];
+                HttpContent content = new FormUrlEncodedContent(form);
+                if (files.Length > 0)
+                {
+                    var parts = new MultipartFormDataContent();
+                    foreach (var field in form) parts.Add(new StringContent(field.Value), field.Key);
+                    for (int i = 0; i < files.Length; i += 2)
+                        parts.Add(new ByteArrayContent(System.Text.Encoding.ASCII.GetBytes("file " + files[i + 1])), Name(files[i]), files[i + 1]);
+                    content = parts;
+                }
+                var r = http.PostAsync(path, content).Result;
                 lastPage = r.Content.ReadAsStringAsync().Result;
                 return r;
             }
@@ -119,6 +135,14 @@ INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES ('DL015', '
                 Assert.NotEqual("", target);
                 return Submit(path, "__EVENTTARGET", target, "__EVENTARGUMENT", "");
             }
+
+            /// <summary>The name of the page's input with this value (a box of a list).</summary>
+            public string NameOf(string value) => Regex.Match(lastPage, "name=\"([^\"]*)\" value=\"" + value + "\"").Groups[1].Value;
+
+            /// <summary>The answer of the page's method (a WebMethod) to these arguments, as the page's script calls it.</summary>
+            public string Call(string path, string method, object arguments) =>
+                (string)Newtonsoft.Json.Linq.JObject.Parse(http.PostAsync(path + "/" + method, new StringContent(Newtonsoft.Json.JsonConvert.SerializeObject(arguments),
+                    System.Text.Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result)["d"];
 
             /// <summary>The text of the page last read or posted, tags left out.</summary>
             public string Text => WebUtility.HtmlDecode(Regex.Replace(Regex.Replace(lastPage, "<[^>]*>", " "), "\\s+", " "));
