@@ -24,7 +24,7 @@
     <input type="text" id="txtBuildingName" runat="server" />
     <input type="text" id="txtRoad" runat="server" />
     <input type="text" id="txtArea" runat="server" />
-    <select id="dtp_state" runat="server"></select>
+    <select id="dtp_state" runat="server" onchange="this.form.submit()"></select>
     <select id="drp_Dis" runat="server"></select>
     <input type="text" id="txtPinCode" runat="server" />
     <input type="text" id="txtEmail" runat="server" />

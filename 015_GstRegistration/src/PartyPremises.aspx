@@ -6,13 +6,13 @@
   <form id="form1" runat="server" enctype="multipart/form-data">
     <telerik:RadScriptManager ID="RadScriptManager1" runat="server" />
     <div id="msg" runat="server"></div>
-    <select id="drp_state" runat="server"></select>
-    <asp:CheckBox ID="chkIsCenter" runat="server" Text="Under central jurisdiction" OnCheckedChanged="chkIsCenter_CheckedChanged" />
+    <select id="drp_state" runat="server" onchange="this.form.submit()"></select>
+    <asp:CheckBox ID="chkIsCenter" runat="server" AutoPostBack="true" Text="Under central jurisdiction" OnCheckedChanged="chkIsCenter_CheckedChanged" />
     <div id="dvWard" runat="server"></div>
     <select id="drp_ward" runat="server"></select>
     <div id="dvJuris" runat="server"></div>
-    <select id="drp_CommCode" runat="server"></select>
-    <select id="drp_Division" runat="server"></select>
+    <select id="drp_CommCode" runat="server" onchange="this.form.submit()"></select>
+    <select id="drp_Division" runat="server" onchange="this.form.submit()"></select>
     <select id="drp_Range" runat="server"></select>
     <input type="text" id="txt_ProvisinalNumber" runat="server" />
     <input type="text" id="txt_GstLogin" runat="server" />

@@ -49,7 +49,7 @@
     <input type="text" id="txt_Road" runat="server" />
     <input type="text" id="txt_Village" runat="server" />
     <input type="text" id="txt_Pincode" runat="server" />
-    <select id="drp_state" runat="server"></select>
+    <select id="drp_state" runat="server" onchange="this.form.submit()"></select>
     <select id="drp_Dis" runat="server"></select>
     <div id="divpropmsg" runat="server"></div>
     <div id="divprop" runat="server"></div>

@@ -22,7 +22,7 @@
     <div id="div_Add" runat="server"></div>
     <div id="div_image" runat="server"></div>
     <select id="drp_Dis" runat="server"></select>
-    <select id="drp_state" runat="server"></select>
+    <select id="drp_state" runat="server" onchange="this.form.submit()"></select>
     <asp:Label ID="lbl_ImagePath" runat="server" />
     <asp:Label ID="lbl_KMPID" runat="server" />
     <div id="msg" runat="server"></div>

@@ -4,17 +4,23 @@
     <input type="text" id="txt_legalname1" runat="server" />
     <input type="text" id="txt_tradename" runat="server" />
     <input type="text" id="txt_pan" runat="server" />
-    <select id="drp_constitution" runat="server"></select>
+    <select id="drp_constitution" runat="server" onchange="this.form.submit()"></select>
     <input type="text" id="txt_otherConst" runat="server" />
-    <select id="drp_state" runat="server"></select>
+    <select id="drp_state" runat="server" onchange="this.form.submit()"></select>
     <div id="dvWard" runat="server"></div>
     <select id="drp_Ward" runat="server"></select>
     <input type="text" id="txt_jurisdiction" runat="server" />
     <div id="dvJuris" runat="server"></div>
-    <select id="drp_CommCode" runat="server"></select>
-    <select id="drp_Division" runat="server"></select>
+    <select id="drp_CommCode" runat="server" onchange="this.form.submit()"></select>
+    <select id="drp_Division" runat="server" onchange="this.form.submit()"></select>
     <select id="drp_Range" runat="server"></select>
-    <div id="dvRow1" runat="server"></div>
+    <div id="dvRow1" runat="server">
+      <select name="ddlRegType"><option value="Select">Select</option><option value="svat">TIN under Value Added Tax</option><option value="cst">Central Sales Tax Registration Number</option>
+        <option value="et">Entry Tax Registration Number</option><option value="ent">Entertainment Tax Registration Number</option><option value="hlt">Hotel and Luxury Tax Registration Number</option>
+        <option value="ce">Central Excise Registration Number</option><option value="svtax">Service Tax Registration Number</option><option value="cin">Corporate Identity Number/Foreign Company Registration Number</option>
+        <option value="llp">Limited Liability Partnership Identification Number</option><option value="iec">Importer/Exporter Code Number</option><option value="mnt">Registration under Duty of Excise on Medicinal and Toilet Preparation Act</option></select>
+      <input type="text" name="regno" placeholder="Registration Number" /> <input type="text" name="dtReg" placeholder="Date of Registration (dd-mm-yyyy)" />
+    </div>
     <div id="dvRow" runat="server"></div>
     <select id="drp_Proof" runat="server"></select>
     <asp:FileUpload ID="file_Proof" runat="server" />

@@ -6,7 +6,7 @@
     <input type="text" id="txtPremise" runat="server" />
     <input type="text" id="txtRoad" runat="server" />
     <input type="text" id="txtLocality" runat="server" />
-    <select id="drp_state" runat="server"></select>
+    <select id="drp_state" runat="server" onchange="this.form.submit()"></select>
     <select id="drp_Dis" runat="server"></select>
     <input type="text" id="txtPin" runat="server" />
     <input type="text" id="txtOfficeEmail" runat="server" />
