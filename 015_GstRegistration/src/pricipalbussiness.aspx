@@ -6,7 +6,7 @@
     <input type="text" id="txtPremise" runat="server" />
     <input type="text" id="txtRoad" runat="server" />
     <input type="text" id="txtLocality" runat="server" />
-    <select id="drp_state" runat="server"></select>
+    <select id="drp_state" runat="server" onchange="this.form.submit()"></select>
     <select id="drp_Dis" runat="server"></select>
     <input type="text" id="txtPin" runat="server" />
     <input type="text" id="txtOfficeEmail" runat="server" />
@@ -20,7 +20,7 @@
     <asp:Label ID="lbl_DocName" runat="server" />
     <asp:HyperLink ID="hlFile" runat="server" />
     <asp:CheckBoxList ID="chkNature" runat="server" />
-    <asp:Button ID="btnPrevious" runat="server" OnClick="btnPrevious_Click" />
-    <asp:Button ID="btnNext" runat="server" OnClick="btnNext_Click" />
+    <asp:Button ID="btnPrevious" runat="server" Text="Previous" OnClick="btnPrevious_Click" />
+    <asp:Button ID="btnNext" runat="server" Text="Save and continue" OnClick="btnNext_Click" />
     <telerik:RadWindowManager ID="RadWindowManager2" runat="server" />
 </asp:Content>
