@@ -12,7 +12,7 @@ using App;
 namespace GSTDALC
 {
     [Serializable()]
-    public class GetRemotClassObject : MarshalByRefObject, IDisposable
+    public partial class GetRemotClassObject : MarshalByRefObject, IDisposable
     {
         private bool disposedValue;
 

@@ -4,3 +4,5 @@ using System.Runtime.CompilerServices;
 // them. The tests and the example call them directly.
 [assembly: InternalsVisibleTo("GST.Tests")]
 [assembly: InternalsVisibleTo("GSTDALC.Example")]
+// The client's business layer (006) calls some of them in-process.
+[assembly: InternalsVisibleTo("GSTBLL")]

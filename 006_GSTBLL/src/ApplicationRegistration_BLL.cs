@@ -198,7 +198,7 @@ namespace GSTBLL
         webex = new BrasatiaException.BrasatiaException();
                     // A new proxy is created on each attempt and released after a successful call.
                     remoteProxy = new GSTDALC.GetRemotClassObject();
-                    isSuccess = remoteProxy.IsConnectedToServer();
+                    isSuccess = remoteProxy.ApplicationRegistration_DALC_IsConnectedToServer();
                     UtilityBLL.ReleaseComObject(remoteProxy);
                     break;
                 }
@@ -240,7 +240,7 @@ namespace GSTBLL
           
                     remoteProxy = new GSTDALC.GetRemotClassObject();       
 
-                    Str_ServPath = remoteProxy.GetServerPath();
+                    Str_ServPath = remoteProxy.ApplicationRegistration_DALC_GetServerPath();
                     UtilityBLL.ReleaseComObject(remoteProxy);
                     break;
                 }
@@ -282,7 +282,7 @@ namespace GSTBLL
 
                     // The outcome comes from the server. A valid call can still return false for
                     // an unknown client.
-                    isSuccess = remoteProxy.CheckValidClient(Clintname, ref webex);
+                    isSuccess = remoteProxy.ApplicationRegistration_DALC_CheckValidClient(Clintname, ref webex);
                     UtilityBLL.ReleaseComObject(remoteProxy);
                     break;
                 }
@@ -327,7 +327,7 @@ namespace GSTBLL
 
                     // The server may replace webex with its own error object through the ref
                     // parameter.
-                    isSuccess = remoteProxy.AddClient(Clintname, ref webex);
+                    isSuccess = remoteProxy.ApplicationRegistration_DALC_AddClient(Clintname, ref webex);
 
                     UtilityBLL.ReleaseComObject(remoteProxy);
 
@@ -372,7 +372,7 @@ namespace GSTBLL
             
                     remoteProxy = new GSTDALC.GetRemotClassObject();
 
-                    isSuccess = remoteProxy.RemoveClient(Clintname, ref webex);
+                    isSuccess = remoteProxy.ApplicationRegistration_DALC_RemoveClient(Clintname, ref webex);
                     UtilityBLL.ReleaseComObject(remoteProxy);
                     break;
                 }
@@ -411,7 +411,7 @@ namespace GSTBLL
                     // Unlike its siblings, this method does not reset webex first, so logging uses
                     // whatever instance an earlier call left.
                     remoteProxy = new GSTDALC.GetRemotClassObject();
-                    arlist = remoteProxy.GetClientList();
+                    arlist = remoteProxy.ApplicationRegistration_DALC_GetClientName();
                     UtilityBLL.ReleaseComObject(remoteProxy);
                     break;
                 }
@@ -449,7 +449,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = new GSTDALC.GetRemotClassObject();
-                    remoteProxy.SetDBType(Dbtype);
+                    remoteProxy.ApplicationRegistration_DALC_SetDBType(Dbtype);
                     UtilityBLL.ReleaseComObject(remoteProxy);
                     break;
                 }
@@ -490,7 +490,7 @@ namespace GSTBLL
                     remoteProxy = new GSTDALC.GetRemotClassObject();
                     // The server receives the same pair, which keeps client and server settings
                     // aligned when the call succeeds.
-                    remoteProxy.SetMasterAndLavel(MasterType, PartyLevel);
+                    remoteProxy.ApplicationRegistration_DALC_SetMasterAndLavel(MasterType, PartyLevel);
                     UtilityBLL.ReleaseComObject(remoteProxy);
                     break;
                 }

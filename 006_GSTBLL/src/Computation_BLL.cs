@@ -52,7 +52,7 @@ namespace GSTBLL
 
                     // The server may replace webexception through the ref argument, and callers
                     // should check it as well as the result.
-                    DataSet_Computation = remoteProxy.GetDataComputation(Fyear, MonthId, Assesseeid, PremiseId, ref webexception);
+                    DataSet_Computation = remoteProxy.Computation_DALC_GetDataComputation(Fyear, MonthId, Assesseeid, PremiseId, ref webexception);
 
                     UtilityBLL.ReleaseComObject(remoteProxy);
 
@@ -94,7 +94,7 @@ namespace GSTBLL
                 {
                     remoteProxy = new GSTDALC.GetRemotClassObject();
 
-                    DataSet_BAL = remoteProxy.GetInvoiceData(InvoiceId, ref webexception);
+                    DataSet_BAL = remoteProxy.DALC_GetInvoiceData(InvoiceId, ref webexception);
 
                     UtilityBLL.ReleaseComObject(remoteProxy);
 
@@ -133,7 +133,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = new GSTDALC.GetRemotClassObject();
-                    DataSet_BAL =  remoteProxy.GetDbCrData(NoteId, ref webexception);
+                    DataSet_BAL =  remoteProxy.DALC_GetDbCrData(NoteId, ref webexception);
 
                     UtilityBLL.ReleaseComObject(remoteProxy);
 
@@ -180,7 +180,7 @@ namespace GSTBLL
 
                     // FormType defaults to 0 when the caller omits it and is passed through
                     // unchanged.
-                    def = remoteProxy.IfRecordExist(AssesseeId, PremiseId, MonthId, Fyear, ref webexception, FormType);
+                    def = remoteProxy.Computation_DALC_IfRecordExist(AssesseeId, PremiseId, MonthId, Fyear, ref webexception, FormType);
 
                     UtilityBLL.ReleaseComObject(remoteProxy);
 
@@ -219,7 +219,7 @@ namespace GSTBLL
                 {
                     remoteProxy = new GSTDALC.GetRemotClassObject();
 
-                    DataSet_Dashboard = remoteProxy.GetGSTR1DataForDashboard(Fyear, MonthId, Assesseeid, PremiseId, ref webexception);
+                    DataSet_Dashboard = remoteProxy.Computation_DALCGetGSTR1DataForDashboard(Fyear, MonthId, Assesseeid, PremiseId, ref webexception);
 
                     UtilityBLL.ReleaseComObject(remoteProxy);
 
@@ -256,7 +256,7 @@ namespace GSTBLL
                 {
                     remoteProxy = new GSTDALC.GetRemotClassObject();
 
-                    DataSet_Dashboard = remoteProxy.GetGSTR2DataForDashboard(Fyear, MonthId, Assesseeid, PremiseId, ref webexception);
+                    DataSet_Dashboard = remoteProxy.Computation_DALCGetGSTR2DataForDashboard(Fyear, MonthId, Assesseeid, PremiseId, ref webexception);
 
                     UtilityBLL.ReleaseComObject(remoteProxy);
 
@@ -294,7 +294,7 @@ namespace GSTBLL
                 {
                     remoteProxy = new GSTDALC.GetRemotClassObject();
 
-                    DataSet_Dashboard = remoteProxy.GetInvalidData(Assesseeid, PremiseId, Fyear, MonthId, ref webexception);
+                    DataSet_Dashboard = remoteProxy.Computation_DALC_GetInvalidData(Assesseeid, PremiseId, Fyear, MonthId, ref webexception);
 
                     UtilityBLL.ReleaseComObject(remoteProxy);
 
@@ -331,7 +331,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = new GSTDALC.GetRemotClassObject();
-                    DataSet_MonthYear = remoteProxy.GetBusinessUnits(Assesseeid, PremiseId, ref webexception);
+                    DataSet_MonthYear = remoteProxy.Computation_DALC_BusinessUnits(Assesseeid, PremiseId, ref webexception);
                     UtilityBLL.ReleaseComObject(remoteProxy);
                     break;
                 }

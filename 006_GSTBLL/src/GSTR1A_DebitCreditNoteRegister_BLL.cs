@@ -116,7 +116,7 @@ namespace GSTBLL
 
                     // The list is not cleared after a save, so a second insert sends the same
                     // notes again.
-                    isSuccess = remoteProxy.InsertDebitCreditRegister1A(buffer, ref webexception);
+                    isSuccess = remoteProxy.CreditDebitMaster_DALC_InsertCreditDebitNote1A(buffer, ref webexception);
 
                     UtilityBLL.ReleaseComObject(remoteProxy);
 
@@ -166,7 +166,7 @@ namespace GSTBLL
                     remoteProxy = new GSTDALC.GetRemotClassObject();
 
                     // No id is passed, so what gets deleted is decided on the server side.
-                    isSuccess = remoteProxy.DeleteCreditDebitNoteRegister1A(ref webexception);
+                    isSuccess = remoteProxy.DALC_DeleteCreditDebitRegisterMaster1A(ref webexception);
 
                     UtilityBLL.ReleaseComObject(remoteProxy);
 
@@ -211,7 +211,7 @@ namespace GSTBLL
 
                     // Keyed by invoice id, and errors from the server come back through
                     // webexception.
-                    DataSet_BAL = remoteProxy.GetDrCrData1A(InvoiceId, ref webexception);
+                    DataSet_BAL = remoteProxy.DALC_GetDrCrData1A(InvoiceId, ref webexception);
 
                     UtilityBLL.ReleaseComObject(remoteProxy);
 
@@ -259,7 +259,7 @@ namespace GSTBLL
 
                     // All five values are passed together for the duplicate check. NoteId can
                     // identify the note being edited so that it is not counted against itself.
-                    isSuccess = remoteProxy.IfNoteExist1A(NoteId, NoteNo, PartyId, AssesseeId, PremiseId, ref webexception);
+                    isSuccess = remoteProxy.GST_CreditDebitRegisterMaster_DALC_IfNoteExist1A(NoteId, NoteNo, PartyId, AssesseeId, PremiseId, ref webexception);
 
                     UtilityBLL.ReleaseComObject(remoteProxy);
 

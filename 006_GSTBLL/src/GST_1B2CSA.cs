@@ -72,7 +72,7 @@ namespace GSTBLL
                     byte[] param = utill.ListToByteArray(B2CSAList);
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.InsertGST_1B2CSARegister(remoteProxy, param, out webexception);
+                    result = remoteProxy.GST_1B2CSA_DALC_GST_B2CSARegister(param, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;
@@ -150,7 +150,7 @@ namespace GSTBLL
                     byte[] param = utill.ListToByteArray(lstEPC);
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.InsertGST_1RHSNSummary_OutSup(remoteProxy, param, out webexception);
+                    result = remoteProxy.GST_1RHSNSummary_OutSup_DALC_InsertGST_1RHSNSummary_OutSup(param, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;
@@ -191,7 +191,7 @@ namespace GSTBLL
                 {
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.GetGST_1RHSNSummary_OutSuplist(remoteProxy, pm_ReturnType,pm_Month,  pm_Fyear,  pm_AssesseeId,pm_PremiseId,  out webexception);
+                    result = remoteProxy.GST_1RHSNSummary_OutSup_DALC_GetDataGST_1RHSNSummary_OutSupList(pm_ReturnType,pm_Month,  pm_Fyear,  pm_AssesseeId,pm_PremiseId,  ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;
@@ -237,7 +237,7 @@ namespace GSTBLL
                     byte[] param = utill.ListToByteArray(lstEPC);
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.UpdateHSNSummary(remoteProxy, param,out webexception);
+                    result = remoteProxy.GST_1RHSNSummary_OutSup_DALC_UpdateHSNSummary(param, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;

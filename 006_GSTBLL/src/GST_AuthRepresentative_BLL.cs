@@ -115,7 +115,7 @@ namespace GSTBLL
                 try
                 {
                     GST_AuthRepresentative_DALC obj_GST_AuthRepresentative_DALC = new GST_AuthRepresentative_DALC();
-                    response = obj_GST_AuthRepresentative_DALC.GetDataGST_AuthRepresentative(Assesseeid, PremiseId, out webexception);
+                    response = obj_GST_AuthRepresentative_DALC.GetDataGST_AuthRepresentativeList(Assesseeid, PremiseId, ref webexception);
                     obj_GST_AuthRepresentative_DALC = null; ;
                     break;
                 }

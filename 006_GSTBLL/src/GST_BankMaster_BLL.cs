@@ -107,7 +107,7 @@ namespace GSTBLL
                 try
                 {
                     GST_BankMaster_DALC objGST_BankMaster = new GST_BankMaster_DALC();
-                    response = objGST_BankMaster.GetBankMasterData(Assesseeid, PremiseId, out webexception);
+                    response = objGST_BankMaster.GetData(Assesseeid, PremiseId, ref webexception);
                     objGST_BankMaster = null;
                     break;
                 }
@@ -146,7 +146,7 @@ namespace GSTBLL
                 try
                 {
                     GST_BankMaster_DALC objGST_BankMaster = new GST_BankMaster_DALC();
-                    response = objGST_BankMaster.UpdateDelFlag(BankId, DelFlag, out webexception);
+                    response = objGST_BankMaster.UpdateDelFlag(BankId, DelFlag, ref webexception);
                     objGST_BankMaster = null;
                     break;
                 }

@@ -131,7 +131,7 @@ namespace GSTBLL
                 try
                 {
                     GST_BusinessPlace_DALC objGst_BusinessPlaceDALC = new GST_BusinessPlace_DALC();
-                    response = objGst_BusinessPlaceDALC.GetAllBusinessPlaceList(BusinessVerticalId, out webexception);
+                    response = objGst_BusinessPlaceDALC.GetDataGST_BusinessPlaceList(BusinessVerticalId, ref webexception);
                     objGst_BusinessPlaceDALC = null;
                     break;
                 }
@@ -212,7 +212,7 @@ namespace GSTBLL
                 try
                 {
                     GST_BusinessPlace_DALC objGst_BusinessPlaceDALC = new GST_BusinessPlace_DALC();
-                    response = objGst_BusinessPlaceDALC.GetPremiseDataByUnitCode(UnitCode, out webexception);
+                    response = objGst_BusinessPlaceDALC.GetPremiseDataByUnitCode(UnitCode, ref webexception);
                     objGst_BusinessPlaceDALC = null;
                     break;
 
@@ -256,7 +256,7 @@ namespace GSTBLL
                 try
                 {
                     GST_BusinessPlace_DALC objGST_BusinessPlace = new GST_BusinessPlace_DALC();
-                    response = objGST_BusinessPlace.UpdateDelFlag(BusinessPlaceId, DelFlag, out webexception);
+                    response = objGST_BusinessPlace.UpdateDelFlag(BusinessPlaceId, DelFlag, ref webexception);
                     objGST_BusinessPlace = null;
                     break;
                 }

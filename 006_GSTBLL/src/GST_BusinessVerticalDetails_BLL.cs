@@ -63,7 +63,7 @@ namespace GSTBLL
             {
                 try
                 {
-                    GST_BusinessVerticalDetails_DALC objGST_BusinessVerticalDetails = new GST_BusinessVerticalDetails_DALC();
+                    GST_BusinessVerticalDetail_DALC objGST_BusinessVerticalDetails = new GST_BusinessVerticalDetail_DALC();
                     Byte[] data = Util.CompressEncode_List_For_Json(lstGst_BusinessVerticalDetails);
                     response = objGST_BusinessVerticalDetails.InsertBusinessVerticalDetails(data, out webexception);
                     objGST_BusinessVerticalDetails = null;
@@ -100,8 +100,8 @@ namespace GSTBLL
             {
                 try
                 {
-                    GST_BusinessVerticalDetails_DALC objGST_BusinessVerticalDetails = new GST_BusinessVerticalDetails_DALC();
-                    response = objGST_BusinessVerticalDetails.GetBusinessVerticalDetailsData(AssesseeId, PremiseId, fyear, out webexception);
+                    GST_BusinessVerticalDetail_DALC objGST_BusinessVerticalDetails = new GST_BusinessVerticalDetail_DALC();
+                    response = objGST_BusinessVerticalDetails.GetBusinessVerticalDetailsData(AssesseeId, PremiseId, fyear, ref webexception);
                     objGST_BusinessVerticalDetails = null;
                     break;
 

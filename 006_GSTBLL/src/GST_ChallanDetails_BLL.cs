@@ -101,7 +101,7 @@ namespace GSTBLL
                 try
                 {
                     GST_ChallanDetails_DALC objGST_ChallanDetails_DALC = new GST_ChallanDetails_DALC();
-                    bresult = objGST_ChallanDetails_DALC.Delete(Id, out webexception);
+                    bresult = objGST_ChallanDetails_DALC.DeleteChallan(Id, ref webexception);
                     objGST_ChallanDetails_DALC = null;
                     break;
                 }
@@ -136,7 +136,7 @@ namespace GSTBLL
                 try
                 {
                     GST_ChallanDetails_DALC objGST_ChallanDetails_DALC = new GST_ChallanDetails_DALC();
-                    ds = objGST_ChallanDetails_DALC.GetChallanData(out webexception);
+                    ds = objGST_ChallanDetails_DALC.GetDataGST_ChallanDetailsList(ref webexception);
                     objGST_ChallanDetails_DALC = null;
                     break;
                 }

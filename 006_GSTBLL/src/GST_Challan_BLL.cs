@@ -85,7 +85,7 @@ namespace GSTBLL
                     // Connecting again on each pass means a retry never reuses a proxy from a
                     // failed attempt.
                     remoteProxy = RemoteConnection.Connect();
-                    flag = remoteProxy.InsertChallan(buffer, ref webexception);
+                    flag = remoteProxy.Challan_DALC_InsertChallanMaster(buffer, ref webexception);
                     // An exception thrown by the call skips this DisConnect.
                     RemoteConnection.DisConnect(remoteProxy);
                 }
@@ -126,7 +126,7 @@ namespace GSTBLL
                 {
                     byte[] buffer = ObjectSerializer.Serialize(Pchild);
                     remoteProxy = RemoteConnection.Connect();
-                    flag = remoteProxy.UpdateChallan(buffer, ref webexception);
+                    flag = remoteProxy.Challan_DALC_UpdateChallan(buffer, ref webexception);
                     RemoteConnection.DisConnect(remoteProxy);
                 }
                 catch (SocketException)
@@ -172,7 +172,7 @@ namespace GSTBLL
                     // On Retry these steps run again before the next attempt.
                     byte[] bytes = ObjectSerializer.Serialize(Pchild);
                     remoteProxy = RemoteConnection.Connect();
-                    flag = remoteProxy.DeleteChallan(bytes, ref webexception);
+                    flag = remoteProxy.Challan_DALC_DeletChallan(bytes, ref webexception);
                     RemoteConnection.DisConnect(remoteProxy);
                 }
                 catch (SocketException)
@@ -209,7 +209,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = RemoteConnection.Connect();
-                    mobjDataSet = remoteProxy.GetChallanData(ChallanId, ref webexception);
+                    mobjDataSet = remoteProxy.DALC_GetChallanData(ChallanId, ref webexception);
                     RemoteConnection.DisConnect(remoteProxy);
                 }
                 catch (SocketException)
@@ -247,7 +247,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = RemoteConnection.Connect();
-                    mobjDataSet = remoteProxy.GetChallanList(AssesseeId, PremiseId, Fyear, MonthId, ref webexception);
+                    mobjDataSet = remoteProxy.GSTR2GetChallanList(AssesseeId, PremiseId, Fyear, MonthId, ref webexception);
                     RemoteConnection.DisConnect(remoteProxy);
                 }
                 catch (SocketException)

@@ -127,7 +127,7 @@ namespace GSTBLL
                {
                    byte[] bytes = ObjectSerializer.Serialize(Pchild);
                    remoteProxy = RemoteConnection.Connect();
-                   issave = remoteProxy.InsertCompanyList(bytes, ref webexception);
+                   issave = remoteProxy.GST_CompanyMaster_DALC_Insert(bytes, ref webexception);
                    RemoteConnection.DisConnect(remoteProxy);
                }
                catch (SocketException)
@@ -168,7 +168,7 @@ namespace GSTBLL
                try
                {
                    remoteProxy = RemoteConnection.Connect();
-                   flag = remoteProxy.IsPanExist(PanNo, ref webexception);
+                   flag = remoteProxy.GST_CompanyMaster_DALC_IsPanExist(PanNo, ref webexception);
                    RemoteConnection.DisConnect(remoteProxy);
                }
                catch (SocketException)
@@ -207,7 +207,7 @@ namespace GSTBLL
                {
 
                    remoteProxy = RemoteConnection.Connect();
-                   mdttable = remoteProxy.GetAssesseeList(ref webexception);
+                   mdttable = remoteProxy.GST_CompanyMaster_DALC_GetAssesseeList(ref webexception);
                    RemoteConnection.DisConnect(remoteProxy);
                }
                catch (SocketException)
@@ -245,7 +245,7 @@ namespace GSTBLL
                {
 
                    remoteProxy = RemoteConnection.Connect();
-                   mdttable = remoteProxy.GetAssesseeList(AssesseeId, ref webexception); 
+                   mdttable = remoteProxy.GST_CompanyMaster_DALC_GetAssesseeList(AssesseeId, ref webexception); 
                    RemoteConnection.DisConnect(remoteProxy);
                }
                catch (SocketException)
@@ -283,7 +283,7 @@ namespace GSTBLL
                try
                {
                    remoteProxy = RemoteConnection.Connect();
-                   mdtTable = remoteProxy.GetPremiseData(AsseesseID, PremiseID, ref webexception);
+                   mdtTable = remoteProxy.GST_CompanyMaster_DALC_GetPremiseData(AsseesseID, PremiseID, ref webexception);
                    RemoteConnection.DisConnect(remoteProxy);
                }
                catch (SocketException)
@@ -321,7 +321,7 @@ namespace GSTBLL
                try
                {
                    remoteProxy = RemoteConnection.Connect();
-                   isUnlock = remoteProxy.IsAssesseeUsed(AssesseeId, ref webexception, ref res);
+                   isUnlock = remoteProxy.GST_CompanyMaster_DALC_IsAssesseeUsed(AssesseeId, ref webexception, ref res);
                    RemoteConnection.DisConnect(remoteProxy);
                }
                catch (SocketException)
@@ -359,7 +359,7 @@ namespace GSTBLL
                try
                {
                    remoteProxy = RemoteConnection.Connect();
-                   flag = remoteProxy.UpdateDelFlag(AssesseeId, DelFlag, ref webexception);
+                   flag = remoteProxy.GST_CompanyMaster_DALC_UpdateDelFlag(AssesseeId, DelFlag, ref webexception);
                    RemoteConnection.DisConnect(remoteProxy);
                }
                catch (SocketException)

@@ -66,7 +66,7 @@ namespace GSTBLL
                 {
                     byte[] buffer = ObjectSerializer.Serialize(ComputationDataList);
                     remoteProxy = RemoteConnection.Connect();
-                    flag = remoteProxy.InsertComputationListData(buffer, ref webexception);
+                    flag = remoteProxy.GST_ComputationListData_DALC_ComputationListDataRegister(buffer, ref webexception);
                     RemoteConnection.DisConnect(remoteProxy);
                 }
                 catch (SocketException)
@@ -103,7 +103,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = RemoteConnection.Connect();
-                    ds = remoteProxy.GetComputationListData(AssesseeId, PremiseId, Fyear, MonthId, _DealerType, ref webexception);
+                    ds = remoteProxy.DALC_GetComputationListData(AssesseeId, PremiseId, Fyear, MonthId, _DealerType, ref webexception);
                     RemoteConnection.DisConnect(remoteProxy);
                 }
                 catch (SocketException)

@@ -74,7 +74,7 @@ namespace GSTBLL
                 {
                     byte[] buffer = ObjectSerializer.Serialize(Pchild);
                     remoteProxy = RemoteConnection.Connect();
-                    flag = remoteProxy.InsertDbCrPurchaseRegister(buffer, ref webexception);
+                    flag = remoteProxy.CrDbPurchase_DALC_InsertCrDbNote(buffer, ref webexception);
                     RemoteConnection.DisConnect(remoteProxy);
                 }
                 catch (SocketException)
@@ -111,7 +111,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = RemoteConnection.Connect();
-                    flag = remoteProxy.DeleteCreditDebitNoteRegister(ref webexception);
+                    flag = remoteProxy.CrDbPurchase_DALC_DeleteCrDbNote(ref webexception);
                     RemoteConnection.DisConnect(remoteProxy);
                 }
                 catch (SocketException)
@@ -148,7 +148,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = RemoteConnection.Connect();
-                    ds = remoteProxy.GetPurchageDrCrData(InvoiceId, ref webexception);
+                    ds = remoteProxy.DALC_GetPurchaseDrCrData(InvoiceId, ref webexception);
                     RemoteConnection.DisConnect(remoteProxy);
                 }
                 catch (SocketException)
@@ -185,7 +185,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = RemoteConnection.Connect();
-                    Ds_DbCrList = remoteProxy.GetGSTR2ADbCrListForApproval(AssesseeId, PremiseId, Fyear, Monthid, ref webexception);
+                    Ds_DbCrList = remoteProxy.DALC_GetGSTR2ADrCrListForApproval(AssesseeId, PremiseId, Fyear, Monthid, ref webexception);
                     RemoteConnection.DisConnect(remoteProxy);
                 }
                 catch (SocketException)
@@ -219,7 +219,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = RemoteConnection.Connect();
-                    Ds_DbCrList = remoteProxy.GetGSTR2ADbCrList(AssesseeId, PremiseId, Fyear, Monthid, ref webexception);
+                    Ds_DbCrList = remoteProxy.DALC_GetGSTR2ADrCrList(AssesseeId, PremiseId, Fyear, Monthid, ref webexception);
                     RemoteConnection.DisConnect(remoteProxy);
                 }
                 catch (SocketException)
@@ -257,7 +257,7 @@ namespace GSTBLL
                 {
                     byte[] buffer = ObjectSerializer.Serialize(Pchild);
                     remoteProxy = RemoteConnection.Connect();
-                    flag = remoteProxy.UpdateDbCrPurchaseRegister(buffer, ref webexception);
+                    flag = remoteProxy.CrDbPurchase_DALC_UpdateCrDbNote(buffer, ref webexception);
                     RemoteConnection.DisConnect(remoteProxy);
                 }
                 catch (SocketException)

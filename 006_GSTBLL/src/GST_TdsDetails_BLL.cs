@@ -84,7 +84,7 @@ namespace GSTBLL
                     // stands at that moment.
                     byte[] eArr = UtilFun.ObjectToByteArray(lstEPC);
                     remoteProxy = new clsCommon();
-                    returnvalue = remoteProxy.Insert_GST_TDS_DETAILS(eArr, out webexception);
+                    returnvalue = remoteProxy.GST_TDSDetails_DALC_InsertRegMaster(eArr, ref webexception);
                     UtilFun.ReleaseObj(remoteProxy);
                     // On success the loop ends here and m_DialogResult is left unchanged.
                     break;
@@ -131,7 +131,7 @@ namespace GSTBLL
                 {
                     byte[] eArr = UtilFun.ObjectToByteArray(lstEPC);
                     remoteProxy = new clsCommon();
-                    returnvalue = remoteProxy.Update_GST_TDS_DETAILS(eArr, out webexception);
+                    returnvalue = remoteProxy.GST_TdsDetails_DALC_UpdateTDSDetails(eArr, ref webexception);
                     UtilFun.ReleaseObj(remoteProxy);
                     break;
                 }
@@ -171,7 +171,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = new clsCommon();
-                    dsresult = remoteProxy.GetDataTdsDetailsForDeposit(Fyear, MonthId, Assesseeid, PremiseId, out webexception);
+                    dsresult = remoteProxy.GST_GetTdsDetailsForDeposit(Fyear, MonthId, Assesseeid, PremiseId, ref webexception);
                     UtilFun.ReleaseObj(remoteProxy);
                     break;
                 }
@@ -208,7 +208,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = new clsCommon();
-                    ds = remoteProxy.GetPurchaseList(AssesseeId, PremiseId, PartyMasterId, Fyear, MonthId, InvList, out webexception);
+                    ds = remoteProxy.DALC_GetPurchaseList(AssesseeId, PremiseId, PartyMasterId, Fyear, MonthId, InvList, ref webexception);
                     UtilFun.ReleaseObj(remoteProxy);
                     break;
                 }
@@ -245,7 +245,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = new clsCommon();
-                    ds = remoteProxy.GetTDSDetailsByContractNo(AssesseeId, PremiseId, PartyMasterId, Fyear, MonthId, Contract_no, InvList, out webexception);
+                    ds = remoteProxy.GetDataGST_TDSDetailsByContractNo(AssesseeId, PremiseId, PartyMasterId, Fyear, MonthId, Contract_no, InvList, ref webexception);
                     UtilFun.ReleaseObj(remoteProxy);
                     break;
                 }
@@ -282,7 +282,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = new clsCommon();
-                    ds = remoteProxy.GetTDSDetailsById(AssesseeId, PremiseId, Fyear, MonthId, Id, out webexception);
+                    ds = remoteProxy.GetDataGST_TDSDetailsById(AssesseeId, PremiseId, Fyear, MonthId, Id, ref webexception);
                     UtilFun.ReleaseObj(remoteProxy);
                     break;
                 }
@@ -319,7 +319,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = new clsCommon();
-                    ds = remoteProxy.GetTDSDetailsList(AssesseeId, PremiseId, Fyear, MonthId, out webexception);
+                    ds = remoteProxy.GetDataGST_TDSDetailsList(AssesseeId, PremiseId, Fyear, MonthId, ref webexception);
                     UtilFun.ReleaseObj(remoteProxy);
                     break;
                 }

@@ -74,7 +74,7 @@ namespace GSTBLL
                 {
                     byte[] eArr = UtilFun.ObjectToByteArray(lstEPC);
                     remoteProxy = new clsCommon();
-                    returnvalue = remoteProxy.InsertUserMaster(eArr, out webexception);
+                    returnvalue = remoteProxy.GST_UserMaster_DALC_InsertUserMaster(eArr, ref webexception);
                     UtilFun.ReleaseObj(remoteProxy);
                     break;
                 }
@@ -110,7 +110,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = new clsCommon();
-                    dsresult = remoteProxy.GetLoginDataData(out webexception);
+                    dsresult = remoteProxy.DALC_GetLoginMasterData(ref webexception);
                     UtilFun.ReleaseObj(remoteProxy);
                     break;
                 }
@@ -147,7 +147,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = new clsCommon();
-                    returnvalue = remoteProxy.IsExistUserName(UserName.RemoveQuote(), out webexception);
+                    returnvalue = remoteProxy.GST_UserMaster_DALC_IsExistUserName(UserName.RemoveQuote(), ref webexception);
                     UtilFun.ReleaseObj(remoteProxy);
                     break;
                 }
@@ -206,7 +206,7 @@ namespace GSTBLL
                 {
                     byte[] eArr = UtilFun.ObjectToByteArray(lstEPC);
                     remoteProxy = new clsCommon();
-                    returnvalue = remoteProxy.Insert_GST_USER(eArr, out webexception);
+                    returnvalue = remoteProxy.GST_UserMaster_DALC_Insert(eArr, ref webexception);
                     UtilFun.ReleaseObj(remoteProxy);
                     break;
                 }
@@ -244,9 +244,9 @@ namespace GSTBLL
                 {
                     remoteProxy = new clsCommon();
                     if (UserId != 0)
-                        dsresult = remoteProxy.GetAssignedDataByUserId(UserId, out webexception);
+                        dsresult = remoteProxy.GST_UserMaster_DALC_GetAssignedData(UserId, ref webexception);
                     else
-                        dsresult = remoteProxy.GetAssignedDataByUserId(out webexception);
+                        dsresult = remoteProxy.GST_UserMaster_DALC_GetAssignedData(ref webexception);
                     UtilFun.ReleaseObj(remoteProxy);
                     break;
                 }

@@ -38,7 +38,7 @@ namespace GSTBLL
                try
                {
                    remoteProxy = new clsCommon();
-                   ds = remoteProxy.GetMasterData(Assesseeid, PremiseId, out webexception);
+                   ds = remoteProxy.ImportTallyData_DALC_GetMasterData(Assesseeid, PremiseId, ref webexception);
                    UtilFun.ReleaseObj(remoteProxy);
                    break;
                }

@@ -195,7 +195,7 @@ namespace GSTBLL
 					// during the wait.
 					do
 					{
-						Temp = bmm.GetZIPFileForApplicationFromServer(val + "App.ZIP", ref webex);
+						Temp = bmm.LocalUpdate_DALC_Get_Get_ZipFile(val + "App.ZIP", ref webex);
 						if (Temp != null)
 						{
 							// A download counts only when the server marks the result
@@ -356,7 +356,7 @@ namespace GSTBLL
 				{
 					this.webex = Util.Exception();
 					remoteProxy = new GetRemotClassObject();
-					returndec = remoteProxy.GetServerVersion(ref this.webex);
+					returndec = remoteProxy.LocalUpdate_DALC_Get_ServerVersion(ref this.webex);
 					remoteProxy.ExitApplication(ref remoteProxy);
 					break;
 				}
@@ -395,7 +395,7 @@ namespace GSTBLL
 				{
 					this.webex = Util.Exception();
 					remoteProxy = new GetRemotClassObject();
-					returndec = remoteProxy.GetServerLocaUpdateVersion(ref this.webex);
+					returndec = remoteProxy.LocalUpdate_DALC_Get_Get_ServerLocalUpdateVersion(ref this.webex);
 					remoteProxy.ExitApplication(ref remoteProxy);
 					break;
 				}
@@ -434,7 +434,7 @@ namespace GSTBLL
 				{
 					this.webex = Util.Exception();
 					remoteProxy = new GetRemotClassObject();
-					returnbytes = remoteProxy.GetConfigXML(ref this.webex);
+					returnbytes = remoteProxy.LocalUpdate_DALC_Get_Get_ConfigXML(ref this.webex);
 					remoteProxy.ExitApplication(ref remoteProxy);
 					break;
 				}
@@ -473,7 +473,7 @@ namespace GSTBLL
 				{
 					this.webex = Util.Exception();
 					remoteProxy = new GetRemotClassObject();
-					RetVal = remoteProxy.CreateApplication_TempFolder(ref this.webex);
+					RetVal = remoteProxy.LocalUpdate_DALC_CreateTempFolder(ref this.webex);
 					remoteProxy.ExitApplication(ref remoteProxy);
 					break;
 				}
@@ -566,7 +566,7 @@ namespace GSTBLL
 				{
 					this.webex = Util.Exception();
 					GetRemotClassObject bmm = new GetRemotClassObject();
-					retVal = bmm.UPDATEFILEFromClient(ConfigXMLFileByte, sConfigXMLFileName, ref this.webex);
+					retVal = bmm.LocalUpdate_DALC_Set_Get_ZipFile(ConfigXMLFileByte, sConfigXMLFileName, ref this.webex);
 					webex = Util.Exception();
 					bmm.ExitApplication(ref bmm);
 					break;
@@ -606,7 +606,7 @@ namespace GSTBLL
 				{
 					this.webex = Util.Exception();
 					GetRemotClassObject bmm = new GetRemotClassObject();
-					RetVal = bmm.CloseServerandUpdate_CreateBat(ref this.webex);
+					RetVal = bmm.LocalUpdate_DALC_CloseServerandUpdate(ref this.webex);
 					bmm.ExitApplication(ref bmm);
 					break;
 				}

@@ -81,7 +81,7 @@ namespace GSTBLL
 				{
 					byte[] b = Util.ListtoByteArray(colEntityPChild);
 					remoteProxy = new GetRemotClassObject();
-					RetVal = remoteProxy.Organisation_Insert(b, ref webexception);
+					RetVal = remoteProxy.OrganisationMaster_DALC_Insert(b, ref webexception);
 					remoteProxy.ExitApplication(ref remoteProxy);
 					break;
 				}
@@ -120,7 +120,7 @@ namespace GSTBLL
 					byte[] b = Util.ListtoByteArray(colEntityPChild);
 					byte[] b2 = Util.ListtoByteArray(AssesseeMasterList);
 					remoteProxy = new GetRemotClassObject();
-					RetVal = remoteProxy.OrganisationMaster_Insert(b, b2, ref webexception);
+					RetVal = remoteProxy.OrganisationMaster_DALC_InsertOrganisationMaster(b, b2, ref webexception);
 					remoteProxy.ExitApplication(ref remoteProxy);
 					break;
 				}

@@ -49,7 +49,7 @@ namespace GSTBLL
 				try
 				{
 					remoteProxy = new GetRemotClassObject();
-					RetVal = remoteProxy.Print_GSTR2AReport(Fyear, Month, ProcName, StateCode, ref webexception);
+					RetVal = remoteProxy.Print_GSTR2AReport_DALC_GetDataPrint_GSTReport_GetDataSet_ByUSPName(Fyear, Month, ProcName, StateCode, ref webexception);
 					remoteProxy.ExitApplication(ref remoteProxy);
 					break;
 				}
@@ -88,7 +88,7 @@ namespace GSTBLL
 				try
 				{
 					remoteProxy = new GetRemotClassObject();
-					RetVal = remoteProxy.Print_GSTR2AReport(Fyear, Month, "USP_GSTR2A_Report", StateCode, ref webexception);
+					RetVal = remoteProxy.Print_GSTR2AReport_DALC_GetDataPrint_GSTReport_GetDataSet_ByUSPName(Fyear, Month, "USP_GSTR2A_Report", StateCode, ref webexception);
 					remoteProxy.ExitApplication(ref remoteProxy);
 					break;
 				}

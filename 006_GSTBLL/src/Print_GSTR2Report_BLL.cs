@@ -48,7 +48,7 @@ namespace GSTBLL
 				try
 				{
 					remoteProxy = new GetRemotClassObject();
-					RetVal = remoteProxy.Print_GSTR2Report(Fyear, Month, ProcName, StateCode, ref webexception);
+					RetVal = remoteProxy.Print_GSTR2Report_DALC_GetDataPrint_GSTReportR2_GetDataSet_ByUSPName(Fyear, Month, ProcName, StateCode, ref webexception);
 					remoteProxy.ExitApplication(ref remoteProxy);
 					break;
 				}
@@ -87,7 +87,7 @@ namespace GSTBLL
 				try
 				{
 					remoteProxy = new GetRemotClassObject();
-					RetVal = remoteProxy.Print_GSTR2Report(Fyear, Month, "USP_GSTR2_Report", StateCode, ref webexception);
+					RetVal = remoteProxy.Print_GSTR2Report_DALC_GetDataPrint_GSTReportR2_GetDataSet_ByUSPName(Fyear, Month, "USP_GSTR2_Report", StateCode, ref webexception);
 					remoteProxy.ExitApplication(ref remoteProxy);
 					break;
 				}

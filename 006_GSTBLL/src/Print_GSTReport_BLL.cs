@@ -48,7 +48,7 @@ namespace GSTBLL
 				try
 				{
 					remoteProxy = new GetRemotClassObject();
-					RetVal = remoteProxy.Print_GSTReport(Fyear, Month, ProcName, StateCode, AssesseeId, PremiseId, ref webexception);
+					RetVal = remoteProxy.Print_GSTReport_DALC_GetDataPrint_GSTReport_GetDataSet_ByUSPName(Fyear, Month, ProcName, StateCode, AssesseeId, PremiseId, ref webexception);
 					remoteProxy.ExitApplication(ref remoteProxy);
 					break;
 				}
@@ -87,7 +87,7 @@ namespace GSTBLL
 				try
 				{
 					remoteProxy = new GetRemotClassObject();
-					RetVal = remoteProxy.Print_GSTReport(Fyear, Month, "USP_GSTR1_Report", StateCode, GSTAsseessId, GSTPremiseId, ref webexception);
+					RetVal = remoteProxy.Print_GSTReport_DALC_GSTR1JsonGenerate(Fyear, Month, "USP_GSTR1_Report", StateCode, GSTAsseessId, GSTPremiseId, ref webexception);
 					remoteProxy.ExitApplication(ref remoteProxy);
 					break;
 				}
@@ -126,7 +126,7 @@ namespace GSTBLL
 				try
 				{
 					remoteProxy = new GetRemotClassObject();
-					RetVal = remoteProxy.Print_GSTReportFileJson(Fyear, Month, "USP_GSTR1_FileJson", StateCode, ref webexception);
+					RetVal = remoteProxy.Print_GSTReport_DALC_GSTR1FileJson(Fyear, Month, "USP_GSTR1_FileJson", StateCode, ref webexception);
 					remoteProxy.ExitApplication(ref remoteProxy);
 					break;
 				}

@@ -7,7 +7,7 @@ namespace GSTBLL
     /// Base class for the BLL classes. It provides the shared proxy field, the standard message
     /// boxes, application exit and disposal.
     /// </summary>
-    public class bll_UtilFunction : IDisposable
+    public partial class bll_UtilFunction : IDisposable
     {
         #region â¢ Private Variable Declaration â¢
         #region - Exit Variable -

@@ -72,7 +72,7 @@ namespace GSTBLL
                 try
                 {
                     Byte[] data = Util.CompressEncode_List_For_Json(businessdetailList);
-                    gst_businessdetail_DALC objgst_businessdetail = new gst_businessdetail_DALC();
+                    GST_bussinessdetail_DALC objgst_businessdetail = new GST_bussinessdetail_DALC();
                     response = objgst_businessdetail.InsertGST_businessdetail(data, out webexception);
                     objgst_businessdetail = null;
                     break;
@@ -111,8 +111,8 @@ namespace GSTBLL
 
                 try
                 {
-                    gst_businessdetail_DALC objgst_businessdetail = new gst_businessdetail_DALC();
-                    response = objgst_businessdetail.GetDataBusinessDetailslist(Assesseeid, PremiseId, out webexception);
+                    GST_bussinessdetail_DALC objgst_businessdetail = new GST_bussinessdetail_DALC();
+                    response = objgst_businessdetail.GetDataGST_GstRegistrationList(Assesseeid, PremiseId, ref webexception);
                     objgst_businessdetail = null;
                     break;
 
@@ -149,8 +149,8 @@ namespace GSTBLL
 
                 try
                 {
-                    gst_businessdetail_DALC objGST_BusinessDetails = new gst_businessdetail_DALC();
-                    response = objGST_BusinessDetails.DeleteBusinessDetails(AsseesseID, PremiseID, out webexception);
+                    GST_bussinessdetail_DALC objGST_BusinessDetails = new GST_bussinessdetail_DALC();
+                    response = objGST_BusinessDetails.DeleteBusinessDetails(AsseesseID, PremiseID, ref webexception);
                     objGST_BusinessDetails = null;
                     break;
                 }

@@ -88,7 +88,7 @@ namespace GSTBLL
                     byte[] param = utill.ListToByteArray(lstEPC);
                    remoteProxy = Getdbobj();
 
-                    result = remoteProxy.Insert(remoteProxy, param, out webexception);
+                    result = remoteProxy.gstr2_tdscredit_DALC_Insertgstr2_tdscredit(param, ref webexception);
 
                     // The proxy is stored back only after the call returns. A call that throws
                     // skips this line.
@@ -143,7 +143,7 @@ namespace GSTBLL
                     byte[] param = utill.ListToByteArray(lstEPC);
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.Update(remoteProxy, param, out webexception);
+                    result = remoteProxy.gstr2_tdscredit_DALC_Update(param, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;
@@ -237,7 +237,7 @@ namespace GSTBLL
                     byte[] param = utill.ListToByteArray(ITCReceivedList);
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.InsertGST2ITCReceivedRegister(remoteProxy, param, out webexception);
+                    result = remoteProxy.GST2ITCReceived_DALC_ITCReceivedRegister(param, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;
@@ -281,7 +281,7 @@ namespace GSTBLL
                 {
                     remoteProxy = Getdbobj();
                   
-                    result = remoteProxy.GetData(remoteProxy,MonthId,Fyear, out webexception);
+                    result = remoteProxy.DALC_GetITCReceivedData(MonthId,Fyear, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;
@@ -372,7 +372,7 @@ namespace GSTBLL
                     byte[] param = utill.ListToByteArray(AISDCreditReceivedList);
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.InsertISDCreditReceived(remoteProxy, param, out webexception);
+                    result = remoteProxy.GST_2AISDCreditReceived_DALC_Insert(param, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;
@@ -419,7 +419,7 @@ namespace GSTBLL
                     byte[] param = utill.ListToByteArray(AISDCreditReceivedList);
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.UpdateISDCreditReceived(remoteProxy, param, out webexception);
+                    result = remoteProxy.GST_2AISDCreditReceived_DALC_Update(param, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;
@@ -461,7 +461,7 @@ namespace GSTBLL
                 {
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.GetGSTR_2AISDListForCompare(remoteProxy, AssesseeId, PremiseId, Fyear,MonthId, out webexception);
+                    result = remoteProxy.GST_2AISDCreditReceived_DALC_GetISDListForCompare(AssesseeId, PremiseId, Fyear,MonthId, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;
@@ -541,7 +541,7 @@ namespace GSTBLL
                     byte[] param = utill.ListToByteArray(ISDCreditReceivedList);
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.InsertISDCreditReceived(remoteProxy, param, out webexception);
+                    result = remoteProxy.ISDCreditReceived_DALC_InsertISDCreditReceived(param, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;
@@ -588,7 +588,7 @@ namespace GSTBLL
                     byte[] param = utill.ListToByteArray(ISDCreditReceivedList);
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.UpdateISDCreditReceived(remoteProxy, param, out webexception);
+                    result = remoteProxy.GST_2ISDCreditReceived_DALC_Update(param, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;
@@ -632,7 +632,7 @@ namespace GSTBLL
                 {
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.GetGSTR_2ISDList(remoteProxy, AssesseeId, PremiseId, Fyear, MonthId, out webexception);
+                    result = remoteProxy.GST_2ISDCreditReceived_DALC_GetISDList(AssesseeId, PremiseId, Fyear, MonthId, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;
@@ -675,7 +675,7 @@ namespace GSTBLL
                 {
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.GetGSTR_2ISDListForCompare(remoteProxy, AssesseeId, PremiseId, Fyear, MonthId, out webexception);
+                    result = remoteProxy.GST_2ISDCreditReceived_DALC_GetISDListForCompare(AssesseeId, PremiseId, Fyear, MonthId, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;
@@ -756,7 +756,7 @@ namespace GSTBLL
                     byte[] param = utill.ListToByteArray(Intermediate4ITCReceivedList);
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.InsertGST2IntermediateRegister(remoteProxy, param, out webexception);
+                    result = remoteProxy.GST_2IntermediateData_DALC_IntermediateData4ITCReceivedRegister(param, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;
@@ -800,7 +800,7 @@ namespace GSTBLL
                 {
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.GetData(remoteProxy, MonthId, Fyear, out webexception);
+                    result = remoteProxy.DALC_GetIntermediateData4ITCReceived(MonthId, Fyear, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;
@@ -883,7 +883,7 @@ namespace GSTBLL
                     byte[] param = utill.ListToByteArray(ATCSCreditReceivedList);
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.InsertGST2A_TCSCreditReceived(remoteProxy, param, out webexception);
+                    result = remoteProxy.GST_2ATCSCreditReceived_DALC_InsertTCSCredit(param, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;
@@ -928,7 +928,7 @@ namespace GSTBLL
                     byte[] param = utill.ListToByteArray(ATCSCreditReceivedList);
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.UpdateGST2ATCSCreditReceived(remoteProxy, param, out webexception);
+                    result = remoteProxy.GST_2ATCSCreditReceived_DALC_UpdateTCSCredit(param, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;
@@ -972,7 +972,7 @@ namespace GSTBLL
                 {
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.GetGST2ATCSCreditData(remoteProxy, AssesseeId, PremiseId, Fyear, MonthId, out webexception);
+                    result = remoteProxy.DALC_GSTR2AGetTCSCreditData(AssesseeId, PremiseId, Fyear, MonthId, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;
@@ -1013,7 +1013,7 @@ namespace GSTBLL
                 {
                     remoteProxy = Getdbobj();
 
-                    result = remoteProxy.GetGST2ATCSCreditDataForCompare(remoteProxy, AssesseeId, PremiseId, Fyear, MonthId, out webexception);
+                    result = remoteProxy.DALC_GSTR2AGetTCSCreditDataForCompare(AssesseeId, PremiseId, Fyear, MonthId, ref webexception);
 
                     utill.Setdbobj(remoteProxy);
                     break;

@@ -57,3 +57,22 @@ namespace GSTUtility
         e_Delt
     }
 }
+
+namespace GSTUtility
+{
+    /// <summary>What the client was doing when a call failed; the business layer's error message names it.</summary>
+    public enum Msg
+    {
+        CheckField,
+        SelectRecord,
+        Insert,
+        UpdateRecord,
+        Deletion
+    }
+
+    /// <summary>The value of an entity's DeleteRow that marks the row for deletion.</summary>
+    public enum DeletedRow
+    {
+        Delete
+    }
+}
