@@ -7,7 +7,7 @@ namespace GSTDALC
     /// <summary>
     /// The facade's members that the desktop client's business layer (006) calls and that have no
     /// counterpart among the prefixed ones: the client channel it registers before it asks for the
-    /// server, and the calls with which it lets go of the object once a call is done.
+    /// server, and the save of the R2 purchase register's report copy.
     /// </summary>
     public partial class GetRemotClassObject
     {
@@ -27,25 +27,6 @@ namespace GSTDALC
         public bool GST_2PurchaseRegister_Rep_DALC_Insert(byte[] bData, ref BrasatiaException.BrasatiaException webexception)
         {
             return new GST_2PurchaseRegister_Rep_DALC().Insert_New(PSDatasetEntity.Instance.ByteToEntity(bData), ref webexception);
-        }
-
-        /// <summary>Ends the caller's use of the object: it is disposed and the caller's reference cleared.</summary>
-        public void ExitApplication(ref GetRemotClassObject remoteObject)
-        {
-            Dispose();
-            remoteObject = null;
-        }
-
-        /// <summary>Ends the caller's use of the object (the client's POS connection).</summary>
-        public void PosDisconnect()
-        {
-            Dispose();
-        }
-
-        /// <summary>Ends the caller's use of the object that the GSTN call family opened.</summary>
-        public void CloseChannelGSTN(GetRemotClassObject remoteObject)
-        {
-            remoteObject?.Dispose();
         }
     }
 }

@@ -31,9 +31,9 @@ namespace GSTBLL
 		/// These three paths are used as folders: the settings file name and package names are
 		/// appended to them.
 		/// </summary>
-		private string CFG_UpdateTempFolder = Util.Get_LocalFolderPath() + "Brasatia_GSTClientConfig.XML";
-		private string CFG_LocalUpdateFolder = Util.Get_LocalFolderPath() + "Brasatia_ClientDBLocalUpdateInfo.XML";
-		private string CFG_ClientFolder = Util.Get_LocalFolderPath() + "Brasatia_ServerDBLocalUpdateInfo.TMP";
+		private string CFG_UpdateTempFolder = Util.Get_LocalFolderPath() + "Brasatia_GSTClientConfig.XML\\";
+		private string CFG_LocalUpdateFolder = Util.Get_LocalFolderPath() + "Brasatia_ClientDBLocalUpdateInfo.XML\\";
+		private string CFG_ClientFolder = Util.Get_LocalFolderPath() + "Brasatia_ServerDBLocalUpdateInfo.TMP\\";
 		private string CFG_ServerConfigXML_FileName = "Brasatia_GSTServerConfig.XML";
 
 		public LocalUpdate_BLL()

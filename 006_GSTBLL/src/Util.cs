@@ -96,7 +96,7 @@ namespace GSTBLL
         #region files
 
         /// <summary>The client's own folder, ending with its separator.</summary>
-        public static string Get_LocalFolderPath() => AppDomain.CurrentDomain.BaseDirectory;
+        public static string Get_LocalFolderPath() => AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar) + Path.DirectorySeparatorChar;
 
         /// <summary>Moves a reader's stream to the position; false when the stream cannot seek.</summary>
         public static bool Bool_SafeBinaryReader(Stream stream, int position)

@@ -149,6 +149,30 @@ namespace GSTBLL
         }
     }
 
+    /// <summary>
+    /// The families' calls that let go of the server's object once a call is done (Util's ExitApplication,
+    /// getPosSocket's PosDisconnect, CallGSTN's CloseChannelGSTN): a step on the client, not a call to the
+    /// server.
+    /// </summary>
+    public static class RemoteRelease
+    {
+        public static void ExitApplication(this GSTDALC.GetRemotClassObject remoteObject, ref GSTDALC.GetRemotClassObject reference)
+        {
+            Remote.Release(reference);
+            reference = null;
+        }
+
+        public static void PosDisconnect(this GSTDALC.GetRemotClassObject remoteObject)
+        {
+            Remote.Release(remoteObject);
+        }
+
+        public static void CloseChannelGSTN(this GSTDALC.GetRemotClassObject remoteObject, GSTDALC.GetRemotClassObject channel)
+        {
+            Remote.Release(channel);
+        }
+    }
+
     /// <summary>Makes the server's object (strConnFactory).</summary>
     public class RemoteFactory
     {
