@@ -33,17 +33,9 @@ namespace GSTBLL
             remote = remoteObject;
         }
 
-        public bool InsertRegisterData(byte[] data, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GST_API_Authentication_DALC_API_AuthenticationRegister(data, ref ex);
-        }
+        public bool InsertRegisterData(byte[] data, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GST_API_Authentication_DALC_API_AuthenticationRegister(data, ref e));
 
-        public DataSet GetData_API_Authentication(long assesseeId, long premiseId, string gstin, string userId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.DALC_GetData_API_Authentication(assesseeId, premiseId, gstin, userId, ref ex);
-        }
+        public DataSet GetData_API_Authentication(long assesseeId, long premiseId, string gstin, string userId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.DALC_GetData_API_Authentication(assesseeId, premiseId, gstin, userId, ref e));
     }
 
     public class da_AssesseeLogin
@@ -55,17 +47,9 @@ namespace GSTBLL
             remote = remoteObject;
         }
 
-        public bool Insert(byte[] data, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GST_AssesseeLoginData_DALC_InsertGST_AssesseeLoginData(data, ref ex);
-        }
+        public bool Insert(byte[] data, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GST_AssesseeLoginData_DALC_InsertGST_AssesseeLoginData(data, ref e));
 
-        public DataSet Fetch_SingleRecord(out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GST_AssesseeLoginData_DALC_GetDataGST_AssesseeLoginDataList(ref ex);
-        }
+        public DataSet Fetch_SingleRecord(out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GST_AssesseeLoginData_DALC_GetDataGST_AssesseeLoginDataList(ref e));
     }
 
     /// <summary>The advance tax of the outward supplies (GSTR-1).</summary>
@@ -78,65 +62,25 @@ namespace GSTBLL
             remote = remoteObject;
         }
 
-        public bool InsertRegisterData(byte[] data, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GST_AdvanceTaxImp_DALC_InsertRegMaster(data, ref ex);
-        }
+        public bool InsertRegisterData(byte[] data, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GST_AdvanceTaxImp_DALC_InsertRegMaster(data, ref e));
 
-        public bool UpdateRegisterData(byte[] data, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.AdvanceTaxImp_DALC_UpdateAdvanceTax(data, ref ex);
-        }
+        public bool UpdateRegisterData(byte[] data, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.AdvanceTaxImp_DALC_UpdateAdvanceTax(data, ref e));
 
-        public bool DeleteRegisterData(byte[] data, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.AdvanceTaxImp_DALC_DeleteRegMaster(data, ref ex);
-        }
+        public bool DeleteRegisterData(byte[] data, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.AdvanceTaxImp_DALC_DeleteRegMaster(data, ref e));
 
-        public bool DeleteRegisterData(out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GST_AdvanceTaxImp_DALC_DeleteAdvanceTaxRegister(ref ex);
-        }
+        public bool DeleteRegisterData(out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GST_AdvanceTaxImp_DALC_DeleteAdvanceTaxRegister(ref e));
 
-        public bool DeleteRegisterData(long advanceId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.AdvanceTaxImp_DALC_DeleteRecordById(advanceId, ref ex);
-        }
+        public bool DeleteRegisterData(long advanceId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.AdvanceTaxImp_DALC_DeleteRecordById(advanceId, ref e));
 
-        public DataSet GetInvoicedata(long invoiceId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.DALC_GetAdvanceTaxImpInvoiceData(invoiceId, ref ex);
-        }
+        public DataSet GetInvoicedata(long invoiceId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.DALC_GetAdvanceTaxImpInvoiceData(invoiceId, ref e));
 
-        public DataSet GetAdvanceList(double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.AdvanceTaxImp_DALC_GetAdvanceTaxList(assesseeId, premiseId, fyear, monthId, ref ex);
-        }
+        public DataSet GetAdvanceList(double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.AdvanceTaxImp_DALC_GetAdvanceTaxList(assesseeId, premiseId, fyear, monthId, ref e));
 
-        public DataSet GetAdvanceById(double assesseeId, double premiseId, int fyear, int monthId, double id, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.AdvanceTaxImp_DALC_GetAdvanceById(assesseeId, premiseId, fyear, monthId, id, ref ex);
-        }
+        public DataSet GetAdvanceById(double assesseeId, double premiseId, int fyear, int monthId, double id, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.AdvanceTaxImp_DALC_GetAdvanceById(assesseeId, premiseId, fyear, monthId, id, ref e));
 
-        public DataSet GetCurrentMonthData(double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.AdvanceTaxImp_DALC_GetCurrentMonthData(assesseeId, premiseId, fyear, monthId, ref ex);
-        }
+        public DataSet GetCurrentMonthData(double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.AdvanceTaxImp_DALC_GetCurrentMonthData(assesseeId, premiseId, fyear, monthId, ref e));
 
-        public DataSet GetCurrentYearData(double assesseeId, double premiseId, int fyear, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.AdvanceTaxImp_DALC_GetCurrentYearData(assesseeId, premiseId, fyear, ref ex);
-        }
+        public DataSet GetCurrentYearData(double assesseeId, double premiseId, int fyear, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.AdvanceTaxImp_DALC_GetCurrentYearData(assesseeId, premiseId, fyear, ref e));
     }
 
     /// <summary>The advance tax of the inward supplies (GSTR-2).</summary>
@@ -149,52 +93,20 @@ namespace GSTBLL
             remote = remoteObject;
         }
 
-        public bool InsertRegisterData(byte[] data, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GST_AdvanceTaxR2_DALC_InsertRegMaster(data, ref ex);
-        }
+        public bool InsertRegisterData(byte[] data, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GST_AdvanceTaxR2_DALC_InsertRegMaster(data, ref e));
 
-        public bool UpdateRegisterData(byte[] data, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GST_AdvanceTaxR2_DALC_UpdateAdvanceTaxRegister(data, ref ex);
-        }
+        public bool UpdateRegisterData(byte[] data, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GST_AdvanceTaxR2_DALC_UpdateAdvanceTaxRegister(data, ref e));
 
-        public bool DeleteRegisterData(out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GST_AdvanceTaxR2_DALC_DeleteAdvanceTaxRegister(ref ex);
-        }
+        public bool DeleteRegisterData(out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GST_AdvanceTaxR2_DALC_DeleteAdvanceTaxRegister(ref e));
 
-        public bool DeleteRegisterData(long id, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GST_AdvanceTaxR2_DALC_DeleteAdvanceTaxR2ById(id, ref ex);
-        }
+        public bool DeleteRegisterData(long id, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GST_AdvanceTaxR2_DALC_DeleteAdvanceTaxR2ById(id, ref e));
 
-        public DataSet GetInvoicedata(long invoiceId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.DALC_GetAdvanceTaxR2InvoiceData(invoiceId, ref ex);
-        }
+        public DataSet GetInvoicedata(long invoiceId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.DALC_GetAdvanceTaxR2InvoiceData(invoiceId, ref e));
 
-        public DataSet GetAdvanceList(double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.DALC_GetAdvanceTaxR2List(assesseeId, premiseId, fyear, monthId, ref ex);
-        }
+        public DataSet GetAdvanceList(double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.DALC_GetAdvanceTaxR2List(assesseeId, premiseId, fyear, monthId, ref e));
 
-        public DataSet GetCurrentMonthData(double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GST_AdvanceTaxR2_DALC_GetCurrentMonthData(assesseeId, premiseId, fyear, monthId, ref ex);
-        }
+        public DataSet GetCurrentMonthData(double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GST_AdvanceTaxR2_DALC_GetCurrentMonthData(assesseeId, premiseId, fyear, monthId, ref e));
 
-        public DataSet GetCurrentYearData(double assesseeId, double premiseId, int fyear, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GST_AdvanceTaxR2_DALC_GetCurrentYearData(assesseeId, premiseId, fyear, ref ex);
-        }
+        public DataSet GetCurrentYearData(double assesseeId, double premiseId, int fyear, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GST_AdvanceTaxR2_DALC_GetCurrentYearData(assesseeId, premiseId, fyear, ref e));
     }
 }

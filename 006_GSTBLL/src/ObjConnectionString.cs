@@ -88,41 +88,17 @@ namespace GSTBLL
     {
         public static GSTR1A_SaleRegisterMaster GetDataEntity() => new GSTR1A_SaleRegisterMaster();
 
-        public static bool InsertSaleRegister1A(GetRemotClassObject remote, byte[] data, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.DALC_InsertSaleRegisterMaster1A(data, ref ex);
-        }
+        public static bool InsertSaleRegister1A(GetRemotClassObject remote, byte[] data, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.DALC_InsertSaleRegisterMaster1A(data, ref e));
 
-        public static bool UpdateSaleRegister1A(GetRemotClassObject remote, byte[] data, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GSTR1A_SaleRegisterMaster_DALC_UpdateSaleRegisterMaster1A(data, ref ex);
-        }
+        public static bool UpdateSaleRegister1A(GetRemotClassObject remote, byte[] data, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GSTR1A_SaleRegisterMaster_DALC_UpdateSaleRegisterMaster1A(data, ref e));
 
-        public static bool DeleteSaleRegister1A(GetRemotClassObject remote, byte[] data, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.DALC_DeleteSaleRegister1A(data, ref ex);
-        }
+        public static bool DeleteSaleRegister1A(GetRemotClassObject remote, byte[] data, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.DALC_DeleteSaleRegister1A(data, ref e));
 
-        public static DataSet GetInvoiceData1A(GetRemotClassObject remote, long invoiceId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.DALC_GetSaleInvoiceData1A(invoiceId, ref ex);
-        }
+        public static DataSet GetInvoiceData1A(GetRemotClassObject remote, long invoiceId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.DALC_GetSaleInvoiceData1A(invoiceId, ref e));
 
-        public static bool IfInvoiceExist1A(GetRemotClassObject remote, long invoiceId, string invoiceNo, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.DALC_IfInvoiceExist1A(invoiceId, invoiceNo, ref ex);
-        }
+        public static bool IfInvoiceExist1A(GetRemotClassObject remote, long invoiceId, string invoiceNo, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.DALC_IfInvoiceExist1A(invoiceId, invoiceNo, ref e));
 
-        public static DataSet GST1A_GetInvoiceListForCompare(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GSTR1A_SaleRegisterMaster_DALC_GST1A_GetInvoiceDataForCompare(assesseeId, premiseId, fyear, monthId, ref ex);
-        }
+        public static DataSet GST1A_GetInvoiceListForCompare(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GSTR1A_SaleRegisterMaster_DALC_GST1A_GetInvoiceDataForCompare(assesseeId, premiseId, fyear, monthId, ref e));
     }
 
     public static class ObjGSTR1A_ItemwiseSaleRegister_DALC
@@ -132,118 +108,50 @@ namespace GSTBLL
 
     public static class ObjGSTR1Return_DALC
     {
-        public static DataSet GetDataGSTR1Return(GetRemotClassObject remote, int fyear, int monthId, double assesseeId, double premiseId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GSTR1Return_DALC_GetDataGSTR1Return(fyear, monthId, assesseeId, premiseId, ref ex);
-        }
+        public static DataSet GetDataGSTR1Return(GetRemotClassObject remote, int fyear, int monthId, double assesseeId, double premiseId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GSTR1Return_DALC_GetDataGSTR1Return(fyear, monthId, assesseeId, premiseId, ref e));
     }
 
     public static class ObjGSTR2Return_DALC
     {
-        public static DataSet GetDataGSTR2Return(GetRemotClassObject remote, int fyear, int monthId, double assesseeId, double premiseId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GetDataGSTR2Return(fyear, monthId, assesseeId, premiseId, ref ex);
-        }
+        public static DataSet GetDataGSTR2Return(GetRemotClassObject remote, int fyear, int monthId, double assesseeId, double premiseId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GetDataGSTR2Return(fyear, monthId, assesseeId, premiseId, ref e));
     }
 
     public static class ObjGSTR2A_TDSCreditDALC
     {
         public static GSTR2A_TDSCredit GetDataEntGSTR2A_TDSCredit() => new GSTR2A_TDSCredit();
 
-        public static bool Insert(GetRemotClassObject remote, byte[] data, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GSTR2A_TDSCredit_DALC_Insert(data, ref ex);
-        }
+        public static bool Insert(GetRemotClassObject remote, byte[] data, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GSTR2A_TDSCredit_DALC_Insert(data, ref e));
 
-        public static bool Update(GetRemotClassObject remote, byte[] data, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GSTR2A_TDSCredit_DALC_Update(data, ref ex);
-        }
+        public static bool Update(GetRemotClassObject remote, byte[] data, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GSTR2A_TDSCredit_DALC_Update(data, ref e));
 
-        public static DataSet GetGSTR2A_TDSCreditData(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GSTR2A_TDSCredit_DALC_GetDataGSTR2A_TDSCredit(assesseeId, premiseId, fyear, monthId, ref ex);
-        }
+        public static DataSet GetGSTR2A_TDSCreditData(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GSTR2A_TDSCredit_DALC_GetDataGSTR2A_TDSCredit(assesseeId, premiseId, fyear, monthId, ref e));
 
-        public static DataSet GetGSTR2A_TDSCreditDataForCompare(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GSTR2A_TDSCredit_DALC_GetDataGSTR2A_TDSCreditForCompare(assesseeId, premiseId, fyear, monthId, ref ex);
-        }
+        public static DataSet GetGSTR2A_TDSCreditDataForCompare(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GSTR2A_TDSCredit_DALC_GetDataGSTR2A_TDSCreditForCompare(assesseeId, premiseId, fyear, monthId, ref e));
     }
 
     public static class ObjGSTR2_DebitCreditNoteRegister_DALC
     {
-        public static bool Insert(GetRemotClassObject remote, byte[] data, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GSTR2_DebitCreditNoteRegister_DALC_Insert(data, ref ex);
-        }
+        public static bool Insert(GetRemotClassObject remote, byte[] data, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GSTR2_DebitCreditNoteRegister_DALC_Insert(data, ref e));
 
-        public static bool UpdateGST2DrCrRegister(GetRemotClassObject remote, byte[] data, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.CreditDebit2_DALC_Update(data, ref ex);
-        }
+        public static bool UpdateGST2DrCrRegister(GetRemotClassObject remote, byte[] data, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.CreditDebit2_DALC_Update(data, ref e));
 
-        public static DataSet GetData(GetRemotClassObject remote, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GSTR2_DebitCreditNoteRegister_DALC_GetData(ref ex);
-        }
+        public static DataSet GetData(GetRemotClassObject remote, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GSTR2_DebitCreditNoteRegister_DALC_GetData(ref e));
 
-        public static DataSet GetDrCrData(GetRemotClassObject remote, long noteId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.DALC_GetDebitCreditData(noteId, ref ex);
-        }
+        public static DataSet GetDrCrData(GetRemotClassObject remote, long noteId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.DALC_GetDebitCreditData(noteId, ref e));
 
-        public static DataSet GetDrCrList(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GSTR2_DbCr_DALC_GetDbCrList(assesseeId, premiseId, fyear, monthId, ref ex);
-        }
+        public static DataSet GetDrCrList(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GSTR2_DbCr_DALC_GetDbCrList(assesseeId, premiseId, fyear, monthId, ref e));
 
-        public static DataSet GetDrCrListYearly(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GSTR2_DbCr_DALC_GetDbCrListYearly(assesseeId, premiseId, fyear, ref ex);
-        }
+        public static DataSet GetDrCrListYearly(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GSTR2_DbCr_DALC_GetDbCrListYearly(assesseeId, premiseId, fyear, ref e));
 
-        public static DataSet GetDrCrListForCompare(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GSTR2_DbCr_DALC_GetDbCrListForCompare(assesseeId, premiseId, fyear, monthId, ref ex);
-        }
+        public static DataSet GetDrCrListForCompare(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GSTR2_DbCr_DALC_GetDbCrListForCompare(assesseeId, premiseId, fyear, monthId, ref e));
 
-        public static DataSet GetDrCrData_dup(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GSTR2_CreditDebitMaster_DALC_GetDrCrData_dup(assesseeId, premiseId, fyear, monthId, ref ex);
-        }
+        public static DataSet GetDrCrData_dup(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GSTR2_CreditDebitMaster_DALC_GetDrCrData_dup(assesseeId, premiseId, fyear, monthId, ref e));
 
-        public static bool DeleteNoteById(GetRemotClassObject remote, long noteId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GSTR2_DebitCreditNoteRegister_DALC_DeleteGSTR2DrCrNoteByNoteId(noteId, ref ex);
-        }
+        public static bool DeleteNoteById(GetRemotClassObject remote, long noteId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GSTR2_DebitCreditNoteRegister_DALC_DeleteGSTR2DrCrNoteByNoteId(noteId, ref e));
 
-        public static bool IfNoteExist(GetRemotClassObject remote, long noteId, string noteNo, double partyId, double assesseeId, double premiseId, string noteType, int fyear, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GSTR2_DebitCreditNoteRegister_DALC_IfNoteExist(noteId, noteNo, partyId, assesseeId, premiseId, noteType, fyear, ref ex);
-        }
+        public static bool IfNoteExist(GetRemotClassObject remote, long noteId, string noteNo, double partyId, double assesseeId, double premiseId, string noteType, int fyear, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GSTR2_DebitCreditNoteRegister_DALC_IfNoteExist(noteId, noteNo, partyId, assesseeId, premiseId, noteType, fyear, ref e));
 
-        public static DataSet GetCurrentMonthData(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex)
-        {
-            ex = new BrasatiaHolder();
-            return remote.GSTR2_DbCr_DALC_GetCurrentMonthData(assesseeId, premiseId, fyear, monthId, ref ex);
-        }
+        public static DataSet GetCurrentMonthData(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out BrasatiaHolder ex) => Remote.Call(out ex, (ref BrasatiaHolder e) => remote.GSTR2_DbCr_DALC_GetCurrentMonthData(assesseeId, premiseId, fyear, monthId, ref e));
     }
 
     public static class ObjGST2_DbCrPurchaseRegister_DALC

@@ -141,6 +141,24 @@ namespace GSTBLL
             return new GSTDALC.GetRemotClassObject();
         }
 
+        internal delegate T FacadeCall<T>(ref BrasatiaException.BrasatiaException ex);
+
+        /// <summary>A call on the facade with a fresh holder, which the caller gets back.</summary>
+        internal static T Call<T>(out BrasatiaException.BrasatiaException ex, FacadeCall<T> call)
+        {
+            ex = new BrasatiaException.BrasatiaException();
+            return call(ref ex);
+        }
+
+        /// <summary>The same, for a caller that holds the holder as its base type (WebtelException).</summary>
+        internal static T Call<T>(out WebtelException.WebtelException webexception, FacadeCall<T> call)
+        {
+            BrasatiaException.BrasatiaException ex;
+            T result = Call(out ex, call);
+            webexception = ex;
+            return result;
+        }
+
         /// <summary>Lets go of the object: a proxy holds nothing on the client, a COM object is released.</summary>
         internal static void Release(object remoteObject)
         {

@@ -52,142 +52,56 @@ namespace GSTBLL
         }
     }
 
-    /// <summary>Hands the holder a facade call filled (its BrasatiaException) to the caller's WebtelException.</summary>
-    internal static class Handed
-    {
-        internal static T Over<T>(T result, BrasatiaHolder ex, out WebtelHolder webexception)
-        {
-            webexception = ex;
-            return result;
-        }
-    }
-
     public static class GST_2PurchageRegisterMaster_BLC
     {
-        public static bool Insert(GetRemotClassObject remote, byte[] data, ref WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.GST2PurchageRegisterMaster_DALC_InsertPurchageRegisterMaster(data, ref ex), ex, out webexception);
-        }
+        public static bool Insert(GetRemotClassObject remote, byte[] data, ref WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.GST2PurchageRegisterMaster_DALC_InsertPurchageRegisterMaster(data, ref e));
 
-        public static bool Update(GetRemotClassObject remote, byte[] data, out WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.PurchaseRegisterMaster_DALC_UpdatePurchaseRegisterMaster(data, ref ex), ex, out webexception);
-        }
+        public static bool Update(GetRemotClassObject remote, byte[] data, out WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.PurchaseRegisterMaster_DALC_UpdatePurchaseRegisterMaster(data, ref e));
 
-        public static bool Delete(GetRemotClassObject remote, long invoiceId, out WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.GST2PurchageRegisterMaster_DALC_DeletePurchageRegisterR2ById(invoiceId, ref ex), ex, out webexception);
-        }
+        public static bool Delete(GetRemotClassObject remote, long invoiceId, out WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.GST2PurchageRegisterMaster_DALC_DeletePurchageRegisterR2ById(invoiceId, ref e));
 
-        public static bool IfInvoiceExist(GetRemotClassObject remote, long invoiceId, string invoiceNo, out WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.DALC_IfPurR2InvoiceExist(invoiceId, invoiceNo, ref ex), ex, out webexception);
-        }
+        public static bool IfInvoiceExist(GetRemotClassObject remote, long invoiceId, string invoiceNo, out WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.DALC_IfPurR2InvoiceExist(invoiceId, invoiceNo, ref e));
 
-        public static DataSet GetInvoiceData(GetRemotClassObject remote, long invoiceId, out WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.DALC_GetPurchaseInvoiceDataR2(invoiceId, ref ex), ex, out webexception);
-        }
+        public static DataSet GetInvoiceData(GetRemotClassObject remote, long invoiceId, out WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.DALC_GetPurchaseInvoiceDataR2(invoiceId, ref e));
 
-        public static DataSet GetInvoiceList(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.GSTR2AGetInvoiceList(assesseeId, premiseId, fyear, monthId, ref ex), ex, out webexception);
-        }
+        public static DataSet GetInvoiceList(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.GSTR2AGetInvoiceList(assesseeId, premiseId, fyear, monthId, ref e));
 
-        public static DataSet GetInvoiceListForComp(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.GSTR2AGetInvoiceListForComp(assesseeId, premiseId, fyear, monthId, ref ex), ex, out webexception);
-        }
+        public static DataSet GetInvoiceListForComp(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.GSTR2AGetInvoiceListForComp(assesseeId, premiseId, fyear, monthId, ref e));
 
-        public static DataSet GetSettledInvoices(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.GSTR2GetSettledInvoices(assesseeId, premiseId, fyear, monthId, ref ex), ex, out webexception);
-        }
+        public static DataSet GetSettledInvoices(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.GSTR2GetSettledInvoices(assesseeId, premiseId, fyear, monthId, ref e));
 
-        public static DataSet GetCurrentMonthData(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.GSTR2GetCurrentMonthData(assesseeId, premiseId, fyear, monthId, ref ex), ex, out webexception);
-        }
+        public static DataSet GetCurrentMonthData(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.GSTR2GetCurrentMonthData(assesseeId, premiseId, fyear, monthId, ref e));
 
-        public static DataSet GetInvoiceListYearly(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, out WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.GST2PurchageRegisterMaster_DALC_GetInvoiceListYearly(assesseeId, premiseId, fyear, ref ex), ex, out webexception);
-        }
+        public static DataSet GetInvoiceListYearly(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, out WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.GST2PurchageRegisterMaster_DALC_GetInvoiceListYearly(assesseeId, premiseId, fyear, ref e));
     }
 
     public static class GST_2PurchaseRegisterDump_BLC
     {
-        public static bool Insert(GetRemotClassObject remote, byte[] data, out WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.GST2PurchageRegisterMaster_DALC_InsertPurchageRegisterMasterDump(data, ref ex), ex, out webexception);
-        }
+        public static bool Insert(GetRemotClassObject remote, byte[] data, out WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.GST2PurchageRegisterMaster_DALC_InsertPurchageRegisterMasterDump(data, ref e));
 
-        public static DataSet GetDumpInvoiceList(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.GSTR2DumpGetInvoiceList(assesseeId, premiseId, fyear, monthId, ref ex), ex, out webexception);
-        }
+        public static DataSet GetDumpInvoiceList(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.GSTR2DumpGetInvoiceList(assesseeId, premiseId, fyear, monthId, ref e));
 
-        public static DataSet GetDumpInvoiceListR2(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.GSTR2DumpGetInvoiceListR2(assesseeId, premiseId, fyear, monthId, ref ex), ex, out webexception);
-        }
+        public static DataSet GetDumpInvoiceListR2(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.GSTR2DumpGetInvoiceListR2(assesseeId, premiseId, fyear, monthId, ref e));
     }
 
     public static class GST_2PurchaseRegister_Rep_BLC
     {
-        public static bool Insert_Rep(GetRemotClassObject remote, byte[] data, out WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.GST_2PurchaseRegister_Rep_DALC_Insert(data, ref ex), ex, out webexception);
-        }
+        public static bool Insert_Rep(GetRemotClassObject remote, byte[] data, out WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.GST_2PurchaseRegister_Rep_DALC_Insert(data, ref e));
 
-        public static DataSet GetInvoiceList(GetRemotClassObject remote, long assesseeId, long premiseId, int fyear, int monthId, out WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.GST_2PurchaseRegister_Rep_DALC_GetInvoicelist(assesseeId, premiseId, fyear, monthId, ref ex), ex, out webexception);
-        }
+        public static DataSet GetInvoiceList(GetRemotClassObject remote, long assesseeId, long premiseId, int fyear, int monthId, out WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.GST_2PurchaseRegister_Rep_DALC_GetInvoicelist(assesseeId, premiseId, fyear, monthId, ref e));
     }
 
     public static class GST_2TCSCreditReceived_BLC
     {
-        public static bool Insert(GetRemotClassObject remote, byte[] data, out WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.GST_2TCSCreditReceived_DALC_InsertTCSCredit(data, ref ex), ex, out webexception);
-        }
+        public static bool Insert(GetRemotClassObject remote, byte[] data, out WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.GST_2TCSCreditReceived_DALC_InsertTCSCredit(data, ref e));
     }
 
     public static class GST_TCSCreditReceived_BLC
     {
-        public static bool Update(GetRemotClassObject remote, byte[] data, out WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.GST_2TCSCreditReceived_DALC_UpdateTCSCredit(data, ref ex), ex, out webexception);
-        }
+        public static bool Update(GetRemotClassObject remote, byte[] data, out WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.GST_2TCSCreditReceived_DALC_UpdateTCSCredit(data, ref e));
 
-        public static DataSet GetTCSCreditData(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.DALC_GSTR2GetTCSCreditData(assesseeId, premiseId, fyear, monthId, ref ex), ex, out webexception);
-        }
+        public static DataSet GetTCSCreditData(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.DALC_GSTR2GetTCSCreditData(assesseeId, premiseId, fyear, monthId, ref e));
 
-        public static DataSet GetTCSCreditDataForCompare(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out WebtelHolder webexception)
-        {
-            var ex = new BrasatiaHolder();
-            return Handed.Over(remote.DALC_GSTR2GetTCSCreditDataForCompare(assesseeId, premiseId, fyear, monthId, ref ex), ex, out webexception);
-        }
+        public static DataSet GetTCSCreditDataForCompare(GetRemotClassObject remote, double assesseeId, double premiseId, int fyear, int monthId, out WebtelHolder webexception) => Remote.Call(out webexception, (ref BrasatiaHolder e) => remote.DALC_GSTR2GetTCSCreditDataForCompare(assesseeId, premiseId, fyear, monthId, ref e));
     }
 }
