@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.IO.Compression;
+using System.Text.RegularExpressions;
 
 namespace GSTBLL.Example
 {
@@ -59,7 +60,7 @@ namespace GSTBLL.Example
                 Console.WriteLine("  GSTR-2 invoices: " + string.Join(", ", client.Gstr2Invoices(5)));
 
                 Console.WriteLine("live update:");
-                Console.WriteLine("  server version " + client.ServerVersion() + " (" + client.ServerConfig() + "), local update " + client.LocalUpdateVersion());
+                Console.WriteLine("  server version " + client.ServerVersion() + " (its version file: " + Regex.Replace(client.ServerConfig() ?? "", @"^\W*<\?xml[^>]*>|\s*\n\s*", "") + "), local update " + client.LocalUpdateVersion());
                 MakeTallyImportArchive();
                 Console.WriteLine("  send the local update: " + client.UploadLocalUpdate());
 
