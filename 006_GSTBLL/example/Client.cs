@@ -9,10 +9,8 @@ namespace GSTBLL.Example
 {
     /// <summary>
     /// A desktop client's jobs through 006's business classes and the server, one method a step, for a month
-    /// of 2017 of assessee 1, premise 2. The entity saves rest on the hidden strings (README), so rows go in
-    /// through the one other save the classes offer: the client's own statement, which the server runs
-    /// (PartyMaster_BLL.UpdatePartyMasterData). Everything is read back, checked and deleted through the
-    /// classes of its register.
+    /// of 2017 of assessee 1, premise 2. Saving records rests on the hidden strings (README), so the rows are
+    /// put in directly (Rows); they are read back, checked and deleted through the classes of their register.
     /// </summary>
     public class Client : MarshalByRefObject
     {
@@ -50,32 +48,7 @@ namespace GSTBLL.Example
 
         #endregion
 
-        /// <summary>The client's own statement, run by the server.</summary>
-        public bool Put(string statement)
-        {
-            Holder ex;
-            return new PartyMaster_BLL().UpdatePartyMasterData(statement, out ex);
-        }
-
-        /// <summary>A row of the month into the table: its assessee, premise, year and month columns, then the others' SQL literals.</summary>
-        bool Row(string table, string periodColumns, int month, string columns, string values)
-        {
-            return Put("INSERT INTO " + table + " (" + periodColumns + ", " + columns + ") VALUES (" + Assessee + ", " + Premise + ", " + Year + ", " + month + ", " + values + ")");
-        }
-
-        /// <summary>A detail row of the table's last master row.</summary>
-        bool Detail(string table, string masterTable, string columns, string values)
-        {
-            return Put("INSERT INTO " + table + " (" + columns + ") SELECT MAX(Id), " + values + " FROM " + masterTable);
-        }
-
         #region masters: parties (the other masters' tables are not in the tree, README)
-
-        public bool SaveParty(string code, string name, string gstin, string state)
-        {
-            return Put("INSERT INTO gst_partymaster (AssesseeID, PremiseID, PartyCode, DealerName, DisplayName, TIN, Statecode) VALUES ("
-                + Assessee + ", " + Premise + ", '" + code + "', '" + name + "', '" + name + "', '" + gstin + "', '" + state + "')");
-        }
 
         /// <summary>The entity save of a party (the vendor masters): "False: Rolled Back, No Entry." here.</summary>
         public string SavePartyAsEntity(string code, string name)
@@ -117,15 +90,6 @@ namespace GSTBLL.Example
 
         #region GSTR-1: sales, their notes, advance tax
 
-        /// <summary>A sale invoice of one item at 18% IGST.</summary>
-        public bool SaveSaleInvoice(int month, string invoiceNo, long partyId, decimal taxable)
-        {
-            return Row("gst_saleregistermaster", "ASSESSEEID, PremiseForFyearID, FYEAR, MonthID", month, "partymasterid, InvoiceNo, InvioceDate, POS, InvoiceValue",
-                    partyId + ", '" + invoiceNo + "', '" + Year + "-" + month.ToString("00") + "-10', '27', " + Amount(taxable * 1.18m))
-                && Detail("gst_itemwisesaleregister", "gst_saleregistermaster", "SaleRegisterMasterID, Fyear, AssesseeId, PremiseForFyearId, MonthId, HSNCode, IGSTRate, IGSTValue, ItemTotalAmount, ItemTaxableAmount, Supply_Type",
-                    Year + ", " + Assessee + ", " + Premise + ", " + month + ", '9983', 18, " + Amount(taxable * 0.18m) + ", " + Amount(taxable * 1.18m) + ", " + Amount(taxable) + ", 'Inter'");
-        }
-
         /// <summary>The month's sale invoices by id, as the GSTR-1 dashboard reads them.</summary>
         public long[] SaleIds(int month)
         {
@@ -138,13 +102,6 @@ namespace GSTBLL.Example
         {
             var ex = new Holder();
             return Column(new Computation_BLL().GetInvoiceData(id, ref ex), "InvoiceNo", "gst_SaleRegisterMaster").FirstOrDefault();
-        }
-
-        public bool SaveNote(int month, string noteNo, string type, decimal difference)
-        {
-            return Row("gst_debitcreditnotemaster", "Assesseeid, PremiseForFyearId, Fyear, MonthID", month, "NoteNum, NoteType", "'" + noteNo + "', '" + type + "'")
-                && Detail("gst_debitcreditnotedetails", "gst_debitcreditnotemaster", "DebitCreditNoteMasterId, AssesseeId, PremiseMasterId, Fyear, Monthid, NoteNum, NoteType, DifferVal",
-                    Assessee + ", " + Premise + ", " + Year + ", " + month + ", '" + noteNo + "', '" + type + "', " + Amount(difference));
         }
 
         public string[] Notes(int month)
@@ -163,12 +120,6 @@ namespace GSTBLL.Example
         {
             Holder ex;
             return new GST_DebitCreditNoteRegister_BLL().DeleteNoteById(id, out ex);
-        }
-
-        public bool SaveAdvance(int month, string documentNo, decimal amount)
-        {
-            return Row("GST_Advance", "AssesseeId, PremiseId, Year, Month", month, "DocumentNo, AdvanceAmount", "'" + documentNo + "', " + Amount(amount))
-                && Detail("GST_AdvanceItem", "GST_Advance", "AdvanceId, TaxableValue, IGSTRate, IGSTValue", Amount(amount) + ", 18, " + Amount(amount * 0.18m));
         }
 
         public string[] Advances(int month)
@@ -193,27 +144,11 @@ namespace GSTBLL.Example
 
         #region GSTR-2: purchases, their notes, TDS credit
 
-        /// <summary>A purchase invoice of one item at 18% IGST, its credit available.</summary>
-        public bool SavePurchaseInvoice(int month, string invoiceNo, long partyId, decimal taxable)
-        {
-            return Row("gst_2purchaseregistermaster", "ASSESSEEID, PremiseForFyearID, FYEAR, MonthID", month, "PartyMasterID, InvoiceNo, inviocedate, POS, InvoiceValue",
-                    partyId + ", '" + invoiceNo + "', '" + Year + "-" + month.ToString("00") + "-12', '27', " + Amount(taxable * 1.18m))
-                && Detail("gst_2itemwisepurchaseregister", "gst_2purchaseregistermaster", "PurchaseRegisterMasterID, FYEAR, AssesseeID, PremiseForFyearID, MonthID, HSNCode, ItemType, IGSTRate, IGSTValue, IGSTAvailable, ItemTotalAmount, ItemTaxableAmount, Supply_Type",
-                    Year + ", " + Assessee + ", " + Premise + ", " + month + ", '8471', 'Inputs', 18, " + Amount(taxable * 0.18m) + ", " + Amount(taxable * 0.18m) + ", " + Amount(taxable * 1.18m) + ", " + Amount(taxable) + ", 'Inter'");
-        }
-
         /// <summary>The month's purchase invoices' numbers, as the GSTR-2 dashboard reads them.</summary>
         public string[] Purchases(int month)
         {
             Holder ex;
             return Column(new Computation_BLL().GetGSTR2DataForDashboard(Year, month, Assessee, Premise, out ex), "InvoiceNo", "gst_2purchaseregistermaster");
-        }
-
-        public bool SavePurchaseNote(int month, string noteNo, string type, decimal difference)
-        {
-            return Row("gst_2dbcrpurchasemaster", "Assesseeid, PremiseForFyearId, Fyear, MonthID", month, "NoteNum, NoteType", "'" + noteNo + "', '" + type + "'")
-                && Detail("gst_2dbcrpurchasedetails", "gst_2dbcrpurchasemaster", "DebitCreditNoteMasterId, Assesseeid, PremisemasterId, Fyear, Monthid, NoteNum, NoteType, DifferVal",
-                    Assessee + ", " + Premise + ", " + Year + ", " + month + ", '" + noteNo + "', '" + type + "', " + Amount(difference));
         }
 
         public string[] PurchaseNotes(int month)
@@ -234,13 +169,6 @@ namespace GSTBLL.Example
             return new GSTR2_DebitCreditNoteRegister_BLL().DeleteNoteById(id, out ex);
         }
 
-        /// <summary>A tax deducted at source by a contract's payer.</summary>
-        public bool SaveTds(int month, string contractNo, decimal taxable)
-        {
-            return Row("gst_tdsdetails", "AssesseeID, PremiseForFyearID, Fyear, MonthID", month, "Contract_No, Taxable_Value, IGST_Rate, IGST_Value",
-                "'" + contractNo + "', " + Amount(taxable) + ", 2, " + Amount(taxable * 0.02m));
-        }
-
         public string[] Tds(int month)
         {
             var ex = new Holder();
@@ -250,13 +178,6 @@ namespace GSTBLL.Example
         #endregion
 
         #region challans
-
-        public bool SaveChallan(int month, string challanNo, decimal amount)
-        {
-            return Row("m_GST_Challan", "Assesseeid, PremiseId, Financialyear, Month", month, "ChallanNo, TotalAmountPaidByChallan", "'" + challanNo + "', " + Amount(amount))
-                && Detail("m_GST_ChallanDetails", "m_GST_Challan", "ChallanId, Assesseeid, PremiseId, Financialyear, Month, Head, TaxAmountPaid",
-                    Assessee + ", " + Premise + ", " + Year + ", " + month + ", 'IGST', " + Amount(amount));
-        }
 
         public string[] Challans(int month)
         {
@@ -347,7 +268,5 @@ namespace GSTBLL.Example
         }
 
         static long[] Ids(DataSet data, string table = null) => Column(data, "Id", table).Select(long.Parse).ToArray();
-
-        static string Amount(decimal value) => value.ToString(System.Globalization.CultureInfo.InvariantCulture);
     }
 }

@@ -5,7 +5,7 @@ namespace GSTBLL.Example
 {
     /// <summary>
     /// GSTBLL.Example.exe server [port] [database] [seats]: the server side (002 behind its licence check),
-    /// until it is ended. GSTBLL.Example.exe [server] [desk]: the client, through 006 and that server.
+    /// until it is ended. GSTBLL.Example.exe [server] [desk] [database]: the client, through 006 and that server.
     /// </summary>
     static class Program
     {
@@ -21,7 +21,7 @@ namespace GSTBLL.Example
                 Console.WriteLine("WGSTServer published on port " + port + " (database " + database + ", " + seats + " seat(s)); end it with Ctrl+C");
                 Thread.Sleep(Timeout.Infinite);
             }
-            return Jobs.Run(args.Length > 0 ? args[0] : "127.0.0.1", args.Length > 1 ? args[1] : Environment.MachineName);
+            return Jobs.Run(args.Length > 0 ? args[0] : "127.0.0.1", args.Length > 1 ? args[1] : Environment.MachineName, args.Length > 2 ? args[2] : "gstbll_example");
         }
     }
 }

@@ -14,7 +14,8 @@ namespace GST.Tests
     /// 006_GSTBLL: the client's business layer against the server (002), both from a copy of the example's
     /// output: the server side started as a user starts it (GSTBLL.Example.exe server, 002 behind its licence
     /// check), the client's jobs run through 006 in an application domain of its own (its channel and the
-    /// server's object are the domain's), with the port file naming the server's port.
+    /// server's object are the domain's), with the port file naming the server's port. Saving records through 006
+    /// rests on the hidden strings (README): the rows that the reads need are put in directly (Rows).
     /// </summary>
     public class Part006Tests
     {
@@ -25,6 +26,8 @@ namespace GST.Tests
         {
             public readonly string Folder = CopyExample();
             public readonly Client Client;
+            public readonly string Database;
+            public readonly Rows Rows;
             readonly Process server;
             readonly AppDomain domain;
 
@@ -36,7 +39,9 @@ namespace GST.Tests
                 if (transport == "tcp")
                     File.WriteAllText(Path.Combine(Folder, "tcpchannel.dll"), "");
                 var published = new StringBuilder();
-                server = Start(published, "server", port.ToString(), "gst006_" + name, seats.ToString());
+                Database = "gst006_" + name;
+                Rows = new Rows("127.0.0.1", Database);
+                server = Start(published, "server", port.ToString(), Database, seats.ToString());
                 Assert.True(Repo.WaitFor(() => server.HasExited || published.ToString().Contains("WGSTServer published"), 60), "the server was not published: " + published);
                 Assert.False(server.HasExited, published.ToString());
                 domain = AppDomain.CreateDomain("client-" + name, null, new AppDomainSetup { ApplicationBase = Folder });
@@ -113,13 +118,13 @@ namespace GST.Tests
         }
 
         [Fact]
-        public void PartiesAreSavedListedAndDeletedThroughTheServer()
+        public void PartiesAreListedFoundAndDeletedThroughTheServer()
         {
             using (var session = new Session("parties"))
             {
                 Client client = session.Client;
-                Assert.True(client.SaveParty("P1", "Asha Traders", "27AAACA1234A1Z5", "27"));
-                Assert.True(client.SaveParty("P2", "Bharat Steels", "29AABCB5678B1Z2", "29"));
+                session.Rows.Party("P1", "Asha Traders", "27AAACA1234A1Z5", "27");
+                session.Rows.Party("P2", "Bharat Steels", "29AABCB5678B1Z2", "29");
                 Assert.Equal(new[] { "Asha Traders", "Bharat Steels" }, client.Parties());
                 Assert.Equal("Bharat Steels", client.PartyName(client.PartyId("P2")));
                 Assert.Equal(0, client.PartyId("P3"));
@@ -131,25 +136,26 @@ namespace GST.Tests
         }
 
         [Fact]
-        public void SalesTheirNotesAndAdvancesAreSavedReadAndDeleted()
+        public void SalesTheirNotesAndAdvancesAreReadAndDeleted()
         {
             using (var session = new Session("gstr1"))
             {
                 Client client = session.Client;
-                client.SaveParty("P1", "Asha Traders", "27AAACA1234A1Z5", "27");
-                Assert.True(client.SaveSaleInvoice(5, "S-1", client.PartyId("P1"), 1000m));
-                Assert.True(client.SaveSaleInvoice(6, "S-2", client.PartyId("P1"), 500m));
+                Rows rows = session.Rows;
+                rows.Party("P1", "Asha Traders", "27AAACA1234A1Z5", "27");
+                rows.SaleInvoice(5, "S-1", client.PartyId("P1"), 1000m);
+                rows.SaleInvoice(6, "S-2", client.PartyId("P1"), 500m);
                 long[] may = client.SaleIds(5);
                 Assert.Single(may);
                 Assert.Equal("S-1", client.SaleInvoice(may[0]));
 
-                Assert.True(client.SaveNote(5, "CN-1", "C", 100m));
-                Assert.True(client.SaveNote(5, "DN-1", "D", 40m));
+                rows.Note(5, "CN-1", "C", 100m);
+                rows.Note(5, "DN-1", "D", 40m);
                 Assert.Equal(new[] { "CN-1", "DN-1" }, client.Notes(5));
                 Assert.True(client.DeleteNote(client.NoteIds(5)[0]));
                 Assert.Equal(new[] { "DN-1" }, client.Notes(5));
 
-                Assert.True(client.SaveAdvance(5, "ADV-1", 5000m));
+                rows.Advance(5, "ADV-1", 5000m);
                 Assert.Equal(new[] { "ADV-1" }, client.Advances(5));
                 Assert.Empty(client.Advances(6));
                 Assert.True(client.DeleteAdvance(client.AdvanceIds(5)[0]));
@@ -158,34 +164,35 @@ namespace GST.Tests
         }
 
         [Fact]
-        public void PurchasesTheirNotesAndTdsCreditAreSavedReadAndDeleted()
+        public void PurchasesTheirNotesAndTdsCreditAreReadAndDeleted()
         {
             using (var session = new Session("gstr2"))
             {
                 Client client = session.Client;
-                Assert.True(client.SavePurchaseInvoice(5, "B-7", 0, 800m));
+                Rows rows = session.Rows;
+                rows.PurchaseInvoice(5, "B-7", 0, 800m);
                 Assert.Equal(new[] { "B-7" }, client.Purchases(5));
                 Assert.Empty(client.Purchases(6));
 
-                Assert.True(client.SavePurchaseNote(5, "DN-9", "D", 40m));
+                rows.PurchaseNote(5, "DN-9", "D", 40m);
                 Assert.Equal(new[] { "DN-9" }, client.PurchaseNotes(5));
                 Assert.True(client.DeletePurchaseNote(client.PurchaseNoteIds(5)[0]));
                 Assert.Empty(client.PurchaseNotes(5));
 
-                Assert.True(client.SaveTds(5, "C-1", 10000m));
-                Assert.True(client.SaveTds(6, "C-2", 5000m));
+                rows.Tds(5, "C-1", 10000m);
+                rows.Tds(6, "C-2", 5000m);
                 Assert.Equal(new[] { "C-1" }, client.Tds(5));
             }
         }
 
         [Fact]
-        public void ChallansAreSavedAndReadWithTheirTaxPaid()
+        public void ChallansAreReadWithTheirTaxPaid()
         {
             using (var session = new Session("challans"))
             {
                 Client client = session.Client;
-                Assert.True(client.SaveChallan(5, "CIN-1", 1500m));
-                Assert.True(client.SaveChallan(5, "CIN-2", 700m));
+                session.Rows.Challan(5, "CIN-1", 1500m);
+                session.Rows.Challan(5, "CIN-2", 700m);
                 Assert.Equal(new[] { "CIN-1", "CIN-2" }, client.Challans(5));
                 Assert.Equal(new[] { "IGST 700.00" }, client.ChallanHeads(client.ChallanIds(5)[1]));
                 Assert.Empty(client.Challans(6));
@@ -194,18 +201,17 @@ namespace GST.Tests
 
         /// <summary>As a new user tries it: the server side, then the example client, each a program of its own.</summary>
         [Fact]
-        public void TheExampleClientSavesASaleAndAPurchaseAndTheMonthsComputationShowsThem()
+        public void TheExampleClientsSaleAndPurchaseShowInTheMonthsComputation()
         {
             var run = new StringBuilder();
             using (var session = new Session("example", seats: 2))
-            using (Process client = session.Start(run, "127.0.0.1", "DESK-9"))
+            using (Process client = session.Start(run, "127.0.0.1", "DESK-9", session.Database))
             {
                 Assert.True(client.WaitForExit(120000), "the example client did not end: " + run);
                 client.WaitForExit();
                 string output = run.ToString();
                 Assert.True(client.ExitCode == 0, output);
-                Assert.Contains("save sale invoices S-1, S-2: True, True", output);
-                Assert.Contains("save purchase invoice B-7: True", output);
+                Assert.Contains("put in directly: parties P1, P2; for May sale invoices S-1, S-2,", output);
                 Assert.Contains("May gst_SaleRegisterMaster: S-1, S-2", output);
                 Assert.Contains("May gst_2purchaseregistermaster: B-7", output);
                 Assert.Contains("May has sales, purchases: True, True; June: False, False", output);
@@ -218,9 +224,9 @@ namespace GST.Tests
             using (var session = new Session("returns"))
             {
                 Client client = session.Client;
-                client.SaveSaleInvoice(5, "S-1", 0, 1000m);
-                client.SaveSaleInvoice(6, "S-2", 0, 300m);
-                client.SavePurchaseInvoice(5, "B-7", 0, 800m);
+                session.Rows.SaleInvoice(5, "S-1", 0, 1000m);
+                session.Rows.SaleInvoice(6, "S-2", 0, 300m);
+                session.Rows.PurchaseInvoice(5, "B-7", 0, 800m);
                 Assert.Equal(new[] { "9983 1000.00" }, client.Gstr1Items(5));
                 Assert.Equal(new[] { "B-7" }, client.Gstr2Invoices(5));
                 Assert.Empty(client.Gstr2Invoices(6));

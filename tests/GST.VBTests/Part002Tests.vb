@@ -105,7 +105,7 @@ Public Class Part002Tests
     <Theory>
     <InlineData("tcp")>
     <InlineData("http")>
-    Public Sub ARemoteClientTakesASeatAndSavesAndReadsAPartyThroughTheServer(transport As String)
+    Public Sub ARemoteClientTakesASeatAndReadsAPartyThroughTheServer(transport As String)
         Dim port As Integer = FreePort()
         Dim serverDomain As AppDomain = AppDomain.CreateDomain("server-" & transport, Nothing, AppDomain.CurrentDomain.SetupInformation)
         Dim clientDomain As AppDomain = AppDomain.CreateDomain("client-" & transport, Nothing, AppDomain.CurrentDomain.SetupInformation)
@@ -122,9 +122,6 @@ Public Class Part002Tests
             Assert.True(client.HasSeat(desk))
             Assert.StartsWith("Maximum user limit of", client.TakeSeat(desk & "-2"))
             Assert.True(client.LeaveSeat(desk))
-
-            ' The client's statement saves the party (the entity save rests on the hidden strings, README).
-            Assert.True(client.SavePartyData("INSERT INTO gst_partymaster (AssesseeID, PremiseID, PartyCode, DealerName) VALUES (1, 2, 'P1', 'Asha Traders')"))
             Assert.Equal("Asha Traders", client.PartyName(client.PartyId("P1")))
         Finally
             AppDomain.Unload(clientDomain)
@@ -173,10 +170,6 @@ Public Class RemoteClient
         Return Facade().ApplicationRegistration_DALC_RemoveClient(desk, New BrasatiaException.BrasatiaException())
     End Function
 
-    Public Function SavePartyData(statement As String) As Boolean
-        Return Facade().PartyMaster_DALC_UpdatePartyMasterData(statement, New BrasatiaException.BrasatiaException())
-    End Function
-
     Public Function PartyId(code As String) As Integer
         Return CInt(Facade().PartyMaster_DALC_CheckPartyExist(code, New BrasatiaException.BrasatiaException()).Tables(0).Rows(0)("ID"))
     End Function
@@ -189,8 +182,9 @@ End Class
 ''' <summary>
 ''' The server behind its licence check, in an application domain of its own (Remoting takes one channel of
 ''' a kind and one object URI a domain): the host's part, which the product reads from its encrypted config
-''' (README), then the steps of frm_Splash's start that follow a passed check: the database type, the
-''' seats, and its own ActivateServer, which takes TCP when tcpchannel.dll lies beside the program, else HTTP.
+''' (README), with a party in its database, then the steps of frm_Splash's start that follow a passed check: the
+''' database type, the seats, and its own ActivateServer, which takes TCP when tcpchannel.dll lies beside the
+''' program, else HTTP.
 ''' </summary>
 Public Class ServerHost
     Inherits MarshalByRefObject
@@ -207,6 +201,13 @@ Public Class ServerHost
                 Call New MySqlScript(connection, File.ReadAllText(Path.Combine(Repo.Root, "001_GSTDALC/db", schema))).Execute()
             Next
             Call New MySqlCommand("INSERT INTO tblassessee () VALUES ()", connection).ExecuteNonQuery()
+            ' A party for the client to read, put in directly: saving one through the facade rests on the hidden strings (README).
+            Dim party As New MySqlCommand("INSERT INTO gst_partymaster (AssesseeID, PremiseID, PartyCode, DealerName) VALUES (@assessee, @premise, @code, @name)", connection)
+            party.Parameters.AddWithValue("@assessee", 1)
+            party.Parameters.AddWithValue("@premise", 2)
+            party.Parameters.AddWithValue("@code", "P1")
+            party.Parameters.AddWithValue("@name", "Asha Traders")
+            party.ExecuteNonQuery()
         End Using
         GSTDALC.clsMySQLDatabaseUtil.CreateMySQLConnection(database)
         clconstException.Commonvariables.MYSQLDBNAME = database
