@@ -53,10 +53,9 @@ namespace GSTDALC.Example
 
             long id = Convert.ToInt64(new PartyMaster_DALC().CheckPartyExist("P1", ref ex).Tables[0].Rows[0]["ID"]);
             Console.WriteLine("party P1 exists with id " + id);
-            Console.WriteLine("update: " + new BaseDALC().Update("update gst_partymaster set DealerName = concat(DealerName, ' Ltd') where ID = " + id, ref ex));
+            Console.WriteLine("update: " + new BaseDALC().Update("update gst_partymaster set DealerName = concat(DealerName, ' Ltd') where PartyCode = 'P1'", ref ex));
             Print("party list (unit 1/2)", new PartyMaster_DALC().GetDataPartylist(1, 2, ref ex));
-            long id2 = Convert.ToInt64(new PartyMaster_DALC().CheckPartyExist("P2", ref ex).Tables[0].Rows[0]["ID"]);
-            Console.WriteLine("delete P2: " + new BaseDALC().Delete("delete from gst_partymaster where ID = " + id2, ref ex));
+            Console.WriteLine("delete P2: " + new BaseDALC().Delete("delete from gst_partymaster where PartyCode = 'P2'", ref ex));
             Console.WriteLine("delete the parties of unit 1/2: " + new PartyMaster_DALC().DeletePartyMaster(1, 2, ref ex));
             Print("party list after the deletes", new PartyMaster_DALC().GetDataPartylist(1, 2, ref ex));
 
