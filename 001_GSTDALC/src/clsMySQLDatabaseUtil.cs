@@ -258,10 +258,6 @@ namespace GSTDALC
         
         #region "Utility Functions"
 
-        /// <summary>
-        /// Registration test-opens the connection once, so this returns false when the server is
-        /// unreachable or the credentials are rejected.
-        /// </summary>
         // The organisation save's way of driving a connection helper: the helper is the first argument.
         public static bool OpenMySqlConn(clsMySQLDatabaseUtil util) { return util.mysqlConnectionOpen(); }
         public static bool BeginMySqlTran(clsMySQLDatabaseUtil util) { return util.mysqlBeginTransaction(); }
@@ -275,6 +271,10 @@ namespace GSTDALC
             return method == "ExecuteScalar" ? util.ExecuteScalar(command) : util.ExecuteNonQuery(command);
         }
 
+        /// <summary>
+        /// Registration test-opens the connection once, so this returns false when the server is
+        /// unreachable or the credentials are rejected.
+        /// </summary>
         public static bool CreateMySQLConnection(string DatabaseName)
         {
             return AddMSSQLConnectionData(GetMySqlConnectionString(DatabaseName), DatabaseName);
