@@ -1,7 +1,6 @@
 using System;
 using System.IO;
 using System.Reflection;
-using System.Windows.Forms;
 using GSTDALC;
 using MySql.Data.MySqlClient;
 
@@ -44,12 +43,6 @@ namespace GSTBLL.Example
             ApplicationRegistration_DALC.SetNoofUser(seats);
             MethodInfo activate = typeof(WGSTSRV.frm_Splash).GetMethod("ActivateServer", BindingFlags.NonPublic | BindingFlags.Instance);
             return (bool)activate.Invoke(new WGSTSRV.frm_Splash(), new object[] { port });
-        }
-
-        /// <summary>Where the server program looks for tcpchannel.dll.</summary>
-        public string ProgramFolder()
-        {
-            return Application.StartupPath;
         }
     }
 }
