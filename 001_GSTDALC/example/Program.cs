@@ -80,7 +80,7 @@ namespace GSTDALC.Example
 
         static void CreateDatabase(string database)
         {
-            using (var connection = new MySqlConnection(MySqlConnectionString("")))
+            using (var connection = new MySqlConnection(clsMySQLDatabaseUtil.GetMySqlConnectionString("")))
             {
                 connection.Open();
                 new MySqlCommand("DROP DATABASE IF EXISTS `" + database + "`; CREATE DATABASE `" + database + "`", connection).ExecuteNonQuery();
@@ -89,8 +89,6 @@ namespace GSTDALC.Example
                     new MySqlScript(connection, File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "db", schema))).Execute();
             }
         }
-
-        static string MySqlConnectionString(string database) => clsMySQLDatabaseUtil.GetMySqlConnectionString(database);
 
         static void Print(string title, DataSet data)
         {
