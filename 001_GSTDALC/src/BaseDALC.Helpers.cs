@@ -186,8 +186,7 @@ namespace GSTDALC
 
         protected bool alterData(string Query, ref BrasatiaException.BrasatiaException webexception)
         {
-            Renew();
-            return Delete(Query, ref webexception);
+            return ExecuteBasicQuery(Query, ref webexception);
         }
 
         protected bool SaveData(List<string> Queries, ref BrasatiaException.BrasatiaException webexception)

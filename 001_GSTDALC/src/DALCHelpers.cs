@@ -336,8 +336,7 @@ namespace GSTDALC
         /// <summary>The named queries of a class that holds a WebtelException.</summary>
         public DataSet getDataSet(BaseDALC dalc, Dictionary<string, string> queries, ref WebtelException.WebtelException webexception)
         {
-            dalc.Renew();
-            return DALCHolder.With(ref webexception, (ref BrasatiaException.BrasatiaException holder) => dalc.GetDataSet(queries, ref holder));
+            return DALCHolder.With(ref webexception, (ref BrasatiaException.BrasatiaException holder) => CommDALC.GetDataset(dalc, queries, ref holder));
         }
     }
 
@@ -382,8 +381,7 @@ namespace GSTDALC
     {
         public static DataSet ExecuteDataSetWithDictonary(BaseDALC dalc, Dictionary<string, string> queries, ref BrasatiaException.BrasatiaException webexception)
         {
-            dalc.Renew();
-            return dalc.GetDataSet(queries, ref webexception);
+            return CommDALC.GetDataset(dalc, queries, ref webexception);
         }
 
         /// <summary>True when the statement changed rows.</summary>

@@ -31,8 +31,7 @@ namespace BrasaTiaUtility
 
         public static DataSet ExecuteDataSet(BaseDALC dalc, string procedure, List<MySqlParameter> parameters, ref BrasatiaException.BrasatiaException webexception)
         {
-            dalc.Renew();
-            return dalc.ExecuteProcedure(procedure, parameters, ref webexception);
+            return BaseDAC.GetDataSet(dalc, procedure, parameters, ref webexception);
         }
 
         /// <summary>True when the procedure changed rows.</summary>
@@ -48,8 +47,7 @@ namespace BrasaTiaUtility
     {
         public static DataSet ExecuteDataset(BaseDALC dalc, string procedure, List<SqlParameter> parameters, ref BrasatiaException.BrasatiaException webexception)
         {
-            dalc.Renew();
-            return dalc.ExecuteProcedureMsSql(procedure, parameters, ref webexception);
+            return BaseDAC.GetDataSet(dalc, procedure, parameters, ref webexception);
         }
     }
 }
