@@ -1,7 +1,4 @@
 using System;
-using System.Collections.Generic;
-using System.Diagnostics;
-using System.IO;
 using System.Linq;
 using System.Net;
 using System.Net.Http;
@@ -19,10 +16,7 @@ namespace GST.Tests
     {
         static Part011Tests()
         {
-            var start = Process.Start(new ProcessStartInfo(Path.Combine(Repo.Root, "011_GSTWebApp", "start")) { UseShellExecute = false, RedirectStandardOutput = true });
-            start.StandardOutput.ReadToEnd();
-            start.WaitForExit();
-            if (start.ExitCode != 0) throw new InvalidOperationException("011_GSTWebApp/start failed");
+            SiteBrowser.Start("011_GSTWebApp");
             StandIn.MariaDb(@"USE comp1;
 DELETE FROM adminmaster; DELETE FROM employeemaster; DELETE FROM partymaster; DELETE FROM partypremise; DELETE FROM partymasterlogin;
 DELETE FROM partydealertypemap; DELETE FROM partyreturntypemap; DELETE FROM monthlyreturnsdetail; DELETE FROM returnsummary;
@@ -52,13 +46,10 @@ DELETE FROM wardmaster WHERE StateCode = '97';
 INSERT INTO wardmaster (WardCode, WardName, StateCode) VALUES ('OT001', 'Test Ward', '97');");
         }
 
-        /// <summary>A browser of the site: its cookies, no automatic redirects.</summary>
-        class Browser
+        /// <summary>A browser of the site.</summary>
+        class Browser : SiteBrowser
         {
-            public readonly CookieContainer Cookies = new CookieContainer();
-            readonly HttpClient http;
-
-            public Browser() => http = new HttpClient(new HttpClientHandler { CookieContainer = Cookies, AllowAutoRedirect = false }) { BaseAddress = new Uri("http://127.0.0.1:8080") };
+            public Browser() : base(8080) { }
 
             /// <summary>A browser signed in as this user (type 1 admin, 2 client, 3 employee).</summary>
             public static Browser SignedIn(string user = "asha", string password = "secret", int type = 1)
@@ -67,22 +58,6 @@ INSERT INTO wardmaster (WardCode, WardName, StateCode) VALUES ('OT001', 'Test Wa
                 Assert.Equal("/Home/Returns", b.Post("Account/Login", "UserName", user, "Password", password, "UserType", type.ToString()).Headers.Location?.OriginalString);
                 return b;
             }
-
-            public HttpResponseMessage Get(string path) => http.GetAsync(path).Result;
-
-            /// <summary>The page's text; it must answer 200.</summary>
-            public string Page(string path)
-            {
-                var r = Get(path);
-                Assert.True(r.StatusCode == HttpStatusCode.OK, path + ": " + r.StatusCode);
-                return r.Content.ReadAsStringAsync().Result;
-            }
-
-            /// <summary>Posts a form of name, value pairs.</summary>
-            public HttpResponseMessage Post(string path, params string[] fields) =>
-                Send(path, new FormUrlEncodedContent(Enumerable.Range(0, fields.Length / 2).Select(i => new KeyValuePair<string, string>(fields[2 * i], fields[2 * i + 1]))));
-
-            public HttpResponseMessage Send(string path, HttpContent content) => http.PostAsync(path, content).Result;
 
             /// <summary>Posts the form of a page that carries an anti-forgery token, as its Save button does.</summary>
             public HttpResponseMessage PostForm(string path, params string[] fields) =>

@@ -21,10 +21,7 @@ namespace GST.Tests
 
         static Part015Tests()
         {
-            var start = Process.Start(new ProcessStartInfo(Path.Combine(Repo.Root, "015_GstRegistration", "start")) { UseShellExecute = false, RedirectStandardOutput = true });
-            start.StandardOutput.ReadToEnd();
-            start.WaitForExit();
-            if (start.ExitCode != 0) throw new InvalidOperationException("015_GstRegistration/start failed");
+            SiteBrowser.Start("015_GstRegistration");
             StandIn.MariaDb(@"USE comp15;
 DELETE FROM adminmaster; DELETE FROM employeemaster; DELETE FROM employeetype; DELETE FROM partymaster; DELETE FROM partypremise;
 DELETE FROM partymasterlogin; DELETE FROM tempemail; DELETE FROM gstpartyregistred; DELETE FROM verificationgst; DELETE FROM guidgenerator;
@@ -52,11 +49,10 @@ USE gstmaster;
 INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES ('DL015', 'Test Ward 15', '07');");
         }
 
-        /// <summary>A browser of the site: its cookies, no automatic redirects, and the form of the page it last read.</summary>
-        class Browser
+        /// <summary>A browser of the site that posts the form of the page it last read.</summary>
+        class Browser : SiteBrowser
         {
-            readonly HttpClient http = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), AllowAutoRedirect = false }) { BaseAddress = new Uri("http://127.0.0.1:8081") };
-            string lastPage = "";
+            public Browser() : base(8081) { }
 
             /// <summary>A browser signed in on LoginIris.aspx; it must be sent to this page.</summary>
             public static Browser SignedIn(string user = "asha", string password = "secret", string to = "/dashboard.aspx")
@@ -64,16 +60,6 @@ INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES ('DL015', '
                 var b = new Browser();
                 Assert.Equal(to, b.Submit("LoginIris.aspx", "loginid", user, "pwd", password).Headers.Location?.OriginalString);
                 return b;
-            }
-
-            public HttpResponseMessage Get(string path) => http.GetAsync(path).Result;
-
-            /// <summary>The page's text; it must answer 200.</summary>
-            public string Page(string path)
-            {
-                var r = Get(path);
-                Assert.True(r.StatusCode == HttpStatusCode.OK, path + ": " + r.StatusCode + " " + Regex.Match(r.Content.ReadAsStringAsync().Result, "<title>.*?</title>|Description:[^<]*").Value);
-                return lastPage = r.Content.ReadAsStringAsync().Result;
             }
 
             /// <summary>Opens the page and posts its form back (PostBack).</summary>
@@ -122,7 +108,7 @@ INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES ('DL015', '
                         parts.Add(new ByteArrayContent(System.Text.Encoding.ASCII.GetBytes("file " + files[i + 1])), Name(files[i]), files[i + 1]);
                     content = parts;
                 }
-                var r = http.PostAsync(path, content).Result;
+                var r = Send(path, content);
                 lastPage = r.Content.ReadAsStringAsync().Result;
                 return r;
             }
@@ -141,8 +127,8 @@ INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES ('DL015', '
 
             /// <summary>The answer of the page's method (a WebMethod) to these arguments, as the page's script calls it.</summary>
             public string Call(string path, string method, object arguments) =>
-                (string)Newtonsoft.Json.Linq.JObject.Parse(http.PostAsync(path + "/" + method, new StringContent(Newtonsoft.Json.JsonConvert.SerializeObject(arguments),
-                    System.Text.Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result)["d"];
+                (string)Newtonsoft.Json.Linq.JObject.Parse(Send(path + "/" + method, new StringContent(Newtonsoft.Json.JsonConvert.SerializeObject(arguments),
+                    System.Text.Encoding.UTF8, "application/json")).Content.ReadAsStringAsync().Result)["d"];
 
             /// <summary>The text of the page last read or posted, tags left out.</summary>
             public string Text => WebUtility.HtmlDecode(Regex.Replace(Regex.Replace(lastPage, "<[^>]*>", " "), "\\s+", " "));
@@ -330,9 +316,8 @@ INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES ('DL015', '
         [Fact]
         public void TheWebServiceChecksAnAdminAndACode()
         {
-            var http = new HttpClient { BaseAddress = new Uri("http://127.0.0.1:8081") };
-            string Call(string method, params string[] fields) => http.PostAsync("WebService1.asmx/" + method,
-                new FormUrlEncodedContent(Enumerable.Range(0, fields.Length / 2).Select(i => new KeyValuePair<string, string>(fields[2 * i], fields[2 * i + 1])))).Result.Content.ReadAsStringAsync().Result;
+            var b = new Browser();
+            string Call(string method, params string[] fields) => b.Post("WebService1.asmx/" + method, fields).Content.ReadAsStringAsync().Result;
             Assert.Contains(">1</double>", Call("Isvaidadmin", "compid", "15", "uname", "asha", "paswd", "secret", "seccode", "YOUR_SECURITY_CODE"));
             Assert.Contains(">0</double>", Call("Isvaidadmin", "compid", "15", "uname", "asha", "paswd", "wrong", "seccode", "YOUR_SECURITY_CODE"));
             Assert.Contains(">-1</double>", Call("Isvaidadmin", "compid", "15", "uname", "asha", "paswd", "secret", "seccode", "other"));
