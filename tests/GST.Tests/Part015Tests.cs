@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Net;
@@ -150,13 +149,7 @@ INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES ('DL015', '
         /// <summary>The path and query of the mail's link (the site's host left out).</summary>
         static string Link(string mail) => Regex.Match(mail, "href=['\"]?(?:http://)?[^/ ]+/([^'\"> ]+)").Groups[1].Value;
 
-        static string Sql(string query)
-        {
-            var p = Process.Start(new ProcessStartInfo("mysql", "comp15 -N -e \"" + query + "\"") { UseShellExecute = false, RedirectStandardOutput = true });
-            string output = p.StandardOutput.ReadToEnd().Trim();
-            p.WaitForExit();
-            return output;
-        }
+        static string Sql(string query) => Part003Tests.Mysql("USE comp15; " + query).Trim();
 
         [Fact]
         public void SignInSendsEachKindOfUserOnAndRefusesAWrongPassword()
