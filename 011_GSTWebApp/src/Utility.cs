@@ -71,7 +71,7 @@ namespace GSTWebApp
         {
             SqlConnectionStringBuilder builder = new SqlConnectionStringBuilder();
             string compid = System.Configuration.ConfigurationManager.AppSettings["compid"];
-            builder.DataSource = ConfigurationManager.AppSettings["DataSource"];
+            builder.DataSource = serverIP;
             builder.InitialCatalog = "comp" + compid;
             builder.IntegratedSecurity = false;
             builder.UserID = "sa";
@@ -93,7 +93,7 @@ namespace GSTWebApp
         {
             SqlConnectionStringBuilder builder = new SqlConnectionStringBuilder();
             string compid = System.Configuration.ConfigurationManager.AppSettings["compid"];
-            builder.DataSource = ConfigurationManager.AppSettings["DataSource"];
+            builder.DataSource = serverIP;
             builder.InitialCatalog = "comp" + compid;
             builder.IntegratedSecurity = false;
             builder.UserID = "sa";
@@ -106,7 +106,7 @@ namespace GSTWebApp
         public static string getconstringmaster()
         {
             SqlConnectionStringBuilder builder = new SqlConnectionStringBuilder();
-            builder.DataSource = ConfigurationManager.AppSettings["DataSource"];
+            builder.DataSource = serverIP;
             builder.InitialCatalog = "gstmaster";
             builder.IntegratedSecurity = false;
             builder.UserID = "sa";
