@@ -25,14 +25,13 @@ namespace Telerik.Web.UI
     public class GridBoundColumn : GridColumn
     {
         public string DataField { get; set; } = "";
-        public string DataFormatString { get; set; } = "{0}";
         protected override string DefaultName => DataField;
 
         internal override void InitializeCell(TableCell cell, GridDataItem item, object data)
         {
             if (data == null) return;
             object value = RadGrid.Field(data, DataField);
-            cell.Text = value == null || value is DBNull ? "&nbsp;" : System.Web.HttpUtility.HtmlEncode(string.Format(DataFormatString, value));
+            cell.Text = value == null || value is DBNull ? "&nbsp;" : System.Web.HttpUtility.HtmlEncode(Convert.ToString(value));
         }
     }
 
@@ -106,7 +105,7 @@ namespace Telerik.Web.UI
         protected override bool OnBubbleEvent(object source, EventArgs args)
         {
             if (!(args is CommandEventArgs command)) return false;
-            RaiseBubbleEvent(this, new GridCommandEventArgs(this, source, command));
+            RaiseBubbleEvent(this, new GridCommandEventArgs(this, command));
             return true;
         }
     }
@@ -119,13 +118,8 @@ namespace Telerik.Web.UI
 
     public class GridCommandEventArgs : CommandEventArgs
     {
-        public GridCommandEventArgs(GridItem item, object commandSource, CommandEventArgs original) : base(original)
-        {
-            Item = item;
-            CommandSource = commandSource;
-        }
+        public GridCommandEventArgs(GridItem item, CommandEventArgs original) : base(original) { Item = item; }
         public GridItem Item { get; }
-        public object CommandSource { get; }
     }
 
     public class GridNeedDataSourceEventArgs : EventArgs { }
@@ -150,8 +144,6 @@ namespace Telerik.Web.UI
         [PersistenceMode(PersistenceMode.InnerProperty)]
         public GridTableView MasterTableView => master;
 
-        public List<GridColumn> Columns => master.Columns;
-        public bool AutoGenerateColumns { get; set; }
         public bool AllowPaging { get; set; }
         public int PageSize { get; set; } = 10;
         public int CurrentPageIndex { get => (int?)ViewState["CurrentPageIndex"] ?? 0; set => ViewState["CurrentPageIndex"] = value; }
