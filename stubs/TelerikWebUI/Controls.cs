@@ -99,7 +99,6 @@ namespace Telerik.Web.UI
         readonly HttpPostedFile file;
         public UploadedFile(HttpPostedFile file) { this.file = file; }
         public Stream InputStream => file.InputStream;
-        public string FileName => Path.GetFileName(file.FileName);
     }
 
     public class FileUploadedEventArgs : EventArgs

@@ -317,5 +317,14 @@ INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES ('DL015', '
             Assert.Contains(">true</boolean>", Call("validateuser", "guid", "code-015", "seccode", "YOUR_SECURITY_CODE", "compid", "15"));
             Assert.Contains(">false</boolean>", Call("validateuser", "guid", "code-999", "seccode", "YOUR_SECURITY_CODE", "compid", "15"));
         }
+
+        [Fact]
+        public void ImageCheckShowsTheUploadedImage()
+        {
+            var b = new Browser();
+            b.Page("ImageCheck.aspx");
+            b.PostFiles("ImageCheck.aspx", new[] { "AsyncUpload1", "me.png" });
+            Assert.Contains("src=\"data:image;base64," + Convert.ToBase64String(System.Text.Encoding.ASCII.GetBytes("file me.png")) + "\"", b.LastPage);
+        }
     }
 }
