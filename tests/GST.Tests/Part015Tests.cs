@@ -223,7 +223,7 @@ INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES ('DL015', '
             var b = Browser.SignedIn();
             string mail = MailTo("mills@example.com", () => b.Click("dashboard.aspx", "Upload Mills", "approve"));
             string premise = Sql("SELECT MAX(ID) FROM partypremise WHERE PartyMasterID = 2");
-            Assert.Equal("Upload Mills", Sql("SELECT PremiseName FROM partypremise WHERE ID = " + premise));
+            Assert.Equal("Upload Mills", Sql("SELECT PremiseName FROM partypremise WHERE ID = (SELECT MAX(ID) FROM partypremise WHERE PartyMasterID = 2)"));
 
             var client = new Browser();
             client.Submit(Link(mail), "uid", "mills", "pwd", "mills-pw", "pwd1", "mills-pw");
@@ -262,7 +262,7 @@ INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES ('DL015', '
                 "mobile", "9800000001", "drp_constitution", "4", "drp_state", "07", "drp_Ward", "DL015", "Pnumber", "07AAACN1234E1Z5", "PAN", "AAACN1234E", "logName", "nova", "pwd", "gst-pw", "btnSave", "Save"));
             Assert.Contains("alert(\"Party Premise details saved successfully...\")", b.LastPage);
             string party = Sql("SELECT ID FROM partymaster WHERE PartyName = 'Nova Exports'");
-            Assert.Equal("07\tDL015\t07AAACN1234E1Z5\tnova", Sql("SELECT StateCode, WardCircle, ProvisinalNumber, GSTLogin FROM partypremise WHERE PartyMasterID = " + party));
+            Assert.Equal("07\tDL015\t07AAACN1234E1Z5\tnova", Sql("SELECT StateCode, WardCircle, ProvisinalNumber, GSTLogin FROM partypremise WHERE PartyMasterID = (SELECT ID FROM partymaster WHERE PartyName = 'Nova Exports')"));
             new Browser().Submit(Link(mail), "uid", "nova-client", "pwd", "n1", "pwd1", "n1");
             Assert.Equal(party, Sql("SELECT partyid FROM partymasterlogin WHERE username = 'nova-client'"));
 

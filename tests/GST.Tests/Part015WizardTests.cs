@@ -4,6 +4,7 @@ using System.Linq;
 using System.Net;
 using System.Text;
 using System.Text.RegularExpressions;
+using MySql.Data.MySqlClient;
 using Xunit;
 
 namespace GST.Tests
@@ -22,12 +23,24 @@ namespace GST.Tests
         /// (the class's setup empties the tables of the registration's sections).</summary>
         static void NewClient(int id, string login, int constitution)
         {
-            StandIn.MariaDb($@"USE comp15; DELETE FROM partymaster WHERE ID = {id}; DELETE FROM partypremise WHERE ID = {id} OR PartyMasterID = {id};
-DELETE FROM partymasterlogin WHERE Id = {id} OR username = '{login}';
+            using (var connection = new MySqlConnection("Server=127.0.0.1;Uid=root;Pwd=gst;Database=comp15"))
+            {
+                connection.Open();
+                var command = new MySqlCommand(@"DELETE FROM partymaster WHERE ID = @id; DELETE FROM partypremise WHERE ID = @id OR PartyMasterID = @id;
+DELETE FROM partymasterlogin WHERE Id = @id OR username = @login;
 INSERT INTO partymaster (ID, PartyName, PANNo, statecode, email, mobileno, Delflag, ConstitutionMasterID) VALUES
- ({id}, 'Client {id}', 'AAACW{id:D4}E', '07', 'client{id}@example.com', '9855555555', 0, {constitution});
-INSERT INTO partypremise (ID, PartyMasterID, PremiseName, StateCode, ProvisinalNumber, Delflag) VALUES ({id}, {id}, 'Client {id}', '07', '07AAACW{id:D4}E1Z5', 0);
-INSERT INTO partymasterlogin (Id, username, password, partyid, premiseid) VALUES ({id}, '{login}', 'wiz-pw', {id}, {id});");
+ (@id, @name, @pan, '07', @email, '9855555555', 0, @constitution);
+INSERT INTO partypremise (ID, PartyMasterID, PremiseName, StateCode, ProvisinalNumber, Delflag) VALUES (@id, @id, @name, '07', @number, 0);
+INSERT INTO partymasterlogin (Id, username, password, partyid, premiseid) VALUES (@id, @login, 'wiz-pw', @id, @id);", connection);
+                command.Parameters.AddWithValue("@id", id);
+                command.Parameters.AddWithValue("@login", login);
+                command.Parameters.AddWithValue("@constitution", constitution);
+                command.Parameters.AddWithValue("@name", "Client " + id);
+                command.Parameters.AddWithValue("@pan", $"AAACW{id:D4}E");
+                command.Parameters.AddWithValue("@email", $"client{id}@example.com");
+                command.Parameters.AddWithValue("@number", $"07AAACW{id:D4}E1Z5");
+                command.ExecuteNonQuery();
+            }
         }
 
         /// <summary>The page a save sent the browser on to ("Data has been saved." and the next page).</summary>
