@@ -10,9 +10,7 @@ namespace PagedList
     public interface IPagedList<out T> : IEnumerable<T>
     {
         int PageNumber { get; }
-        int PageSize { get; }
         int PageCount { get; }
-        int TotalItemCount { get; }
         bool HasPreviousPage { get; }
         bool HasNextPage { get; }
     }
@@ -27,17 +25,13 @@ namespace PagedList
             if (pageNumber < 1) throw new ArgumentOutOfRangeException(nameof(pageNumber));
             if (pageSize < 1) throw new ArgumentOutOfRangeException(nameof(pageSize));
             var all = source?.ToList() ?? new List<T>();
-            TotalItemCount = all.Count;
             PageNumber = pageNumber;
-            PageSize = pageSize;
-            PageCount = (TotalItemCount + pageSize - 1) / pageSize;
+            PageCount = (all.Count + pageSize - 1) / pageSize;
             items = all.Skip((pageNumber - 1) * pageSize).Take(pageSize).ToList();
         }
 
         public int PageNumber { get; }
-        public int PageSize { get; }
         public int PageCount { get; }
-        public int TotalItemCount { get; }
         public bool HasPreviousPage => PageNumber > 1;
         public bool HasNextPage => PageNumber < PageCount;
         public IEnumerator<T> GetEnumerator() => items.GetEnumerator();
