@@ -1,7 +1,5 @@
 Imports System.Diagnostics
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports System.Reflection
 Imports System.Runtime.Remoting
 Imports System.Runtime.Remoting.Channels
@@ -19,39 +17,20 @@ Public Class Part002Tests
 
     ''' <summary>Starts a copy of the server with a home of its own: Mono keeps the user's registry there.</summary>
     Private Shared Function StartServer(app As String) As Process
-        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(app, "WGSTSRV.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = app}
-        psi.EnvironmentVariables("MONO_IOMAP") = "all"
-        psi.EnvironmentVariables("HOME") = app
-        Return Process.Start(psi)
-    End Function
-
-    ''' <summary>Whether a window with this title is shown.</summary>
-    Private Shared Function Shown(title As String) As Boolean
-        Dim p As Process = Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name ""^" & title & "$""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Dim found As String = p.StandardOutput.ReadToEnd()
-        p.WaitForExit()
-        Return found.Trim() <> ""
+        Return Repo.StartMono(Path.Combine(app, "WGSTSRV.exe"), app)
     End Function
 
     ''' <summary>Runs a copy of the server up to its registration form, then the user's part, and ends it.</summary>
     Private Shared Sub UntilTheRegistrationForm(app As String, user As Action(Of Process))
         Using server As Process = StartServer(app)
             Try
-                Assert.True(Repo.WaitFor(Function() Shown("Data Import System"), 60), "the registration form did not open")
+                Assert.True(Repo.WaitFor(Function() Screen.Shown("Data Import System"), 60), "the registration form did not open")
                 user(server)
             Finally
                 If Not server.HasExited Then server.Kill()
             End Try
         End Using
     End Sub
-
-    Private Shared Function FreePort() As Integer
-        Dim probe As New TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
-        Return port
-    End Function
 
     <Fact>
     Public Sub TheServerStartsWithItsVersionAndOpensTheRegistrationForm()
@@ -81,16 +60,11 @@ Public Class Part002Tests
     Public Sub TheLiveUpdatePollStartsTheAPIUpdateWhenTheServerHasANewerVersion()
         Dim app As String = Repo.CopyOutput(Project)
         Dim apilu As String = Path.Combine(app, "APILU.exe")
-        File.WriteAllText(apilu, "#!/bin/sh" & vbLf & "echo started > ""$(dirname ""$0"")/apilu.txt""" & vbLf)
-        Process.Start("chmod", "+x """ & apilu & """").WaitForExit()
+        Repo.WriteScript(apilu, "#!/bin/sh" & vbLf & "echo started > ""$(dirname ""$0"")/apilu.txt""" & vbLf)
         Dim folder As String = Path.Combine(app & "-server", "liveupdate", "GSTCorporate")
         Directory.CreateDirectory(folder)
         File.WriteAllText(Path.Combine(folder, "APILiveUpdate.xml"), File.ReadAllText(Path.Combine(app, "Config", "APILiveUpdate.xml")).Replace("<Ver>1.0<", "<Ver>1.1<"))
-        Dim port As Integer = FreePort()
-        Dim config As String = Path.Combine(app, "WGSTSRV.exe.config")
-        File.WriteAllText(config, File.ReadAllText(config).Replace("127.0.0.1:8091", "127.0.0.1:" & port))
-        Dim stub As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(Repo.Output("stubs/LiveUpdate"), "LiveUpdate.exe") & """ """ & app & "-server"" " & port) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        stub.StandardOutput.ReadLine() ' "Serving ..." once it listens
+        Dim stub As Process = Repo.StartLiveUpdate(Path.Combine(app, "WGSTSRV.exe.config"), app & "-server")
         Using server As Process = StartServer(app)
             Try
                 Assert.True(Repo.WaitFor(Function() File.Exists(Path.Combine(app, "apilu.txt")), 60), "APILU.exe was not started")
@@ -106,7 +80,7 @@ Public Class Part002Tests
     <InlineData("tcp")>
     <InlineData("http")>
     Public Sub ARemoteClientTakesASeatAndReadsAPartyThroughTheServer(transport As String)
-        Dim port As Integer = FreePort()
+        Dim port As Integer = Repo.FreePort()
         Dim serverDomain As AppDomain = AppDomain.CreateDomain("server-" & transport, Nothing, AppDomain.CurrentDomain.SetupInformation)
         Dim clientDomain As AppDomain = AppDomain.CreateDomain("client-" & transport, Nothing, AppDomain.CurrentDomain.SetupInformation)
         Try

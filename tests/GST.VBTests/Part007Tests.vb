@@ -1,8 +1,6 @@
 Imports System.Diagnostics
 Imports System.IO
 Imports System.IO.Compression
-Imports System.Net
-Imports System.Net.Sockets
 Imports Xunit
 
 ''' <summary>007_DALNOVO: the launcher started as a user starts it, under Xvfb, with the live-update stand-in
@@ -14,11 +12,6 @@ Public Class Part007Tests
     Private Shared Function ProgramText(label As String) As String
         Return "#!/bin/sh" & vbLf & "echo " & label & " >> ""$(dirname ""$0"")/started.txt""" & vbLf
     End Function
-
-    Private Shared Sub WriteProgram(file As String, text As String)
-        IO.File.WriteAllText(file, text)
-        Process.Start("chmod", "+x """ & file & """").WaitForExit()
-    End Sub
 
     ''' <summary>A copy of the program with Config\runtype.xml naming the run type.</summary>
     Private Shared Function PrepareApp(runType As String) As String
@@ -42,24 +35,10 @@ Public Class Part007Tests
         End Using
     End Sub
 
-    ''' <summary>Starts the stand-in on a free port over a folder and points the program's DownLoadPath at it.</summary>
-    Private Shared Function StartLiveUpdate(app As String, folder As String) As Process
-        Dim probe As New TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
-        Dim config As String = Path.Combine(app, "DALNOVO.exe.config")
-        File.WriteAllText(config, File.ReadAllText(config).Replace("127.0.0.1:8091", "127.0.0.1:" & port))
-        Dim stub As String = Path.Combine(Repo.Output("stubs/LiveUpdate"), "LiveUpdate.exe")
-        Dim server As Process = Process.Start(New ProcessStartInfo("mono", """" & stub & """ """ & folder & """ " & port) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        server.StandardOutput.ReadLine() ' "Serving ..." once it listens
-        Return server
-    End Function
-
     ''' <summary>Runs DALNOVO against the stand-in serving app-server while the user acts; it closes itself once
     ''' the program runs.</summary>
     Private Shared Sub RunWithLiveUpdate(app As String, user As Action)
-        Dim server As Process = StartLiveUpdate(app, app & "-server")
+        Dim server As Process = Repo.StartLiveUpdate(Path.Combine(app, "DALNOVO.exe.config"), app & "-server")
         Dim p As Process = Repo.StartMono(Path.Combine(app, "DALNOVO.exe"))
         Try
             user()
@@ -78,7 +57,7 @@ Public Class Part007Tests
     <Fact>
     Public Sub LiveUpdateUnpacksTheNewerArchivesOverTheProgramAndStartsTheServer()
         Dim app As String = PrepareApp("Server")
-        WriteProgram(Path.Combine(app, "WGSTSRV.exe"), ProgramText("old") & InstalledText)
+        Repo.WriteScript(Path.Combine(app, "WGSTSRV.exe"), ProgramText("old") & InstalledText)
         Dim folder As String = Path.Combine(app & "-server", "LiveUpdate", "WGST")
         Directory.CreateDirectory(folder)
         File.WriteAllText(Path.Combine(folder, "gstliveupdate.xml"), NewerVersion("server"))
@@ -99,7 +78,7 @@ Public Class Part007Tests
     <Fact>
     Public Sub LiveUpdateWithNoNewerVersionOnlyStartsTheProgram()
         Dim app As String = PrepareApp("Server")
-        WriteProgram(Path.Combine(app, "WGSTSRV.exe"), ProgramText("installed"))
+        Repo.WriteScript(Path.Combine(app, "WGSTSRV.exe"), ProgramText("installed"))
         ' Direct.txt: the update was asked for, so the installed version is compared; the server holds no archive.
         File.WriteAllText(Path.Combine(app, "Direct.txt"), "")
         Dim folder As String = Path.Combine(app & "-server", "LiveUpdate", "WGST")
@@ -123,7 +102,7 @@ Public Class Part007Tests
     <Fact>
     Public Sub ClientUpdateUnpacksTheLocalServersArchiveAndStartsTheClient()
         Dim app As String = PrepareApp("Client")
-        WriteProgram(Path.Combine(app, "WGST.exe"), ProgramText("old") & InstalledText)
+        Repo.WriteScript(Path.Combine(app, "WGST.exe"), ProgramText("old") & InstalledText)
         ' What the client took from its server: the newer version file and the client's archive.
         Dim fromServer As String = Path.Combine(app, "WGSTLTemp")
         Directory.CreateDirectory(fromServer)
@@ -149,8 +128,8 @@ Public Class Part007Tests
     <InlineData("Standalone", "", False)>
     Public Sub TheRunTypeDecidesWhatIsClosedAndStarted(runType As String, startedName As String, serverClosed As Boolean)
         Dim app As String = PrepareApp(runType)
-        WriteProgram(Path.Combine(app, "WGST.exe"), ProgramText("WGST"))
-        WriteProgram(Path.Combine(app, "WGSTSRV.exe"), ProgramText("WGSTSRV"))
+        Repo.WriteScript(Path.Combine(app, "WGST.exe"), ProgramText("WGST"))
+        Repo.WriteScript(Path.Combine(app, "WGSTSRV.exe"), ProgramText("WGSTSRV"))
         File.WriteAllText(Path.Combine(app, "IsLocalUpdate.txt"), "")
         Dim running As String = app & "-running"
         Directory.CreateDirectory(running)

@@ -1,6 +1,8 @@
 Imports System
 Imports System.Diagnostics
 Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
 
 ''' <summary>Paths into the checkout and the VB parts' build output, and starting a program under Mono.</summary>
 Module Repo
@@ -30,13 +32,44 @@ Module Repo
         Return dir
     End Function
 
-    ''' <summary>Starts a program as a user does: mono in its own folder, with MONO_IOMAP=all.</summary>
-    Public Function StartMono(exe As String) As Process
+    ''' <summary>
+    ''' Starts a program as a user does: mono in its own folder, with MONO_IOMAP=all; given a home, Mono keeps
+    ''' the user's registry there.
+    ''' </summary>
+    Public Function StartMono(exe As String, Optional home As String = Nothing) As Process
         Dim psi As New ProcessStartInfo("mono", """" & exe & """") With {
             .UseShellExecute = False,
             .WorkingDirectory = Path.GetDirectoryName(exe)}
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        If home IsNot Nothing Then psi.EnvironmentVariables("HOME") = home
         Return Process.Start(psi)
+    End Function
+
+    ''' <summary>Writes a shell script that a test starts in place of a program.</summary>
+    Public Sub WriteScript(file As String, text As String)
+        IO.File.WriteAllText(file, text)
+        Process.Start("chmod", "+x """ & file & """").WaitForExit()
+    End Sub
+
+    Public Function FreePort() As Integer
+        Dim probe As New TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        Return port
+    End Function
+
+    ''' <summary>
+    ''' Starts the live-update stand-in (stubs/LiveUpdate) over a folder on a free port, points the program's
+    ''' config (its 127.0.0.1:8091) there, and returns once it listens.
+    ''' </summary>
+    Public Function StartLiveUpdate(config As String, folder As String) As Process
+        Dim port As Integer = FreePort()
+        File.WriteAllText(config, File.ReadAllText(config).Replace("127.0.0.1:8091", "127.0.0.1:" & port))
+        Dim stub As String = Path.Combine(Output("stubs/LiveUpdate"), "LiveUpdate.exe")
+        Dim server As Process = Process.Start(New ProcessStartInfo("mono", """" & stub & """ """ & folder & """ " & port) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        server.StandardOutput.ReadLine() ' "Serving ..." once it listens
+        Return server
     End Function
 
     ''' <summary>Waits up to the given seconds for a condition, polling.</summary>
@@ -58,6 +91,11 @@ Module Screen
         Dim text As String = p.StandardOutput.ReadToEnd()
         p.WaitForExit()
         Return text
+    End Function
+
+    ''' <summary>Whether a window with this title is shown.</summary>
+    Public Function Shown(title As String) As Boolean
+        Return Xdotool("search --onlyvisible --name ""^" & title & "$""").Trim() <> ""
     End Function
 
     ''' <summary>Clicks every visible button with this caption; true when one was found.</summary>
