@@ -29,7 +29,7 @@ namespace GST.Tests
                 Assert.True(setup.WaitForExit(60000) && setup.ExitCode == 0, "the database was not created");
             }
 
-            string api = Path.Combine(Path.GetTempPath(), "gstapi-" + Guid.NewGuid().ToString("N"));
+            string api = Path.Combine(Repo.Temp, "gstapi-" + Guid.NewGuid().ToString("N"));
             Directory.CreateDirectory(api);
             foreach (var (register, json) in registers) File.WriteAllText(Path.Combine(api, register + ".json"), json);
 

@@ -17,7 +17,7 @@ namespace GST.Tests
     /// </summary>
     public class Part014Tests
     {
-        readonly string folder = Path.Combine(Path.GetTempPath(), "gsttest-" + Guid.NewGuid().ToString("N"));
+        readonly string folder = Path.Combine(Repo.Temp, "gsttest-" + Guid.NewGuid().ToString("N"));
 
         /// <summary>Runs what shows message boxes, answering each with the next caption; returns their texts.</summary>
         static List<string> Answering(Action action, params string[] answers)

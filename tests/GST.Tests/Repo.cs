@@ -18,10 +18,13 @@ namespace GST.Tests
 
         public static string Output(string project) => Path.Combine(Root, project, "bin", "Debug");
 
+        /// <summary>Where the tests make their folders and files: the run's folder that tests/run sets (GSTTEST_TMP) and removes, else the system's.</summary>
+        public static readonly string Temp = Environment.GetEnvironmentVariable("GSTTEST_TMP") ?? Path.GetTempPath();
+
         /// <summary>A fresh folder holding a copy of a program's build output, so a run can change it.</summary>
         public static string CopyOutput(string project)
         {
-            string dir = Path.Combine(Path.GetTempPath(), "gsttest-" + Guid.NewGuid().ToString("N"));
+            string dir = Path.Combine(Temp, "gsttest-" + Guid.NewGuid().ToString("N"));
             Directory.CreateDirectory(dir);
             foreach (string f in Directory.GetFiles(Output(project))) File.Copy(f, Path.Combine(dir, Path.GetFileName(f)));
             return dir;

@@ -25,7 +25,7 @@ namespace GST.Tests
         public void UnpacksTheArchiveBesideItselfAndStartsTheConfiguredProgram()
         {
             string app = Prepare(out string exe);
-            string archive = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() + ".zip");
+            string archive = Path.Combine(Repo.Temp, Path.GetRandomFileName() + ".zip");
             using (var zip = ZipFile.Open(archive, ZipArchiveMode.Create))
             {
                 foreach (var (name, text) in new[] { ("one.txt", "first"), ("sub/two.txt", "second"), ("../escaped.txt", "out") })

@@ -16,7 +16,7 @@ Public Class Part010Tests
     Private ReadOnly startDirectory As String = Environment.CurrentDirectory
 
     Public Sub New()
-        Environment.CurrentDirectory = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "gst010-" & Guid.NewGuid().ToString("N"))).FullName
+        Environment.CurrentDirectory = Directory.CreateDirectory(Path.Combine(Repo.Temp, "gst010-" & Guid.NewGuid().ToString("N"))).FullName
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -20,10 +20,13 @@ Module Repo
         Return Path.Combine(Root, project, "bin", "Debug")
     End Function
 
+    ''' <summary>Where the tests make their folders and files: the run's folder that tests/run sets (GSTTEST_TMP) and removes, else the system's.</summary>
+    Public ReadOnly Temp As String = If(Environment.GetEnvironmentVariable("GSTTEST_TMP"), Path.GetTempPath())
+
     ''' <summary>A fresh folder holding a copy of a program's build output, subfolders too, so a run can change it.</summary>
     Public Function CopyOutput(project As String) As String
         Dim source As String = Output(project)
-        Dim dir As String = Path.Combine(Path.GetTempPath(), "gsttest-" & Guid.NewGuid().ToString("N"))
+        Dim dir As String = Path.Combine(Temp, "gsttest-" & Guid.NewGuid().ToString("N"))
         For Each f As String In Directory.GetFiles(source, "*", SearchOption.AllDirectories)
             Dim target As String = Path.Combine(dir, f.Substring(source.Length + 1))
             Directory.CreateDirectory(Path.GetDirectoryName(target))
