@@ -1,13 +1,10 @@
 ' Stand-in for Express.BasicAuth and ExtExpress.BasicAuth (the motherboard's serial number), which
 ' aren't to be had: the serial this machine shows in /sys/class/dmi/id/board_serial ("" where it
-' shows none). The authorisation keys are kept and not checked.
+' shows none). The authorisation keys are not checked.
 
 Namespace Express
     Public Class BasicAuth
-        Private ReadOnly keys As String()
-
         Public Sub New(ByVal authKeys As String())
-            keys = authKeys
         End Sub
 
         Public Function GetHyperVMotherBoaordSerialNo() As String
