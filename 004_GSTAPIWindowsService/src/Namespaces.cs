@@ -1,6 +1,5 @@
 // Namespaces that 004's files import in using directives but take nothing from; declared so that the
 // directives compile.
-namespace GSTUtility { }
 namespace GST_Utility { }
 namespace GSTDALC { }
 namespace GSTUtilityDALC { }
