@@ -1,4 +1,3 @@
-using System.Diagnostics;
 using System.IO;
 using Xunit;
 
@@ -8,14 +7,6 @@ namespace GST.Tests
     public class Part003Tests
     {
         const string Project = "003_GSTSETUPIIS/example";
-
-        internal static string Mysql(string sql)
-        {
-            var p = Process.Start(new ProcessStartInfo("mysql", "-h 127.0.0.1 -u root -pgst -N -e \"" + sql + "\"") { UseShellExecute = false, RedirectStandardOutput = true });
-            string output = p.StandardOutput.ReadToEnd();
-            p.WaitForExit();
-            return output;
-        }
 
         /// <summary>A fresh copy of the example with its settings file, the password in it replaced by the given one.</summary>
         static string Prepare(string password, out string exe)
@@ -42,11 +33,11 @@ namespace GST.Tests
         public void ChecksTheServerAndCreatesTheDatabaseWithItsTables()
         {
             Prepare("gst", out string exe);
-            Mysql("DROP DATABASE IF EXISTS gst003test");
+            Repo.Mysql("DROP DATABASE IF EXISTS gst003test");
 
             Assert.Equal(0, Run(exe, "gst003test"));
             Assert.Equal(new[] { "gst_advancetax", "gst_advancetaxPurchase", "gst_creditdebitnoteregisterpurchase", "gst_partymaster", "gst_purchaseregistermaster", "gst_pushcreditdebitnoteregister", "gst_saleregister" },
-                Mysql("SELECT TABLE_NAME FROM information_schema.TABLES WHERE TABLE_SCHEMA = 'gst003test' ORDER BY 1").Split(new[] { '\n' }, System.StringSplitOptions.RemoveEmptyEntries));
+                Repo.Mysql("SELECT TABLE_NAME FROM information_schema.TABLES WHERE TABLE_SCHEMA = 'gst003test' ORDER BY 1").Split(new[] { '\n' }, System.StringSplitOptions.RemoveEmptyEntries));
 
             // A second run finds the database and its tables and succeeds again.
             Assert.Equal(0, Run(exe, "gst003test"));
@@ -56,10 +47,10 @@ namespace GST.Tests
         public void AServerThatRefusesTheSignInGivesFalseAndCreatesNothing()
         {
             string app = Prepare("wrong", out string exe);
-            Mysql("DROP DATABASE IF EXISTS gst003refused");
+            Repo.Mysql("DROP DATABASE IF EXISTS gst003refused");
 
             Assert.Equal(1, Run(exe, "gst003refused"));
-            Assert.Equal("", Mysql("SHOW DATABASES LIKE 'gst003refused'"));
+            Assert.Equal("", Repo.Mysql("SHOW DATABASES LIKE 'gst003refused'"));
             Assert.Contains("MySQL connection unsuccessful", File.ReadAllText(Path.Combine(app, "log.txt")));
         }
     }

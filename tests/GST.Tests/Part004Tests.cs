@@ -23,7 +23,7 @@ namespace GST.Tests
         /// </summary>
         static string Sync(string database, int recordCount, params (string Register, string Json)[] registers)
         {
-            Part003Tests.Mysql("DROP DATABASE IF EXISTS " + database);
+            Repo.Mysql("DROP DATABASE IF EXISTS " + database);
             using (var setup = Repo.StartMono(Path.Combine(Repo.Output("003_GSTSETUPIIS/example"), "GSTSETUPIIS.Example.exe"), database))
             {
                 Assert.True(setup.WaitForExit(60000) && setup.ExitCode == 0, "the database was not created");
@@ -89,9 +89,9 @@ namespace GST.Tests
                 ("Sale", "[" + Sale("INV-1", "L1", 2019, 4, "8471") + "," + Sale("INV-2", "L2", 2019, 4, null) + "]"));
 
             Assert.Equal(new[] { "Sharma Traders\t07AAAAA0000A1Z5\t1\t1\t1" },
-                Part003Tests.Mysql("SELECT PartyName, GSTIN, IsCompleted, IsSuccess, IsRead FROM gst004job.gst_partymaster").Split(new[] { '\n' }, StringSplitOptions.RemoveEmptyEntries));
+                Repo.Mysql("SELECT PartyName, GSTIN, IsCompleted, IsSuccess, IsRead FROM gst004job.gst_partymaster").Split(new[] { '\n' }, StringSplitOptions.RemoveEmptyEntries));
             Assert.Equal(new[] { "INV-1\t1180.00\t1\t1\t\t1", "INV-2\t1180.00\t1\t0\tHSN code is required\t1" },
-                Part003Tests.Mysql("SELECT InvoiceNo, Value, IsCompleted, IsSuccess, ErrorMsg, IsRead FROM gst004job.gst_saleregister ORDER BY InvoiceNo").Split(new[] { '\n' }, StringSplitOptions.RemoveEmptyEntries));
+                Repo.Mysql("SELECT InvoiceNo, Value, IsCompleted, IsSuccess, ErrorMsg, IsRead FROM gst004job.gst_saleregister ORDER BY InvoiceNo").Split(new[] { '\n' }, StringSplitOptions.RemoveEmptyEntries));
 
             JObject upload = Kept(api, "UploadData", "Sale").Single();
             Assert.Equal(new[] { "INV-1", "INV-2" }, upload["Push_Data_List"].Select(r => (string)r["InvoiceNo"]));
@@ -114,7 +114,7 @@ namespace GST.Tests
             // batch holds two months and goes as two requests.
             Assert.Equal(new[] { "2019/4:A", "2019/5:B", "2019/5:C,C" },
                 Kept(api, "UploadData", "Sale").Select(u => u["Year"] + "/" + u["Month"] + ":" + string.Join(",", u["Push_Data_List"].Select(r => (string)r["InvoiceNo"]))));
-            Assert.Equal("4", Part003Tests.Mysql("SELECT COUNT(*) FROM gst004batch.gst_saleregister WHERE IsCompleted = 1 AND IsSuccess = 1").Trim());
+            Assert.Equal("4", Repo.Mysql("SELECT COUNT(*) FROM gst004batch.gst_saleregister WHERE IsCompleted = 1 AND IsSuccess = 1").Trim());
         }
 
         [Fact]
@@ -125,7 +125,7 @@ namespace GST.Tests
 
             Assert.Equal(new[] { "A" }, Kept(api, "UploadData", "Sale").Select(u => string.Join(",", u["Push_Data_List"].Select(r => (string)r["InvoiceNo"]))));
             Assert.Equal(new[] { "A\t1\t1\t", "B\t1\t0\tInvalid Year or Month", "C\t1\t0\tInvalid Year or Month" },
-                Part003Tests.Mysql("SELECT InvoiceNo, IsCompleted, IsSuccess, ErrorMsg FROM gst004month.gst_saleregister ORDER BY InvoiceNo").Split(new[] { '\n' }, StringSplitOptions.RemoveEmptyEntries));
+                Repo.Mysql("SELECT InvoiceNo, IsCompleted, IsSuccess, ErrorMsg FROM gst004month.gst_saleregister ORDER BY InvoiceNo").Split(new[] { '\n' }, StringSplitOptions.RemoveEmptyEntries));
         }
     }
 }

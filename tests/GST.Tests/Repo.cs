@@ -41,6 +41,15 @@ namespace GST.Tests
             return Process.Start(psi);
         }
 
+        /// <summary>Runs SQL on the MariaDB of the tests (as the programs sign in) and returns its rows, tab-separated.</summary>
+        public static string Mysql(string sql)
+        {
+            var p = Process.Start(new ProcessStartInfo("mysql", "-h 127.0.0.1 -u root -pgst -N -e \"" + sql + "\"") { UseShellExecute = false, RedirectStandardOutput = true });
+            string output = p.StandardOutput.ReadToEnd();
+            p.WaitForExit();
+            return output;
+        }
+
         /// <summary>Waits up to the given seconds for a condition, polling.</summary>
         public static bool WaitFor(Func<bool> condition, int seconds, Action each = null)
         {
