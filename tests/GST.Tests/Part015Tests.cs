@@ -149,7 +149,7 @@ INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES ('DL015', '
         /// <summary>The path and query of the mail's link (the site's host left out).</summary>
         static string Link(string mail) => Regex.Match(mail, "href=['\"]?(?:http://)?[^/ ]+/([^'\"> ]+)").Groups[1].Value;
 
-        static string Sql(string query) => Part003Tests.Mysql("USE comp15; " + query).Trim();
+        static string Sql(string query) => Repo.Mysql("USE comp15; " + query).Trim();
 
         [Fact]
         public void SignInSendsEachKindOfUserOnAndRefusesAWrongPassword()
