@@ -42,23 +42,29 @@ namespace GST.Tests
                 Database = "gst006_" + name;
                 Rows = new Rows("127.0.0.1", Database);
                 server = Start(published, "server", port.ToString(), Database, seats.ToString());
-                Assert.True(Repo.WaitFor(() => server.HasExited || published.ToString().Contains("WGSTServer published"), 60), "the server was not published: " + published);
-                Assert.False(server.HasExited, published.ToString());
+                Assert.True(Repo.WaitFor(() => server.HasExited || Text(published).Contains("WGSTServer published"), 60), "the server was not published: " + Text(published));
+                Assert.False(server.HasExited, Text(published));
                 domain = AppDomain.CreateDomain("client-" + name, null, new AppDomainSetup { ApplicationBase = Folder });
                 Client = (Client)domain.CreateInstanceAndUnwrap(typeof(Client).Assembly.FullName, typeof(Client).FullName);
                 Assert.True(Client.Connect("127.0.0.1"), "the client did not reach the server");
             }
 
-            /// <summary>Runs the example (its server or client side) from the copy, its output kept in the builder.</summary>
+            /// <summary>Runs the example (its server or client side) from the copy, its output kept in the builder, which
+            /// holds Ended once the output is closed (Mono may hand on lines after WaitForExit returns).</summary>
             public Process Start(StringBuilder output, params string[] args)
             {
                 var psi = new ProcessStartInfo("mono", "GSTBLL.Example.exe " + string.Join(" ", args)) { UseShellExecute = false, WorkingDirectory = Folder, RedirectStandardOutput = true };
                 psi.EnvironmentVariables["MONO_IOMAP"] = "all";
                 Process program = Process.Start(psi);
-                program.OutputDataReceived += (sender, line) => { lock (output) output.AppendLine(line.Data); };
+                program.OutputDataReceived += (sender, line) => { lock (output) output.AppendLine(line.Data ?? Ended); };
                 program.BeginOutputReadLine();
                 return program;
             }
+
+            public const string Ended = "(output closed)";
+
+            /// <summary>The output so far, read under the lock that the output handler takes.</summary>
+            public static string Text(StringBuilder output) { lock (output) return output.ToString(); }
 
             public void Dispose()
             {
@@ -207,9 +213,9 @@ namespace GST.Tests
             using (var session = new Session("example", seats: 2))
             using (Process client = session.Start(run, "127.0.0.1", "DESK-9", session.Database))
             {
-                Assert.True(client.WaitForExit(120000), "the example client did not end: " + run);
+                Assert.True(Repo.WaitFor(() => Session.Text(run).Contains(Session.Ended), 120), "the example client did not end: " + Session.Text(run));
                 client.WaitForExit();
-                string output = run.ToString();
+                string output = Session.Text(run);
                 Assert.True(client.ExitCode == 0, output);
                 Assert.Contains("put in directly: parties P1, P2; for May sale invoices S-1, S-2,", output);
                 Assert.Contains("May gst_SaleRegisterMaster: S-1, S-2", output);
