@@ -28,13 +28,15 @@ INSERT INTO employeemaster (EmployeeID, UserName, ClientPassword, FirstName, Dis
 INSERT INTO partymaster (ID, PartyName, PANNo, statecode, ProvisinalNumber, email, mobileno, ward, GSTLogin, GSTPassword) VALUES
  (1, 'Dash Traders', 'AAACD1234E', '07', '07AAACD1234E1Z5', 'dash@example.com', '9811111111', 'DL001', 'dash', 'pw'),
  (2, 'Upload Mills', 'AAACU1234E', '09', '09AAACU1234E1Z5', 'mills@example.com', '9822222222', 'UP001', 'mills', 'pw'),
- (3, 'Edit Agencies', 'AAACE1234E', '07', '07AAACE1234E1Z5', 'edit@example.com', '9833333333', 'DL001', 'edit', 'pw');
+ (3, 'Edit Agencies', 'AAACE1234E', '07', '07AAACE1234E1Z5', 'edit@example.com', '9833333333', 'DL001', 'edit', 'pw'),
+ (4, 'Turn Traders', 'AAACT1234E', '07', '07AAACT1234E1Z5', 'turn@example.com', '9855555555', 'DL001', 'turn', 'pw');
 INSERT INTO partypremise (ID, PartyMasterID, PremiseName, StateCode, ProvisinalNumber, WardCircle, GSTLogin, GSTPassword) VALUES
  (1, 1, 'Dash Traders', '07', '07AAACD1234E1Z5', 'DL001', 'dash', 'pw'), (2, 2, 'Upload Mills', '09', '09AAACU1234E1Z5', 'UP001', 'mills', 'pw'),
- (3, 3, 'Edit Agencies', '07', '07AAACE1234E1Z5', 'DL001', 'edit', 'pw');
-INSERT INTO partyreturntypemap (PartyId, PremiseId, ReturnTypeId, ApplicableFromMonth, ApplicableFromYear) VALUES (1, 1, 1, 1, 2017), (1, 1, 2, 1, 2017), (1, 1, 3, 1, 2017);
+ (3, 3, 'Edit Agencies', '07', '07AAACE1234E1Z5', 'DL001', 'edit', 'pw'), (4, 4, 'Turn Traders', '07', '07AAACT1234E1Z5', 'DL001', 'turn', 'pw');
+INSERT INTO partyreturntypemap (PartyId, PremiseId, ReturnTypeId, ApplicableFromMonth, ApplicableFromYear) VALUES (1, 1, 1, 1, 2017), (1, 1, 2, 1, 2017), (1, 1, 3, 1, 2017), (4, 4, 1, 12, YEAR(NOW()) - 1);
 INSERT INTO monthlyreturnsdetail (Id, ReturnTypeId, ReturnTypeText, ReturnStatus, PartyId, PremiseId, Month, Year) VALUES
- (101, 1, 'GSTR-1', 2, 1, 1, 1, 2018), (102, 2, 'GSTR-2', 3, 1, 1, 1, 2018), (103, 3, 'GSTR-3', 3, 1, 1, 1, 2018), (201, 1, 'GSTR-1', 2, 2, 2, 1, 2018);
+ (101, 1, 'GSTR-1', 2, 1, 1, 1, 2018), (102, 2, 'GSTR-2', 3, 1, 1, 1, 2018), (103, 3, 'GSTR-3', 3, 1, 1, 1, 2018), (201, 1, 'GSTR-1', 2, 2, 2, 1, 2018),
+ (401, 1, 'GSTR-1', 2, 4, 4, 1, YEAR(NOW()));
 INSERT INTO returnsummary (MRDId, Particulars, ValueOfSupplies, Count, PartyId, PremiseId) VALUES (101, 'B2B', 118000, 12, 1, 1), (102, 'IMPG', 5000, 2, 1, 1);
 INSERT INTO returnsummarydetail (MRDId, Particulars, InvoiceCount, TaxableAmount, IGST, CGST, SGST, PartyId, PremiseId) VALUES
  (101, 'B2B', 12, 100000, 18000, 0, 0, 1, 1), (102, 'B2B', 2, 4000, 720, 0, 0, 1, 1), (103, 'OSUP', 20, 50000, 0, 4500, 4500, 1, 1);
@@ -72,6 +74,13 @@ INSERT INTO wardmaster (WardCode, WardName, StateCode) VALUES ('OT001', 'Test Wa
             Regex.Matches(Regex.Matches(page, "<tr>(.*?)</tr>", RegexOptions.Singleline).Cast<Match>().First(m => m.Value.Contains(text)).Value, "<td>(.*?)</td>", RegexOptions.Singleline)
                  .Cast<Match>().Select(m => Regex.Replace(m.Groups[1].Value, "<[^>]*>", "").Trim()).ToArray();
 
+        /// <summary>The field of its action's JSON answer that a page's form shows as its message; the page stands within the site's.</summary>
+        static string MessageField(string page)
+        {
+            Assert.Contains("Log Off", page);
+            return Regex.Match(page, "onsubmit=\"return send\\(this, &#39;(\\w+)&#39;\\)\"").Groups[1].Value;
+        }
+
         [Fact]
         public void ASignInOpensTheDashboardAndLogOffEndsIt()
         {
@@ -91,6 +100,9 @@ INSERT INTO wardmaster (WardCode, WardName, StateCode) VALUES ('OT001', 'Test Wa
             Assert.Equal(new[] { "Dash Traders", "1", "07AAACD1234E1Z5", (months - 1).ToString(), (months - 1).ToString(), (months - 1).ToString(), "-", "-" }, pending);
             Assert.Equal(new[] { "1", "0", "0", "-", "-" }, Row(b.Page("Home/Returns?ReturnType=2"), "Dash Traders").Skip(3));
             Assert.Equal(new[] { "0", "1", "1", "-", "-" }, Row(b.Page("Home/Returns?ReturnType=3"), "Dash Traders").Skip(3));
+            // Mapped from last December: its return of this January is in the range, though January comes before December.
+            Assert.Equal((DateTime.Now.Month - 1).ToString(), Row(b.Page("Home/Returns?ReturnType=0"), "Turn Traders")[3]);
+            Assert.Equal("1", Row(b.Page("Home/Returns?ReturnType=2"), "Turn Traders")[3]);
         }
 
         [Fact]
@@ -138,6 +150,7 @@ INSERT INTO wardmaster (WardCode, WardName, StateCode) VALUES ('OT001', 'Test Wa
             Assert.Contains("value=\"2\"  /> Composition", form);
             var saved = Browser.Json(b.Post("Party/PartyReturnTypeMap", "PartyId", "2", "PremiseId", "2", "DealerTypeId", "2", "ApplicableFromMonth", "4", "ApplicableFromYear", DateTime.Now.Year.ToString()));
             Assert.Equal(true, (bool)saved["isSaved"]);
+            Assert.Equal("Record Saved Successfully", (string)saved[MessageField(form)]);
             Assert.Contains("value=\"2\" checked /> Composition", b.Page("Party/PartyReturnTypeMap?PartyId=2&PremiseId=2"));
             Assert.Equal("Composition", Row(b.Page("Party/Index"), "Upload Mills")[3]);
             Assert.Equal(new[] { "-", "-", "-", "0", "-" }, Row(b.Page("Home/Returns?ReturnType=2"), "Upload Mills").Skip(3));
@@ -157,6 +170,9 @@ INSERT INTO wardmaster (WardCode, WardName, StateCode) VALUES ('OT001', 'Test Wa
             var edit = NewClient.Select((v, i) => i == 1 ? "Edit Agencies Ltd" : i == 3 ? "AAACE1234E" : i == 7 ? "07" : i == 9 ? "DL002" : i == 11 ? "07AAACE1234E1Z6" : v).ToArray();
             Assert.Equal("/Party", b.Post("Party/PartyMaster?PartyId=3&PremiseId=3", edit).Headers.Location.OriginalString);
             Assert.Equal(new[] { "Edit Agencies Ltd", "Edit Agencies", "07AAACE1234E1Z6" }, Row(b.Page("Party/Index"), "07AAACE1234E1Z6").Take(3));
+            string reopened = b.Page("Party/PartyMaster?PartyId=3&PremiseId=3");
+            Assert.Contains("value=\"07AAACE1234E1Z6\"", reopened);
+            Assert.Contains("selected=\"selected\" value=\"DL002\"", reopened);
         }
 
         [Fact]
@@ -219,9 +235,10 @@ INSERT INTO wardmaster (WardCode, WardName, StateCode) VALUES ('OT001', 'Test Wa
         public void APasswordIsChanged()
         {
             var b = Browser.SignedIn("kiran", "old-pass");
-            Assert.Contains("name=\"eid\" value=\"2\"", b.Page("User/ChangePassword"));
+            string page = b.Page("User/ChangePassword");
+            Assert.Contains("name=\"eid\" value=\"2\"", page);
             var r = Browser.Json(b.Post("User/ChangePassword", "eid", "2", "temptype", "1", "OldPassword", "old-pass", "NewPassword", "new-pass"));
-            Assert.Equal("Password changed successfully", (string)r["msg"]);
+            Assert.Equal("Password changed successfully", (string)r[MessageField(page)]);
             Browser.SignedIn("kiran", "new-pass");
         }
 

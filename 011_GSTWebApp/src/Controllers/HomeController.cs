@@ -55,13 +55,10 @@ namespace GSTWebApp.Controllers
                                 int currentMonth = DateTime.Now.Month;
                                 int currentYear = DateTime.Now.Year;
 
-                                // The range test compares month and year separately, so a later
-                                // year only matches months on or after the start month and an
-                                // earlier year only months on or before the current month.
                                 var matchedReturns = (from r in dbContext.entMonthlyReturnsDetail
-                                                      where ((r.Year > fromYear && r.Month >= fromMonth) ||
+                                                      where (r.Year > fromYear ||
                                                      (r.Year == fromYear && r.Month >= fromMonth)) &&
-                                                     ((r.Year < currentYear && r.Month <= currentMonth) ||
+                                                     (r.Year < currentYear ||
                                                      (r.Year == currentYear && r.Month <= currentMonth)) &&
                                                      (r.PartyId == party.PartyId) &&
                                                      (r.PremiseId == party.PremiseId)
@@ -128,9 +125,9 @@ namespace GSTWebApp.Controllers
                                 int currentYear = DateTime.Now.Year;
 
                                 var matchedReturns = (from r in dbContext.entMonthlyReturnsDetail
-                                                      where ((r.Year > fromYear && r.Month >= fromMonth) ||
+                                                      where (r.Year > fromYear ||
                                                      (r.Year == fromYear && r.Month >= fromMonth)) &&
-                                                     ((r.Year < currentYear && r.Month <= currentMonth) ||
+                                                     (r.Year < currentYear ||
                                                      (r.Year == currentYear && r.Month <= currentMonth)) &&
                                                      (r.PartyId == party.PartyId) &&
                                                      (r.PremiseId == party.PremiseId)

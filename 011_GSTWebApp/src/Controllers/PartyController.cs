@@ -232,6 +232,8 @@ namespace GSTWebApp.Controllers
             if (PartyId != null && PremiseId != null)
             {
                 model = dbContext.entPartyMaster.Where(x => x.Delflag == 0 && x.ID == PartyId).FirstOrDefault();
+                var premise = dbContext.entPartyPremise.Where(x => x.ID == PremiseId).FirstOrDefault();
+                model.statecode = premise.StateCode; model.ProvisinalNumber = premise.ProvisinalNumber; model.ward = premise.WardCircle; model.GSTLogin = premise.GSTLogin;
                 ViewBag.WardList = GetWard(model.statecode, model.ward);
             }
             ViewBag.Heading = "Client Master";
