@@ -20,7 +20,7 @@ CREATE TABLE IF NOT EXISTS employeemaster (
 CREATE TABLE IF NOT EXISTS employeetype (
   EmployeeTypeId INT AUTO_INCREMENT PRIMARY KEY, EmoloyeeType VARCHAR(100), CompanyID DECIMAL(18,0), delflag INT NOT NULL DEFAULT 0);
 CREATE TABLE IF NOT EXISTS partymaster (
-  ID DECIMAL(18,0) NOT NULL PRIMARY KEY, PartyName VARCHAR(200), PANNo VARCHAR(10), ProprietorName VARCHAR(200),
+  ID BIGINT UNSIGNED NOT NULL AUTO_INCREMENT PRIMARY KEY, PartyName VARCHAR(200), PANNo VARCHAR(10), ProprietorName VARCHAR(200),
   TradeName VARCHAR(200), Delflag INT NOT NULL DEFAULT 0, ConstitutionMasterID INT, ConstitutionOther VARCHAR(100),
   statecode VARCHAR(5), ProvisinalNumber VARCHAR(15), LegalNameasperState VARCHAR(200), CenterJurisdiction VARCHAR(200),
   Reason VARCHAR(200), email VARCHAR(100), mobileno VARCHAR(20), TypeOfDocument VARCHAR(100), DocumentPath VARCHAR(200),
@@ -269,7 +269,7 @@ BEGIN
   SELECT IF(ROW_COUNT() > 0, 1, 0) AS Result;
 END//
 
--- Adds a client and its first premises; answers the client's new ID.
+-- Adds a client and its first premises; answers the client's new ID, which the table's identity gives once only.
 CREATE OR REPLACE PROCEDURE usp_PartyMasterInsert(a_ID INT, a_PartyName VARCHAR(200), a_PANNo VARCHAR(10),
   a_ProprietorName VARCHAR(200), a_TradeName VARCHAR(200), a_Delflag INT, a_ConstitutionMasterID INT,
   a_ConstitutionOther VARCHAR(100), a_statecode VARCHAR(5), a_ProvisinalNumber VARCHAR(15), a_LegalNameasperState VARCHAR(200),
@@ -278,14 +278,14 @@ CREATE OR REPLACE PROCEDURE usp_PartyMasterInsert(a_ID INT, a_PartyName VARCHAR(
   a_Commissionerate VARCHAR(20), a_Division VARCHAR(20), a_Range VARCHAR(20))
 BEGIN
   DECLARE v_party, v_premise DECIMAL(18,0);
-  SELECT IFNULL(MAX(ID), 0) + 1 INTO v_party FROM partymaster;
   SELECT IFNULL(MAX(ID), 0) + 1 INTO v_premise FROM partypremise;
-  INSERT INTO partymaster (ID, PartyName, PANNo, ProprietorName, TradeName, Delflag, ConstitutionMasterID, ConstitutionOther,
+  INSERT INTO partymaster (PartyName, PANNo, ProprietorName, TradeName, Delflag, ConstitutionMasterID, ConstitutionOther,
                            statecode, ProvisinalNumber, LegalNameasperState, CenterJurisdiction, Reason, email, mobileno, ward,
                            GSTLogin, GSTPassword)
-  VALUES (v_party, a_PartyName, a_PANNo, a_ProprietorName, a_TradeName, a_Delflag, a_ConstitutionMasterID, a_ConstitutionOther,
+  VALUES (a_PartyName, a_PANNo, a_ProprietorName, a_TradeName, a_Delflag, a_ConstitutionMasterID, a_ConstitutionOther,
           a_statecode, a_ProvisinalNumber, a_LegalNameasperState, a_CenterJurisdiction, a_Reason, a_emailid, a_mobileno,
           a_WardCircle, a_GstLogin, a_GstPassword);
+  SET v_party = LAST_INSERT_ID();
   INSERT INTO partypremise (ID, PartyMasterID, LegalName, StateCode, Email, Mobile, ProvisinalNumber, LegalNameasperState,
                             WardCircle, CenterJurisdiction, PremiseName, Delflag, GSTLogin, GSTPassword, IsUnderCenterJuris,
                             CommissionerateCode, DivisionCode, RangeCode)

@@ -65,7 +65,7 @@ CREATE TABLE IF NOT EXISTS natureofbusinessmaster (
   ID DECIMAL(18,0) NOT NULL, Name VARCHAR(255), IsActive INT, Value VARCHAR(255),
   PRIMARY KEY (ID));
 CREATE TABLE IF NOT EXISTS partymaster (
-  ID DECIMAL(18,0) NOT NULL, PartyName VARCHAR(255), PANNo VARCHAR(255), ProprietorName VARCHAR(255), TradeName VARCHAR(255), Delflag INT, ConstitutionMasterID INT, ConstitutionOther VARCHAR(255), statecode VARCHAR(255), ProvisinalNumber VARCHAR(255), LegalNameasperState VARCHAR(255), CenterJurisdiction VARCHAR(255), Reason VARCHAR(255), email VARCHAR(255), mobileno VARCHAR(255), TypeOfDocument VARCHAR(255), DocumentPath VARCHAR(255), ward VARCHAR(255), GSTLogin VARCHAR(255), GSTPassword VARCHAR(255), IsVerified INT,
+  ID BIGINT UNSIGNED NOT NULL AUTO_INCREMENT, PartyName VARCHAR(255), PANNo VARCHAR(255), ProprietorName VARCHAR(255), TradeName VARCHAR(255), Delflag INT, ConstitutionMasterID INT, ConstitutionOther VARCHAR(255), statecode VARCHAR(255), ProvisinalNumber VARCHAR(255), LegalNameasperState VARCHAR(255), CenterJurisdiction VARCHAR(255), Reason VARCHAR(255), email VARCHAR(255), mobileno VARCHAR(255), TypeOfDocument VARCHAR(255), DocumentPath VARCHAR(255), ward VARCHAR(255), GSTLogin VARCHAR(255), GSTPassword VARCHAR(255), IsVerified INT,
   PRIMARY KEY (ID));
 CREATE TABLE IF NOT EXISTS partypremisenaturebusiness (
   Id BIGINT UNSIGNED NOT NULL AUTO_INCREMENT, PartyPremiseId DECIMAL(18,0) NOT NULL, NatureofBusinessId VARCHAR(255) NOT NULL, delflag INT NOT NULL DEFAULT 0,
@@ -112,6 +112,10 @@ REPLACE INTO constitution (Id, Name, cosncode, Value) VALUES
   (4, 'Limited Liability Partnership', 'LLP', 'LLP'), (5, 'Society/ Club/ Trust/ AOP', 'STA', 'STA'), (6, 'Government Department', 'GOV', 'GOV'),
   (7, 'Others', 'OTH', 'OTH'), (8, 'Proprietorship', 'PRO', 'PRO'), (9, 'Private Limited Company', 'PVT', 'PVT'),
   (14, 'Partnership', 'PAR', 'PAR'), (15, 'Public Limited Company', 'PUB', 'PUB');
+-- The employee types of company 15 (011's comp.sql, loaded next, keeps these ids for company 1's in comp1).
+CREATE TABLE IF NOT EXISTS employeetype (
+  EmployeeTypeId INT AUTO_INCREMENT PRIMARY KEY, EmoloyeeType VARCHAR(100), CompanyID DECIMAL(18,0), delflag INT NOT NULL DEFAULT 0);
+INSERT IGNORE INTO employeetype (EmployeeTypeId, EmoloyeeType, CompanyID) VALUES (1, 'Accountant', 15), (2, 'Manager', 15);
 -- Category 1 proves the constitution, 2 the signatory's authority, 3 the premises or the bank account (4 and 15).
 REPLACE INTO documenttype (Id, TypeOfDocument, DocumentCategory, DocValue) VALUES
   (1, 'Certificate of Incorporation', 1, 'REGC'), (2, 'Memorandum / Articles of Association', 1, 'MAAA'), (3, 'Others', 1, 'OTHD'),

@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeBehind="AdditionalBusiness.aspx.cs" Inherits="GstRegistration.WebForm6" %>
+<%@ Page Language="C#" AutoEventWireup="true" MasterPageFile="~/main.master" CodeBehind="AdditionalBusiness.aspx.cs" Inherits="GstRegistration.WebForm6" %>
 <asp:Content ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
     <telerik:RadScriptManager ID="RadScriptManager1" runat="server" />
     <telerik:RadPanelBar ID="RadPanelBar1" runat="server"><Items><telerik:RadPanelItem Text="" /></Items></telerik:RadPanelBar>

@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" EnableEventValidation="false" CodeBehind="WebForm10.aspx.cs" Inherits="GstRegistration.WebForm10" %>
+<%@ Page Language="C#" AutoEventWireup="true" MasterPageFile="~/main.master" EnableEventValidation="false" CodeBehind="WebForm10.aspx.cs" Inherits="GstRegistration.WebForm10" %>
 <%-- Event validation off: Mono refuses a RadioButton group posted unchanged (an "Invalid postback" error). --%>
 <asp:Content ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
     <input type="hidden" id="hdn1" runat="server" />

@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeBehind="ProprietorPartners.aspx.cs" Inherits="GstRegistration.WebForm9" %>
+<%@ Page Language="C#" AutoEventWireup="true" MasterPageFile="~/main.master" CodeBehind="ProprietorPartners.aspx.cs" Inherits="GstRegistration.WebForm9" %>
 <asp:Content ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
     <asp:FileUpload ID="FileUpload1" runat="server" />
     <asp:Image ID="Image1" runat="server" />

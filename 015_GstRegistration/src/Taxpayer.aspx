@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeBehind="Taxpayer.aspx.cs" Inherits="GstRegistration.WebForm1" %>
+<%@ Page Language="C#" AutoEventWireup="true" MasterPageFile="~/main.master" CodeBehind="Taxpayer.aspx.cs" Inherits="GstRegistration.WebForm1" %>
 <asp:Content ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
     <input type="text" id="txt_legalname" runat="server" />
     <input type="text" id="txt_legalname1" runat="server" />

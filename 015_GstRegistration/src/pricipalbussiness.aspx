@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeBehind="WebForm3.aspx.cs" Inherits="GstRegistration.WebForm3" %>
+<%@ Page Language="C#" AutoEventWireup="true" MasterPageFile="~/main.master" CodeBehind="WebForm3.aspx.cs" Inherits="GstRegistration.WebForm3" %>
 <asp:Content ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
     <div id="msg" runat="server"></div>
     <input type="text" id="txtBuilding" runat="server" />

@@ -9,8 +9,8 @@
 //   POST /services/registration              a signed-in session's registration (JSON with its "pan"): kept as
 //                                            <Kept>/registration/<n>.json; answers its ARN
 //   GET  /services/logout                    ends the sign-in
-//   POST /services/search/status             {stcd, type "pan", value, captcha}: the status of the registrations kept
-//                                            for that PAN
+//   POST /services/search/status             {stcd, type "pan", value, captcha}: the status of the latest registration
+//                                            kept for that PAN in that state
 // A captcha serves for one check. Errors answer 4xx with {"message": ...}.
 using System;
 using System.Collections.Generic;
@@ -106,7 +106,7 @@ namespace GstPortal
                     if (!CaptchaMatches(session, posted)) return Refuse(response, 400, "Enter the characters shown in the image.");
                     string pan = ((string)posted["value"] ?? "").ToUpperInvariant();
                     JObject found = Directory.GetFiles(kept, "*.json").OrderBy(f => int.Parse(Path.GetFileNameWithoutExtension(f))).Select(f => JObject.Parse(File.ReadAllText(f)))
-                        .LastOrDefault(r => ((string)r["pan"] ?? "").ToUpperInvariant() == pan && (string)posted["type"] == "pan");
+                        .LastOrDefault(r => ((string)r["pan"] ?? "").ToUpperInvariant() == pan && (string)r["stcd"] == (string)posted["stcd"] && (string)posted["type"] == "pan");
                     if (found == null) return Refuse(response, 404, "No registration application found for this PAN.");
                     return Json(new { status = "ARN " + found["arn"] + ": Pending for Processing" });
             }

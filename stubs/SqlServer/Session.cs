@@ -354,8 +354,8 @@ namespace SqlServerStandIn
                         bool longValues = rows.Any(row => (row[c] as string)?.Length > 4000 || (row[c] as byte[])?.Length > 8000);
                         int scale = column["NumericScale"] is DBNull ? 0 : Convert.ToInt32(column["NumericScale"]);
                         // MariaDB takes AUTO_INCREMENT on integers only: a BIGINT UNSIGNED one (a type SQL Server lacks)
-                        // stands for SQL Server's DECIMAL(18,0) IDENTITY.
-                        bool decimalIdentity = column["IsAutoIncrement"] is true && reader.GetFieldType(c) == typeof(ulong);
+                        // stands for SQL Server's DECIMAL(18,0) IDENTITY, also where a derived table hides that it is one.
+                        bool decimalIdentity = reader.GetFieldType(c) == typeof(ulong);
                         types[c] = TdsType.ForColumn(decimalIdentity ? typeof(decimal) : reader.GetFieldType(c), scale, computed && fitsInt, longValues);
                         w.Write(0);
                         w.Write((ushort)1);                    // nullable: SqlClient reads the nullable (N) types only so

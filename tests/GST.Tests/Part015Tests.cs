@@ -22,16 +22,15 @@ namespace GST.Tests
         {
             SiteBrowser.Start("015_GstRegistration");
             StandIn.MariaDb(@"USE comp15;
-DELETE FROM adminmaster; DELETE FROM employeemaster; DELETE FROM employeetype; DELETE FROM partymaster; DELETE FROM partypremise;
+DELETE FROM adminmaster; DELETE FROM employeemaster; DELETE FROM partymaster; DELETE FROM partypremise;
 DELETE FROM partymasterlogin; DELETE FROM tempemail; DELETE FROM gstpartyregistred; DELETE FROM verificationgst; DELETE FROM guidgenerator;
 DELETE FROM kmp; DELETE FROM bankaccountdetail; DELETE FROM goodsservicemaster;
 DELETE FROM documentmaster; DELETE FROM existingregistration; DELETE FROM partypremisenaturebusiness; DELETE FROM partyadditionalplace; DELETE FROM additionalplacebusiness;
 INSERT INTO adminmaster (AdminID, CompanyID, Name, Designation, Username, AdminPassword, email) VALUES
  (1, 15, 'Asha Rao', 'Partner', 'asha', 'secret', 'asha@example.com'), (2, 15, 'Kiran Mehta', 'Manager', 'kiran', 'old-pass', 'kiran@example.com');
-INSERT INTO employeetype (EmployeeTypeId, EmoloyeeType, CompanyID) VALUES (15, 'Accountant', 15);
 INSERT INTO employeemaster (EmployeeID, UserName, ClientPassword, FirstName, DisplayName, TypeOfEmployee, CorEMail, CompanyID, AdminID, delflag) VALUES
- (1, 'ravi', 'emp-pass', 'Ravi Kumar', 'Ravi Kumar', 15, 'ravi@example.com', 15, 1, 0),
- (2, 'mohan', 'emp-pass', 'Mohan Lal', 'Mohan Lal', 15, 'mohan@example.com', 15, 1, 0);
+ (1, 'ravi', 'emp-pass', 'Ravi Kumar', 'Ravi Kumar', 1, 'ravi@example.com', 15, 1, 0),
+ (2, 'mohan', 'emp-pass', 'Mohan Lal', 'Mohan Lal', 1, 'mohan@example.com', 15, 1, 0);
 INSERT INTO partymaster (ID, PartyName, PANNo, statecode, ProvisinalNumber, email, mobileno, Delflag, IsVerified) VALUES
  (1, 'Dash Traders', 'AAACD1234E', '07', '07AAACD1234E1Z5', 'dash@example.com', '9811111111', 0, 1),
  (2, 'Upload Mills', 'AAACU1234E', '09', '09AAACU1234E1Z5', 'mills@example.com', '9822222222', 0, 0),
@@ -151,6 +150,15 @@ INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES ('DL015', '
 
         static string Sql(string query) => Repo.Mysql("USE comp15; " + query).Trim();
 
+        /// <summary>Adds a client in Delhi (provisional number 07, the PAN, 1Z5) on PartyMaster.aspx as an admin does.</summary>
+        static void AddClient(Browser b, string name, string pan, string email, string login)
+        {
+            b.Submit("PartyMaster.aspx?new=y", "drp_state", "07");
+            b.PostBack("PartyMaster.aspx?new=y", "pname", name, "legalname2", name + " Pvt Ltd", "email", email, "mobile", "9800000001", "drp_constitution", "4",
+                "drp_state", "07", "drp_Ward", "DL015", "Pnumber", "07" + pan + "1Z5", "PAN", pan, "logName", login, "pwd", "gst-pw", "btnSave", "Save");
+            Assert.Contains("alert(\"Party Premise details saved successfully...\")", b.LastPage);
+        }
+
         [Fact]
         public void SignInSendsEachKindOfUserOnAndRefusesAWrongPassword()
         {
@@ -162,6 +170,8 @@ INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES ('DL015', '
             Assert.Contains("Invalid login id password...", b.Text);
             Assert.Equal("/Account/Login", b.Get("Login.aspx").Headers.Location.OriginalString);
             Assert.Equal("/LoginIris.aspx", b.Get("dashboard.aspx").Headers.Location.OriginalString);
+            foreach (string page in new[] { "Taxpayer", "pricipalbussiness", "AdditionalBusiness", "ProprietorPartners", "PrimaryAuthorized" })
+                Assert.Equal("/LoginIris.aspx", b.Get(page + ".aspx").Headers.Location?.OriginalString);
         }
 
         [Fact]
@@ -236,11 +246,16 @@ INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES ('DL015', '
         public void TheDashboardOpensAPartyToEditAndDeletesOne()
         {
             var b = Browser.SignedIn();
-            Sql("INSERT INTO partymaster (ID, PartyName, PANNo, Delflag) VALUES (9, 'Gone Stores', 'AAACG1234E', 0); INSERT INTO partypremise (ID, PartyMasterID, PremiseName, Delflag) VALUES (9, 9, 'Gone Stores', 0)");
             Assert.Equal("/PartyMaster.aspx?Id=1", b.Click("dashboard.aspx", "Dash Traders", "EditPart").Headers.Location.OriginalString);
             Assert.Contains("value=\"07AAACD1234E1Z5\"", b.Page("PartyMaster.aspx?Id=1"));
-            b.Click("dashboard.aspx", "Gone Stores", "DelPart");
-            Assert.Equal("", Sql("SELECT ID FROM partymaster WHERE ID = 9"));
+            AddClient(b, "Gone Stores", "AAACG1234E", "gone@example.com", "gone");
+            string gone = Sql("SELECT ID FROM partymaster WHERE PartyName = 'Gone Stores'");
+            b.Click("dashboard.aspx", "<td>Gone Stores</td>", "DelPart");
+            Assert.Equal("", Sql("SELECT ID FROM partymaster WHERE PartyName = 'Gone Stores'"));
+            // The next client gets an ID of its own, so the deleted one's premises stay out of its rows.
+            AddClient(b, "Next Stores", "AAACH1234E", "next@example.com", "next");
+            Assert.NotEqual(gone, Sql("SELECT ID FROM partymaster WHERE PartyName = 'Next Stores'"));
+            Assert.DoesNotContain("<td>Gone Stores</td>", b.Page("dashboard.aspx"));
         }
 
         [Fact]
@@ -257,10 +272,7 @@ INSERT IGNORE INTO wardmaster (WardCode, WardName, StateCode) VALUES ('DL015', '
         public void APartyIsAddedWithItsLinkMailedAndEditedWithItsProvisionalNumberChecked()
         {
             var b = Browser.SignedIn();
-            b.Submit("PartyMaster.aspx?new=y", "drp_state", "07");
-            string mail = MailTo("nova@example.com", () => b.PostBack("PartyMaster.aspx?new=y", "pname", "Nova Exports", "legalname2", "Nova Exports Pvt Ltd", "email", "nova@example.com",
-                "mobile", "9800000001", "drp_constitution", "4", "drp_state", "07", "drp_Ward", "DL015", "Pnumber", "07AAACN1234E1Z5", "PAN", "AAACN1234E", "logName", "nova", "pwd", "gst-pw", "btnSave", "Save"));
-            Assert.Contains("alert(\"Party Premise details saved successfully...\")", b.LastPage);
+            string mail = MailTo("nova@example.com", () => AddClient(b, "Nova Exports", "AAACN1234E", "nova@example.com", "nova"));
             string party = Sql("SELECT ID FROM partymaster WHERE PartyName = 'Nova Exports'");
             Assert.Equal("07\tDL015\t07AAACN1234E1Z5\tnova", Sql("SELECT StateCode, WardCircle, ProvisinalNumber, GSTLogin FROM partypremise WHERE PartyMasterID = (SELECT ID FROM partymaster WHERE PartyName = 'Nova Exports')"));
             new Browser().Submit(Link(mail), "uid", "nova-client", "pwd", "n1", "pwd1", "n1");
