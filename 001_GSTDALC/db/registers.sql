@@ -632,7 +632,10 @@ BEGIN
   DELETE FROM GST_Advance WHERE Register = 'R2';
 END$$
 
--- The sales register's record procedures (SaleRegisterMaster_DALC).
+-- The sales register's record procedures (SaleRegisterMaster_DALC). An invoice's delete (also through
+-- GST_TransactionMaster, as DeleteSaleByInvoiceId deletes) takes its lines with it.
+CREATE TRIGGER gst_saleregistermaster_delete AFTER DELETE ON gst_saleregistermaster FOR EACH ROW
+  DELETE FROM gst_itemwisesaleregister WHERE SaleRegisterMasterID = OLD.Id$$
 CREATE PROCEDURE DeleteSaleRegister()
 BEGIN
   DELETE FROM gst_itemwisesaleregister;

@@ -134,6 +134,13 @@ namespace GSTBLL.Example
             return Ids(new GST_AdvanceTaxImp_BLL().GetAdvanceList(Assessee, Premise, Year, month, ref ex));
         }
 
+        /// <summary>Deletes a sale invoice through the server's object (no 006 class sends this delete).</summary>
+        public bool DeleteSale(long id)
+        {
+            var ex = new Holder();
+            return Server.SaleRegisterMaster_DALC_DeleteSaleByInvoiceId(id, ref ex);
+        }
+
         public bool DeleteAdvance(long id)
         {
             Holder ex;
@@ -228,6 +235,19 @@ namespace GSTBLL.Example
             return Column(gstr1, "HSNCode", "gst_itemwisesaleregister").Zip(Column(gstr1, "ItemTaxableAmount", "gst_itemwisesaleregister"), (hsn, value) => hsn + " " + value).ToArray();
         }
 
+        /// <summary>The taxable values of the month's sale lines in its computation and in its HSN summary (the latter
+        /// through the server's object: no 006 class reads it).</summary>
+        public string[] SaleLines(int month)
+        {
+            Holder ex;
+            var summary = new Holder();
+            return new[]
+            {
+                Column(new Computation_BLL().GetDataComputation(Year, month, Assessee, Premise, out ex), "ItemTaxableAmount", "gst_itemwisesaleregister"),
+                Column(Server.GST_Returns_DALC_GetGSTR1Summary(Assessee, Premise, Year, month, ref summary), "TaxableValue", "FetchGSTR1HSNSummary")
+            }.Select(values => string.Join(", ", values)).ToArray();
+        }
+
         /// <summary>The GSTR-2 return's invoices.</summary>
         public string[] Gstr2Invoices(int month)
         {
@@ -259,6 +279,10 @@ namespace GSTBLL.Example
         public decimal LocalUpdateVersion() => new LocalUpdate_BLL().Get_LocalUpdateVersion();
 
         #endregion
+
+        /// <summary>The server's object, as 006's classes reach it (a call made on the new object itself would run in
+        /// the client: Mono's JIT skips the proxy for it).</summary>
+        static GSTDALC.GetRemotClassObject Server => new GSTDALC.GetRemotClassObject();
 
         /// <summary>A column of the read's table (its first unless named; [] when the read gave none).</summary>
         static string[] Column(DataSet data, string column, string table = null)

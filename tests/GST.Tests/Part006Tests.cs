@@ -151,9 +151,14 @@ namespace GST.Tests
                 rows.Party("P1", "Asha Traders", "27AAACA1234A1Z5", "27");
                 rows.SaleInvoice(5, "S-1", client.PartyId("P1"), 1000m);
                 rows.SaleInvoice(6, "S-2", client.PartyId("P1"), 500m);
+                rows.SaleInvoice(5, "S-3", client.PartyId("P1"), 250m);
                 long[] may = client.SaleIds(5);
-                Assert.Single(may);
+                Assert.Equal(2, may.Length);
                 Assert.Equal("S-1", client.SaleInvoice(may[0]));
+                // A deleted invoice's lines leave the month's computation, GSTR-1 data and HSN summary with it.
+                Assert.True(client.DeleteSale(may[0]));
+                Assert.Equal(new[] { "250.00", "250.00" }, client.SaleLines(5));
+                Assert.Equal(new[] { "9983 250.00" }, client.Gstr1Items(5));
 
                 rows.Note(5, "CN-1", "C", 100m);
                 rows.Note(5, "DN-1", "D", 40m);
