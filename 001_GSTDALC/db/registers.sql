@@ -164,9 +164,10 @@ CREATE TABLE m_GST_Challan (
   TotalAmountPaidByChallan DECIMAL(18,2) DEFAULT 0, IntrestPaidByCash DECIMAL(18,2) DEFAULT 0,
   ChallanyesNo VARCHAR(100) DEFAULT '', ChallanNo VARCHAR(100) DEFAULT '', BankDetails VARCHAR(100) DEFAULT '',
   delflag VARCHAR(1) DEFAULT 'N', ChallanId BIGINT DEFAULT 0, Month BIGINT DEFAULT 0);
+-- A challan's heads: Id is the challan's (m_GST_Challan.Id), ChallanDetailsId the head's own key.
 CREATE TABLE m_GST_ChallanDetails (
-  Id BIGINT NOT NULL AUTO_INCREMENT PRIMARY KEY, delflag VARCHAR(1) DEFAULT 'N',
-  ChallanDetailsId BIGINT DEFAULT 0, ChallanId BIGINT DEFAULT 0, Assesseeid BIGINT DEFAULT 0,
+  ChallanDetailsId BIGINT NOT NULL AUTO_INCREMENT PRIMARY KEY, delflag VARCHAR(1) DEFAULT 'N',
+  Id BIGINT DEFAULT 0, Assesseeid BIGINT DEFAULT 0,
   PremiseId BIGINT DEFAULT 0, Financialyear BIGINT DEFAULT 0, Month BIGINT DEFAULT 0,
   Head VARCHAR(50) DEFAULT '', TaxAmountPaid DECIMAL(18,2) DEFAULT 0);
 CREATE TABLE m_GST_ChallanTaxPaid (

@@ -37,7 +37,7 @@ namespace GSTBLL.Example
                 rows.PurchaseInvoice(5, "B-7", bharat, 800m);
                 rows.PurchaseNote(5, "DN-9", "D", 40m);
                 rows.Tds(5, "C-1", 10000m);
-                rows.Challan(5, "CIN-1", 1500m);
+                rows.Challan(5, "CIN-1", ("IGST", 1500m));
                 Console.WriteLine("put in directly: parties P1, P2; for May sale invoices S-1, S-2, credit note CN-1, advance ADV-1, purchase invoice B-7, debit note DN-9, TDS credit of contract C-1, challan CIN-1");
 
                 Console.WriteLine("masters:");

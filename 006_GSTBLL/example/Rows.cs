@@ -67,11 +67,12 @@ namespace GSTBLL.Example
                 Taxable_Value = taxable, IGST_Rate = 2, IGST_Value = taxable * 0.02m });
         }
 
-        /// <summary>A challan that pays IGST.</summary>
-        public void Challan(int month, string challanNo, decimal amount)
+        /// <summary>A challan and the heads it pays.</summary>
+        public void Challan(int month, string challanNo, params (string Head, decimal Paid)[] heads)
         {
-            long id = Put("m_GST_Challan", new { Assesseeid = Assessee, PremiseId = Premise, Financialyear = Year, Month = month, ChallanNo = challanNo, TotalAmountPaidByChallan = amount });
-            Put("m_GST_ChallanDetails", new { ChallanId = id, Assesseeid = Assessee, PremiseId = Premise, Financialyear = Year, Month = month, Head = "IGST", TaxAmountPaid = amount });
+            long id = Put("m_GST_Challan", new { Assesseeid = Assessee, PremiseId = Premise, Financialyear = Year, Month = month, ChallanNo = challanNo, TotalAmountPaidByChallan = heads.Sum(h => h.Paid) });
+            foreach (var (head, paid) in heads)
+                Put("m_GST_ChallanDetails", new { Id = id, Assesseeid = Assessee, PremiseId = Premise, Financialyear = Year, Month = month, Head = head, TaxAmountPaid = paid });
         }
 
         /// <summary>A parameterised insert of the row's properties; the new row's id.</summary>

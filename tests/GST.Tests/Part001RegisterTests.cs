@@ -199,7 +199,7 @@ namespace GST.Tests
             long[] challans = new[] { ("CIN-1", 1500m), ("CIN-2", 700m) }.Select(c =>
             {
                 long id = Part001Registers.Put("m_GST_Challan", new { Assesseeid = 1, PremiseId = 2, Financialyear = 2017, Month = 5, ChallanNo = c.Item1, TotalAmountPaidByChallan = c.Item2 });
-                Part001Registers.Put("m_GST_ChallanDetails", new { Assesseeid = 1, PremiseId = 2, Financialyear = 2017, Month = 5, Head = "IGST", TaxAmountPaid = c.Item2 });
+                Part001Registers.Put("m_GST_ChallanDetails", new { Id = id, Assesseeid = 1, PremiseId = 2, Financialyear = 2017, Month = 5, Head = "IGST", TaxAmountPaid = c.Item2 });
                 return id;
             }).ToArray();
             var ex = Holder();

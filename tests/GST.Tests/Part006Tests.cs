@@ -202,10 +202,12 @@ namespace GST.Tests
             using (var session = new Session("challans"))
             {
                 Client client = session.Client;
-                session.Rows.Challan(5, "CIN-1", 1500m);
-                session.Rows.Challan(5, "CIN-2", 700m);
+                session.Rows.Challan(5, "CIN-1", ("CGST", 750m), ("SGST", 750m));
+                session.Rows.Challan(5, "CIN-2", ("IGST", 700m));
                 Assert.Equal(new[] { "CIN-1", "CIN-2" }, client.Challans(5));
-                Assert.Equal(new[] { "IGST 700.00" }, client.ChallanHeads(client.ChallanIds(5)[1]));
+                long[] ids = client.ChallanIds(5);
+                Assert.Equal(new[] { "CGST 750.00", "SGST 750.00" }, client.ChallanHeads(ids[0]));
+                Assert.Equal(new[] { "IGST 700.00" }, client.ChallanHeads(ids[1]));
                 Assert.Empty(client.Challans(6));
             }
         }
