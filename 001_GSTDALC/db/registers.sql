@@ -774,18 +774,15 @@ CREATE PROCEDURE FetchReturnDetails(IN _AssesseeId BIGINT, IN _PremiseId BIGINT,
   SELECT * FROM GST_ReturnStatus WHERE AssesseeId = _AssesseeId AND PremiseId = _PremiseId
     AND FYear = _FYear AND MonthId = _MonthId AND ReturnType = _RetType AND ReturnAction = _RetAction$$
 
--- Print data of the second return and of the auto-drafted one (Print_GSTR2Report_DALC,
--- Print_GSTR2AReport_DALC; the caller names the procedure): the month's invoice count, then the invoices.
-CREATE PROCEDURE Print_GSTR2Report(IN Month INT, IN FY INT, IN StateCode VARCHAR(10))
+-- Print data of the second return and of the auto-drafted one, by the names their callers give (GetData_GSTR2
+-- of Print_GSTR2Report_BLL, GetData_GSTR1 of Print_GSTR2AReport_BLL): the month's purchase count, then the purchases.
+CREATE PROCEDURE USP_GSTR2_Report(IN Month INT, IN FY INT, IN StateCode VARCHAR(10))
 BEGIN
   SELECT COUNT(*) AS INV_COUNT FROM gst_2purchaseregistermaster WHERE FYEAR = FY AND MonthID = Month;
   SELECT InvoiceNo, InvioceDate, PartyGSTIN, InvoiceValue FROM gst_2purchaseregistermaster WHERE FYEAR = FY AND MonthID = Month ORDER BY InvoiceNo;
 END$$
-CREATE PROCEDURE Print_GSTR2AReport(IN Month INT, IN FY INT, IN StateCode VARCHAR(10))
-BEGIN
-  SELECT COUNT(*) AS INV_COUNT FROM gst_2purchaseregistermaster WHERE FYEAR = FY AND MonthID = Month AND Org_InvoiceId <> 0;
-  SELECT InvoiceNo, InvioceDate, PartyGSTIN, InvoiceValue FROM gst_2purchaseregistermaster WHERE FYEAR = FY AND MonthID = Month AND Org_InvoiceId <> 0 ORDER BY InvoiceNo;
-END$$
+CREATE PROCEDURE USP_GSTR2A_Report(IN Month INT, IN FY INT, IN StateCode VARCHAR(10))
+  CALL USP_GSTR2_Report(Month, FY, StateCode)$$
 -- Print data of the first return (Print_GSTReport_DALC).
 CREATE PROCEDURE Print_GSTR1Report(IN Month2 INT, IN Year1 INT, IN state VARCHAR(10), IN iAssessmentID BIGINT, IN iPremiseID BIGINT)
   CALL GSTR1_Invoices(iAssessmentID, iPremiseID, Year1, Month2, 1, 0)$$

@@ -248,6 +248,14 @@ namespace GSTBLL.Example
             }.Select(values => string.Join(", ", values)).ToArray();
         }
 
+        /// <summary>The month's purchases in the GSTR-2 and in the GSTR-2A print data.</summary>
+        public string[] PrintedPurchases(int month)
+        {
+            Holder ex;
+            return new[] { new Print_GSTR2Report_BLL().GetData_GSTR2(Year, month, "27", out ex), new Print_GSTR2AReport_BLL().GetData_GSTR1(Year, month, "27", out ex) }
+                .Select(print => string.Join(", ", Column(print, "InvoiceNo", "_INV_COUNT"))).ToArray();
+        }
+
         /// <summary>The GSTR-2 return's invoices.</summary>
         public string[] Gstr2Invoices(int month)
         {

@@ -243,6 +243,7 @@ namespace GST.Tests
                 Assert.Equal(new[] { "9983 1000.00" }, client.Gstr1Items(5));
                 Assert.Equal(new[] { "B-7" }, client.Gstr2Invoices(5));
                 Assert.Empty(client.Gstr2Invoices(6));
+                Assert.Equal(new[] { "B-7", "B-7" }, client.PrintedPurchases(5));
             }
         }
 
