@@ -151,9 +151,14 @@ namespace GST.Tests
                 rows.Party("P1", "Asha Traders", "27AAACA1234A1Z5", "27");
                 rows.SaleInvoice(5, "S-1", client.PartyId("P1"), 1000m);
                 rows.SaleInvoice(6, "S-2", client.PartyId("P1"), 500m);
+                rows.SaleInvoice(5, "S-3", client.PartyId("P1"), 250m);
                 long[] may = client.SaleIds(5);
-                Assert.Single(may);
+                Assert.Equal(2, may.Length);
                 Assert.Equal("S-1", client.SaleInvoice(may[0]));
+                // A deleted invoice's lines leave the month's computation, GSTR-1 data and HSN summary with it.
+                Assert.True(client.DeleteSale(may[0]));
+                Assert.Equal(new[] { "250.00", "250.00" }, client.SaleLines(5));
+                Assert.Equal(new[] { "9983 250.00" }, client.Gstr1Items(5));
 
                 rows.Note(5, "CN-1", "C", 100m);
                 rows.Note(5, "DN-1", "D", 40m);
@@ -197,10 +202,12 @@ namespace GST.Tests
             using (var session = new Session("challans"))
             {
                 Client client = session.Client;
-                session.Rows.Challan(5, "CIN-1", 1500m);
-                session.Rows.Challan(5, "CIN-2", 700m);
+                session.Rows.Challan(5, "CIN-1", ("CGST", 750m), ("SGST", 750m));
+                session.Rows.Challan(5, "CIN-2", ("IGST", 700m));
                 Assert.Equal(new[] { "CIN-1", "CIN-2" }, client.Challans(5));
-                Assert.Equal(new[] { "IGST 700.00" }, client.ChallanHeads(client.ChallanIds(5)[1]));
+                long[] ids = client.ChallanIds(5);
+                Assert.Equal(new[] { "CGST 750.00", "SGST 750.00" }, client.ChallanHeads(ids[0]));
+                Assert.Equal(new[] { "IGST 700.00" }, client.ChallanHeads(ids[1]));
                 Assert.Empty(client.Challans(6));
             }
         }
@@ -236,6 +243,7 @@ namespace GST.Tests
                 Assert.Equal(new[] { "9983 1000.00" }, client.Gstr1Items(5));
                 Assert.Equal(new[] { "B-7" }, client.Gstr2Invoices(5));
                 Assert.Empty(client.Gstr2Invoices(6));
+                Assert.Equal(new[] { "B-7", "B-7" }, client.PrintedPurchases(5));
             }
         }
 
