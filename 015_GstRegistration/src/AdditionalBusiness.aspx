@@ -18,21 +18,21 @@
     </telerik:RadGrid>
     <div id="divPart1" runat="server"></div>
     <div id="msg" runat="server"></div>
-    <input type="text" id="txtBuildingNo" runat="server" />
+    <p><label>Building no. / flat no. <input type="text" id="txtBuildingNo" runat="server" /></label></p>
     <asp:Label ID="lblAddPlacesId" runat="server" />
-    <input type="text" id="txtFloorNo" runat="server" />
-    <input type="text" id="txtBuildingName" runat="server" />
-    <input type="text" id="txtRoad" runat="server" />
-    <input type="text" id="txtArea" runat="server" />
-    <select id="dtp_state" runat="server" onchange="this.form.submit()"></select>
-    <select id="drp_Dis" runat="server"></select>
-    <input type="text" id="txtPinCode" runat="server" />
-    <input type="text" id="txtEmail" runat="server" />
-    <input type="text" id="txtMobile" runat="server" />
-    <input type="text" id="txtPhone" runat="server" />
-    <input type="text" id="txtFax" runat="server" />
-    <select id="ddlPossession" runat="server"></select>
-    <asp:CheckBoxList ID="chklstBusiness" runat="server" />
+    <p><label>Floor no. <input type="text" id="txtFloorNo" runat="server" /></label></p>
+    <p><label>Building name <input type="text" id="txtBuildingName" runat="server" /></label></p>
+    <p><label>Road / street <input type="text" id="txtRoad" runat="server" /></label></p>
+    <p><label>Area <input type="text" id="txtArea" runat="server" /></label></p>
+    <p><label>State <select id="dtp_state" runat="server" onchange="this.form.submit()"></select></label></p>
+    <p><label>City / district <select id="drp_Dis" runat="server"></select></label></p>
+    <p><label>PIN code <input type="text" id="txtPinCode" runat="server" /></label></p>
+    <p><label>Office email address <input type="text" id="txtEmail" runat="server" /></label></p>
+    <p><label>Mobile <input type="text" id="txtMobile" runat="server" /></label></p>
+    <p><label>Phone <input type="text" id="txtPhone" runat="server" /></label></p>
+    <p><label>Fax <input type="text" id="txtFax" runat="server" /></label></p>
+    <p><label>Nature of possession of premises <select id="ddlPossession" runat="server"></select></label></p>
+    <p>Nature of business activity</p><asp:CheckBoxList ID="chklstBusiness" runat="server" />
     <asp:Button ID="btnPrevious" runat="server" Text="Previous" OnClick="btnPrevious_Click" />
     <asp:Button ID="btnShowList" runat="server" Text="Show list" OnClick="btnShowList_Click" />
     <asp:Button ID="btnAddNew" runat="server" Text="Save and add another" CommandName="AddNew" OnClick="btnSave_Click" />

@@ -5,11 +5,11 @@
     <asp:Button ID="btnPrevious" runat="server" Text="Previous" OnClick="btnPrevious_Click" />
     <asp:Button ID="btnSaveContinue" runat="server" Text="Save and continue" CommandName="SAVECONTINUE" OnClick="btnSave_Click" />
     <asp:Button ID="btnShowList" runat="server" Text="Show list" OnClick="btnShowList_Click" />
-    <select id="ddlDocumentType" runat="server"></select>
-    <select id="ddl_AccType" runat="server"></select>
+    <p><label>Document type <select id="ddlDocumentType" runat="server"></select></label></p>
+    <p><label>Account type <select id="ddl_AccType" runat="server"></select></label></p>
     <div id="divBankDetails" runat="server"></div>
     <div id="dvFile" runat="server"></div>
-    <input type="file" id="fluplddoc" runat="server" />
+    <p><label>Document <input type="file" id="fluplddoc" runat="server" /></label></p>
     <telerik:RadGrid ID="gridBankDetails" runat="server" OnItemCommand="gridPossession_ItemCommand" OnItemDataBound="gridBankDetails_ItemDataBound">
       <MasterTableView DataKeyNames="ID">
         <Columns>
@@ -25,11 +25,11 @@
     <asp:HyperLink ID="hlFile" runat="server" />
     <asp:Label ID="lblBankDetailsId" runat="server" />
     <div id="msg" runat="server"></div>
-    <input type="text" id="txtAccNo" runat="server" />
-    <textarea id="txtBankAddress" runat="server"></textarea>
-    <input type="text" id="txtBankName" runat="server" />
-    <input type="text" id="txtIFSCCode" runat="server" />
-    <input type="text" id="txtOthersType" runat="server" />
+    <p><label>Account number <input type="text" id="txtAccNo" runat="server" /></label></p>
+    <p><label>Bank address <textarea id="txtBankAddress" runat="server"></textarea></label></p>
+    <p><label>Bank name <input type="text" id="txtBankName" runat="server" /></label></p>
+    <p><label>IFSC code <input type="text" id="txtIFSCCode" runat="server" /></label></p>
+    <p><label>Other account type <input type="text" id="txtOthersType" runat="server" /></label></p>
     <asp:Button ID="btnBack" runat="server" Text="btnBack" OnClick="btnBack_Click" />
     <asp:Button ID="btnGetAddress" runat="server" Text="Find the branch" OnClick="btnGetAddress_Click" />
 </asp:Content>

@@ -21,40 +21,40 @@
     <div id="msg" runat="server"></div>
     <div id="div_image" runat="server"></div>
     <asp:Image ID="Image1" runat="server" />
-    <asp:FileUpload ID="FileUpload1" runat="server" />
-    <asp:CheckBox ID="chk_Primary" runat="server" />
-    <input type="text" id="txt_FirstName" runat="server" />
-    <input type="text" id="txt_MiddleName" runat="server" />
-    <input type="text" id="txt_LastName" runat="server" />
-    <input type="text" id="txt_FH_FN" runat="server" />
-    <input type="text" id="txt_FH_MN" runat="server" />
-    <input type="text" id="txt_FH_LN" runat="server" />
-    <input type="text" id="txt_DOB" runat="server" />
-    <asp:RadioButton ID="rdo_Male" GroupName="gender" runat="server" />
-    <asp:RadioButton ID="rdo_FeMale" GroupName="gender" runat="server" />
-    <asp:RadioButton ID="rdo_Other" GroupName="gender" runat="server" />
-    <input type="text" id="txt_Mobile" runat="server" />
-    <input type="text" id="txt_Email" runat="server" />
-    <input type="text" id="txt_Telephone" runat="server" />
-    <input type="text" id="txt_Designation" runat="server" />
-    <input type="text" id="txt_PAN" runat="server" />
-    <input type="text" id="txt_DIN" runat="server" />
-    <input type="text" id="txt_Passport" runat="server" />
-    <asp:RadioButton ID="rdo_Yes" GroupName="citizen" Checked="true" runat="server" />
-    <asp:RadioButton ID="rdo_No" GroupName="citizen" runat="server" />
-    <input type="text" id="txt_Aadhar" runat="server" />
-    <input type="text" id="txt_Flat" runat="server" />
-    <input type="text" id="txt_Floor" runat="server" />
-    <input type="text" id="txt_Building" runat="server" />
-    <input type="text" id="txt_Road" runat="server" />
-    <input type="text" id="txt_Village" runat="server" />
-    <input type="text" id="txt_Pincode" runat="server" />
-    <select id="drp_state" runat="server" onchange="this.form.submit()"></select>
-    <select id="drp_Dis" runat="server"></select>
+    <p><label>Image <asp:FileUpload ID="FileUpload1" runat="server" /></label></p>
+    <p><label>Primary authorized signatory <asp:CheckBox ID="chk_Primary" runat="server" /></label></p>
+    <p><label>First name <input type="text" id="txt_FirstName" runat="server" /></label></p>
+    <p><label>Middle name <input type="text" id="txt_MiddleName" runat="server" /></label></p>
+    <p><label>Last name <input type="text" id="txt_LastName" runat="server" /></label></p>
+    <p><label>Father first name <input type="text" id="txt_FH_FN" runat="server" /></label></p>
+    <p><label>Father middle name <input type="text" id="txt_FH_MN" runat="server" /></label></p>
+    <p><label>Father last name <input type="text" id="txt_FH_LN" runat="server" /></label></p>
+    <p><label>Date of birth (dd-mm-yyyy) <input type="text" id="txt_DOB" runat="server" /></label></p>
+    <p><label>Gender: male <asp:RadioButton ID="rdo_Male" GroupName="gender" runat="server" /></label></p>
+    <p><label>Gender: female <asp:RadioButton ID="rdo_FeMale" GroupName="gender" runat="server" /></label></p>
+    <p><label>Gender: other <asp:RadioButton ID="rdo_Other" GroupName="gender" runat="server" /></label></p>
+    <p><label>Mobile number <input type="text" id="txt_Mobile" runat="server" /></label></p>
+    <p><label>Email <input type="text" id="txt_Email" runat="server" /></label></p>
+    <p><label>Telephone <input type="text" id="txt_Telephone" runat="server" /></label></p>
+    <p><label>Designation <input type="text" id="txt_Designation" runat="server" /></label></p>
+    <p><label>PAN number <input type="text" id="txt_PAN" runat="server" /></label></p>
+    <p><label>DIN <input type="text" id="txt_DIN" runat="server" /></label></p>
+    <p><label>Passport number <input type="text" id="txt_Passport" runat="server" /></label></p>
+    <p><label>Citizen of India: yes <asp:RadioButton ID="rdo_Yes" GroupName="citizen" Checked="true" runat="server" /></label></p>
+    <p><label>Citizen of India: no <asp:RadioButton ID="rdo_No" GroupName="citizen" runat="server" /></label></p>
+    <p><label>Aadhar number <input type="text" id="txt_Aadhar" runat="server" /></label></p>
+    <p><label>Building no. / flat no. <input type="text" id="txt_Flat" runat="server" /></label></p>
+    <p><label>Floor no. <input type="text" id="txt_Floor" runat="server" /></label></p>
+    <p><label>Premise name <input type="text" id="txt_Building" runat="server" /></label></p>
+    <p><label>Road / street <input type="text" id="txt_Road" runat="server" /></label></p>
+    <p><label>Locality / village <input type="text" id="txt_Village" runat="server" /></label></p>
+    <p><label>PIN code <input type="text" id="txt_Pincode" runat="server" /></label></p>
+    <p><label>State <select id="drp_state" runat="server" onchange="this.form.submit()"></select></label></p>
+    <p><label>City / district <select id="drp_Dis" runat="server"></select></label></p>
     <div id="divpropmsg" runat="server"></div>
     <div id="divprop" runat="server"></div>
-    <select id="drp_docType" runat="server"></select>
-    <asp:FileUpload ID="FileUpload2" runat="server" />
+    <p><label>Document type <select id="drp_docType" runat="server"></select></label></p>
+    <p><label>Document <asp:FileUpload ID="FileUpload2" runat="server" /></label></p>
     <div id="dvFile" runat="server"></div>
     <asp:HyperLink ID="hlFile" runat="server" />
     <asp:Button ID="btnPrevious" runat="server" Text="Previous" OnClick="btnPrevious_Click" />
