@@ -82,6 +82,7 @@ namespace GSTWebApp.Controllers
             }
             catch (Exception ex)
             {
+                throw;
             }
             // On fallback an empty list is passed so the GSTR-1 detail view always receives a
             // non-null model.
@@ -91,8 +92,8 @@ namespace GSTWebApp.Controllers
         }
 
         /// <summary>
-        /// Returns a partial view for GSTR-1 and GSTR-2 only. For other types or on exception, it
-        /// returns a full default view with no model.
+        /// Returns a partial view for GSTR-1 and GSTR-2 only. For other types it returns a full
+        /// default view with no model. Exceptions propagate to the caller.
         /// </summary>
         public ActionResult GetOtherDetail(string ReturnType, long MonthlyDetailId)
         {
@@ -114,6 +115,7 @@ namespace GSTWebApp.Controllers
             }
             catch (Exception ex)
             {
+                throw;
             }
             return View();
         }
