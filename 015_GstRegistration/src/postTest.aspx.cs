@@ -1,4 +1,5 @@
 using System;
+using System.Web.Configuration;
 using System.Web.UI;
 using System.Web.UI.WebControls;
 
@@ -52,9 +53,9 @@ namespace GstRegistration
             decimal Partyid = Convert.ToDecimal(Session["PartyId"]);
             decimal Premiseid = Convert.ToDecimal(Session["PREMISEID"]);
 
-            //hard coded
-            string userName = "portaluser";
-            string password = "YOUR_PASSWORD";
+            //portal account credentials from configuration
+            string userName = WebConfigurationManager.AppSettings["PortalUserName"];
+            string password = WebConfigurationManager.AppSettings["PortalPassword"];
 
             if (txtCaptcha.Text.Trim().Length == 0)
             {
