@@ -67,7 +67,7 @@ namespace GSTDALC
         }
 
         /// <summary>Records the error on the holder; the data class goes on to return its empty result.</summary>
-        public static void ThrowException(WebtelException.WebtelException holder, string exceptionId)
+        public static void RecordError(WebtelException.WebtelException holder, string exceptionId)
         {
             holder.ConstructBrasatiaException(exceptionId);
         }

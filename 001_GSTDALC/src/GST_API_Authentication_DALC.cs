@@ -31,7 +31,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
 
             return ds;

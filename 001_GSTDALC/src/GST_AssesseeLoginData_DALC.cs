@@ -33,7 +33,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return ds;
         }
@@ -52,7 +52,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return ds;
         }

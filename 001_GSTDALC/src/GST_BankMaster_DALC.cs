@@ -30,7 +30,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return ds;
         }
@@ -56,7 +56,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return isSuccess;
         }

@@ -65,7 +65,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return ds;
         }
@@ -83,7 +83,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return ds;
         }
@@ -103,7 +103,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return ds;
         }
@@ -122,7 +122,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return ds;
         }   
@@ -148,7 +148,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
 
             return isSuccess;
