@@ -218,7 +218,7 @@ namespace GSTDALC
             Parameters[Name] = Value;
         }
 
-        protected void FlushException(WebtelException.WebtelException holder, string message)
+        protected void SetStatusMessage(WebtelException.WebtelException holder, string message)
         {
             holder.WMessage(message);
         }

@@ -323,7 +323,7 @@ namespace GSTDALC
             return value.ToString(System.Globalization.CultureInfo.InvariantCulture);
         }
 
-        public void perr_mes(WebtelException.WebtelException holder, string message)
+        public void SetStatusMessage(WebtelException.WebtelException holder, string message)
         {
             holder.WMessage(message);
         }

@@ -37,12 +37,12 @@ namespace GSTDALC
                 if (resultSucccess == true)
                 {
                     resultSucccess = true;
-                    Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                    Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
                 }
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webexception.expMessage = _ex.Message;
                 resultSucccess = false;
             }
@@ -60,11 +60,11 @@ namespace GSTDALC
             {
                 LstQuery["GST_ChallanDetails"] = "select * FROM m_GST_ChallanDetails where delflag='N'";
                 ds = PerformDataOperation(LstQuery, ref webexception);
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webex.expMessage = _ex.Message;
             }
             return ds;
@@ -83,11 +83,11 @@ namespace GSTDALC
             {
                 LstQuery["GST_ChallanDetails"] = "select * FROM m_GST_ChallanDetails where delflag='N' and ChallanDetailsId=" + prmId;
                 ds = PerformDataOperation(LstQuery, ref webexception);
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webex.expMessage = _ex.Message;
             }
             return ds;

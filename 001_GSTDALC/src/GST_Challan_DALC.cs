@@ -36,12 +36,12 @@ namespace GSTDALC
                 if (resultSucccess == true)
                 {
                     resultSucccess = true;
-                    Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                    Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
                 }
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webexception.expMessage = _ex.Message;
                 resultSucccess = false;
             }
@@ -66,11 +66,11 @@ namespace GSTDALC
                 // Both queries are in one dictionary. The table names in the returned dataset are
                 // the dictionary keys.
                 ds = PerformDataOperation(LstQuery, ref webexception);
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webex.expMessage = _ex.Message;
             }
             return ds;
@@ -91,11 +91,11 @@ namespace GSTDALC
                 // Query For Get Challan Detail data
                 LstQuery["GST_ChallanDetails"] = "SELECT Id,Assesseeid,PremiseId,Financialyear,Month,Head,TaxAmountPaid,delflag  FROM m_GST_ChallanDetails  where m_GST_ChallanDetails.delflag='N'  AND m_GST_ChallanDetails.Id=" + ChallanId + "";
                 ds = PerformDataOperation(LstQuery, ref webexception);
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webex.expMessage = _ex.Message;
             }
             return ds;
@@ -113,11 +113,11 @@ namespace GSTDALC
             {
                 LstQuery["GST_Challan"] = "select * FROM m_GST_Challan where delflag='N'";
                 ds = PerformDataOperation(LstQuery, ref webexception);
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webex.expMessage = _ex.Message;
             }
             return ds;
@@ -135,11 +135,11 @@ namespace GSTDALC
             {
                 LstQuery["GST_Challan"] = "select * FROM m_GST_Challan where delflag='N' and ChallanId=" + prmId;
                 ds = PerformDataOperation(LstQuery, ref webexception);
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webex.expMessage = _ex.Message;
             }
             return ds;

@@ -43,11 +43,11 @@ namespace GSTDALC
                         IspanExist = true;
                     }
                 }
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webexception.expMessage = _ex.Message;
             }
             return IspanExist;
@@ -73,11 +73,11 @@ namespace GSTDALC
                         dt = ds.Tables["GetAssesseeList"].Copy();
                     }
                 }
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webex.expMessage = _ex.Message;
             }
             return dt;
@@ -103,11 +103,11 @@ namespace GSTDALC
                     }
                 }
 
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webex.expMessage = _ex.Message;
             }
             return dt;
@@ -126,11 +126,11 @@ namespace GSTDALC
 
                 LstQuery["GetPremiseData"] = "select * from m_GST_premises where delflag= 'N' and PremiseId= " + objdbutility.GetOptDouble(ref PremiseID) + " ";
                 ds = PerformDataOperation(LstQuery, ref webexception);
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webex.expMessage = _ex.Message;
             }
             return ds;
@@ -155,11 +155,11 @@ namespace GSTDALC
                 
 
                 IsSuccess = ExecuteBasicQuery(quryList, ref webexception);
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webexception.expMessage = _ex.Message;
             }
             return IsSuccess;
@@ -244,11 +244,11 @@ namespace GSTDALC
                         res = Utilityobj.ReplaceMessageString(GSTConstants.VaildateAssessee, res, GSTConstants.endmsg);
                     }
                 }
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webexception.expMessage = _ex.Message;
             }
             return deleteSuccess;

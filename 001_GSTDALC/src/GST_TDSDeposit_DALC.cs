@@ -37,11 +37,11 @@ namespace GSTDALC
                 SetDictionaryValue(dbParams, "where", " F_get_querystring_rxv('AssesseeId',@AssesseeId) = " + Assesseeid + " and F_get_querystring_rxv('premiseid' ,@AssesseeId) = " + PremiseId +" and F_get_querystring_rxv('financialyear',@AssesseeId) = " + Fyear + " and F_get_querystring_rxv('monthid',@AssesseeId) = " + MonthId +" and F_get_querystring_rxv('4458',@AssesseeId) = " + Id + "");
                 SetDictionaryValue(dbParams, "wherecolGST_TDSDepositDt", " F_get_querystring_rxv('AssesseeId',@AssesseeId) = " + Assesseeid + " and F_get_querystring_rxv('premiseid' ,@AssesseeId) = " + PremiseId + " and F_get_querystring_rxv('financialyear',@AssesseeId) = " + Fyear + " and F_get_querystring_rxv('monthid',@AssesseeId) = " + MonthId + " and F_get_querystring_rxv('4458',@AssesseeId) = " + Id + "");
                 resultDs = SelectData(dbParams, ref webexception);
-                FlushException(webex, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webex, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
-                FlushException(webex, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
             }
             return resultDs;
@@ -61,11 +61,11 @@ namespace GSTDALC
                 SetDictionaryValue(dbParams, "wherecolGST_TDSDepositDt", " F_get_querystring_rxv('AssesseeId',@AssesseeId) = " + Assesseeid + " and F_get_querystring_rxv('premiseid' ,@AssesseeId) = " + PremiseId + " and F_get_querystring_rxv('financialyear',@AssesseeId) = " + Fyear + " and F_get_querystring_rxv('monthid',@AssesseeId) = " + MonthId + "");
 
                 resultDs = SelectData(dbParams, ref webexception);
-                FlushException(webex, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webex, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
-                FlushException(webex, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
             }
             return resultDs;

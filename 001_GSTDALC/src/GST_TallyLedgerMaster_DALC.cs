@@ -34,11 +34,11 @@ namespace GSTDALC
             {
                 SetDictionaryValue(dbParams, "mode", "P.GetGST_TallyLedgerMasterData");
                 resultDs = SelectData(dbParams, ref webexception);
-                FlushException(webex, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webex, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
-                FlushException(webex, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
             }
             return resultDs;
@@ -55,11 +55,11 @@ namespace GSTDALC
                 // other by-id lookups.
                 SetDictionaryValue(dbParams1, "mode", "ID=" + prmId + "");
                 resultDs = SelectData(dbParams1, ref webexception);
-                FlushException(webex, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webex, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
-                FlushException(webex, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
             }
             return resultDs;

@@ -34,11 +34,11 @@ namespace GSTDALC
               
                 resultDs = SelectData(dbParams, ref webexception);
                 
-                FlushException(webex, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webex, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
-                FlushException(webex, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
             }
             return resultDs;
@@ -61,7 +61,7 @@ namespace GSTDALC
                 SetDictionaryValue(dbParams, "where", "F_get_querystring_rxv('username',username )='" + safeUserName + "'");
                 
                 DataSet resultDs = SelectData(dbParams, ref webexception);
-                FlushException(webexception, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webexception, "DALC: SQL Query formation completed successfully");
 
                 // A null result, an empty outer table or an empty nested table all fall through to
                 // false.
@@ -82,7 +82,7 @@ namespace GSTDALC
             }
             catch (Exception e)
             {
-                FlushException(webexception, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webexception, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webexception, ExceptionCategory.DATAACCESS, e);
                 return false;
             }
@@ -103,11 +103,11 @@ namespace GSTDALC
                 SetDictionaryValue(dbParams, "colGST_MenuAssigned", "P.GetGST_MenuAssigned");
 
                 resultDs = SelectData(dbParams, ref webexception);
-                FlushException(webex, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webex, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
-                FlushException(webex, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
             }
             return resultDs;
@@ -126,11 +126,11 @@ namespace GSTDALC
                 SetDictionaryValue(dbParams, "colGST_MenuAssigned", "UserId=" + UserId + " ");
 
                 resultDs = SelectData(dbParams, ref webexception);
-                FlushException(webex, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webex, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
-                FlushException(webex, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
             }
             return resultDs;

@@ -32,11 +32,11 @@ namespace GSTDALC
             {
                 LstQuery["GST_bussinessdetail"] = "select * FROM m_GST_bussinessdetail where m_GST_bussinessdetail.Assesseeid = " + Assesseeid + " and m_GST_bussinessdetail.PremiseId = " + PremiseId + "";
                 ds = PerformDataOperation(LstQuery, ref webexception);
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webex.expMessage = _ex.Message;
             }
             return ds;
@@ -55,12 +55,12 @@ namespace GSTDALC
             {
                 deleteQuery = "delete FROM  m_GST_bussinessdetail where  m_GST_bussinessdetail.Assesseeid = " + Assesseeid + " and m_GST_bussinessdetail.PremiseId = " + PremiseId + "";
                 resultSucccess = ExecuteBasicQuery(deleteQuery, ref webexception);
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
                 resultSucccess = true;
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webexception.expMessage = _ex.Message;
             }
             return resultSucccess;

@@ -33,11 +33,11 @@ namespace GSTDALC
                 SetDictionaryValue(dbParams, "where", " F_get_querystring_rxv('AssesseeId',@AssesseeId) = " + Assesseeid + " and F_get_querystring_rxv('premiseid' ,@AssesseeId) = " + PremiseId + " ");
 
                 resultDs = SelectData(dbParams, ref webexception);
-                FlushException(webex, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webex, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
-                FlushException(webex, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
             }
             return resultDs;
@@ -55,11 +55,11 @@ namespace GSTDALC
                 SetDictionaryValue(dbParams, "where", prmParams);
 
                 resultDs = SelectData(dbParams, ref webexception);
-                FlushException(webex, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webex, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
-                FlushException(webex, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
             }
             return resultDs;
@@ -84,12 +84,12 @@ namespace GSTDALC
                 retId = "delete from " + from + " where assesseeid=" + Assesseeid + " and premiseid=" + PremiseId + "";
 
                 retVal = ExecuteSQL(retId, ref webexception);
-                FlushException(webexception, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webexception, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
                 retVal = false;
-                FlushException(webexception, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webexception, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webexception, ExceptionCategory.DATAACCESS, e);
             }
             return retVal;

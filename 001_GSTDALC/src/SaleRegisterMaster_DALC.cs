@@ -52,11 +52,11 @@ namespace GSTDALC
                 resultDs = SelectData(dbParams, ref webexception);
                 // This logs on webex, not on the webexception argument passed to SelectData, so
                 // the two may not be the same object.
-                FlushException(webex, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webex, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
-                FlushException(webex, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
                 // The exception is swallowed here; callers must inspect the exception object
                 // instead of relying on a throw.
                 populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
@@ -79,12 +79,12 @@ namespace GSTDALC
                 retId = "P.DeleteSaleRegister";
 
                 retVal = ExecuteSQL(retId, ref webexception);
-                FlushException(webexception, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webexception, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
                 retVal = false;
-                FlushException(webexception, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webexception, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webexception, ExceptionCategory.DATAACCESS, e);
             }
             return retVal;
@@ -114,11 +114,11 @@ namespace GSTDALC
                 SetDictionaryValue(dbParams, "coltransactionstatus", " P.GetGST_TransactionSalestatusList  " + InvoiceId);
 
                 resultDs = SelectData(dbParams, ref webexception);
-                FlushException(webex, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webex, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
-                FlushException(webex, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
             }
             return resultDs;
@@ -149,11 +149,11 @@ namespace GSTDALC
                     }
                 }
 
-                FlushException(webexception, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webexception, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
-                FlushException(webexception, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webexception, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webexception, ExceptionCategory.DATAACCESS, e);
             }
             return retVal;
@@ -173,11 +173,11 @@ namespace GSTDALC
                 SetDictionaryValue(dbParams, "wherecolinvoicelist", "F_get_querystring_rxv('assesseeid',@assesseeid.Value) = " + AsseseeId + " and F_get_querystring_rxv('premiseid' ,@assesseeid) = " + Premiseid + " and F_get_querystring_rxv('financialyear',@assesseeid) = " + Fyear + " and F_get_querystring_rxv('monthid',@assesseeid) = " + Monthid + "");
 
                 resultDs = SelectData(dbParams, ref webexception);
-                FlushException(webex, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webex, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
-                FlushException(webex, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
             }
 
@@ -196,12 +196,12 @@ namespace GSTDALC
                 retId = "delete from GST_TransactionMaster where id=" + InvoiceId + "; delete from GST_TransCharges where transactionMasterId=" + InvoiceId + "";
 
                 retVal = ExecuteSQL(retId, ref webexception);
-                FlushException(webexception, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webexception, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
                 retVal = false;
-                FlushException(webexception, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webexception, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webexception, ExceptionCategory.DATAACCESS, e);
             }
             return retVal;
@@ -222,11 +222,11 @@ namespace GSTDALC
                 SetDictionaryValue(dbParams, "wherecolinvoicelist", "F_get_querystring_rxv('assesseeid',@assesseeid.Value) = " + AsseseeId + " and F_get_querystring_rxv('premiseid' ,@assesseeid) = " + Premiseid + " and F_get_querystring_rxv('financialyear',@assesseeid) = " + Fyear + " and F_get_querystring_rxv('monthid',@assesseeid) = " + Monthid + " and F_get_querystring_rxv('147',@assesseeid) = 'Retained'");
 
                 resultDs = SelectData(dbParams, ref webexception);
-                FlushException(webex, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webex, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
-                FlushException(webex, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
             }
 
@@ -246,11 +246,11 @@ namespace GSTDALC
                 SetDictionaryValue(dbParams, "wherecolinvoicelist", "F_get_querystring_rxv('assesseeid',@assesseeid.Value) = " + AsseseeId + " and F_get_querystring_rxv('premiseid' ,@assesseeid) = " + Premiseid + " and F_get_querystring_rxv('financialyear',@assesseeid) = " + Fyear + "");
 
                 resultDs = SelectData(dbParams, ref webexception);
-                FlushException(webex, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webex, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
-                FlushException(webex, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
             }
 
@@ -268,11 +268,11 @@ namespace GSTDALC
                 SetDictionaryValue(dbParams, "wherecolinvoicelist", "F_get_querystring_rxv('assesseeid',@assesseeid) = " + AssesseeId + " and F_get_querystring_rxv('premiseid' ,@assesseeid) = " + PremiseId + " and F_get_querystring_rxv('financialyear',@assesseeid) = " + Fyear + " and F_get_querystring_rxv('monthid',@assesseeid) = " + MonthId + "");
 
                 resultDs = SelectData(dbParams, ref webexception);
-                FlushException(webex, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webex, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
-                FlushException(webex, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
             }
 
@@ -295,11 +295,11 @@ namespace GSTDALC
                 SetDictionaryValue(dbParams, "where", "F_get_querystring_rxv('assesseeid',@assesseeid.Value) = " + AsseseeId + " and F_get_querystring_rxv('premiseid' ,@assesseeid) = " + Premiseid + " and F_get_querystring_rxv('financialyear',@assesseeid) = " + Fyear + " and F_get_querystring_rxv('monthid',@assesseeid) = " + Monthid + " and F_get_querystring_rxv('147',@assesseeid) = '" + safeInvoiceNo + "' AND IFNULL(is_active,8)=1" + "");
 
                 resultDs = SelectData(dbParams, ref webexception);
-                FlushException(webex, "DALC: SQL Query formation completed successfully");
+                SetStatusMessage(webex, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
             {
-                FlushException(webex, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
                 populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
             }
 
