@@ -24,17 +24,17 @@ namespace GSTDALC
         }
 
         /// <summary>Keeps the id of the row just saved (0 after a rollback).</summary>
-        public static void SetException(WebtelException.WebtelException holder, long id)
+        public static void SetInsertedId(WebtelException.WebtelException holder, long id)
         {
             holder.InsertedId = id;
         }
 
-        public static long GetExceptionTypeID(WebtelException.WebtelException holder)
+        public static long GetInsertedId(WebtelException.WebtelException holder)
         {
             return holder.InsertedId;
         }
 
-        public static void SetExceptionCaption(WebtelException.WebtelException holder, string caption)
+        public static void SetFunctionName(WebtelException.WebtelException holder, string caption)
         {
             holder.funname = caption;
         }
@@ -46,7 +46,7 @@ namespace GSTDALC
         }
 
         /// <summary>The data class of an application's (company's) own database.</summary>
-        public static BaseDALC pReturnTransactionStatusUsingApplication(int applicationId)
+        public static BaseDALC GetCompanyAssesseeDalc(int applicationId)
         {
             return new AssesseeMaster_DALC(applicationId);
         }

@@ -40,8 +40,8 @@ namespace GSTDALC
                     }
                     else
                     {
-                        // Resets the exception type ID, which later carries the generated key.
-                        GLOBALFUNCTIONS.SetException(webex, 0);
+                        // Resets the inserted id, which later carries the generated key.
+                        GLOBALFUNCTIONS.SetInsertedId(webex, 0);
 
                         long lExceptionValue;
                         EntityBaseNew objParentEntity;
@@ -67,7 +67,7 @@ namespace GSTDALC
                                         // the commit test in finally sees the failure.
                                         GLOBALFUNCTIONS.pMessage(webex, GlobalVariableNew.pOne);   //successfull insertion
 
-                                        GLOBALFUNCTIONS.SetException(webex, lExceptionValue);
+                                        GLOBALFUNCTIONS.SetInsertedId(webex, lExceptionValue);
 
                                         foreach (EntityBaseNew objChildRecords in objSelectedPArents.GetChild())
                                         {
@@ -116,9 +116,9 @@ namespace GSTDALC
                 {
                     // The taxpayer list is added only after all parent and child inserts succeed.
                     // It uses the stored ID to pick the application context.
-                    if (CheckIfAlreadyAssesseeorExist((int)GLOBALFUNCTIONS.GetExceptionTypeID(webex), ref webex))
+                    if (CheckIfAlreadyAssesseeorExist((int)GLOBALFUNCTIONS.GetInsertedId(webex), ref webex))
                     {
-                        if (!(bool)GLOBALFUNCTIONS.pReturnTransactionStatusUsingApplication((int)GLOBALFUNCTIONS.GetExceptionTypeID(webex)).ExecuteOrmanageMethods("AddListOfAssessee", objAssesseeMasterList, ref webex))
+                        if (!(bool)GLOBALFUNCTIONS.GetCompanyAssesseeDalc((int)GLOBALFUNCTIONS.GetInsertedId(webex)).ExecuteOrmanageMethods("AddListOfAssessee", objAssesseeMasterList, ref webex))
                         {
                             GLOBALFUNCTIONS.pMessage(webex, GlobalVariableNew.pDefaultExceptionMessage);
                         }
@@ -140,7 +140,7 @@ namespace GSTDALC
                 }
                 else
                 {
-                    GLOBALFUNCTIONS.SetException(webex, 0);
+                    GLOBALFUNCTIONS.SetInsertedId(webex, 0);
                     clsMySQLDatabaseUtil.RollbackMySqlTran(mysqlcon);
                     retValue = false;
                 }
@@ -176,7 +176,7 @@ namespace GSTDALC
             else
             {
                 GLOBALFUNCTIONS.pMessage(webex, GlobalVariableNew.pDefaultExceptionMessage);
-                GLOBALFUNCTIONS.SetExceptionCaption(webex, StringTable.Get(216355));
+                GLOBALFUNCTIONS.SetFunctionName(webex, StringTable.Get(216355));
                 GLOBALFUNCTIONS.AddException(webex, "One/more Assessee already exist in database");
             }
 
