@@ -172,7 +172,7 @@ namespace GSTDALC
         /// </summary>
         public bool IsAssesseeUsed(long AssesseeId, ref BrasatiaException.BrasatiaException webexception, ref string res)
         {
-            bool deleteSuccess = false;
+            bool isUsed = false;
             DataSet ds =utilityobject.GetDataSet();
             Dictionary<string, string> lstQuery = objDALCQuery.GetObject();
 
@@ -205,7 +205,7 @@ namespace GSTDALC
                     {
                         if ((ds.Tables["m_gst_premises"] != null && Convert.ToInt32(ds.Tables["m_gst_premises"].Rows.Count) > 0))
                         {
-                            deleteSuccess = true;
+                            isUsed = true;
                             res = GSTConstants.VaildateAssesseeData;
                         }
                     }
@@ -213,7 +213,7 @@ namespace GSTDALC
                     {
                         if ((ds.Tables["m_gst_company_uidmapping"] != null && Convert.ToInt32(ds.Tables["m_gst_company_uidmapping"].Rows.Count) > 0))
                         {
-                            deleteSuccess = true;
+                            isUsed = true;
                             // The first reference found sets the full standalone message. Later
                             // ones append their shorter suffix message.
                             if (res == "")
@@ -228,7 +228,7 @@ namespace GSTDALC
                     {
                         if ((ds.Tables["t_gst_user"] != null && Convert.ToInt32(ds.Tables["t_gst_user"].Rows.Count) > 0))
                         {
-                            deleteSuccess = true;
+                            isUsed = true;
                             if (res == "")
                             {
                                 res = GSTConstants.VaildateUserData;
@@ -251,7 +251,7 @@ namespace GSTDALC
                 Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webexception.expMessage = _ex.Message;
             }
-            return deleteSuccess;
+            return isUsed;
         }
     }
 }

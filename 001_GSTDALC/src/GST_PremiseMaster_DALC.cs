@@ -443,7 +443,7 @@ namespace GSTDALC
         /// <returns></returns>
         public bool IsBusinessVerticalUsed(long BusinessVerticalId, ref BrasatiaException.BrasatiaException webexception, ref string res)
         {
-            bool CanBeDeleted = false;
+            bool isUsed = false;
             DataSet ds = new DataSet();
             Dictionary<string, string> htList = new Dictionary<string, string>();
             try
@@ -467,7 +467,7 @@ namespace GSTDALC
                             // *_FIRST variants because text is already present.
                             if (Convert.ToInt64(ds.Tables[Constants.TABLE].Rows.Count) > Constants.Zero_Value)
                             {
-                                CanBeDeleted = true;
+                                isUsed = true;
                                 res = GSTMessages.USED_IN_RTO;
                             }
                         }
@@ -477,7 +477,7 @@ namespace GSTDALC
                             {
                                 if (Convert.ToInt64(ds.Tables[Constants.TABLE1].Rows.Count) > Constants.Zero_Value)
                                 {
-                                    CanBeDeleted = true;
+                                    isUsed = true;
                                     if (res == "")
                                     {
                                         res = GSTMessages.USED_IN_TRASACTION;
@@ -495,7 +495,7 @@ namespace GSTDALC
                             {
                                 if (Convert.ToInt64(ds.Tables[Constants.TABLE2].Rows.Count) > Constants.Zero_Value)
                                 {
-                                    CanBeDeleted = true;
+                                    isUsed = true;
                                     if (res == "")
                                     {
                                         res = GSTMessages.USED_IN_B2B;
@@ -522,7 +522,7 @@ namespace GSTDALC
                 General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
-            return CanBeDeleted;
+            return isUsed;
         }
 
         /// <summary>

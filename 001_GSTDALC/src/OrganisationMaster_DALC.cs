@@ -43,7 +43,7 @@ namespace GSTDALC
                         // Resets the inserted id, which later carries the generated key.
                         GLOBALFUNCTIONS.SetInsertedId(webex, 0);
 
-                        long lExceptionValue;
+                        long newParentId;
                         EntityBaseNew objParentEntity;
 
                         foreach (EntityPChild objSelectedPArents in objEntity)
@@ -56,37 +56,37 @@ namespace GSTDALC
 
                                 if (MySqlDatabaseSetup.BuildSaveCommand(objParentEntity, ref mysqlcmd))
                                 {
-                                    // The execution result is parsed into lExceptionValue, which
+                                    // The execution result is parsed into newParentId, which
                                     // is used as the new parent's key for children and as the ID
                                     // passed to the taxpayer step. A value that cannot be parsed
                                     // becomes 0 and counts as a failure.
-                                    Int64.TryParse(Convert.ToString(clsMySQLDatabaseUtil.ExecMySqlCommand(mysqlcon, mysqlcmd, "ExecuteNonQuery")), out lExceptionValue);
-                                    if (lExceptionValue > 0)
+                                    Int64.TryParse(Convert.ToString(clsMySQLDatabaseUtil.ExecMySqlCommand(mysqlcon, mysqlcmd, "ExecuteNonQuery")), out newParentId);
+                                    if (newParentId > 0)
                                     {
                                         // pOne marks success. Any later failure overwrites it, so
                                         // the commit test in finally sees the failure.
                                         GLOBALFUNCTIONS.pMessage(webex, GlobalVariableNew.pOne);   //successfull insertion
 
-                                        GLOBALFUNCTIONS.SetInsertedId(webex, lExceptionValue);
+                                        GLOBALFUNCTIONS.SetInsertedId(webex, newParentId);
 
                                         foreach (EntityBaseNew objChildRecords in objSelectedPArents.GetChild())
                                         {
                                             // The parent key must be set on each child before its
                                             // command is built, because BuildSaveCommand reads the
                                             // child's current values.
-                                            objChildRecords.SetBaseFKey(lExceptionValue);
+                                            objChildRecords.SetBaseFKey(newParentId);
 
                                             mysqlcmd = new MySqlCommand();
 
                                             if (MySqlDatabaseSetup.BuildSaveCommand(objChildRecords, ref mysqlcmd))
                                             {
-                                                Int64 pReturnValue1;
-                                                Int64.TryParse(Convert.ToString(clsMySQLDatabaseUtil.ExecMySqlCommand(mysqlcon, mysqlcmd, "ExecuteNonQuery")), out pReturnValue1);
+                                                Int64 childRowsAffected;
+                                                Int64.TryParse(Convert.ToString(clsMySQLDatabaseUtil.ExecMySqlCommand(mysqlcon, mysqlcmd, "ExecuteNonQuery")), out childRowsAffected);
                                                 // A child that affects no rows sets the error
                                                 // message and stops the remaining children. The
                                                 // check after the inner loop then also stops the
                                                 // parents.
-                                                if (pReturnValue1 == 0)
+                                                if (childRowsAffected == 0)
                                                 {
                                                     GLOBALFUNCTIONS.pMessage(webex, GlobalVariableNew.pDefaultExceptionMessage);
                                                     break;
