@@ -134,7 +134,7 @@ namespace GSTDALC
                     FileUtility.GetFileLength(setupsourcereader.BaseStream);
                     sourcedata = setupsourcereader.ReadBytes(NumberUtility.ToInt32(setupsourcereader.BaseStream.Length));
                     FileUtility.CloseFileStream(setupsourcereader);
-                    FileUtility.ReleaseComObject();
+                    FileUtility.WaitForPendingFinalizers();
                     FileUtility.GarbageCollection();
 
                     webexception.Set_Success(true);
@@ -172,7 +172,7 @@ namespace GSTDALC
                     FileUtility.GetFileLength(myzipreader.BaseStream);
                     sourcedata = myzipreader.ReadBytes(NumberUtility.ToInt32(myzipreader.BaseStream.Length));
                     FileUtility.CloseFileStream(myzipreader);
-                    FileUtility.ReleaseComObject();
+                    FileUtility.WaitForPendingFinalizers();
                     FileUtility.GarbageCollection();
 
                     webexception.Set_Success(true);
@@ -301,7 +301,7 @@ namespace GSTDALC
         {
             try
             {
-                Process[] prolist = ProcessUtility.GetProcessesById("DRATETRARoute");
+                Process[] prolist = ProcessUtility.GetProcessesByName("DRATETRARoute");
                 foreach (Process pp in prolist)
                 {
                     ProcessUtility.CloseMainWindow(pp);
@@ -322,7 +322,7 @@ namespace GSTDALC
                 // process.
                 if (IsProcessOpen())
                 {
-                    Process[] prolist = ProcessUtility.GetProcessesById("WServerIIS");
+                    Process[] prolist = ProcessUtility.GetProcessesByName("WServerIIS");
                     foreach (Process pp in prolist)
                     {
                         bool kil = ProcessUtility.CloseMainWindow(pp);
@@ -350,7 +350,7 @@ namespace GSTDALC
         {
             bool ret = false;
             ret  =false;
-            if (ProcessUtility.GetProcessesById("WServerIIS").Length > 1)
+            if (ProcessUtility.GetProcessesByName("WServerIIS").Length > 1)
                 ret = true;
             return ret;
         }

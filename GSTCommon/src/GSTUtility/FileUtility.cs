@@ -15,7 +15,7 @@ namespace GSTUtility
         public static long GetFileLength(Stream stream) => stream.Length;
         public static void CloseFileStream(BinaryReader reader) => reader.Close();
         public static void CloseFileStream(BinaryWriter writer) => writer.Close();
-        public static void ReleaseComObject() => GC.WaitForPendingFinalizers();
+        public static void WaitForPendingFinalizers() => GC.WaitForPendingFinalizers();
         public static void GarbageCollection() => GC.Collect();
         public static void SetFileAttributes(string path, FileAttributes attributes) => File.SetAttributes(path, attributes);
         public static void WriteAllText(string path, string text) => File.WriteAllText(path, text);
@@ -42,7 +42,7 @@ namespace GSTUtility
     public static class ProcessUtility
     {
         /// <summary>The running processes of that program name.</summary>
-        public static Process[] GetProcessesById(string processName) => Process.GetProcessesByName(processName);
+        public static Process[] GetProcessesByName(string processName) => Process.GetProcessesByName(processName);
         public static bool CloseMainWindow(Process process) => process.CloseMainWindow();
         public static void Kill(Process process) => process.Kill();
         public static Process StartProcess(string path) => Process.Start(path);
