@@ -49,14 +49,14 @@ namespace GSTDALC
             bool ret = false;
             if (FileUtility.FileExists(XmlName))
             {
-                XmlDocument myid = new XmlDocument();
+                XmlDocument versionDocument = new XmlDocument();
                 // Setting the resolver to null stops the document from resolving external entities
                 // or DTDs while it loads.
-                myid.XmlResolver = null;
-                XmlUtility.LoadXMLDocument(myid, XmlName);
+                versionDocument.XmlResolver = null;
+                XmlUtility.LoadXMLDocument(versionDocument, XmlName);
 
-                int iMajor = NumberUtility.ToInt32(myid.GetElementsByTagName("Major")[0].InnerText);
-                int iMinor = NumberUtility.ToInt32(myid.GetElementsByTagName("Minor")[0].InnerText);
+                int iMajor = NumberUtility.ToInt32(versionDocument.GetElementsByTagName("Major")[0].InnerText);
+                int iMinor = NumberUtility.ToInt32(versionDocument.GetElementsByTagName("Minor")[0].InnerText);
                 // The middle part is always 0. For example, Major 3 and Minor 7 give "3.0.7".
                 XmlVersion = iMajor.ToString() + ".0." + iMinor.ToString();
                 ret = true;
@@ -263,7 +263,7 @@ namespace GSTDALC
         public bool CloseServerandUpdate(ref BrasatiaException webexception)
         {
             bool ret = false;
-            StopServerAppDRATETRA();
+            StopWServerIIS();
             try
             {
                 try
@@ -314,7 +314,7 @@ namespace GSTDALC
             catch (Exception)
             { }
         }
-        void StopServerAppDRATETRA()
+        void StopWServerIIS()
         {
             try
             {
