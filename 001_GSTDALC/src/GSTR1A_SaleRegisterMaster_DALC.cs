@@ -54,14 +54,14 @@ namespace GSTDALC
                 if (ApplicationRegistration_DALC.GlobalPartyMasterType == GSTUtility.PartyMasterType.Normal)
                 {
                     dicQuery.Add(GSTUtility.clsGlobal.prms_Select_list,
-                                 string.Concat(GSTUtility.clsGlobal.strProcuedreOuputOppParameter,
+                                 string.Concat(GSTUtility.clsGlobal.GetInvoiceDataCallStart,
                                                InvoiceId,
                                                GSTUtility.clsGlobal.strProcedureEndQuote));
                 }
                 else
                 {
                     dicQuery.Add(GSTUtility.clsGlobal.prms_Select_list,
-                                 string.Concat(GSTUtility.clsGlobal.strProcuedreOuputOppParameterWithTPDId,
+                                 string.Concat(GSTUtility.clsGlobal.GetInvoiceDataCallStartWithTPDId,
                                                InvoiceId,
                                                GSTUtility.clsGlobal.strProcedureEndQuote));
                 }
@@ -69,7 +69,7 @@ namespace GSTDALC
                 // Three result sets are filled under fixed table keys: the master row, the line
                 // details and the additional cess details. Callers read the tables by these keys.
                 dicQuery.Add(GSTUtility.clsGlobal.Inv_Details,
-                             string.Format(GSTUtility.clsGlobalComponents.strInvoiceDetailFiveParameter, InvoiceId));
+                             string.Format(GSTUtility.clsGlobalComponents.FillInvoiceDetailsCallFormat, InvoiceId));
 
                 dicQuery.Add(GSTUtility.clsGlobal.prmsAddCessInvoiceDetails,
                              string.Format("GST1A_FillAddCessInvoiceDetails({0})", InvoiceId));

@@ -16,9 +16,9 @@ namespace GSTUtility
         /// <summary>The result-table key of an invoice's additional cess lines.</summary>
         public static string prmsAddCessInvoiceDetails = "AddCessInvoiceDetails";
         /// <summary>The opening of the call that reads one amended invoice; the invoice id and strProcedureEndQuote follow.</summary>
-        public static string strProcuedreOuputOppParameter = "GST1A_GetInvoiceData(";
+        public static string GetInvoiceDataCallStart = "GST1A_GetInvoiceData(";
         /// <summary>The same call for party types other than Normal, which also returns the party's TPD id.</summary>
-        public static string strProcuedreOuputOppParameterWithTPDId = "GST1A_GetInvoiceDataWithTPDId(";
+        public static string GetInvoiceDataCallStartWithTPDId = "GST1A_GetInvoiceDataWithTPDId(";
         public static string strProcedureEndQuote = ")";
         public static string strComma = ",";
         /// <summary>Clears the amendment sales register.</summary>
@@ -48,7 +48,7 @@ namespace GSTUtility
     public static class clsGlobalComponents
     {
         /// <summary>The call that reads an amended invoice's lines; {0} is the invoice id.</summary>
-        public static string strInvoiceDetailFiveParameter = "GST1A_FillInvoiceDetails({0})";
+        public static string FillInvoiceDetailsCallFormat = "GST1A_FillInvoiceDetails({0})";
     }
 
     /// <summary>The MySQL server the data layer connects to; the hosting server program sets it.</summary>
