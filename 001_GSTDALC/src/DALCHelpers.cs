@@ -203,7 +203,7 @@ namespace GSTDALC
     /// <summary>The application database's connection and the premise procedure's command on either engine.</summary>
     public static class Queryhelper
     {
-        public static string GetConnectionString()
+        public static string GetDatabaseName()
         {
             return Commonvariables.MYSQLDBNAME;
         }
@@ -213,7 +213,7 @@ namespace GSTDALC
             return new MySqlCommand("SP_GST_PremiseMaster");
         }
 
-        public static SqlCommand GetNpOracleCommand()
+        public static SqlCommand GetSqlServerCommand()
         {
             return new SqlCommand("SP_GST_PremiseMaster");
         }

@@ -61,7 +61,7 @@ namespace GSTDALC
         public const string pDefaultExceptionMessage = ValidationsNew.pDefaultExceptionMessage;
         public const GSTUtility.DatabaseType MySql = GSTUtility.DatabaseType.mysql;
         /// <summary>The other engine, which the data layer reaches through SqlClient.</summary>
-        public const GSTUtility.DatabaseType OLEDb = GSTUtility.DatabaseType.mssql;
+        public const GSTUtility.DatabaseType SqlServer = GSTUtility.DatabaseType.mssql;
     }
 
     public static class ValidationsNew

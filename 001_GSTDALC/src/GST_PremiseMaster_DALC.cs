@@ -215,7 +215,7 @@ namespace GSTDALC
             // branches and returns false.
             if (Common.AppDatabasetype == ConstantAppDbType.MYSQL)
             {
-                clsMySQLDatabaseUtil mySQLDatabaseUtil = DatabaseConnection.DBase(Queryhelper.GetConnectionString());
+                clsMySQLDatabaseUtil mySQLDatabaseUtil = DatabaseConnection.DBase(Queryhelper.GetDatabaseName());
                 try
                 {
                     if (mySQLDatabaseUtil.mysqlConnectionOpen())
@@ -242,12 +242,12 @@ namespace GSTDALC
             }
             else if (Common.AppDatabasetype == ConstantAppDbType.SQLSERVER)
             {
-                clsDatabaseUtil sqlDatabaseUtil = DBUtilConnecton.DBase(Queryhelper.GetConnectionString());
+                clsDatabaseUtil sqlDatabaseUtil = DBUtilConnecton.DBase(Queryhelper.GetDatabaseName());
                 try
                 {
                     if (sqlDatabaseUtil.Open())
                     {
-                        SqlCommand sqlCommand = Queryhelper.GetNpOracleCommand();
+                        SqlCommand sqlCommand = Queryhelper.GetSqlServerCommand();
                         sqlCommand.CommandType = CommandType.StoredProcedure;
                         // The SQL Server branch sends the auditor query key, not
                         // Queries.CheckPremiseExist, so the two providers run different queries
@@ -277,7 +277,7 @@ namespace GSTDALC
             bool result = false;
             if (Common.AppDatabasetype == ConstantAppDbType.MYSQL)
             {
-                clsMySQLDatabaseUtil mySQLDatabaseUtil = DatabaseConnection.DBase(Queryhelper.GetConnectionString());
+                clsMySQLDatabaseUtil mySQLDatabaseUtil = DatabaseConnection.DBase(Queryhelper.GetDatabaseName());
                 try
                 {
                     if (mySQLDatabaseUtil.mysqlConnectionOpen())
@@ -302,12 +302,12 @@ namespace GSTDALC
             }
             else if (Common.AppDatabasetype == ConstantAppDbType.SQLSERVER)
             {
-                clsDatabaseUtil sqlDatabaseUtil = DBUtilConnecton.DBase(Queryhelper.GetConnectionString());
+                clsDatabaseUtil sqlDatabaseUtil = DBUtilConnecton.DBase(Queryhelper.GetDatabaseName());
                 try
                 {
                     if (sqlDatabaseUtil.Open())
                     {
-                        SqlCommand sqlCommand = Queryhelper.GetNpOracleCommand();
+                        SqlCommand sqlCommand = Queryhelper.GetSqlServerCommand();
                         sqlCommand.CommandType = CommandType.StoredProcedure;
                         sqlCommand.Parameters.AddWithValue(Constants.MySql_Param_Q_Type, Queries.CheckPremiseExistForAuditor);
                         int count = Convert.ToInt32(sqlDatabaseUtil.ExecuteScalar(sqlCommand));

@@ -221,7 +221,7 @@ namespace GSTDALC
                 {
                 }
             }
-            else if (AppDatabasetype == GlobalVariableNew.OLEDb)
+            else if (AppDatabasetype == GlobalVariableNew.SqlServer)
             {
                 clsDatabaseUtil objData = GetInstanceForSql(AppDatabaseName);
 
