@@ -21,7 +21,7 @@ namespace GSTDALC
 	internal sealed class GSTApplicatationClass
 	{		
 		/// <summary>The database types the report classes compare with: MySQL and SQL Server.</summary>
-		public const GSTUtility.DatabaseType AppDatabase_SQl = GSTUtility.DatabaseType.mysql, AppDatabase_MSql = GSTUtility.DatabaseType.mssql;
+		public const GSTUtility.DatabaseType AppDatabase_MySql = GSTUtility.DatabaseType.mysql, AppDatabase_SqlServer = GSTUtility.DatabaseType.mssql;
 
 		/// <summary>The lookup tables' Access file beside the program and its sign-in; the files give no values.</summary>
 		public static String Accessdbcomp, Accessdbusername, Accessdbpwd;

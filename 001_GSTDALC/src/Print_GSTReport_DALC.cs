@@ -28,10 +28,10 @@ namespace GSTDALC
         {
             DataSet DS = new DataSet();
 
-            // AppDatabase_SQl selects the MySQL path and AppDatabase_MSql the SQL Server path.
+            // AppDatabase_MySql selects the MySQL path and AppDatabase_SqlServer the SQL Server path.
             // With any other setting no query runs and the empty DataSet made above is named and
             // returned.
-            if (AppDatabasetype == GSTApplicatationClass.AppDatabase_SQl)
+            if (AppDatabasetype == GSTApplicatationClass.AppDatabase_MySql)
             {
                 List<MySqlParameter> colParm = new List<MySqlParameter>();
                 colParm.Add(clsMySQLUtility.Param("@Month2", Month));
@@ -42,7 +42,7 @@ namespace GSTDALC
 
                 DS = clsMySQLUtility.GetDataset(this, ProcName, colParm, ref webexception);
             }
-            else if (AppDatabasetype == GSTApplicatationClass.AppDatabase_MSql)
+            else if (AppDatabasetype == GSTApplicatationClass.AppDatabase_SqlServer)
             {
                 List<SqlParameter> colParm = new List<SqlParameter>();
                 colParm.Add(clsSQLUtility.CreateParam("@Month2", Month));
@@ -204,7 +204,7 @@ namespace GSTDALC
         public DataSet GetDataPrint_GSTReport_GetDataSet_ByUSPName(int Fyear, int Month, String ProcName, String StateCode, long AssesseeId, long PremiseId, ref WebtelException.WebtelException webexception)
         {
             DataSet DS = new DataSet();
-            if (AppDatabasetype == GSTApplicatationClass.AppDatabase_SQl)
+            if (AppDatabasetype == GSTApplicatationClass.AppDatabase_MySql)
             {
                 List<MySqlParameter> colParm = new List<MySqlParameter>();
                 colParm.Add(clsMySQLUtility.Param("@Month2", Month));
@@ -215,7 +215,7 @@ namespace GSTDALC
 
                 DS = clsMySQLUtility.GetDataset(this, ProcName, colParm, ref webexception);
             }
-            else if (AppDatabasetype == GSTApplicatationClass.AppDatabase_MSql)
+            else if (AppDatabasetype == GSTApplicatationClass.AppDatabase_SqlServer)
             {
                 List<SqlParameter> colParm = new List<SqlParameter>();
                 colParm.Add(clsSQLUtility.CreateParam("@Month2", Month));
