@@ -277,7 +277,7 @@ namespace GSTDALC
         /// </summary>
         public static bool CreateMySQLConnection(string DatabaseName)
         {
-            return AddMSSQLConnectionData(GetMySqlConnectionString(DatabaseName), DatabaseName);
+            return RegisterConnectionString(GetMySqlConnectionString(DatabaseName), DatabaseName);
         }
 
         public static string GetMySqlConnectionString(string DatabaseName)
@@ -298,7 +298,7 @@ namespace GSTDALC
                                                 GSTUtility.clsSQLServer.ConnectionOptions });
         }
 
-        private static bool AddMSSQLConnectionData(string localconnstr, string name)
+        private static bool RegisterConnectionString(string localconnstr, string name)
         {
             bool flag = false;
             try

@@ -404,7 +404,7 @@ namespace GSTDALC
         
         public static bool CreateOleDbConnection(string DatabaseName)
         {
-            return AddMSSQLConnectionData(BuildConnectionStringFromConfig(DatabaseName), DatabaseName);
+            return RegisterConnectionString(BuildConnectionStringFromConfig(DatabaseName), DatabaseName);
         }
 
         /// <summary>
@@ -434,16 +434,16 @@ namespace GSTDALC
                 ObjCon.Close();
                 ConnectionTable.Clear();
             }
-            return AddMSSQLConnectionData(localConnectionString, DatabaseName);
+            return RegisterConnectionString(localConnectionString, DatabaseName);
         }
 
         /// <summary>Registers an Access (Jet) file under its name, test-opening it first.</summary>
         public static bool CreateAccessConnection(string Path, string UserName, string Password, string DatabaseName)
         {
-            return AddMSSQLConnectionData("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Path + "\\" + DatabaseName + ";User ID=" + UserName + ";Password=" + Password + ";", DatabaseName);
+            return RegisterConnectionString("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Path + "\\" + DatabaseName + ";User ID=" + UserName + ";Password=" + Password + ";", DatabaseName);
         }
 
-        private static bool AddMSSQLConnectionData(string localconnstr, string name)
+        private static bool RegisterConnectionString(string localconnstr, string name)
         {
             bool flag = false;
             try
@@ -482,7 +482,7 @@ namespace GSTDALC
 
         /// <summary>
         /// The comparison is on trimmed names, matching how keys are stored in
-        /// AddMSSQLConnectionData.
+        /// RegisterConnectionString.
         /// </summary>
         private static bool Checkconnectionexist(string connName)
         {
