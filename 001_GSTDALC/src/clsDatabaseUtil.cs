@@ -122,7 +122,7 @@ namespace GSTDALC
         {
             try
             {
-                localcon = CreateSQLConnectionLocal(DatabaseName);
+                localcon = FindConnectionString(DatabaseName);
                 if (localcon == null || localcon.Length < 20)
                 {
                     ConnectionExist = false;
@@ -332,9 +332,9 @@ namespace GSTDALC
                        + ";Password=" + Password + ";";
             if (ConnectionStringExists(DatabaseName))
             {
-                SqlConnection OLEDBConnection = new SqlConnection(con);
-                OLEDBConnection.Open();
-                OLEDBConnection.Close();
+                SqlConnection testConnection = new SqlConnection(con);
+                testConnection.Open();
+                testConnection.Close();
                 connectionStrings.Clear();
             }
 
@@ -363,7 +363,7 @@ namespace GSTDALC
             }
             return createConnection;
         }
-        string CreateSQLConnectionLocal(string DatabaseName)
+        string FindConnectionString(string DatabaseName)
         {
             foreach (System.Collections.DictionaryEntry de in connectionStrings)
             {
@@ -905,8 +905,8 @@ namespace GSTDALC
         {
             len = 0;
             BinaryFormatter bf = new BinaryFormatter();
-            BZip2.WebBinaryZipInStream StreamOutZip = new BZip2.WebBinaryZipInStream(new MemoryStream(bytDs));
-            return (DataSet)bf.Deserialize(StreamOutZip);
+            BZip2.WebBinaryZipInStream zipIn = new BZip2.WebBinaryZipInStream(new MemoryStream(bytDs));
+            return (DataSet)bf.Deserialize(zipIn);
         }
 
         public static byte[] GetArrListByte(ArrayList arrList)
@@ -923,8 +923,8 @@ namespace GSTDALC
         public static ArrayList GetByteArrList(byte[] bData)
         {
             BinaryFormatter bf = new BinaryFormatter();
-            BZip2.WebBinaryZipInStream StreamOutZip = new BZip2.WebBinaryZipInStream(new MemoryStream(bData));
-            return (ArrayList)bf.Deserialize(StreamOutZip);
+            BZip2.WebBinaryZipInStream zipIn = new BZip2.WebBinaryZipInStream(new MemoryStream(bData));
+            return (ArrayList)bf.Deserialize(zipIn);
         }
     }
 }
