@@ -1349,7 +1349,7 @@ namespace GSTDALC
                         Clib.set_cmd_type(mysqlcmd, CommandType.Text);
                         // The statement text is used exactly as given, with no parameters, so
                         // callers must build it fully.
-                        Clib.cmd_get_query(mysqlcmd, Query);
+                        Clib.SetCommandText(mysqlcmd, Query);
                         if (mysqlcon.ExecuteNonQuery(mysqlcmd) > 0)
                         {
                             webex.WSet(92);
@@ -1383,7 +1383,7 @@ namespace GSTDALC
                     {
                         cmd = new SqlCommand();
                         Clib.set_cmd_type(cmd, CommandType.Text);
-                        Clib.cmd_get_query(cmd, Query);
+                        Clib.SetCommandText(cmd, Query);
                         // Zero affected rows returns false and leaves the flag unchanged.
                         if (con.ExecuteNonQuery(cmd) > 0)
                         {
@@ -1432,7 +1432,7 @@ namespace GSTDALC
                             {
                                 mysqlcmd = new MySqlCommand();
                                 Clib.set_cmd_type(mysqlcmd, CommandType.Text);
-                                Clib.cmd_get_query(mysqlcmd, Query);
+                                Clib.SetCommandText(mysqlcmd, Query);
                                 // The loop does not stop on a statement that affects zero rows.
                                 // Later statements still run.
                                 if (mysqlcon.ExecuteNonQuery(mysqlcmd) > 0)
@@ -1487,7 +1487,7 @@ namespace GSTDALC
                             {
                                 cmd = new SqlCommand();
                                 Clib.set_cmd_type(cmd, CommandType.Text);
-                                Clib.cmd_get_query(cmd, Query);
+                                Clib.SetCommandText(cmd, Query);
                                 // The SQL Server branch follows the same last-statement rule as
                                 // the MySQL branch.
                                 if (con.ExecuteNonQuery(cmd) > 0)
@@ -1628,9 +1628,9 @@ namespace GSTDALC
                     {
                         mysqlcmd = new MySqlCommand();
                         Clib.set_cmd_type(mysqlcmd, CommandType.Text);
-                        // The dictionary is passed whole to Clib.SqlExecSeqQueryObject, which
+                        // The dictionary is passed whole to Clib.GetNamedQueriesDataSet, which
                         // returns the DataSet for this branch.
-                        result = Clib.SqlExecSeqQueryObject(mysqlcon, mysqlcmd, lstQuery);
+                        result = Clib.GetNamedQueriesDataSet(mysqlcon, mysqlcmd, lstQuery);
                     }
                 }
                 catch (Exception e)
@@ -1699,7 +1699,7 @@ namespace GSTDALC
                         Clib.set_cmd_type(mysqlcmd, CommandType.StoredProcedure);
                         // With CommandType.StoredProcedure, the command text must be the procedure
                         // name alone.
-                        Clib.cmd_get_query(mysqlcmd, ProcName);
+                        Clib.SetCommandText(mysqlcmd, ProcName);
                         result = mysqlcon.GetDataSet(mysqlcmd);
 
 
@@ -1730,7 +1730,7 @@ namespace GSTDALC
                     {
                         cmd = new SqlCommand();
                         Clib.set_cmd_type(cmd, CommandType.StoredProcedure);
-                        Clib.cmd_get_query(cmd, ProcName);
+                        Clib.SetCommandText(cmd, ProcName);
                         result = con.GetDataSet(cmd);
                         webex.WSet(92);
                     }
@@ -2092,7 +2092,7 @@ namespace GSTDALC
                     {
                         mysqlcmd = new MySqlCommand();
                         Clib.set_cmd_type(mysqlcmd, CommandType.Text);
-                        Clib.cmd_get_query(mysqlcmd, Query);
+                        Clib.SetCommandText(mysqlcmd, Query);
                         // An update that matches rows but changes nothing may report zero affected
                         // rows, depending on the server's affected-rows setting.
                         if (mysqlcon.ExecuteNonQuery(mysqlcmd) > 0)
@@ -2126,7 +2126,7 @@ namespace GSTDALC
                     {
                         cmd = new SqlCommand();
                         Clib.set_cmd_type(cmd, CommandType.Text);
-                        Clib.cmd_get_query(cmd, Query);
+                        Clib.SetCommandText(cmd, Query);
                         // The SQL Server branch uses the same affected-row rule.
                         if (con.ExecuteNonQuery(cmd) > 0)
                         {

@@ -19,7 +19,7 @@ namespace GST_Old.GSTApplication
             command.CommandType = type;
         }
 
-        public static void cmd_get_query(DbCommand command, string query)
+        public static void SetCommandText(DbCommand command, string query)
         {
             command.CommandText = query;
         }
@@ -51,7 +51,7 @@ namespace GST_Old.GSTApplication
             return connection.GetDataSet(command, queries, tableNames);
         }
 
-        public static DataSet SqlExecSeqQueryObject(clsMySQLDatabaseUtil connection, MySqlCommand command, Dictionary<string, string> queries)
+        public static DataSet GetNamedQueriesDataSet(clsMySQLDatabaseUtil connection, MySqlCommand command, Dictionary<string, string> queries)
         {
             return connection.GetDataSet(command, queries);
         }
