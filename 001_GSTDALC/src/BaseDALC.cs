@@ -335,7 +335,7 @@ namespace GSTDALC
             {
                 MasterId = objEntity.MasterRef;
             }
-            else if (MySqlDatabaseSetup.BuildModifyCommand(objEntity, ref mysqlcmd))
+            else if (MySqlEntityCommandBuilder.BuildModifyCommand(objEntity, ref mysqlcmd))
             {
                 // Only the out value is used. The boolean from represent_long is ignored, and a
                 // failed parse shows up as MasterId staying 0.
@@ -466,7 +466,7 @@ namespace GSTDALC
                                     // If the builder returns false, that master and its details
                                     // are skipped silently, and the flag keeps the value from the
                                     // previous master.
-                                    if (MySqlDatabaseSetup.BuildModifyCommand(objChild, ref mysqlcmd))
+                                    if (MySqlEntityCommandBuilder.BuildModifyCommand(objChild, ref mysqlcmd))
                                     {
                                         // Only the out value is used. A null, non-numeric or zero
                                         // scalar leaves MasterId at 0 and fails the batch.
@@ -485,7 +485,7 @@ namespace GSTDALC
                                                 // created.
                                                 child.MasterRef = MasterId;
                                                 mysqlcmd = new MySqlCommand();
-                                                if (MySqlDatabaseSetup.BuildModifyCommand(child, ref mysqlcmd))
+                                                if (MySqlEntityCommandBuilder.BuildModifyCommand(child, ref mysqlcmd))
                                                 {
                                                     bool RowCount1 = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
 
@@ -692,7 +692,7 @@ namespace GSTDALC
                                 if (objChild != null)
                                 {
                                     mysqlcmd = new MySqlCommand();
-                                    if (MySqlDatabaseSetup.BuildModifyCommand(objChild, ref mysqlcmd))
+                                    if (MySqlEntityCommandBuilder.BuildModifyCommand(objChild, ref mysqlcmd))
                                     {
                                         // Only the out value is used. A zero id aborts the batch.
                                         bool RowCount = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
@@ -707,7 +707,7 @@ namespace GSTDALC
                                                 // built.
                                                 child.MasterRef = MasterId;
                                                 mysqlcmd = new MySqlCommand();
-                                                if (MySqlDatabaseSetup.BuildModifyCommand(child, ref mysqlcmd))
+                                                if (MySqlEntityCommandBuilder.BuildModifyCommand(child, ref mysqlcmd))
                                                 {
                                                     bool RowCount1 = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
 
@@ -910,7 +910,7 @@ namespace GSTDALC
                                     // BuildSaveCommand builds the master's command on MySQL. If it
                                     // returns false, the master is skipped and the flag keeps its
                                     // previous value.
-                                    if (MySqlDatabaseSetup.BuildSaveCommand(objChild, ref mysqlcmd))
+                                    if (MySqlEntityCommandBuilder.BuildSaveCommand(objChild, ref mysqlcmd))
                                     {
                                         // Only the out value is used. A zero id aborts the batch.
                                         bool RowCount = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
@@ -925,7 +925,7 @@ namespace GSTDALC
                                                 // command is built.
                                                 child.MasterRef = MasterId;
                                                 mysqlcmd = new MySqlCommand();
-                                                if (MySqlDatabaseSetup.BuildSaveCommand(child, ref mysqlcmd))
+                                                if (MySqlEntityCommandBuilder.BuildSaveCommand(child, ref mysqlcmd))
                                                 {
                                                     bool RowCount1 = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
 
@@ -1127,7 +1127,7 @@ namespace GSTDALC
                                 if (objParentBase != null)
                                 {
                                     mysqlcmd = new MySqlCommand();
-                                    if (MySqlDatabaseSetup.BuildRemoveCommand(objParentBase, ref mysqlcmd))
+                                    if (MySqlEntityCommandBuilder.BuildRemoveCommand(objParentBase, ref mysqlcmd))
                                     {
                                         // The affected-row count is the only success test for the
                                         // master. A master that is already gone therefore fails
@@ -1152,7 +1152,7 @@ namespace GSTDALC
                                                     mysqlcmd = new MySqlCommand();
                                                     // Detail removal is built from the master id and not
                                                     // from each detail's own key.
-                                                    if (MySqlDatabaseSetup.BuildCommandWithId(child, ref mysqlcmd, MasterId))
+                                                    if (MySqlEntityCommandBuilder.BuildCommandWithId(child, ref mysqlcmd, MasterId))
                                                     {
                                                         // The detail count is not checked. Removing zero
                                                         // detail rows is accepted, and only an exception
@@ -1861,7 +1861,7 @@ namespace GSTDALC
                                 if (objChild != null)
                                 {
                                     mysqlcmd = new MySqlCommand();
-                                    if (MySqlDatabaseSetup.BuildRecordCommand(objChild, ref mysqlcmd))
+                                    if (MySqlEntityCommandBuilder.BuildRecordCommand(objChild, ref mysqlcmd))
                                     {
                                         // Only the out value is used. A zero or unparsable master
                                         // id aborts the batch.
@@ -1875,7 +1875,7 @@ namespace GSTDALC
                                             {
 
                                                 mysqlcmd = new MySqlCommand();
-                                                if (MySqlDatabaseSetup.BuildRecordCommand(child, ref mysqlcmd))
+                                                if (MySqlEntityCommandBuilder.BuildRecordCommand(child, ref mysqlcmd))
                                                 {
                                                     bool RowCount1 = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
 

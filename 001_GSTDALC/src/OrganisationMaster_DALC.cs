@@ -54,7 +54,7 @@ namespace GSTDALC
                             {
                                 mysqlcmd = new MySqlCommand();
 
-                                if (MySqlDatabaseSetup.BuildSaveCommand(objParentEntity, ref mysqlcmd))
+                                if (MySqlEntityCommandBuilder.BuildSaveCommand(objParentEntity, ref mysqlcmd))
                                 {
                                     // The execution result is parsed into newParentId, which
                                     // is used as the new parent's key for children and as the ID
@@ -78,7 +78,7 @@ namespace GSTDALC
 
                                             mysqlcmd = new MySqlCommand();
 
-                                            if (MySqlDatabaseSetup.BuildSaveCommand(objChildRecords, ref mysqlcmd))
+                                            if (MySqlEntityCommandBuilder.BuildSaveCommand(objChildRecords, ref mysqlcmd))
                                             {
                                                 Int64 childRowsAffected;
                                                 Int64.TryParse(Convert.ToString(clsMySQLDatabaseUtil.ExecMySqlCommand(mysqlcon, mysqlcmd, "ExecuteNonQuery")), out childRowsAffected);

@@ -15,9 +15,9 @@ namespace GSTDALC
     /// caller's command partly filled in that case.
     /// </summary>
     [Serializable]
-    internal sealed class MySqlDatabaseSetup
+    internal sealed class MySqlEntityCommandBuilder
     {
-        public MySqlDatabaseSetup()
+        public MySqlEntityCommandBuilder()
         {
         }
 
