@@ -57,15 +57,15 @@ namespace GSTDALC
         /// Runs a procedure that takes no arguments, so the delete is not narrowed to any record by
         /// this code.
         /// </summary>
-        public bool DeleteSaleRegister(ref BrasatiaException.BrasatiaException webexception)
+        public bool DeleteAllAdvances(ref BrasatiaException.BrasatiaException webexception)
         {
             bool isSuccess = false;
-            string whereQuery = "";
+            string procedureName = "";
             try
             {
-                whereQuery = "[SP_DeleteAdvance]";
+                procedureName = "[SP_DeleteAdvance]";
 
-                isSuccess = base.ExecuteProcedure(whereQuery, ref webexception);
+                isSuccess = base.ExecuteProcedure(procedureName, ref webexception);
 
                 webex.funname = Global.FILE_FUNCTION_SUCC;
 

@@ -54,15 +54,15 @@ namespace GSTDALC
         /// <summary>
         /// Runs SP_DeleteAdvanceR2 without any argument that would narrow it to one record.
         /// </summary>
-        public bool DeleteSaleRegister(ref BrasatiaException.BrasatiaException webexception)
+        public bool DeleteAllAdvancesR2(ref BrasatiaException.BrasatiaException webexception)
         {
             bool isSuccess = false;
-            string whereQuery = "";
+            string procedureName = "";
             try
             {
-                whereQuery = "[SP_DeleteAdvanceR2]";
+                procedureName = "[SP_DeleteAdvanceR2]";
 
-                isSuccess = base.ExecuteProcedure(whereQuery, ref webexception);
+                isSuccess = base.ExecuteProcedure(procedureName, ref webexception);
 
                 webex.funname = Global.FILE_FUNCTION_SUCC;
             }

@@ -548,7 +548,7 @@ namespace GSTDALC
         public bool GST_AdvanceTaxImp_DALC_DeleteAdvanceTaxRegister(ref BrasatiaException.BrasatiaException webexception)
         {
             GST_AdvanceTaxImp_DALC _AdvanceTaxImp_DALC_Delete = new GST_AdvanceTaxImp_DALC();
-            return _AdvanceTaxImp_DALC_Delete.DeleteSaleRegister(ref webexception);
+            return _AdvanceTaxImp_DALC_Delete.DeleteAllAdvances(ref webexception);
         }
         public DataSet DALC_GetAdvanceTaxImpInvoiceData(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
@@ -677,7 +677,7 @@ namespace GSTDALC
         public bool GST_AdvanceTaxR2_DALC_DeleteAdvanceTaxRegister(ref BrasatiaException.BrasatiaException webexception)
         {
             GST_AdvanceTaxR2_DALC _AdvanceTaxR2_DALC_Delete = new GST_AdvanceTaxR2_DALC();
-            return _AdvanceTaxR2_DALC_Delete.DeleteSaleRegister(ref webexception);
+            return _AdvanceTaxR2_DALC_Delete.DeleteAllAdvancesR2(ref webexception);
         }
         public DataSet DALC_GetAdvanceTaxR2InvoiceData(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
