@@ -26,17 +26,17 @@ namespace GSTDALC
         /// Empties both amendment tables for every taxpayer at once; the returned flag is whatever
         /// Delete reports, or false when an exception is caught.
         /// </summary>
-        public bool DebitCreditRegisterMaster1A(ref BrasatiaException.BrasatiaException webexception)
+        public bool DeleteAllNotes1A(ref BrasatiaException.BrasatiaException webexception)
         {
             bool Success = true;
-            string sqlTableCreation = "";
+            string deleteStatements = "";
             try
             {
                 // Two statements go in one command string, so they only run if the connection
                 // accepts multiple statements per command.
-                sqlTableCreation = "Delete from gst_debitcreditnotemaster1A; Delete from gst_debitcreditnotedetails1A";
+                deleteStatements = "Delete from gst_debitcreditnotemaster1A; Delete from gst_debitcreditnotedetails1A";
                 
-                Success = Delete(sqlTableCreation, ref webexception);
+                Success = Delete(deleteStatements, ref webexception);
                 webex.Message = "Success";
             }
             catch (Exception ex)

@@ -31,7 +31,7 @@ namespace GSTDALC
             }
             return lstSaleRegisterMaster;
         }
-        public bool DebitCreditRegisterMaster(ref BrasatiaException.BrasatiaException webexception)
+        public bool DeleteAllNotes(ref BrasatiaException.BrasatiaException webexception)
         {
             bool bStatus = true;
             string sQuery = "";

@@ -420,7 +420,7 @@ namespace GSTDALC
         public bool CreditDebitRegisterMaster_DALC_DeleteCreditDebitRegisterMaster(ref BrasatiaException.BrasatiaException webexception)
         {
             GST_DebitCreditRegisterMaster_DALC _CreditDebitMaster_DALC_Delete = new GST_DebitCreditRegisterMaster_DALC();
-            return _CreditDebitMaster_DALC_Delete.DebitCreditRegisterMaster(ref webexception);
+            return _CreditDebitMaster_DALC_Delete.DeleteAllNotes(ref webexception);
         }
         public DataSet DALC_GetDrCrData(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
@@ -491,7 +491,7 @@ namespace GSTDALC
         public bool CrDbPurchase_DALC_DeleteCrDbNote(ref BrasatiaException.BrasatiaException webexception)
         {
             GST_DbCrPurchase_DALC _CrDbPurchase_DALC_Delete = new GST_DbCrPurchase_DALC();
-            return _CrDbPurchase_DALC_Delete.DebitCreditRegisterMaster(ref webexception);
+            return _CrDbPurchase_DALC_Delete.DeleteAllNotes(ref webexception);
         }
         public DataSet DALC_GetPurchaseDrCrData(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
@@ -1074,7 +1074,7 @@ namespace GSTDALC
         public bool DALC_DeleteCreditDebitRegisterMaster1A(ref BrasatiaException.BrasatiaException webexception)
         {
             GSTR1A_DebitCreditRegisterMaster_DALC _CreditDebitMaster_DALC = new GSTR1A_DebitCreditRegisterMaster_DALC();
-            return _CreditDebitMaster_DALC.DebitCreditRegisterMaster1A(ref webexception);
+            return _CreditDebitMaster_DALC.DeleteAllNotes1A(ref webexception);
         }
         public DataSet DALC_GetDrCrData1A(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
