@@ -2056,17 +2056,17 @@ namespace GSTDALC
         public bool deletegst_3bdetailsofinterstatesupofunper(int Fyear, int Month, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
             GST_3B_DALC _DeleteGST3B = new GST_3B_DALC();
-            return _DeleteGST3B.deletedata(Fyear, Month, StateCode, GSTAsseessId, GSTPremiseId, ref webexception, PSConstants.DATABASEPATH_gst_3bdetailsofinterstatesupofunper);
+            return _DeleteGST3B.deletedata(Fyear, Month, StateCode, GSTAsseessId, GSTPremiseId, ref webexception, PSConstants.DeleteProc_gst_3bdetailsofinterstatesupofunper);
         }
         public bool deletegst_3bdetailsofinterstatesupofcompo(int Fyear, int Month, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
             GST_3B_DALC _DeleteGST3B = new GST_3B_DALC();
-            return _DeleteGST3B.deletedata(Fyear, Month, StateCode, GSTAsseessId, GSTPremiseId, ref webexception, PSConstants.DATABASEPATH_gst_3bdetailsofinterstatesupofcompo);
+            return _DeleteGST3B.deletedata(Fyear, Month, StateCode, GSTAsseessId, GSTPremiseId, ref webexception, PSConstants.DeleteProc_gst_3bdetailsofinterstatesupofcompo);
         }
         public bool deletegst_3bdetailsofinterstatesupofuinholder(int Fyear, int Month, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
             GST_3B_DALC _DeleteGST3B = new GST_3B_DALC();
-            return _DeleteGST3B.deletedata(Fyear, Month, StateCode, GSTAsseessId, GSTPremiseId, ref webexception, PSConstants.DATABASEPATH_gst_3bdetailsofinterstatesupofuinholder);
+            return _DeleteGST3B.deletedata(Fyear, Month, StateCode, GSTAsseessId, GSTPremiseId, ref webexception, PSConstants.DeleteProc_gst_3bdetailsofinterstatesupofuinholder);
         }
 
         public bool Insertgst_3beligibleitc(int Fyear, int Month, string ProcName, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception, decimal a1_itax, decimal a1_ctax, decimal a1_stax, decimal a1_cess, decimal a2_itax, decimal a2_ctax, decimal a2_stax, decimal a2_cess, decimal a3_itax, decimal a3_ctax, decimal a3_stax, decimal a3_cess, decimal a4_itax, decimal a4_ctax, decimal a4_stax, decimal a4_cess, decimal a5_itax, decimal a5_ctax, decimal a5_stax, decimal a5_cess, decimal b1_itax, decimal b1_ctax, decimal b1_stax, decimal b1_cess, decimal b2_itax, decimal b2_ctax, decimal b2_stax, decimal b2_cess, decimal c_itax, decimal c_ctax, decimal c_stax, decimal c_cess, decimal d1_itax, decimal d1_ctax, decimal d1_stax, decimal d1_cess, decimal d2_itax, decimal d2_ctax, decimal d2_stax, decimal d2_cess, string FlagC1, string FlagC2, string FlagC3, string FlagC4, string FlagC5, decimal FlagN1, decimal FlagN2, decimal FlagN3, decimal FlagN4, decimal FlagN5)

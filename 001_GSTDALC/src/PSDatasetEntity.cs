@@ -43,8 +43,8 @@ namespace GSTDALC
         public static string DATABASEPATH;
 
         /// <summary>The procedures that clear one 3B section of a period (db/registers.sql).</summary>
-        public const string DATABASEPATH_gst_3bdetailsofinterstatesupofunper = "Deletegst_3bdetailsofinterstatesupofunper",
-            DATABASEPATH_gst_3bdetailsofinterstatesupofcompo = "Deletegst_3bdetailsofinterstatesupofcompo",
-            DATABASEPATH_gst_3bdetailsofinterstatesupofuinholder = "Deletegst_3bdetailsofinterstatesupofuinholder";
+        public const string DeleteProc_gst_3bdetailsofinterstatesupofunper = "Deletegst_3bdetailsofinterstatesupofunper",
+            DeleteProc_gst_3bdetailsofinterstatesupofcompo = "Deletegst_3bdetailsofinterstatesupofcompo",
+            DeleteProc_gst_3bdetailsofinterstatesupofuinholder = "Deletegst_3bdetailsofinterstatesupofuinholder";
     }
 }
