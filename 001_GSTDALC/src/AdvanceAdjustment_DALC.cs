@@ -63,14 +63,14 @@ namespace Tax.Business.App_Code.DALC
 namespace GSTDALC
 {
     /// <summary>The adjustments of advances paid (GSTR-2) against purchases.</summary>
-    public static class Advanceadjdtment_DALC_GetData
+    public static class AdvanceAdjustmentR2_DALC_GetData
     {
         public static DataSet GetDataGST_AdvanceAdjustmentList(int Fyear, int MonthId, double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
             return AdvanceAdjustmentRows.OfPeriod("gst_advanceadjustmentmasterr2", "", ref webexception, Fyear, MonthId, Assesseeid, PremiseId);
         }
 
-        public static DataSet GetDatagst_advanceadjdtmentById(double prmgst_advanceadjustmentId, int Fyear, int MonthId, double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
+        public static DataSet GetDatagst_advanceadjustmentr2ById(double prmgst_advanceadjustmentId, int Fyear, int MonthId, double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
             return AdvanceAdjustmentRows.WithLines("gst_advanceadjustmentmasterr2", "gst_advanceadjustmentr2", prmgst_advanceadjustmentId, ref webexception);
         }

@@ -707,20 +707,20 @@ namespace GSTDALC
         public DataSet GST_AdvanceAdjustmentR2_DALC_GetDataGST_AdvanceAdjustmentList(int Fyear, int MonthId, double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
             DataSet ObjDataSet = new DataSet();
-            return Advanceadjdtment_DALC_GetData.GetDataGST_AdvanceAdjustmentList(Fyear, MonthId, Assesseeid, PremiseId, ref webexception);
+            return AdvanceAdjustmentR2_DALC_GetData.GetDataGST_AdvanceAdjustmentList(Fyear, MonthId, Assesseeid, PremiseId, ref webexception);
         }
         public DataSet gst_advanceadjustmentR2_DALC_GetDatagst_advanceadjustmentById(double prmgst_advanceadjustmentId, int Fyear, int MonthId, double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
             DataSet ObjDataSet = new DataSet();
-            return Advanceadjdtment_DALC_GetData.GetDatagst_advanceadjdtmentById(prmgst_advanceadjustmentId, Fyear, MonthId, Assesseeid, PremiseId, ref webexception);
+            return AdvanceAdjustmentR2_DALC_GetData.GetDatagst_advanceadjustmentr2ById(prmgst_advanceadjustmentId, Fyear, MonthId, Assesseeid, PremiseId, ref webexception);
         }
         public DataSet GST_AdvanceAdjustmentR2_DALC_GetDataSaleRegister(int Fyear, int MonthId, double Assesseeid, double PremiseId, double PartyMasterId, ref BrasatiaException.BrasatiaException webexception)
         {
-            return Advanceadjdtment_DALC_GetData.GetDataPurchaseRegister(Fyear, MonthId, Assesseeid, PremiseId, PartyMasterId, ref webexception);
+            return AdvanceAdjustmentR2_DALC_GetData.GetDataPurchaseRegister(Fyear, MonthId, Assesseeid, PremiseId, PartyMasterId, ref webexception);
         }
         public DataSet GST_AdvanceAdjustmentR2_DALC_GetDataAdvanceTaxAdjustment(int Fyear, int MonthId, double Assesseeid, double PremiseId, double PartyMasterId, ref BrasatiaException.BrasatiaException webexception)
         {
-            return Advanceadjdtment_DALC_GetData.GetDataAdvanceTaxAdjustment(Fyear, MonthId, Assesseeid, PremiseId, PartyMasterId, ref webexception);
+            return AdvanceAdjustmentR2_DALC_GetData.GetDataAdvanceTaxAdjustment(Fyear, MonthId, Assesseeid, PremiseId, PartyMasterId, ref webexception);
         }
         public bool GST_AdvanceAdjustmentR2_DALC_UpdateAdjustment(byte[] bData, ref BrasatiaException.BrasatiaException webexception)
         {
@@ -729,7 +729,7 @@ namespace GSTDALC
         }
         public DataSet GST_AdvanceAdjustmentR2_DALC_GetDataPurchaseRegisterByPartyList(int Fyear, int MonthId, double Assesseeid, double PremiseId, string PartyIdList, int FormType, ref BrasatiaException.BrasatiaException webexception)
         {
-            return Advanceadjdtment_DALC_GetData.GetDataPurchaseRegisterByPartyList(Fyear, MonthId, Assesseeid, PremiseId, PartyIdList, FormType, ref webexception);
+            return AdvanceAdjustmentR2_DALC_GetData.GetDataPurchaseRegisterByPartyList(Fyear, MonthId, Assesseeid, PremiseId, PartyIdList, FormType, ref webexception);
         }
 
         //TDs Details
