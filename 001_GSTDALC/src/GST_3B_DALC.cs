@@ -178,7 +178,7 @@ namespace GSTDALC
         /// integrated, central, state and cess amounts, in that order. The five text and five
         /// numeric flags are extra slots passed through to the procedure unchanged.
         /// </summary>
-        public bool Insertgst_3boutsuptoreverse(int Fyear, int Month, string ProcName, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception, decimal a_totaltaxval, decimal a_inttax, decimal a_centax, decimal a_statetax, decimal a_cess, decimal b_totaltaxval, decimal b_inttax, decimal b_centax, decimal b_statetax, decimal b_cess, decimal c_totaltaxval, decimal c_inttax, decimal c_centax, decimal c_statetax, decimal c_cess, decimal d_totaltaxval, decimal d_inttax, decimal ad_centax, decimal d_statetax, decimal d_cess, decimal e_totaltaxval, decimal e_inttax, decimal e_centax, decimal e_statetax, decimal e_cess, string FlagC1, string FlagC2, string FlagC3, string FlagC4, string FlagC5, decimal FlagN1, decimal FlagN2, decimal FlagN3, decimal FlagN4, decimal FlagN5)
+        public bool Insertgst_3boutsuptoreverse(int Fyear, int Month, string ProcName, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception, decimal a_totaltaxval, decimal a_inttax, decimal a_centax, decimal a_statetax, decimal a_cess, decimal b_totaltaxval, decimal b_inttax, decimal b_centax, decimal b_statetax, decimal b_cess, decimal c_totaltaxval, decimal c_inttax, decimal c_centax, decimal c_statetax, decimal c_cess, decimal d_totaltaxval, decimal d_inttax, decimal d_centax, decimal d_statetax, decimal d_cess, decimal e_totaltaxval, decimal e_inttax, decimal e_centax, decimal e_statetax, decimal e_cess, string FlagC1, string FlagC2, string FlagC3, string FlagC4, string FlagC5, decimal FlagN1, decimal FlagN2, decimal FlagN3, decimal FlagN4, decimal FlagN5)
         {
             // Starts true and is replaced only by the helper's result, so a path that never calls
             // the helper reports success.
@@ -214,8 +214,8 @@ namespace GSTDALC
                     MyDALCHelper.AddDecParamToMySqlPrmtrLst(ref paramlist, "pi_c_cess", c_cess);
                     MyDALCHelper.AddDecParamToMySqlPrmtrLst(ref paramlist, "pi_d_totaltaxval", d_totaltaxval);
                     MyDALCHelper.AddDecParamToMySqlPrmtrLst(ref paramlist, "pi_d_inttax", d_inttax);
-                    // The d-row central tax value is taken from the ad_centax argument.
-                    MyDALCHelper.AddDecParamToMySqlPrmtrLst(ref paramlist, "pi_d_centax", ad_centax);
+                    // The d-row central tax value is taken from the d_centax argument.
+                    MyDALCHelper.AddDecParamToMySqlPrmtrLst(ref paramlist, "pi_d_centax", d_centax);
                     MyDALCHelper.AddDecParamToMySqlPrmtrLst(ref paramlist, "pi_d_statetax", d_statetax);
                     MyDALCHelper.AddDecParamToMySqlPrmtrLst(ref paramlist, "pi_d_cess", d_cess);
                     MyDALCHelper.AddDecParamToMySqlPrmtrLst(ref paramlist, "pi_e_totaltaxval", e_totaltaxval);
