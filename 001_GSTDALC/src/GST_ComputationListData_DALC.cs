@@ -23,7 +23,7 @@ namespace GSTDALC
         {
             DataSet ds = utilityobject.GetDataSet();
             // The enum's integer value is compared with Itc_Flag in the where clause.
-            int TaxRegularDealer = (int)_DealerType;
+            int dealerTypeFlag = (int)_DealerType;
             string fromDate = COLib.Utility.GetFromDate(Fyear, MonthId);
             LstQuery = objDALCQuery.GetObject();
             try
@@ -34,7 +34,7 @@ namespace GSTDALC
                     " m_gst_company_uidmapping ON m_gst_tax_register.UidMappingId = m_gst_company_uidmapping.Uidmappingid " +
                     " WHERE m_gst_tax_register.delflag = 'N' AND AssesseeId = " + AssesseeId + " and PremiseId =  " + PremiseId +
                     " AND m_gst_tax_register.FiscalYear =  " + Fyear + " AND m_gst_tax_register.TaxPeriod <= " + MonthId +
-                    " and  m_gst_tax_register.Itc_Flag =" + TaxRegularDealer;
+                    " and  m_gst_tax_register.Itc_Flag =" + dealerTypeFlag;
 
                 ds = PerformDataOperation(LstQuery, ref webexception);
                 Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);

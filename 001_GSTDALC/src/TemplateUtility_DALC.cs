@@ -25,7 +25,7 @@ namespace GSTDALC
         #endregion
         public DataSet GetGlobalData(ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet DSDateyear = new DataSet();
+            DataSet result = new DataSet();
 
             con = new clsOledbDatabaseUtil(GSTApplicatationClass.Accessdbcomp);
             OleDbCommand cmd = new OleDbCommand();
@@ -78,7 +78,7 @@ namespace GSTDALC
 
                     // Queries and table names are paired by position, so both lists must be added
                     // to in the same order.
-                    DSDateyear = con.GetDataSet(cmd, arrSQLQuery, arrSQLTable);
+                    result = con.GetDataSet(cmd, arrSQLQuery, arrSQLTable);
                 }
             }
             catch (Exception e)
@@ -94,11 +94,11 @@ namespace GSTDALC
                 con.Close();
                 con = null;
             }
-            return DSDateyear;
+            return result;
         }
         public DataSet GetComputationStructure(DealerType DType, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet DSDateyear = new DataSet();
+            DataSet result = new DataSet();
 
             con = new clsOledbDatabaseUtil(GSTApplicatationClass.Accessdbcomp);
             OleDbCommand cmd = new OleDbCommand();
@@ -120,7 +120,7 @@ namespace GSTDALC
                     // not know which source table was read.
                     arrSQLTable.Add("Computaion");
 
-                    DSDateyear = con.GetDataSet(cmd, arrSQLQuery, arrSQLTable);
+                    result = con.GetDataSet(cmd, arrSQLQuery, arrSQLTable);
                 }
             }
             catch (Exception e)
@@ -132,12 +132,12 @@ namespace GSTDALC
                 con.Close();
                 con = null;
             }
-            return DSDateyear;
+            return result;
         }
 
         public DataSet GetDashBoardComputationStructure(ReturnType objReturn, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet DSDateyear = new DataSet();
+            DataSet result = new DataSet();
 
             con = new clsOledbDatabaseUtil(GSTApplicatationClass.Accessdbcomp);
             OleDbCommand cmd = new OleDbCommand();
@@ -154,7 +154,7 @@ namespace GSTDALC
 
                     arrSQLTable.Add("Computation");
 
-                    DSDateyear = con.GetDataSet(cmd, arrSQLQuery, arrSQLTable);
+                    result = con.GetDataSet(cmd, arrSQLQuery, arrSQLTable);
                 }
             }
             catch (Exception e)
@@ -166,12 +166,12 @@ namespace GSTDALC
                 con.Close();
                 con = null;
             }
-            return DSDateyear;
+            return result;
         }
 
         public DataSet GetReturnType(ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet DSDateyear = new DataSet();
+            DataSet result = new DataSet();
 
             con = new clsOledbDatabaseUtil(GSTApplicatationClass.Accessdbcomp);
             OleDbCommand cmd = new OleDbCommand();
@@ -187,7 +187,7 @@ namespace GSTDALC
                     
                     arrSQLTable.Add("ReturnType");
 
-                    DSDateyear = con.GetDataSet(cmd, arrSQLQuery, arrSQLTable);
+                    result = con.GetDataSet(cmd, arrSQLQuery, arrSQLTable);
                 }
             }
             catch (Exception e)
@@ -199,12 +199,12 @@ namespace GSTDALC
                 con.Close();
                 con = null;
             }
-            return DSDateyear;
+            return result;
         }
 
         public DataSet GetStateData(ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet DSDateyear = new DataSet();
+            DataSet result = new DataSet();
 
             con = new clsOledbDatabaseUtil(GSTApplicatationClass.Accessdbcomp);
             OleDbCommand cmd = new OleDbCommand();
@@ -218,7 +218,7 @@ namespace GSTDALC
                     arrSQLQuery.Add("Select Id, State, SCode,NSCode From StateMas");
                     arrSQLTable.Add("StateMas");
 
-                    DSDateyear = con.GetDataSet(cmd, arrSQLQuery, arrSQLTable);
+                    result = con.GetDataSet(cmd, arrSQLQuery, arrSQLTable);
                 }
             }
             catch (Exception e)
@@ -230,7 +230,7 @@ namespace GSTDALC
                 con.Close();
                 con = null;
             }
-            return DSDateyear;
+            return result;
         }
 
         /// <summary>The document types of a category (DocType).</summary>
