@@ -99,8 +99,8 @@ namespace GSTDALC
 
     public static class General
     {
-        public const string DEBUG_MESSAGE3 = "DALC: query completed";
-        public const string DEBUG_MESSAGE4 = "DALC: query failed";
+        public const string QUERY_COMPLETED = "DALC: query completed";
+        public const string QUERY_FAILED = "DALC: query failed";
 
         public static void AddDebugMessageList(WebtelException.WebtelException holder, string message)
         {

@@ -36,12 +36,12 @@ namespace GSTDALC
                 // Common.P_TYPR, so both names must stay understood by LoadData.
                 AddParameters.AddPara(ht, "P_TYPE", "BIND");
                 ds = LoadData(ht, ref webexception);                
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
 
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 // LoadData errors are logged to webexception first and then rethrown through
                 // BoException, so callers see both the debug entry and the exception.
                 BrasatiaException.BoException.Throw(webexception, exception);
@@ -64,11 +64,11 @@ namespace GSTDALC
                 // "BINDBYID12". A fractional Double would print as "12.5", so pass whole numbers.
                 AddParameters.AddPara(htById, "P_TYPE", "BINDBYID" + prmId);
                 ds = LoadData(htById, ref webexception);
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return ds;
@@ -86,11 +86,11 @@ namespace GSTDALC
             {
                 AddParameters.AddPara(htList, Common.P_TYPR, "BINDALLWITHASSIGNEE");
                 ds = LoadData(htList, ref webexception);
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return ds;
@@ -112,11 +112,11 @@ namespace GSTDALC
                 // are returned.
                 AddParameters.AddPara(htList, Common.P_TYPR, "GETALLWITHASSIGNEE" + AssesseeId + " AND IS_PRIMARY_GSTIN=1 ");
                 ds = LoadData(htList, ref webexception);
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return ds;
@@ -153,11 +153,11 @@ namespace GSTDALC
                         }
                     }
                 }
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return result;
@@ -195,11 +195,11 @@ namespace GSTDALC
                         }
                     }
                 }
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return result;
@@ -349,11 +349,11 @@ namespace GSTDALC
                 }
                 AddParameters.AddPara(htList, Common.P_TYPR, "BINDALLWITHASSIGNEE" + userCondition);
                 ds = LoadData(htList, ref webexception);
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return ds;
@@ -374,11 +374,11 @@ namespace GSTDALC
                 // becomes 'AB''C' after the key.
                 AddParameters.AddPara(ht, Common.P_TYPR, "GetPremiseDataByGSTIN" + Constants.SINGLE_INVERTED_COMMA + EscapeSqlValue(GSTIN) + Constants.SINGLE_INVERTED_COMMA);
                 ds = LoadData(ht, ref webexception);
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return ds;
@@ -398,11 +398,11 @@ namespace GSTDALC
                 // The vertical code is quoted and escaped the same way as the GSTIN lookups.
                 AddParameters.AddPara(ht, Common.P_TYPR, "GetPremiseDataByBusVirticalCode" + Constants.SINGLE_INVERTED_COMMA + EscapeSqlValue(BusVerticalCode) + Constants.SINGLE_INVERTED_COMMA);
                 ds = LoadData(ht, ref webexception);
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return ds;
@@ -429,7 +429,7 @@ namespace GSTDALC
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BoException.Throw(webexception, exception);
             }
             return result;
@@ -515,11 +515,11 @@ namespace GSTDALC
                         }
                     }
                 }
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return isUsed;
@@ -540,11 +540,11 @@ namespace GSTDALC
                 // Same quoting as GetPremiseDataByGSTIN, but it sends the API query key.
                 AddParameters.AddPara(ht, Common.P_TYPR, "GetPremiseData_ForAPI" + Constants.SINGLE_INVERTED_COMMA + EscapeSqlValue(GSTIN) + Constants.SINGLE_INVERTED_COMMA);
                 ds = LoadData(ht, ref webexception);
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return ds;

@@ -34,11 +34,11 @@ namespace GSTDALC
                 // accept that name.
                 AddParameters.AddPara(ht, "P_TYPE", "BIND");
                 ds = LoadData(ht, ref webexception);
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return ds;
@@ -59,11 +59,11 @@ namespace GSTDALC
                 // would print with a decimal point.
                 AddParameters.AddPara(htById, "P_TYPE", "BINDBYID" + prmId);
                 ds = LoadData(htById, ref webexception);
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return ds;
