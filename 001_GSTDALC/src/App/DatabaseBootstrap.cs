@@ -48,7 +48,7 @@ namespace GSTDALC
         /// Clears the SQL text only on the first call; later calls just keep the disposed flag set,
         /// so repeated Dispose calls are harmless.
         /// </summary>
-        internal void Dispose2(bool disposing)
+        internal void Dispose(bool disposing)
         {
             if (!this.disposedValue)
             {
@@ -60,7 +60,7 @@ namespace GSTDALC
 
         public void Dispose()
         {
-            this.Dispose2(true);
+            this.Dispose(true);
             // There is no finalizer here, so this call only keeps the usual dispose pattern.
             GC.SuppressFinalize(this);
         }
