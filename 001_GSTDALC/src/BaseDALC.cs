@@ -658,13 +658,13 @@ namespace GSTDALC
             return result;
         }
         #endregion
-        #region function InsertNew1
+        #region function InsertNewFromArrayList
         /// <summary>
         /// Same two-level save as InsertNew, but it takes an untyped ArrayList. Every element must
         /// be castable to EntityPChild and then to EntityBaseNew. Any other element throws inside
         /// the loop, sets flag 1 and causes a rollback.
         /// </summary>
-        public bool InsertNew1(System.Collections.ArrayList objEntity, ref BrasatiaException.BrasatiaException webexception)
+        public bool InsertNewFromArrayList(System.Collections.ArrayList objEntity, ref BrasatiaException.BrasatiaException webexception)
         {
 
             long MasterId, ChildId;
