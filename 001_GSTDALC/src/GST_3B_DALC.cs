@@ -34,7 +34,7 @@ namespace GSTDALC
             // AppDatabasetype picks the provider. 1 goes through the MySQL helper and 2 through
             // the SQL Server helper. Any other value runs neither, so the empty DataSet created
             // above is returned.
-            if ((int)AppDatabasetype == 1)
+            if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
             {
                 // The parameter names must match the procedure's declared parameter names exactly,
                 // prefix included, so renaming one here means renaming it in the procedure too.
@@ -46,7 +46,7 @@ namespace GSTDALC
                 param_list.Add(new MySqlParameter("pi_gstpremise_id", GSTPremiseId));
                 ds = BrasaTiaUtility.MyDALCHelper.ExecuteDataSet(this, ProcName, param_list, ref webexception);
             }
-            else if ((int)AppDatabasetype == 2)
+            else if (AppDatabasetype == GSTUtility.DatabaseType.mssql)
             {
                 // Same five keys and names as the MySQL branch, so one procedure name can be
                 // served by either backend as long as both procedures share the signature.
@@ -186,7 +186,7 @@ namespace GSTDALC
             try
             {
                 // Only the MySQL provider is handled in this and the following save methods.
-                if ((int)AppDatabasetype == 1)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     List<MySqlParameter> paramlist = new List<MySqlParameter>();
                     // Parameters are matched by name, but each one must still exist in the
@@ -259,7 +259,7 @@ namespace GSTDALC
             bool Result = true;
             try
             {
-                if ((int)AppDatabasetype == 1)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     List<MySqlParameter> paramlist = new List<MySqlParameter>();
                     MyDALCHelper.AddIntParamToMySqlPrmtrLst(ref paramlist, "pi_month", Month);
@@ -302,7 +302,7 @@ namespace GSTDALC
             bool Result = true;
             try
             {
-                if ((int)AppDatabasetype == 1)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     List<MySqlParameter> paramlist = new List<MySqlParameter>();
                     MyDALCHelper.AddIntParamToMySqlPrmtrLst(ref paramlist, "pi_month", Month);
@@ -342,7 +342,7 @@ namespace GSTDALC
             bool Result = true;
             try
             {
-                if ((int)AppDatabasetype == 1)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     List<MySqlParameter> paramlist = new List<MySqlParameter>();
                     MyDALCHelper.AddIntParamToMySqlPrmtrLst(ref paramlist, "pi_month", Month);
@@ -384,7 +384,7 @@ namespace GSTDALC
             bool Result = true;
             try
             {
-                if ((int)AppDatabasetype == 1)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     List<MySqlParameter> paramlist = new List<MySqlParameter>();
                     MyDALCHelper.AddIntParamToMySqlPrmtrLst(ref paramlist, "pi_month", Month);
@@ -465,7 +465,7 @@ namespace GSTDALC
             bool Result = true;
             try
             {
-                if ((int)AppDatabasetype == 1)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     List<MySqlParameter> paramlist = new List<MySqlParameter>();
                     MyDALCHelper.AddIntParamToMySqlPrmtrLst(ref paramlist, "pi_month", Month);
@@ -509,7 +509,7 @@ namespace GSTDALC
             bool Result = true;
             try
             {
-                if ((int)AppDatabasetype == 1)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     List<MySqlParameter> paramlist = new List<MySqlParameter>();
                     MyDALCHelper.AddIntParamToMySqlPrmtrLst(ref paramlist, "pi_month", Month);
@@ -587,7 +587,7 @@ namespace GSTDALC
             bool Result = true;
             try
             {
-                if ((int)AppDatabasetype == 1)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     List<MySqlParameter> paramlist = new List<MySqlParameter>();
                     MyDALCHelper.AddIntParamToMySqlPrmtrLst(ref paramlist, "pi_month", Month);
@@ -633,7 +633,7 @@ namespace GSTDALC
             bool Result = true;
             try
             {
-                if ((int)AppDatabasetype == 1)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     List<MySqlParameter> paramlist = new List<MySqlParameter>();
                     MyDALCHelper.AddIntParamToMySqlPrmtrLst(ref paramlist, "pi_month", Month);

@@ -29,7 +29,7 @@ namespace GSTDALC
             try
             {
                 /*****MySql*******/
-                if ((long)AppDatabasetype == (long)Constants.Appdatabase.MySQL)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     sqlParam = UTILITIES.Utility.CreateDictionary();
                     // Only imports that recorded at least one row (TotRecord > 0) are listed,
@@ -37,7 +37,7 @@ namespace GSTDALC
                     sqlParam.Add("Qry", "select GSTINFld,AssesseeIdFld,PremiseIdFld,UniqueSerialNumberMasterIDFld,Period,TallyYear,TransactionType,Type,PlaceOfSupply,PlaceOfSupplyCode,TotRecord,FileSheetName,UploadFilePath,UploadOriginalFile from GST_schGST_TallyImportSettingMas where AssesseeIdFld=" + AssesseeId + " and PremiseIdFld = " + PremiseId + " and TotRecord>0 order by Id DESC;");
                 }
                 /*****SqlServer*******/
-                if ((long)AppDatabasetype == (long)Constants.Appdatabase.SqlServer)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mssql)
                 {
                     // The SQL Server text is the same as the MySQL one, so a change to the query
                     // has to be made in both branches.

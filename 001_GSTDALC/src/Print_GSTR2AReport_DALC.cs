@@ -21,7 +21,7 @@ namespace GSTDALC
         public DataSet GetDataPrint_GSTR2AReport_GetDataSet_ByUSPName(int Fyear, int Month, string ProcName, string StateCode, ref BrasatiaException.BrasatiaException webexception)
         {
             DataSet ds = new DataSet();
-            if ((int)(AppDatabasetype) == 1)
+            if (AppDatabasetype == DatabaseType.mysql)
             {
                 List<MySqlParameter> objMySqlParmLst = new List<MySqlParameter>();
                 objMySqlParmLst.Add(new MySqlParameter("@Month", Month));
@@ -31,7 +31,7 @@ namespace GSTDALC
                 ds = BaseDAC.GetDataSet(this, ProcName, objMySqlParmLst, ref webexception);
             }
 
-            else if ((int)(AppDatabasetype) == 2)
+            else if (AppDatabasetype == DatabaseType.mssql)
             {
                 List<SqlParameter> objSqlParmLst = new List<SqlParameter>();
                 objSqlParmLst.Add(new SqlParameter("@Month", Month));
