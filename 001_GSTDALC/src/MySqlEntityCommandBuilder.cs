@@ -166,7 +166,7 @@ namespace GSTDALC
                     }
                 }
                 else
-                    if (argObject.PAction != 3)
+                    if (argObject.EAction != StateofEntity.Delete)
                     {
                         objQueryBuilder.Append(" update " + argObject.Tablename + " set ");
                         argObject.GetFirstChildColumn();
@@ -353,7 +353,7 @@ namespace GSTDALC
                     }
                 }
                 else
-                    if (argObject.PAction == 3)
+                    if (argObject.EAction == StateofEntity.Delete)
                     {
                         // Action 3 builds a delete from the StringTable prefix plus the table
                         // name, using the same ID clause as the updates.
@@ -448,7 +448,7 @@ namespace GSTDALC
 
                 if (argObject.PAction != 1)
                 {
-                    if (argObject.PAction == 3)
+                    if (argObject.EAction == StateofEntity.Delete)
                     {
                         objQueryBuilder.Append(StringTable.Get(149830) + argObject.Tablename);
 
