@@ -32,9 +32,7 @@ namespace GSTDALC
             ht = new Dictionary<string, string>();
             try
             {
-                // This call passes the literal key "P_TYPE" where the other lookups use
-                // Common.P_TYPR, so both names must stay understood by LoadData.
-                AddParameters.AddPara(ht, "P_TYPE", "BIND");
+                AddParameters.AddPara(ht, Common.P_TYPR, "BIND");
                 ds = LoadData(ht, ref webexception);                
                 General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
 
@@ -62,7 +60,7 @@ namespace GSTDALC
             {
                 // The id is appended straight onto the query key, e.g. prmId 12 gives
                 // "BINDBYID12". A fractional Double would print as "12.5", so pass whole numbers.
-                AddParameters.AddPara(htById, "P_TYPE", "BINDBYID" + prmId);
+                AddParameters.AddPara(htById, Common.P_TYPR, "BINDBYID" + prmId);
                 ds = LoadData(htById, ref webexception);
                 General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }

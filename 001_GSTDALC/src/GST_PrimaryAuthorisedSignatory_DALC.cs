@@ -30,9 +30,7 @@ namespace GSTDALC
             ht = new Dictionary<string, string>();
             try
             {
-                // This call uses the literal key "P_TYPE", not Common.P_TYPR, so LoadData must
-                // accept that name.
-                AddParameters.AddPara(ht, "P_TYPE", "BIND");
+                AddParameters.AddPara(ht, Common.P_TYPR, "BIND");
                 ds = LoadData(ht, ref webexception);
                 General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
@@ -57,7 +55,7 @@ namespace GSTDALC
             {
                 // The id is appended to the key, e.g. 3 gives "BINDBYID3". A fractional Double
                 // would print with a decimal point.
-                AddParameters.AddPara(htById, "P_TYPE", "BINDBYID" + prmId);
+                AddParameters.AddPara(htById, Common.P_TYPR, "BINDBYID" + prmId);
                 ds = LoadData(htById, ref webexception);
                 General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
