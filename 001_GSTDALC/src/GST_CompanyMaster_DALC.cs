@@ -201,17 +201,17 @@ namespace GSTDALC
 
                     // Each of the three checks also requires that the first table in the dataset
                     // has rows.
-                    if ((ds.Tables.Count > 0 && Convert.ToInt32(ds.Tables[0].Rows.Count) > 0))
+                    if ((ds.Tables.Count > 0 && ds.Tables[0].Rows.Count > 0))
                     {
-                        if ((ds.Tables["m_gst_premises"] != null && Convert.ToInt32(ds.Tables["m_gst_premises"].Rows.Count) > 0))
+                        if ((ds.Tables["m_gst_premises"] != null && ds.Tables["m_gst_premises"].Rows.Count > 0))
                         {
                             isUsed = true;
                             res = GSTConstants.VaildateAssesseeData;
                         }
                     }
-                    if ((ds.Tables.Count > 0 && Convert.ToInt32(ds.Tables[0].Rows.Count) > 0))
+                    if ((ds.Tables.Count > 0 && ds.Tables[0].Rows.Count > 0))
                     {
-                        if ((ds.Tables["m_gst_company_uidmapping"] != null && Convert.ToInt32(ds.Tables["m_gst_company_uidmapping"].Rows.Count) > 0))
+                        if ((ds.Tables["m_gst_company_uidmapping"] != null && ds.Tables["m_gst_company_uidmapping"].Rows.Count > 0))
                         {
                             isUsed = true;
                             // The first reference found sets the full standalone message. Later
@@ -224,9 +224,9 @@ namespace GSTDALC
                                 res = res + GSTConstants.Vaildateuidmapping;
                         }
                     }
-                    if ((ds.Tables.Count > 0 && Convert.ToInt32(ds.Tables[0].Rows.Count) > 0))
+                    if ((ds.Tables.Count > 0 && ds.Tables[0].Rows.Count > 0))
                     {
-                        if ((ds.Tables["t_gst_user"] != null && Convert.ToInt32(ds.Tables["t_gst_user"].Rows.Count) > 0))
+                        if ((ds.Tables["t_gst_user"] != null && ds.Tables["t_gst_user"].Rows.Count > 0))
                         {
                             isUsed = true;
                             if (res == "")

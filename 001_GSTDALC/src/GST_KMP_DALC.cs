@@ -111,7 +111,7 @@ namespace GSTDALC
             List<string> sqlCmdList = new List<string>();
             try
             {
-                sqlCmdList.Add("Update Gst_KMP set DelFlag=" + (int)DelFlag + " Where KMPId=" + KMPId + " ");
+                sqlCmdList.Add("Update Gst_KMP set DelFlag=" + DelFlag + " Where KMPId=" + KMPId + " ");
                 // If SaveData throws, retVal stays false.
                 retVal = SaveData(sqlCmdList, ref webexception);
                 // Unlike the delete methods below, this reports completion through OnFinished.

@@ -145,7 +145,7 @@ namespace GSTDALC
                     // false.
                     if (ds.Tables[Constants.TABLE1] != null)
                     {
-                        if (Convert.ToInt64(ds.Tables[Constants.TABLE1].Rows.Count) > Constants.Zero_Value)
+                        if (ds.Tables[Constants.TABLE1].Rows.Count > Constants.Zero_Value)
                         {
                             result = true;
                         }
@@ -187,7 +187,7 @@ namespace GSTDALC
                     {
                         // Any returned row means the GSTIN is already in use, so a duplicate gives
                         // true.
-                        if (Convert.ToInt64(ds.Tables[Constants.TABLE1].Rows.Count) > Constants.Zero_Value)
+                        if (ds.Tables[Constants.TABLE1].Rows.Count > Constants.Zero_Value)
                         {
                             result = true;
                         }
@@ -457,23 +457,23 @@ namespace GSTDALC
                     // res is cleared only when a DataSet comes back. If ds is null, the caller's
                     // value is left unchanged.
                     res = "";
-                    if (Convert.ToInt64(ds.Tables.Count) > Constants.Zero_Value)
+                    if (ds.Tables.Count > Constants.Zero_Value)
                     {
                         if (ds.Tables[Constants.TABLE] != null)
                         {
                             // RTO is checked first, so its message leads. The later ones use their
                             // *_FIRST variants because text is already present.
-                            if (Convert.ToInt64(ds.Tables[Constants.TABLE].Rows.Count) > Constants.Zero_Value)
+                            if (ds.Tables[Constants.TABLE].Rows.Count > Constants.Zero_Value)
                             {
                                 isUsed = true;
                                 res = GSTMessages.USED_IN_RTO;
                             }
                         }
-                        if (Convert.ToInt64(ds.Tables.Count) > Constants.Zero_Value)
+                        if (ds.Tables.Count > Constants.Zero_Value)
                         {
                             if (ds.Tables[Constants.TABLE1] != null)
                             {
-                                if (Convert.ToInt64(ds.Tables[Constants.TABLE1].Rows.Count) > Constants.Zero_Value)
+                                if (ds.Tables[Constants.TABLE1].Rows.Count > Constants.Zero_Value)
                                 {
                                     isUsed = true;
                                     if (res == "")
@@ -487,11 +487,11 @@ namespace GSTDALC
                                 }
                             }
                         }
-                        if (Convert.ToInt64(ds.Tables.Count) > Constants.Zero_Value)
+                        if (ds.Tables.Count > Constants.Zero_Value)
                         {
                             if (ds.Tables[Constants.TABLE2] != null)
                             {
-                                if (Convert.ToInt64(ds.Tables[Constants.TABLE2].Rows.Count) > Constants.Zero_Value)
+                                if (ds.Tables[Constants.TABLE2].Rows.Count > Constants.Zero_Value)
                                 {
                                     isUsed = true;
                                     if (res == "")

@@ -67,11 +67,11 @@ namespace GSTDALC
                 // false.
                 if (resultDs != null)
                 {
-                    if (Convert.ToInt32(ApplicationRegistration_DALC.FormartDS(resultDs).Rows.Count) > 0)
+                    if (ApplicationRegistration_DALC.FormartDS(resultDs).Rows.Count > 0)
                     {
                         if (ApplicationRegistration_DALC.FormartDT(ApplicationRegistration_DALC.FormartDS(resultDs).Rows[0]["GST_UserMaster"]).Rows.Count > 0)
                         {
-                            if (Convert.ToInt32(ApplicationRegistration_DALC.FormartDT(ApplicationRegistration_DALC.FormartDS(resultDs).Rows[0]["GST_UserMaster"]).Rows.Count) > 0)
+                            if (ApplicationRegistration_DALC.FormartDT(ApplicationRegistration_DALC.FormartDS(resultDs).Rows[0]["GST_UserMaster"]).Rows.Count > 0)
                             {
                                 return true;
                             }

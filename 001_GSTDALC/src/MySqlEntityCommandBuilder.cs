@@ -120,7 +120,7 @@ namespace GSTDALC
                 catch (Exception objExp)
                 {
                     retValue = false;
-                    GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                    GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                     GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
                 }
             }
@@ -137,12 +137,12 @@ namespace GSTDALC
                         {
                             // The ID column goes only into the WHERE clause and is never set. pID
                             // stays 0 if no column matches ValidationsNew.pIDCAPS.
-                            if (Convert.ToString(argObject.PName).ToUpper() == ValidationsNew.pIDCAPS)
+                            if (argObject.PName.ToUpper() == ValidationsNew.pIDCAPS)
                             {
                                 pID = Convert.ToInt64(argObject.PValue);
                             }
                             else
-                                if (argObject.PKeyName.ToUpper() == Convert.ToString(argObject.PName).ToUpper())
+                                if (argObject.PKeyName.ToUpper() == argObject.PName.ToUpper())
                                 {
                                     objQueryBuilder = objQueryBuilder.Append(argObject.PName + StringTable.Get(216168));
                                     break;
@@ -161,7 +161,7 @@ namespace GSTDALC
                     catch (Exception objExp)
                     {
                         retValue = false;
-                        GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                        GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                         GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
                     }
                 }
@@ -177,7 +177,7 @@ namespace GSTDALC
                         {
                             do
                             {
-                                if (Convert.ToString(argObject.PName).ToUpper() == ValidationsNew.pIDCAPS)
+                                if (argObject.PName.ToUpper() == ValidationsNew.pIDCAPS)
                                 {
                                     pID = Convert.ToInt64(argObject.PValue);
                                 }
@@ -222,7 +222,7 @@ namespace GSTDALC
                         catch (Exception objExp)
                         {
                             retValue = false;
-                            GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                            GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                             GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
                         }
                     }
@@ -318,7 +318,7 @@ namespace GSTDALC
                 catch (Exception objExp)
                 {
                     retValue = false;
-                    GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                    GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                     GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
                 }
             }
@@ -348,7 +348,7 @@ namespace GSTDALC
                     catch (Exception objExp)
                     {
                         retValue = false;
-                        GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                        GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                         GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
                     }
                 }
@@ -370,7 +370,7 @@ namespace GSTDALC
                         catch (Exception objExp)
                         {
                             retValue = false;
-                            GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                            GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                             GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
                         }
                     }
@@ -384,7 +384,7 @@ namespace GSTDALC
                         {
                             do
                             {
-                                if (Convert.ToString(argObject.PName).ToUpper() != ValidationsNew.pIDCAPS)
+                                if (argObject.PName.ToUpper() != ValidationsNew.pIDCAPS)
                                 {
                                     if (pCommaPlaced == 0)
                                     {
@@ -422,7 +422,7 @@ namespace GSTDALC
                         catch (Exception objExp)
                         {
                             retValue = false;
-                            GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                            GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                             GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
                         }
                     }
@@ -465,7 +465,7 @@ namespace GSTDALC
                         catch (Exception objExp)
                         {
                             retValue = false;
-                            GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                            GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                             GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
                         }
                     }
@@ -498,7 +498,7 @@ namespace GSTDALC
             catch (Exception objExp)
             {
                 retValue = false;
-                GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                 GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
             }
 
@@ -527,7 +527,7 @@ namespace GSTDALC
 
                 do
                 {
-                    if (Convert.ToString(argObject.PName).ToUpper() != ValidationsNew.pIDCAPS)
+                    if (argObject.PName.ToUpper() != ValidationsNew.pIDCAPS)
                     {
                         if (pCommaPlaced == 0)
                         {
@@ -574,7 +574,7 @@ namespace GSTDALC
             catch (Exception objExp)
             {
                 retValue = false;
-                GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                 GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
             }
 

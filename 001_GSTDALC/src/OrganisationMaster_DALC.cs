@@ -101,7 +101,7 @@ namespace GSTDALC
                             }
 
                             // Stops processing further parents once any error message is present.
-                            if (Convert.ToString(GLOBALFUNCTIONS.pMessage(webex)) == GlobalVariableNew.pDefaultExceptionMessage)
+                            if (GLOBALFUNCTIONS.pMessage(webex) == GlobalVariableNew.pDefaultExceptionMessage)
                                 break;
                         }
 
@@ -112,7 +112,7 @@ namespace GSTDALC
                     GLOBALFUNCTIONS.pMessage(webex, GlobalVariableNew.pDefaultExceptionMessage);
                 }
 
-                if (Convert.ToString(GLOBALFUNCTIONS.pMessage(webex)) == GlobalVariableNew.pOne)
+                if (GLOBALFUNCTIONS.pMessage(webex) == GlobalVariableNew.pOne)
                 {
                     // The taxpayer list is added only after all parent and child inserts succeed.
                     // It uses the stored ID to pick the application context.
@@ -134,7 +134,7 @@ namespace GSTDALC
             {
                 // Commit or rollback depends only on the message text, not on retValue. On
                 // rollback the stored ID is reset to 0.
-                if (Convert.ToString(GLOBALFUNCTIONS.pMessage(webex)) == GlobalVariableNew.pOne)
+                if (GLOBALFUNCTIONS.pMessage(webex) == GlobalVariableNew.pOne)
                 {
                     clsMySQLDatabaseUtil.CommitMySqlTran(mysqlcon);
                 }

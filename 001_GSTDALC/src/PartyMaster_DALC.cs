@@ -84,7 +84,7 @@ namespace GSTDALC
             dctprms = new Dictionary<string, string>();
             try
             {
-                string strProc = Convert.ToString(string.Concat("Sp_PartyMaster_ID!@ID!", prmPartyId));
+                string strProc = string.Concat("Sp_PartyMaster_ID!@ID!", prmPartyId);
                 AddParameter(dctprms, "@ProcName", strProc);
                 ds = BaseDAC.GetAll(this, dctprms, ref webexception);
                 webex.BrasatiaInformation(MessageInfo.GS00024.ToString());
@@ -104,7 +104,7 @@ namespace GSTDALC
             string StrProc = "";
             try
             {
-                StrProc = string.Concat("Sp_PartyMaster_Delete!" + "@AssesseeID" + "!" + Assesseeid + "!" + "@PREMISEID" + "!" + PremiseId);
+                StrProc = "Sp_PartyMaster_Delete!" + "@AssesseeID" + "!" + Assesseeid + "!" + "@PREMISEID" + "!" + PremiseId;
                 blnStatus = BaseDAC.Delete(this, StrProc, ref webexception);
                 webex.BrasatiaInformation(MessageInfo.GS00024.ToString());
             }
@@ -123,7 +123,7 @@ namespace GSTDALC
             dctprms = new Dictionary<string, string>();
             try
             {
-                string StrPartyCode = Convert.ToString("N'" + EscapeSqlLiteral(PartyCode) + "'");
+                string StrPartyCode = "N'" + EscapeSqlLiteral(PartyCode) + "'";
                 if (ApplicationRegistration_DALC.GlobalPartyMasterType == PartyMasterType.PartyMaster)
                 {
 
@@ -205,7 +205,7 @@ namespace GSTDALC
             try
             {
 
-                string StrPrms = Convert.ToString("N'" + EscapeSqlLiteral(PartyCode) + "'" + "'!GSTIN" + EscapeSqlLiteral(GSTIN) + "!UnitCode" + EscapeSqlLiteral(UnitCode) + "'");
+                string StrPrms = "N'" + EscapeSqlLiteral(PartyCode) + "'" + "'!GSTIN" + EscapeSqlLiteral(GSTIN) + "!UnitCode" + EscapeSqlLiteral(UnitCode) + "'";
                 AddParameter(dctprms, "@ProcName", "Sp_PartyMaster_CheckUnitCodeEXist" + StrPrms);
 
 
@@ -229,7 +229,7 @@ namespace GSTDALC
             try
             {
 
-                string StrPrms = Convert.ToString("N'" + EscapeSqlLiteral(PartyCode) + "'");
+                string StrPrms = "N'" + EscapeSqlLiteral(PartyCode) + "'";
                 AddParameter(dctprms, "@ProcName", "Sp_PartyMaster_CheckPartyExist" + "!" + "@PartyCode" + "!" + StrPrms);
 
 

@@ -143,7 +143,7 @@ namespace GSTDALC
                 // before indexing Rows[0].
                 if (ApplicationRegistration_DALC.FormartDS(resultDs).Rows.Count > 0)
                 {
-                    if (Convert.ToInt32(ApplicationRegistration_DALC.FormartDT(ApplicationRegistration_DALC.FormartDS(resultDs).Rows[0]["GST_TransactionMaster"]).Rows.Count) > 0)
+                    if (ApplicationRegistration_DALC.FormartDT(ApplicationRegistration_DALC.FormartDS(resultDs).Rows[0]["GST_TransactionMaster"]).Rows.Count > 0)
                     {
                         retVal = true;
                     }

@@ -358,7 +358,7 @@ namespace GSTDALC
             }
             catch (Exception ex)
             {
-                SetError(Convert.ToString(ex).ToString());
+                SetError(Convert.ToString(ex));
                 createConnection = false;
             }
             return createConnection;

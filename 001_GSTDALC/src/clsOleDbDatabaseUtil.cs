@@ -461,7 +461,7 @@ namespace GSTDALC
             }
             catch (Exception Ex)
             {
-                ErrorLog(Convert.ToString(Ex.Message));
+                ErrorLog(Ex.Message);
                 flag = false;
             }
             return flag;
