@@ -152,12 +152,10 @@ namespace GSTDALC
         }        
         public DataSet PartyMaster_DALC_GetDataPartylist(double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new PartyMaster_DALC().GetDataPartylist(Assesseeid, PremiseId, ref webexception);
         }        
         public DataSet PartyMaster_DALC_GetDataParty_ById(int prmPartyId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new PartyMaster_DALC().GetDataParty_ById(prmPartyId, ref webexception);
         }
         public bool PartyMaster_DALC_DeletePartyMaster(double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
@@ -168,7 +166,6 @@ namespace GSTDALC
         //GSTR1 Service Api
         public DataSet API_PartyMaster_DALC_GetDataPartylist(double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception, string PartyCode)
         {
-            DataSet ObjDataSet = new DataSet();
             return new PartyMaster_DALC().API_GetDataPartylist(Assesseeid, PremiseId, ref webexception, PartyCode);
         }
         public bool PartyMaster_DALC_UpdatePartyMasterData(string Query, ref BrasatiaException.BrasatiaException webexception)
@@ -177,12 +174,10 @@ namespace GSTDALC
         }
         public DataSet PartyMaster_DALC_CheckPartyUnitCodeExist(string PartyCode, string GSTIN, string UnitCode, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new PartyMaster_DALC().CheckPartyUnitCodeExist(PartyCode, GSTIN, UnitCode, ref webexception);
         }
         public DataSet PartyMaster_DALC_CheckPartyExist(string PartyCode, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new PartyMaster_DALC().CheckPartyExist(PartyCode, ref webexception);
         }
         
@@ -212,7 +207,6 @@ namespace GSTDALC
         }
         public DataSet DALC_GetSaleInvoiceData(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new SaleRegisterMaster_DALC().GetInvoiceData(InvoiceId, ref webexception);
         }
         public bool DALC_IfInvoiceExist(long AssesseeId, long PremiseId, int Fyear, long InvoiceId,string InvoiceNo, ref BrasatiaException.BrasatiaException webexception)
@@ -242,7 +236,6 @@ namespace GSTDALC
         }
         public DataSet GST_SaleRegister_Rep_DALC_GetInvoicelist(long AsseseeId, long Premiseid, int Fyear, int Monthid, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_SaleRegister_Rep_DALC().GetInvoicelist(AsseseeId,Premiseid, Fyear,Monthid, ref webexception);
         }
         //Ecommerece Sale Register
@@ -253,7 +246,6 @@ namespace GSTDALC
         }
         public DataSet DALC_GetEcomSaleData(ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new EcomSaleRegisterMaster_DALC().GetEcomSaleData(ref webexception);
         }
 
@@ -276,7 +268,6 @@ namespace GSTDALC
         }
         public DataSet DALC_GetPurchageInvoiceData(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             PurchageRegisterMaster_DALC _PurchageRegisterMaster_DALC_GetData = new PurchageRegisterMaster_DALC();
             return _PurchageRegisterMaster_DALC_GetData.GetInvoiceData(InvoiceId, ref webexception);
         }
@@ -299,25 +290,21 @@ namespace GSTDALC
         //Computation
         public DataSet Computation_DALCGetGSTR1DataForDashboard(int Fyear,int MonthId,double Assesseeid,double PremiseId,ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             Computation_DALC _ComputationOperationDALC = new Computation_DALC();
             return _ComputationOperationDALC.GetGSTR1DataForDashboard(Fyear, MonthId, Assesseeid, PremiseId, ref webexception);
         }
         public DataSet Computation_DALCGetGSTR2DataForDashboard(int Fyear, int MonthId, double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             Computation_DALC _ComputationOperationDALC = new Computation_DALC();
             return _ComputationOperationDALC.GetGSTR2DataForDashboard(Fyear, MonthId, Assesseeid, PremiseId, ref webexception);
         }
         public DataSet Computation_DALC_GetDataComputation(int Fyear, int MonthId, double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             Computation_DALC _ComputationOperationDALC = new Computation_DALC();
             return _ComputationOperationDALC.GetDataComputation(Fyear, MonthId, Assesseeid, PremiseId, ref webexception);            
         }
         public DataSet DALC_GetInvoiceData(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             Computation_DALC _ComputationOperationDALC = new Computation_DALC();
             return _ComputationOperationDALC.GetInvoiceData(InvoiceId, ref webexception);
         }
@@ -325,7 +312,6 @@ namespace GSTDALC
         //Drcrnote
         public DataSet DALC_GetDbCrData(double NoteId,ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             Computation_DALC _DALC_CreditDebitNote = new Computation_DALC();
             return _DALC_CreditDebitNote.GetDbCrData(NoteId, ref webexception);
         }
@@ -333,19 +319,16 @@ namespace GSTDALC
         //Computation
         public GSTEntity.GST_CheckRecord Computation_DALC_IfRecordExist(double AssesseeId, double PremiseId, int MonthId, int Fyear, ref BrasatiaException.BrasatiaException webexception, int FormType = 0)
         {
-            GSTEntity.GST_CheckRecord ObjCheckRecord = new GSTEntity.GST_CheckRecord();
             Computation_DALC _ComputationOperationDALC = new Computation_DALC();
             return _ComputationOperationDALC.IfRecordExist(AssesseeId, PremiseId, MonthId, Fyear, ref webexception, FormType);
         }
         public DataSet Computation_DALC_GetInvalidData(double AssesseeId, double PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             Computation_DALC _ComputationOperationDALC = new Computation_DALC();
             return _ComputationOperationDALC.GetInvalidData(AssesseeId, PremiseId, Fyear, MonthId, ref webexception);
         }
         public DataSet Computation_DALC_BusinessUnits(long AssesseeId, long PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_PremiseMaster_DALC _ComputationOperationDALC = new GST_PremiseMaster_DALC();
             return _ComputationOperationDALC.GetAllPremiseList(AssesseeId, ref webexception);
         }
@@ -378,7 +361,6 @@ namespace GSTDALC
         }
         public DataSet GST_AdvanceTax_DALC_GetAdvanceTaxList(double Assesseeid, double PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_AdvanceTaxImp_DALC _GST_AdvanceTax_DALC_GetData = new GST_AdvanceTaxImp_DALC();
             return _GST_AdvanceTax_DALC_GetData.GetAdvanceList(Assesseeid, PremiseId, Fyear, MonthId, ref webexception);
         }        
@@ -424,7 +406,6 @@ namespace GSTDALC
         }
         public DataSet DALC_GetDrCrData(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_DebitCreditRegisterMaster_DALC _CreditDebitMaster_DALC_GetData = new GST_DebitCreditRegisterMaster_DALC();
             return _CreditDebitMaster_DALC_GetData.GetDrCrData(InvoiceId, ref webexception);
         }
@@ -435,13 +416,11 @@ namespace GSTDALC
         }
         public DataSet GST_DbCr_DALC_GetDbCrListYearly(double Assesseeid, double PremiseId, int Fyear, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_DebitCreditRegisterMaster_DALC _CreditDebitMaster_DALC = new GST_DebitCreditRegisterMaster_DALC();
             return _CreditDebitMaster_DALC.GetDbCrListYearly(Assesseeid, PremiseId, Fyear, ref webexception);
         }
         public DataSet GST_DbCr_DALC_GetCurrentMonthData(double Assesseeid, double PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_DebitCreditRegisterMaster_DALC _CreditDebitMaster_DALC = new GST_DebitCreditRegisterMaster_DALC();
             return _CreditDebitMaster_DALC.GetDbCrList(Assesseeid, PremiseId,Fyear, MonthId, ref webexception);
         }
@@ -452,7 +431,6 @@ namespace GSTDALC
         }
         public DataSet GSTR2_DbCr_DALC_GetCurrentMonthData(double Assesseeid, double PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();            
             GSTR2_DebitCreditNoteRegister_DALC _GSTR2_DebitCreditNoteRegister_DALC = new GSTR2_DebitCreditNoteRegister_DALC();
             return _GSTR2_DebitCreditNoteRegister_DALC.GetDbCrList(Assesseeid, PremiseId, Fyear, MonthId, ref webexception);
         }
@@ -463,7 +441,6 @@ namespace GSTDALC
         }
         public DataSet GST_DbCr_DALC_GetDbCrList(double Assesseeid, double PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_DebitCreditRegisterMaster_DALC _CreditDebitMaster_DALC = new GST_DebitCreditRegisterMaster_DALC();
             return _CreditDebitMaster_DALC.GetDbCrList(Assesseeid, PremiseId, Fyear, MonthId, ref webexception);
         }
@@ -476,7 +453,6 @@ namespace GSTDALC
         //Drcrnote
         public DataSet GSTR2_DbCr_DALC_GetDbCrListYearly(double Assesseeid, double PremiseId, int Fyear, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GSTR2_DebitCreditNoteRegister_DALC _GSTR2_DebitCreditNoteRegister_DALC = new GSTR2_DebitCreditNoteRegister_DALC();
             return _GSTR2_DebitCreditNoteRegister_DALC.GetDbCrListYearly(Assesseeid, PremiseId, Fyear, ref webexception);
         }
@@ -495,13 +471,11 @@ namespace GSTDALC
         }
         public DataSet DALC_GetPurchaseDrCrData(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_DbCrPurchase_DALC _CrDbPurchase_DALC_GetData = new GST_DbCrPurchase_DALC();
             return _CrDbPurchase_DALC_GetData.GetPurchageDrCrData(InvoiceId, ref webexception);
         }
         public DataSet DALC_GetGSTR2ADrCrList(double AssesseeId, double PremiseId, int Fyear, int Monthid, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_DbCrPurchase_DALC _CrDbPurchase_DALC_GetData = new GST_DbCrPurchase_DALC();
             return _CrDbPurchase_DALC_GetData.GetGSTR2ADrCrList(AssesseeId, PremiseId, Fyear, Monthid, ref webexception);
         }
@@ -513,7 +487,6 @@ namespace GSTDALC
         }
         public DataSet DALC_GetGSTR2ADrCrListForApproval(double AssesseeId, double PremiseId, int Fyear, int Monthid, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_DbCrPurchase_DALC _CrDbPurchase_DALC_GetData = new GST_DbCrPurchase_DALC();
             return _CrDbPurchase_DALC_GetData.GetGSTR2ADrCrList(AssesseeId, PremiseId, Fyear, Monthid, ref webexception);
         }
@@ -521,7 +494,6 @@ namespace GSTDALC
         //AdvanceTax
         public DataSet AdvanceTaxImp_DALC_GetAdvanceById(double AssesseeId, double PremiseId, int Fyear,int MonthId,double Id, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_AdvanceTaxImp_DALC().GetAdvanceById(AssesseeId, PremiseId, Fyear,MonthId, Id, ref webexception);
         }
         public bool GST_AdvanceTaxImp_DALC_InsertRegMaster(byte[] bData, ref BrasatiaException.BrasatiaException webexception)
@@ -537,12 +509,10 @@ namespace GSTDALC
         }
         public DataSet AdvanceTaxImp_DALC_GetCurrentYearData(double AssesseeId, double PremiseId,int Fyear, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_AdvanceTaxImp_DALC().GetCurrentYearData(AssesseeId, PremiseId, Fyear, ref webexception);
         }
         public DataSet AdvanceTaxImp_DALC_GetCurrentMonthData(double AssesseeId, double PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_AdvanceTaxImp_DALC().GetCurrentMonthData(AssesseeId, PremiseId, Fyear, MonthId, ref webexception);
         }
         public bool GST_AdvanceTaxImp_DALC_DeleteAdvanceTaxRegister(ref BrasatiaException.BrasatiaException webexception)
@@ -552,13 +522,11 @@ namespace GSTDALC
         }
         public DataSet DALC_GetAdvanceTaxImpInvoiceData(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_AdvanceTaxImp_DALC _AdvanceTaxImp_DALC_GetData = new GST_AdvanceTaxImp_DALC();
             return _AdvanceTaxImp_DALC_GetData.GetInvoiceData(InvoiceId, ref webexception);
         }
         public DataSet AdvanceTaxImp_DALC_GetAdvanceTaxList(double AssesseeId, double PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_AdvanceTaxImp_DALC().GetAdvanceList(AssesseeId,PremiseId, Fyear, MonthId, ref webexception);
         }
         public bool AdvanceTaxImp_DALC_DeleteRecordById(long AdvanceId, ref BrasatiaException.BrasatiaException webexception)
@@ -585,12 +553,10 @@ namespace GSTDALC
         }
         public DataSet GST_AdvanceAdjustment_DALC_GetDataGST_AdvanceAdjustmentList(int Fyear, int MonthId, double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return Tax.Business.App_Code.DALC.GST_AdvanceAdjustment_DALC_GetData.GetDataGST_AdvanceAdjustmentList(Fyear, MonthId, Assesseeid, PremiseId, ref webexception);
         }
         public DataSet gst_advanceadjustment_DALC_GetDatagst_advanceadjustmentById(double prmgst_advanceadjustmentId, int Fyear, int MonthId, double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return Tax.Business.App_Code.DALC.gst_advanceadjustment_DALC_GetData.GetDatagst_advanceadjustmentById(prmgst_advanceadjustmentId, Fyear, MonthId, Assesseeid, PremiseId, ref webexception);
         }
         public DataSet GST_AdvanceAdjustment_DALC_GetDataSaleRegisterByPartyList(int Fyear, int MonthId, double Assesseeid, double PremiseId, string PartyIdList, int FormType, ref BrasatiaException.BrasatiaException webexception)
@@ -619,37 +585,31 @@ namespace GSTDALC
         //Print_GSTReport
         public DataSet Print_GSTReport_DALC_GetDataPrint_GSTReport_GetDataSet_ByUSPName(int Fyear, int Month, string ProcName, string StateCode, long AssesseeId, long PremiseID, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             WebtelException.WebtelException holder = webexception;
             return new Print_GSTReport_DALC().GetDataPrint_GSTReport_GetDataSet_ByUSPName(Fyear, Month, ProcName, StateCode, AssesseeId, PremiseID, ref holder);
         }
         public DataSet Print_GSTReport_DALC_GSTR1JsonGenerate(int Fyear, int Month, string ProcName, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             WebtelException.WebtelException holder = webexception;
             return new Print_GSTReport_DALC().GSTR1JsonGenerate(Fyear, Month, ProcName, StateCode, GSTAsseessId, GSTPremiseId, ref holder);
         }
         public DataSet Print_GSTReport_DALC_GSTR1FileJson(int Fyear, int Month, string ProcName, string StateCode, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             WebtelException.WebtelException holder = webexception;
             return new Print_GSTReport_DALC().GSTR1FileJson(Fyear, Month, ProcName, StateCode, ref holder);
         }
         public DataSet Print_GSTR2Report_DALC_GetDataPrint_GSTReportR2_GetDataSet_ByUSPName(int Fyear, int Month, string ProcName, string StateCode,ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new Print_GSTR2Report_DALC().GetDataPrint_GSTR2Report_GetDataSet_ByUSPName(Fyear, Month, ProcName, StateCode, ref webexception);
         }
 
 
         public DataSet Print_GSTR2AReport_DALC_GetDataPrint_GSTReport_GetDataSet_ByUSPName(int Fyear, int Month, string ProcName, string StateCode, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new Print_GSTR2AReport_DALC().GetDataPrint_GSTR2AReport_GetDataSet_ByUSPName(Fyear, Month, ProcName, StateCode, ref webexception);
         }
         public DataSet GST_2PurchaseRegister_Rep_DALC_GetInvoicelist(long AsseseeId, long Premiseid, int Fyear, int Monthid, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_2PurchaseRegister_Rep_DALC _GST_2PurchaseRegister_Rep_DALC = new GST_2PurchaseRegister_Rep_DALC();
             return _GST_2PurchaseRegister_Rep_DALC.GetInvoiceList(AsseseeId, Premiseid, Fyear, Monthid, ref webexception);
         }
@@ -657,7 +617,6 @@ namespace GSTDALC
         //GSTR2 Return
         public DataSet GetDataGSTR2Return(int Fyear, int MonthId, double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();            
             GSTR2Return_DALC _GetDataGSTR2Return = new GSTR2Return_DALC();
             return _GetDataGSTR2Return.GetDataGSTR2Return(Fyear, MonthId, Assesseeid, PremiseId,ref webexception);
         }
@@ -681,7 +640,6 @@ namespace GSTDALC
         }
         public DataSet DALC_GetAdvanceTaxR2InvoiceData(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_AdvanceTaxR2_DALC _AdvanceTaxR2_DALC_GetData = new GST_AdvanceTaxR2_DALC();
             return _AdvanceTaxR2_DALC_GetData.GetInvoiceData(InvoiceId, ref webexception);
         }
@@ -706,12 +664,10 @@ namespace GSTDALC
         }
         public DataSet GST_AdvanceAdjustmentR2_DALC_GetDataGST_AdvanceAdjustmentList(int Fyear, int MonthId, double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return AdvanceAdjustmentR2_DALC_GetData.GetDataGST_AdvanceAdjustmentList(Fyear, MonthId, Assesseeid, PremiseId, ref webexception);
         }
         public DataSet gst_advanceadjustmentR2_DALC_GetDatagst_advanceadjustmentById(double prmgst_advanceadjustmentId, int Fyear, int MonthId, double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return AdvanceAdjustmentR2_DALC_GetData.GetDatagst_advanceadjustmentr2ById(prmgst_advanceadjustmentId, Fyear, MonthId, Assesseeid, PremiseId, ref webexception);
         }
         public DataSet GST_AdvanceAdjustmentR2_DALC_GetDataSaleRegister(int Fyear, int MonthId, double Assesseeid, double PremiseId, double PartyMasterId, ref BrasatiaException.BrasatiaException webexception)
@@ -754,25 +710,21 @@ namespace GSTDALC
         }
         public DataSet DALC_GetPurchaseList(double AssesseeId,double PremiseId, double PartyId,int Fyear, int MonthId, string InvList, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_TdsDetails_DALC _GST_TDSDetails_DALC_GetData = new GST_TdsDetails_DALC();
             return _GST_TDSDetails_DALC_GetData.GetDataPurchaselist(AssesseeId,PremiseId, PartyId,Fyear, MonthId, InvList, ref webexception);
         }
         public DataSet GetDataGST_TDSDetailsByContractNo(double AssesseeId, double PremiseId, double PartyId, int Fyear, int MonthId, string Contract_No , string InvList , ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_TdsDetails_DALC _GST_TDSDetails_DALC_GetData = new GST_TdsDetails_DALC();
             return _GST_TDSDetails_DALC_GetData.GetDataGST_TDSDetailsByContractNo(AssesseeId, PremiseId, PartyId, Fyear, MonthId, Contract_No, InvList, ref webexception);
         }
         public DataSet GetDataGST_TDSDetailsById(double AssesseeId, double PremiseId, int Fyear, int MonthId, double Id, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_TdsDetails_DALC _GST_TDSDetails_DALC_GetData = new GST_TdsDetails_DALC();
             return _GST_TDSDetails_DALC_GetData.GetDataGST_TDSDetailsById(AssesseeId, PremiseId, Fyear, MonthId, Id, ref webexception);
         }
         public DataSet GetDataGST_TDSDetailsList(double AssesseeId, double PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_TdsDetails_DALC _GST_TDSDetails_DALC_GetData = new GST_TdsDetails_DALC();
             return _GST_TDSDetails_DALC_GetData.GetDataGST_TDSDetailsList(AssesseeId, PremiseId, Fyear, MonthId, ref webexception);
         }
@@ -828,7 +780,6 @@ namespace GSTDALC
         }
         public DataSet DALC_GetPurchaseInvoiceDataR2(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST2PurchageRegisterMaster_DALC _PurchageRegisterMaster_DALC_GetData = new GST2PurchageRegisterMaster_DALC();
             WebtelException.WebtelException holder = webexception;
             return _PurchageRegisterMaster_DALC_GetData.GetInvoiceDataR2(InvoiceId, ref holder);
@@ -882,19 +833,16 @@ namespace GSTDALC
         }
         public DataSet GSTR2_DebitCreditNoteRegister_DALC_GetData(ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GSTR2_DebitCreditNoteRegister_DALC _GSTR2_DebitCreditNoteRegister_DALC = new GSTR2_DebitCreditNoteRegister_DALC();
             return _GSTR2_DebitCreditNoteRegister_DALC.GetData(ref webexception);
         }
         public DataSet GSTR2_DbCr_DALC_GetDbCrList(double Assesseeid, double PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GSTR2_DebitCreditNoteRegister_DALC _GSTR2_DebitCreditNoteRegister_DALC = new GSTR2_DebitCreditNoteRegister_DALC();
             return _GSTR2_DebitCreditNoteRegister_DALC.GetDbCrList(Assesseeid, PremiseId, Fyear, MonthId, ref webexception);
         }
         public DataSet DALC_GetDebitCreditData(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GSTR2_DebitCreditNoteRegister_DALC _GSTR2_DebitCreditNoteRegister_DALC = new GSTR2_DebitCreditNoteRegister_DALC();
             return _GSTR2_DebitCreditNoteRegister_DALC.GetDebitCreditData(InvoiceId, ref webexception);
         }
@@ -906,7 +854,6 @@ namespace GSTDALC
         }
         public DataSet GSTR2_DbCr_DALC_GetDbCrListForCompare(double Assesseeid, double PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GSTR2_DebitCreditNoteRegister_DALC _GSTR2_DebitCreditNoteRegister_DALC = new GSTR2_DebitCreditNoteRegister_DALC();
             return _GSTR2_DebitCreditNoteRegister_DALC.GetGSTR2DbCrListForCompare(Assesseeid, PremiseId, Fyear, MonthId, ref webexception);
         }
@@ -936,13 +883,11 @@ namespace GSTDALC
         }
         public DataSet GST_2ISDCreditReceived_DALC_GetISDList(double Assesseeid, double PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_2ISDCreditReceived_DALC _ISDCreditReceived_DALC = new GST_2ISDCreditReceived_DALC();
             return _ISDCreditReceived_DALC.GetGSTR_2ISDList(Assesseeid, PremiseId, Fyear, MonthId, ref webexception);
         }
         public DataSet GST_2ISDCreditReceived_DALC_GetISDListForCompare(double Assesseeid, double PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_2ISDCreditReceived_DALC _ISDCreditReceived_DALC = new GST_2ISDCreditReceived_DALC();
             return _ISDCreditReceived_DALC.GetGSTR_2ISDListForCompare(Assesseeid, PremiseId, Fyear, MonthId, ref webexception);
         }
@@ -955,17 +900,14 @@ namespace GSTDALC
         }
         public DataSet GST_InvoicesIssued_DALC_GetDataGST_InvoicesIssuedList(ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_InvoicesIssued_DALC().GetDataGST_InvoicesIssuedList(ref webexception);
         }
         public DataSet GST_InvoicesIssued_DALC_GetDataGST_InvoicesIssuedById(double prmGST_InvoicesIssuedId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_InvoicesIssued_DALC().GetDataGST_InvoicesIssuedById(prmGST_InvoicesIssuedId, ref webexception);
         }
         public DataSet GST_InvoicesIssued_DALC_GetDataGST_InvoicesIssuedListByAssesseeIDPremiseIDFYear(double AssesseeID,double PremiseID, double FYear,double MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_InvoicesIssued_DALC().GetDataGST_InvoicesIssuedByAssesseeIDPremiseIDFYear(AssesseeID,PremiseID, FYear,MonthId, ref webexception);
         }
         public bool InvoicesIssued_DALC_DeleteInvoicesIssued(double Id, ref BrasatiaException.BrasatiaException webexception)
@@ -1014,13 +956,11 @@ namespace GSTDALC
         }
         public DataSet DALC_GSTR2GetTCSCreditData(double AssesseeId,double PremiseId,int Fyear,int MonthId,ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_2TCSCreditReceived_DALC _GST_2TCSCreditDALC_GetData = new GST_2TCSCreditReceived_DALC();
             return _GST_2TCSCreditDALC_GetData.GetTCSCreditData(AssesseeId,PremiseId,Fyear,MonthId, ref webexception);
         }
         public DataSet DALC_GSTR2GetTCSCreditDataForCompare(double AssesseeId, double PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_2TCSCreditReceived_DALC _GST_2TCSCreditDALC_GetData = new GST_2TCSCreditReceived_DALC();
             return _GST_2TCSCreditDALC_GetData.GetTCSCreditDataForCompare(AssesseeId, PremiseId, Fyear, MonthId, ref webexception);
         }
@@ -1045,7 +985,6 @@ namespace GSTDALC
         }
         public DataSet DALC_GetSaleInvoiceData1A(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GSTR1A_SaleRegisterMaster_DALC _DALC_GstSale = new GSTR1A_SaleRegisterMaster_DALC();
             return _DALC_GstSale.GetInvoiceData1A(InvoiceId, ref webexception);
         }
@@ -1060,7 +999,6 @@ namespace GSTDALC
         }
         public DataSet GSTR1A_SaleRegisterMaster_DALC_GST1A_GetInvoiceDataForCompare(double AssesseeId, double PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GSTR1A_SaleRegisterMaster_DALC _Sale_GetInvoicelistForCompare = new GSTR1A_SaleRegisterMaster_DALC();
             return _Sale_GetInvoicelistForCompare.GST1A_GetInvoiceDataForCompare(AssesseeId, PremiseId, Fyear, MonthId, ref webexception);
         }
@@ -1078,7 +1016,6 @@ namespace GSTDALC
         }
         public DataSet DALC_GetDrCrData1A(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GSTR1A_DebitCreditRegisterMaster_DALC _CreditDebitMaster_DALC1A = new GSTR1A_DebitCreditRegisterMaster_DALC();
             return _CreditDebitMaster_DALC1A.GetDrCrData1A(InvoiceId, ref webexception);
         }
@@ -1097,7 +1034,6 @@ namespace GSTDALC
         }
         public DataSet DALC_GetGSTR4PurchaseInvoiceData(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             PurchageRegisterMaster_DALC _GST_4Purchase_GetData = new PurchageRegisterMaster_DALC();
             return _GST_4Purchase_GetData.GetInvoiceData(InvoiceId, ref webexception);
         }
@@ -1117,13 +1053,11 @@ namespace GSTDALC
         }
         public DataSet gstr2_tdscredit_DALC_GetDatagstr2_tdscreditList(ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             WebtelException.WebtelException holder = webexception;
             return new gstr2_tdscredit_DALC().GetDatagstr2_tdscreditList(ref holder);
         }
         public DataSet gstr2_tdscredit_DALC_GetDatagstr2_tdscreditById(double prmgstr2_tdscreditId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             WebtelException.WebtelException holder = webexception;
             return new gstr2_tdscredit_DALC().GetDatagstr2_tdscreditById(prmgstr2_tdscreditId, ref holder);
         }
@@ -1146,12 +1080,10 @@ namespace GSTDALC
         }
         public DataSet GST_ITC_ReversalR2_DALC_GetDataGST_ITC_ReversalR2List(ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_ITC_ReversalR2_DALC().GetDataGST_ITC_ReversalR2List(ref webexception);
         }
         public DataSet GST_ITC_ReversalR2_DALC_GetDataGST_ITC_ReversalR2ById(double prmGST_ITC_ReversalR2Id, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_ITC_ReversalR2_DALC().GetDataGST_ITC_ReversalR2ById(prmGST_ITC_ReversalR2Id, ref webexception);
         }
         public bool GST_ITC_ReversalR2_DALC_Insert(byte[] bData, ref BrasatiaException.BrasatiaException webexception)
@@ -1168,19 +1100,16 @@ namespace GSTDALC
         }
         public DataSet gst_TallyLedgerMaster_DALC_GetDatagst_TallyLedgerMasterList(ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_TallyLedgerMaster_DALC().GetDatagst_TallyLedgerMasterList(ref webexception);
         }
         public DataSet gst_TallyLedgerMaster_DALC_GetDatagst_TallyLedgerMasterById(double prmgst_TallyLedgerMasterId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_TallyLedgerMaster_DALC().GetDatagst_TallyLedgerMasterById(prmgst_TallyLedgerMasterId, ref webexception);
         }
 
         //PUll From Tally
         public DataSet ImportTallyData_DALC_GetMasterData(double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             ImportTallyData_DALC _ImportTallyData_DALC = new ImportTallyData_DALC();
             return _ImportTallyData_DALC.GetMasterData(Assesseeid, PremiseId, ref webexception);
         }
@@ -1194,7 +1123,6 @@ namespace GSTDALC
         }
         public DataSet DALC_GetIntermediateData4ITCReceived(int MonthId, int Fyear, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             WebtelException.WebtelException holder = webexception;
             return new GST_2IntermediateData4ITCReceived_DALC().GetData(MonthId,Fyear, ref holder);
         }
@@ -1207,7 +1135,6 @@ namespace GSTDALC
         }
         public DataSet DALC_GetITCReceivedData(int MonthId, int Fyear, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             WebtelException.WebtelException holder = webexception;
             return new GST_2ITCReceived_DALC().GetData(MonthId, Fyear, ref holder);
         }
@@ -1232,14 +1159,12 @@ namespace GSTDALC
         }
         public DataSet DALC_GSTR2AGetTCSCreditData(double AssesseeId, double PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_2ATCSCreditReceived_DALC _GST_2ATCSCreditDALC_GetData = new GST_2ATCSCreditReceived_DALC();
             WebtelException.WebtelException holder = webexception;
             return _GST_2ATCSCreditDALC_GetData.GetGSTR2ATCSCreditData(AssesseeId, PremiseId, Fyear, MonthId, ref holder);
         }
         public DataSet DALC_GSTR2AGetTCSCreditDataForCompare(double AssesseeId, double PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_2ATCSCreditReceived_DALC _GST_2ATCSCreditDALC_GetData = new GST_2ATCSCreditReceived_DALC();
             WebtelException.WebtelException holder = webexception;
             return _GST_2ATCSCreditDALC_GetData.GetGSTR2ATCSCreditDataForCompare(AssesseeId, PremiseId, Fyear, MonthId, ref holder);
@@ -1254,7 +1179,6 @@ namespace GSTDALC
 
         public DataSet DALC_GetImportFromTallyData(double AssesseeId, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_TallyImportSettingMas_DALC().GetImprotFromTallyData(AssesseeId, PremiseId, ref webexception);
         }
 
@@ -1266,21 +1190,18 @@ namespace GSTDALC
         //GSTR2A-TDSCredit
         public DataSet GSTR2A_TDSCredit_DALC_GetDataGSTR2A_TDSCredit(double AssesseeId, double PremiseId, int Fyear, int Monthid, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GSTR2A_TDSCredit_DALC _GSTR2A_TDSCredit_DALC_GetData = new GSTR2A_TDSCredit_DALC();
             WebtelException.WebtelException holder = webexception;
             return _GSTR2A_TDSCredit_DALC_GetData.GetDataGSTR2A_TDSCreditList(AssesseeId, PremiseId, Fyear, Monthid, ref holder);
         }
         public DataSet GSTR2A_TDSCredit_DALC_GetDataGSTR2A_TDSCreditForCompare(double AssesseeId, double PremiseId, int Fyear, int Monthid, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GSTR2A_TDSCredit_DALC _GSTR2A_TDSCredit_DALC_GetData = new GSTR2A_TDSCredit_DALC();
             WebtelException.WebtelException holder = webexception;
             return _GSTR2A_TDSCredit_DALC_GetData.GetDataGSTR2A_TDSCreditListForCompare(AssesseeId, PremiseId, Fyear, Monthid, ref holder);
         }
         public DataSet GSTR2A_TDSCredit_DALC_GetDataGSTR2A_TDSCreditById(double prmgstr2_tdscreditId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             WebtelException.WebtelException holder = webexception;
             return new GSTR2A_TDSCredit_DALC().GetDataGSTR2A_TDSCreditById(prmgstr2_tdscreditId, ref holder);
         }
@@ -1304,12 +1225,10 @@ namespace GSTDALC
 
         public DataSet OutSupplies_DALC_GetDataOutwardSupplies(double Assesseeid, double PremiseId, int Fyear, Int16 MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new SaleRegisterMaster_DALC().GetInvoicelist(Assesseeid, PremiseId, Fyear, MonthId, ref webexception);
         }
         public DataSet OutSupplies_DALC_GetDataOutwardSuppliesAmendment(double Assesseeid, double PremiseId, int Fyear, Int16 MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GSTR1A_SaleRegisterMaster_DALC().GST1A_GetInvoiceDataForCompare(Assesseeid, PremiseId, Fyear, MonthId, ref webexception);
         }
 
@@ -1328,7 +1247,6 @@ namespace GSTDALC
         }
         public DataSet GST_2AISDCreditReceived_DALC_GetISDListForCompare(double Assesseeid, double PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_2AISDCreditReceived_DALC _GST_2AISDCredit3BReceived_DALC = new GST_2AISDCreditReceived_DALC();
             return _GST_2AISDCredit3BReceived_DALC.GetGSTR2AISDListForComp(Assesseeid, PremiseId, Fyear, MonthId, ref webexception);
         }
@@ -1336,7 +1254,6 @@ namespace GSTDALC
         //GST Tally Company List
         public DataSet GST_TallyCompList_DALC_GetCompList(ref BrasatiaException.BrasatiaException webex)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_TallyCompList_DALC().GetComplist(ref webex);
         }
         public bool GST_TallyCompList_Insert(byte[] bData, ref BrasatiaException.BrasatiaException webex)
@@ -1353,12 +1270,10 @@ namespace GSTDALC
         }
         public DataSet GST_BusinessPlace_DALC_GetDataGST_BusinessPlaceList(long BusinessVerticalId,ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_BusinessPlace_DALC().GetDataGST_BusinessPlaceList(BusinessVerticalId,ref webexception);
         }
         public DataSet GST_BusinessPlace_DALC_GetDataGST_BusinessPlaceById(double prmGST_BusinessPlaceId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_BusinessPlace_DALC().GetDataGST_BusinessPlaceById(prmGST_BusinessPlaceId, ref webexception);
         }
 
@@ -1395,12 +1310,10 @@ namespace GSTDALC
         }
         public DataSet GST_AssesseeLoginData_DALC_GetDataGST_AssesseeLoginDataList(ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_AssesseeLoginData_DALC().GetDataGST_AssesseeLoginDataList(ref webexception);
         }
         public DataSet GST_AssesseeLoginData_DALC_GetDataGST_AssesseeLoginDataById(double prmGST_AssesseeLoginDataId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_AssesseeLoginData_DALC().GetDataGST_AssesseeLoginDataById(prmGST_AssesseeLoginDataId, ref webexception);
         } 
 
@@ -1412,13 +1325,11 @@ namespace GSTDALC
         }
         public DataSet GST_PrimaryAuthorisedSignatory_DALC_GetDataGST_PrimaryAuthorisedSignatoryList(ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_PrimaryAuthorisedSignatory_DALC().GetDataGST_PrimaryAuthorisedSignatoryList(ref webexception);
         }
 
         public DataSet GST_PrimaryAuthorisedSignatory_DALC_GetDataGST_PrimaryAuthorisedSignatoryById(double prmGST_PrimaryAuthorisedSignatoryId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_PrimaryAuthorisedSignatory_DALC().GetDataGST_PrimaryAuthorisedSignatoryById(prmGST_PrimaryAuthorisedSignatoryId, ref webexception);
         }       
 
@@ -1485,7 +1396,6 @@ namespace GSTDALC
         }
         public DataSet GST_CompanyMaster_DALC_GetPremiseData(double AsseesseID, double PremiseID, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_CompanyMaster_DALC().GetPremiseData(AsseesseID, PremiseID, ref webexception);
         }
         public bool GST_CompanyMaster_DALC_IsGstinExist(double AssesseeId, string GSTIN, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
@@ -1518,12 +1428,10 @@ namespace GSTDALC
         }
         public DataSet GST_ChallanTaxPaid_DALC_GetDataGST_ChallanTaxPaidList(ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_ChallanTaxPaid_DALC().GetDataGST_ChallanTaxPaidList(ref webexception);
         }
         public DataSet GST_ChallanTaxPaid_DALC_GetDataGST_ChallanTaxPaidById(double prmGST_ChallanTaxPaidId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_ChallanTaxPaid_DALC().GetDataGST_ChallanTaxPaidById(prmGST_ChallanTaxPaidId, ref webexception);
         }
 
@@ -1535,13 +1443,11 @@ namespace GSTDALC
         }
         public DataSet DALC_GetPendingMasterData(double AssesseeId, double PremiseId, int fyear, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_PendingMaster_DALC _GetData_DALCForPending = new GST_PendingMaster_DALC();
             return _GetData_DALCForPending.GetPendingMasterData(AssesseeId, PremiseId, fyear, ref webexception);
         }
         public DataSet DALC_GetPendingDetailsData(double AssesseeId, double PremiseId, int fyear, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_PendingMaster_DALC _GetData_DALCForPending = new GST_PendingMaster_DALC();
             return _GetData_DALCForPending.GetPendingData(AssesseeId, PremiseId, fyear, ref webexception);
         }
@@ -1564,12 +1470,10 @@ namespace GSTDALC
         }
         public DataSet GST_SettingMaster_DALC_GetDataGST_SettingMasterList(double pmo_AssessId, double pmo_PremiseId, int Fyear, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_SettingMaster_DALC().GetDataGST_SettingMasterList(pmo_AssessId, pmo_PremiseId, Fyear, ref webexception);
         }
         public DataSet GST_SettingMaster_DALC_GetDataGST_SettingMasterById(double prmGST_SettingMasterId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_SettingMaster_DALC().GetDataGST_SettingMasterById(prmGST_SettingMasterId, ref webexception);
         }
 
@@ -1599,13 +1503,11 @@ namespace GSTDALC
         }
         public DataSet DALC_GetCreditDistributionData(double CrDistributionMasterId, double AssesseeId, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_CreditDistribution_DALC _GST_CreditDistributionMaster_DALC = new GST_CreditDistribution_DALC();
             return _GST_CreditDistributionMaster_DALC.GetGetCreditDistributionData(CrDistributionMasterId, AssesseeId, PremiseId, ref webexception);
         }
         public DataSet GST_CreditDistributionMaster_DALC_DeleteCreditDistributionChildData(double CrDistributionMasterId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_CreditDistribution_DALC _GST_CreditDistributionMaster_DALC = new GST_CreditDistribution_DALC();
             return _GST_CreditDistributionMaster_DALC.DeleteCreditDistributionChildData(CrDistributionMasterId, ref webexception);
         }
@@ -1618,17 +1520,14 @@ namespace GSTDALC
         }
         public DataSet GST_KMP_DALC_GetDataGST_KMPList(ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_KMP_DALC().GetDataGST_KMPList(ref webexception);
         }
         public DataSet GST_KMP_DALC_GetDataGST_KMPListByAssesseeId(double AssesseeId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_KMP_DALC().GetDataGST_KMPListByAssesseeId(AssesseeId, ref webexception);
         }
         public DataSet GST_KMP_DALC_GetDataGST_KMPById(double prmGST_KMPId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_KMP_DALC().GetDataGST_KMPById(prmGST_KMPId, ref webexception);
         }
         public bool GST_KMP_DALC_UpdateDelFlag(long KMPId, int DelFlag, ref BrasatiaException.BrasatiaException webexception)
@@ -1644,7 +1543,6 @@ namespace GSTDALC
         }
         public DataSet GST_BankMaster_DALC_GetDataBankMaster(double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_BankMaster_DALC().GetData(Assesseeid, PremiseId, ref webexception);
         }
         public bool GST_BankMaster_DALC_UpdateDelFlag(long BankId, int DelFlag, ref BrasatiaException.BrasatiaException webexception)
@@ -1670,17 +1568,14 @@ namespace GSTDALC
         }
         public DataSet DALC_GetLoginMasterData(ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_UserMaster_DALC().GetUserMasterData(ref webexception);
         }
         public DataSet GST_UserMaster_DALC_GetAssignedData(ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_UserMaster_DALC().GetDataGST_AssignedData(ref webexception);
         }
         public DataSet GST_UserMaster_DALC_GetAssignedData(long UserId,ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_UserMaster_DALC().GetDataGST_AssignedData(UserId, ref webexception);
         }
 
@@ -1726,13 +1621,11 @@ namespace GSTDALC
         }
         public DataSet GST_1RHSNSummary_OutSup_DALC_GetDataGST_1RHSNSummary_OutSupList(int pm_ReturnType, int pm_Month,int pm_Fyear, double pm_AssesseeId, double pm_PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             WebtelException.WebtelException holder = webexception;
             return new GST_1RHSNSummary_OutSup_DALC().GetDataGST_1RHSNSummary_OutSupList(pm_ReturnType,pm_Month,pm_Fyear,pm_AssesseeId,pm_PremiseId, ref holder);
         }
         public DataSet GST_1RHSNSummary_OutSup_DALC_GetDataGST_1RHSNSummary_OutSupById(int prmGST_1RHSNSummary_OutSupId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             WebtelException.WebtelException holder = webexception;
             return new GST_1RHSNSummary_OutSup_DALC().GetDataGST_1RHSNSummary_OutSupById(prmGST_1RHSNSummary_OutSupId, ref holder);
         }        
@@ -1754,7 +1647,6 @@ namespace GSTDALC
         //InputDistribution
         public DataSet GST_InputDistribution_DALC_GetInvoiceList(double AssesseeId, double PremiseId,int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_InputDistribution_DALC _Inputdistribution_DALC_GetData = new GST_InputDistribution_DALC();
             return _Inputdistribution_DALC_GetData.GetInvoiceList(AssesseeId, PremiseId,Fyear, MonthId, ref webexception);
         }
@@ -1766,7 +1658,6 @@ namespace GSTDALC
         }
         public DataSet GST_InputDistribution_DALC_GetDistributionList(double AssesseeId, double PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_InputDistribution_DALC _Inputdistribution_DALC_GetData = new GST_InputDistribution_DALC();
             return _Inputdistribution_DALC_GetData.GetDistributionList(AssesseeId, PremiseId, Fyear, MonthId, ref webexception);
         }
@@ -1774,7 +1665,6 @@ namespace GSTDALC
         //GST_ITCShareMaster
         public DataSet GST_ITCShareMaster_DALC_GetITCPartyList(double AssesseeId, double PremiseId, int fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_ITCShareMaster_DALC _GST_ITCShareMaster_DALC_GetData = new GST_ITCShareMaster_DALC();
             return _GST_ITCShareMaster_DALC_GetData.GetITCPartyList(AssesseeId, PremiseId, fyear, MonthId, ref webexception);
         }
@@ -1796,7 +1686,6 @@ namespace GSTDALC
 
         public DataSet DALC_GetBusinessVerticalDetailsData(double AssesseeId,double PremiseId, int fyear, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_BusinessVerticalDetail_DALC _GST_BusinessVerticalDetail_DALC = new GST_BusinessVerticalDetail_DALC();
             return _GST_BusinessVerticalDetail_DALC.GetBusinessVerticalDetailsData(AssesseeId,PremiseId, fyear, ref webexception);
         }
@@ -1841,7 +1730,6 @@ namespace GSTDALC
         }
         public DataSet DALC_GetComputationListData(long AssesseeId, long PremiseId, int Fyear,int MonthId,GSTUtility.DealerType _DealerType,ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_ComputationListData_DALC _GST_ComputationListData_DALC_GetData = new GST_ComputationListData_DALC();
             return _GST_ComputationListData_DALC_GetData.GetData(AssesseeId, PremiseId, Fyear,MonthId,_DealerType ,ref webexception);
         }
@@ -1854,7 +1742,6 @@ namespace GSTDALC
         }
         public DataSet DALC_GetData_API_Authentication(long AssesseeID, long PremiseID,string GSTIN,string UserID ,ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_API_Authentication_DALC _Getdata = new GST_API_Authentication_DALC();
             return _Getdata.GetData(AssesseeID, PremiseID,GSTIN ,UserID , ref webexception);
         }
@@ -1868,13 +1755,11 @@ namespace GSTDALC
         }
         public DataSet InwsupfromISD_DALC_GetDataPartylist(double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             InwsupfromISD_DALC _InwsupfromISD_DALC_GetData = new InwsupfromISD_DALC();
             return _InwsupfromISD_DALC_GetData.GetDataPartylist(Assesseeid, PremiseId, ref webexception);
         }
         public DataSet InwsupfromISD_DALC_GetDataParty_ById(int prmPartyId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             InwsupfromISD_DALC _InwsupfromISD_DALC_GetData = new InwsupfromISD_DALC();
             return _InwsupfromISD_DALC_GetData.GetDataParty_ById(prmPartyId, ref webexception);
         }
@@ -1893,13 +1778,11 @@ namespace GSTDALC
         }
         public DataSet GST_AuthRepresentative_DALC_GetDataGST_AuthRepresentativeList(double Assesseeid,double PremiseId,ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_AuthRepresentative_DALC _GST_AuthRepresentative_DALC_GetData = new GST_AuthRepresentative_DALC();
             return _GST_AuthRepresentative_DALC_GetData.GetDataGST_AuthRepresentativeList(Assesseeid, PremiseId, ref webexception);
         }
         public DataSet GST_AuthRepresentative_DALC_GetDataGST_AuthRepresentativeById(double prmGST_AuthRepresentativeId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_AuthRepresentative_DALC _GST_AuthRepresentative_DALC_GetData = new GST_AuthRepresentative_DALC();
             return _GST_AuthRepresentative_DALC_GetData.GetDataGST_AuthRepresentativeById(prmGST_AuthRepresentativeId, ref webexception);
         }
@@ -1914,7 +1797,6 @@ namespace GSTDALC
         }
         public DataSet Gst_bussinessdetail_GetDatabussinessdetaillist(double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_bussinessdetail_DALC _bussinessdetail_DALC_GetData = new GST_bussinessdetail_DALC();
             return _bussinessdetail_DALC_GetData.GetDataGST_GstRegistrationList(Assesseeid, PremiseId, ref webexception);
         }
@@ -1949,7 +1831,6 @@ namespace GSTDALC
 
         public DataSet DALC_GetChallanData(long ChallanId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_Challan_DALC _BData = new GST_Challan_DALC();
             return _BData.GetChallanData(ChallanId, ref webexception);
         }
@@ -1965,7 +1846,6 @@ namespace GSTDALC
         }
         public DataSet GstRegistration_GetDataRegistrationlist(double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_GstRegistration_DALC _Registration_DALC_GetData = new GST_GstRegistration_DALC();
             return _Registration_DALC_GetData.GetDataGST_GstRegistrationList(Assesseeid, PremiseId, ref webexception);
         }
@@ -1979,7 +1859,6 @@ namespace GSTDALC
         }
         public DataSet Dodument_GetDataDocumentlist(double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_Document_DALC _Document_DALC_GetData = new GST_Document_DALC();
             return _Document_DALC_GetData.GetDataGST_GstDocumentList(Assesseeid, PremiseId, ref webexception);
         }
@@ -1994,7 +1873,6 @@ namespace GSTDALC
         }
         public DataSet GST_smaster_DALC_GetDatasmaster(string CDKey_val,string RegID_val, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_smaster_DALC _GST_smaster_DALC_GetData = new GST_smaster_DALC();
             return _GST_smaster_DALC_GetData.GetData(CDKey_val, RegID_val, ref webexception);
         }
@@ -2002,7 +1880,6 @@ namespace GSTDALC
         //AdjustmentOfITCDALC
         public DataSet DALC_GetAdjustmentOfITCData(long AssesseeId, long PremiseID, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             AdjustmentOfITCDALC_GetData _AdjustmentOfITCDALC_GetData = new AdjustmentOfITCDALC_GetData();
             return _AdjustmentOfITCDALC_GetData.DALC_GetData(AssesseeId, PremiseID,Fyear, MonthId, ref webexception);
         }
@@ -2015,18 +1892,15 @@ namespace GSTDALC
         }
         public DataSet DALC_loadandcheck_registration_GetDataSet(string ProcName, long AssesseeId,long PremiseID, ref BrasatiaException.BrasatiaException webexception)
         { 
-            DataSet ObjDataSet = new DataSet();
             return GstProcedureDALC_GetData.DALC_loadandcheck_registration_GetDataSet(ProcName, AssesseeId,PremiseID, ref webexception);
         }
         public DataSet DALC_loadandcheck_registration_GetData(long AssesseeId,long PremiseID, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             return new GST_GstRegistration_DALC().GetDataGST_GstRegistrationList(AssesseeId,PremiseID, ref webexception);
         }
 
         public DataSet GST_3BAllData(int Fyear, int Month, string ProcName, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
-            DataSet ObjDataSet = new DataSet();
             GST_3B_DALC _PrintBusinessDLC_GetData = new GST_3B_DALC();
             return _PrintBusinessDLC_GetData.GST_3BAllData(Fyear, Month, ProcName, StateCode, GSTAsseessId, GSTPremiseId, ref webexception);
         }
