@@ -339,7 +339,7 @@ namespace GSTDALC
             {
                 // Only the out value is used. The boolean from represent_long is ignored, and a
                 // failed parse shows up as MasterId staying 0.
-                bool RowCount = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
+                Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
             }
 
             if (MasterId > 0)
@@ -395,7 +395,7 @@ namespace GSTDALC
             {
                 // Only the out value matters. A null or non-numeric scalar leaves MasterId at 0,
                 // which counts as failure.
-                bool RowCount = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
+                Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
             }
 
             if (MasterId > 0)
@@ -470,7 +470,7 @@ namespace GSTDALC
                                     {
                                         // Only the out value is used. A null, non-numeric or zero
                                         // scalar leaves MasterId at 0 and fails the batch.
-                                        bool RowCount = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
+                                        Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
                                         if (MasterId > 0)
                                         {
                                             // A successful master sets the flag to 92 and records
@@ -487,7 +487,7 @@ namespace GSTDALC
                                                 mysqlcmd = new MySqlCommand();
                                                 if (MySqlEntityCommandBuilder.BuildModifyCommand(child, ref mysqlcmd))
                                                 {
-                                                    bool RowCount1 = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
+                                                    Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
 
                                                     // A detail that returns id 0 sets flag 1 and stops
                                                     // the remaining details. The outer check then stops
@@ -550,7 +550,7 @@ namespace GSTDALC
                     }
                     // The helper is closed and released, so this instance cannot run another
                     // operation.
-                    bool res = this.mysqlcon.mysqlConnectionClose();
+                    this.mysqlcon.mysqlConnectionClose();
                     this.mysqlcon = null;
                     this.mysqlcmd = null;
 
@@ -578,7 +578,7 @@ namespace GSTDALC
                                     if (clsDatabaseUtil.GetInsertQuery(objChild, ref cmd))
                                     {
                                         // Only the out value is used. A zero id fails the batch.
-                                        bool RowCount = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
+                                        Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
                                         if (MasterId > 0)
                                         {
                                             webex.WSet(92);
@@ -592,7 +592,7 @@ namespace GSTDALC
                                                 cmd = new SqlCommand();
                                                 if (clsDatabaseUtil.GetInsertQuery(child, ref cmd))
                                                 {
-                                                    bool RowCount1 = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
+                                                    Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
 
                                                     // A detail id of 0 sets flag 1 and breaks. The outer
                                                     // flag check then ends the batch.
@@ -695,7 +695,7 @@ namespace GSTDALC
                                     if (MySqlEntityCommandBuilder.BuildModifyCommand(objChild, ref mysqlcmd))
                                     {
                                         // Only the out value is used. A zero id aborts the batch.
-                                        bool RowCount = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
+                                        Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
                                         if (MasterId > 0)
                                         {
                                             webex.WSet(92);
@@ -709,7 +709,7 @@ namespace GSTDALC
                                                 mysqlcmd = new MySqlCommand();
                                                 if (MySqlEntityCommandBuilder.BuildModifyCommand(child, ref mysqlcmd))
                                                 {
-                                                    bool RowCount1 = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
+                                                    Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
 
                                                     // A zero detail id stops the details and, through
                                                     // the outer check, the batch.
@@ -766,7 +766,7 @@ namespace GSTDALC
                     }
                     // The helper is closed and released, so this instance cannot run another
                     // operation.
-                    bool res = this.mysqlcon.mysqlConnectionClose();
+                    this.mysqlcon.mysqlConnectionClose();
                     this.mysqlcon = null;
                     this.mysqlcmd = null;
 
@@ -795,7 +795,7 @@ namespace GSTDALC
                                     if (clsDatabaseUtil.GetInsertQuery(objChild, ref cmd))
                                     {
                                         // A zero or unparsable master id aborts the batch.
-                                        bool RowCount = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
+                                        Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
                                        
 
                                         if (MasterId > 0)
@@ -811,7 +811,7 @@ namespace GSTDALC
                                                 cmd = new SqlCommand();
                                                 if (clsDatabaseUtil.GetInsertQuery(child, ref cmd))
                                                 {
-                                                    bool RowCount1 = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
+                                                    Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
 
                                                     // A zero detail id sets the failure flag and stops
                                                     // the details.
@@ -913,7 +913,7 @@ namespace GSTDALC
                                     if (MySqlEntityCommandBuilder.BuildSaveCommand(objChild, ref mysqlcmd))
                                     {
                                         // Only the out value is used. A zero id aborts the batch.
-                                        bool RowCount = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
+                                        Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
                                         if (MasterId > 0)
                                         {
                                             webex.WSet(92);
@@ -927,7 +927,7 @@ namespace GSTDALC
                                                 mysqlcmd = new MySqlCommand();
                                                 if (MySqlEntityCommandBuilder.BuildSaveCommand(child, ref mysqlcmd))
                                                 {
-                                                    bool RowCount1 = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
+                                                    Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
 
                                                     // A zero detail id sets the failure flag and stops
                                                     // the details.
@@ -983,7 +983,7 @@ namespace GSTDALC
                     }
                     // The helper is closed and released, so this instance cannot run another
                     // operation.
-                    bool res = this.mysqlcon.mysqlConnectionClose();
+                    this.mysqlcon.mysqlConnectionClose();
                     this.mysqlcon = null;
                     this.mysqlcmd = null;
 
@@ -1012,7 +1012,7 @@ namespace GSTDALC
                                     if (clsDatabaseUtil.GetInsertQuery(objChild, ref cmd))
                                     {
                                         // A zero or unparsable master id aborts the batch.
-                                        bool RowCount = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
+                                        Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
                                         if (MasterId > 0)
                                         {
                                             webex.WSet(92);
@@ -1026,7 +1026,7 @@ namespace GSTDALC
                                                 cmd = new SqlCommand();
                                                 if (clsDatabaseUtil.GetInsertQuery(child, ref cmd))
                                                 {
-                                                    bool RowCount1 = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
+                                                    Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
 
                                                     // A zero detail id sets the failure flag and stops
                                                     // the details.
@@ -1157,7 +1157,7 @@ namespace GSTDALC
                                                         // The detail count is not checked. Removing zero
                                                         // detail rows is accepted, and only an exception
                                                         // fails the batch.
-                                                        int Count = Clib.MySqlQuery(mysqlcon, mysqlcmd);
+                                                        Clib.MySqlQuery(mysqlcon, mysqlcmd);
 
                                                         // Nothing in this inner loop sets flag 1, so this
                                                         // break is reached only if the flag was already 1 on
@@ -1263,7 +1263,7 @@ namespace GSTDALC
                                                     {
                                                         // The detail result is ignored. Only an exception
                                                         // fails the batch.
-                                                        int Count = con.ExecuteDeleteQuery(cmd);
+                                                        con.ExecuteDeleteQuery(cmd);
 
                                                         if (webex.WFlag == 1)
                                                         {
@@ -1865,7 +1865,7 @@ namespace GSTDALC
                                     {
                                         // Only the out value is used. A zero or unparsable master
                                         // id aborts the batch.
-                                        bool RowCount = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
+                                        Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
                                         if (MasterId > 0)
                                         {
                                             webex.WSet(92);
@@ -1877,7 +1877,7 @@ namespace GSTDALC
                                                 mysqlcmd = new MySqlCommand();
                                                 if (MySqlEntityCommandBuilder.BuildRecordCommand(child, ref mysqlcmd))
                                                 {
-                                                    bool RowCount1 = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
+                                                    Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
 
                                                     // A zero detail result sets the failure flag, stops
                                                     // the details and causes a rollback.
@@ -1932,7 +1932,7 @@ namespace GSTDALC
                     }
                     // The helper is closed and released, so this instance cannot run another
                     // operation.
-                    bool res = this.mysqlcon.mysqlConnectionClose();
+                    this.mysqlcon.mysqlConnectionClose();
                     this.mysqlcon = null;
                     this.mysqlcmd = null;
 
@@ -1960,7 +1960,7 @@ namespace GSTDALC
                                     if (clsDatabaseUtil.GetUpdateQuretyNew(objChild, ref cmd))
                                     {
                                         // A zero or unparsable master id aborts the batch.
-                                        bool RowCount = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
+                                        Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
                                         if (MasterId > 0)
                                         {
                                             webex.WSet(92);
@@ -1972,7 +1972,7 @@ namespace GSTDALC
                                                 cmd = new SqlCommand();
                                                 if (clsDatabaseUtil.GetUpdateQuretyNew(child, ref cmd))
                                                 {
-                                                    bool RowCount1 = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
+                                                    Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
 
                                                     // A zero detail id sets the failure flag and stops
                                                     // the details.
