@@ -349,7 +349,6 @@ namespace GSTDALC
         private bool IsProcessOpen()
         {
             bool ret = false;
-            ret  =false;
             if (ProcessUtility.GetProcessesByName("WServerIIS").Length > 1)
                 ret = true;
             return ret;

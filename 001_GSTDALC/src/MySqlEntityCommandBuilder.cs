@@ -105,7 +105,7 @@ namespace GSTDALC
 
                             // The parameter name must match the "@" + PName placeholder added
                             // above, or execution fails on an unbound parameter.
-                            MySqlParameter msqlpar = argMySqlCommand.Parameters.Add(CreateParameter("@" + argObject.PName, objValue, argObject.Type));
+                            argMySqlCommand.Parameters.Add(CreateParameter("@" + argObject.PName, objValue, argObject.Type));
                         }
                     }
                     while (argObject.GetNextChildColumn());
@@ -305,7 +305,7 @@ namespace GSTDALC
                                 objValue = argObject.PValue;
                             }
 
-                            MySqlParameter msqlpar = argMySqlCommand.Parameters.Add(CreateParameter("@" + argObject.PName, objValue, argObject.GetColumn(argObject.PName).Type));
+                            argMySqlCommand.Parameters.Add(CreateParameter("@" + argObject.PName, objValue, argObject.GetColumn(argObject.PName).Type));
                         }
                     }
                     while (argObject.GetNextChildColumn());
@@ -324,11 +324,10 @@ namespace GSTDALC
             }
             else
             {
-                Int64 pID = 0;
                 // For existing rows the ID is read before any branch. Convert.ToInt64 throws here
                 // on a non-numeric value, outside any try block, so that exception reaches the
                 // caller.
-                pID = Convert.ToInt64(argObject.GetColumn(ValidationsNew.pIDCAPS).PValue);
+                Int64 pID = Convert.ToInt64(argObject.GetColumn(ValidationsNew.pIDCAPS).PValue);
 
                 if (argObject.PAction == 1)
                 {
@@ -408,7 +407,7 @@ namespace GSTDALC
                                         objValue = argObject.PValue;
                                     }
 
-                                    MySqlParameter msqlpar = argMySqlCommand.Parameters.Add(CreateParameter("@" + argObject.PName, objValue, argObject.GetColumn(argObject.PName).Type));
+                                    argMySqlCommand.Parameters.Add(CreateParameter("@" + argObject.PName, objValue, argObject.GetColumn(argObject.PName).Type));
                                 }
                             }
                             while (argObject.GetNextChildColumn());
@@ -443,8 +442,7 @@ namespace GSTDALC
 
             if (argObject.PEntityStatus != 0)
             {
-                Int64 pID = 0;
-                pID = Convert.ToInt64(argObject.GetColumn(ValidationsNew.pIDCAPS).PValue);
+                Int64 pID = Convert.ToInt64(argObject.GetColumn(ValidationsNew.pIDCAPS).PValue);
 
                 if (argObject.PAction != 1)
                 {
@@ -522,8 +520,7 @@ namespace GSTDALC
 
             try
             {
-                Int64 pID = 0;
-                pID = Convert.ToInt64(argObject.GetColumn(ValidationsNew.pIDCAPS).PValue);
+                Int64 pID = Convert.ToInt64(argObject.GetColumn(ValidationsNew.pIDCAPS).PValue);
 
                 do
                 {

@@ -326,9 +326,7 @@ namespace GSTDALC
 
         public static bool CreateAccessConnection(string Path, string UserName, string Password, string DatabaseName)
         {
-            string con = "";
-
-            con = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Path + "\\" + DatabaseName + ";User ID=" + UserName
+            string con = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Path + "\\" + DatabaseName + ";User ID=" + UserName
                        + ";Password=" + Password + ";";
             if (ConnectionStringExists(DatabaseName))
             {
@@ -405,7 +403,7 @@ namespace GSTDALC
                         Command.Transaction = TR;
 
                     SqlDataAdapter objAdap = new SqlDataAdapter(Command);
-                    int objCount = objAdap.Fill(ds);
+                    objAdap.Fill(ds);
                 }
                 catch (Exception e)
                 {
@@ -431,7 +429,7 @@ namespace GSTDALC
                     for (short i = 0; i <= Querylist.Count - 1; i++)
                     {
                         objAdap.SelectCommand.CommandText = Querylist[i];
-                        int objCount = objAdap.Fill(ds, QueryTableName[i]);
+                        objAdap.Fill(ds, QueryTableName[i]);
                     }
                 }
                 catch (Exception e)
@@ -458,7 +456,7 @@ namespace GSTDALC
                     foreach (string keyName in lstQuery.Keys)
                     {
                         objAdap.SelectCommand.CommandText = lstQuery[keyName];
-                        int objCount = objAdap.Fill(ds, keyName);
+                        objAdap.Fill(ds, keyName);
                     }
                 }
                 catch (Exception e)
@@ -531,7 +529,7 @@ namespace GSTDALC
             {
                 sbSave.Append("INSERT INTO " + objEntity.mTableName + " (");
                 sbParam.Append(") VALUES(");
-                bool fCont = objEntity.GetFirstKey();
+                objEntity.GetFirstKey();
                 int x = 0;
                 try
                 {
@@ -583,7 +581,7 @@ namespace GSTDALC
                             {
                                 OBJ = objEntity.GetMember();
                             }
-                            SqlParameter Param = cmd.Parameters.Add(clsDatabaseUtil.AddParameter("@" + objEntity.PropertyName(), OBJ, objEntity.GetKeyDataType(objEntity.PropertyName()))); // SET UP SQL PARAMETER
+                            cmd.Parameters.Add(clsDatabaseUtil.AddParameter("@" + objEntity.PropertyName(), OBJ, objEntity.GetKeyDataType(objEntity.PropertyName()))); // SET UP SQL PARAMETER
                         }
                     }
                     while (objEntity.GetLastKey());
@@ -600,8 +598,7 @@ namespace GSTDALC
             }
             else
             {
-                long id = 0;
-                id = Convert.ToInt64(objEntity.GetPropertyValue("Id"));
+                long id = Convert.ToInt64(objEntity.GetPropertyValue("Id"));
                 if (objEntity.GetType() == (int)EntityTableTypes.MailInbox)
                 {
                     sbSave.Append("UPDATE " + objEntity.mTableName + " set ");
@@ -609,7 +606,7 @@ namespace GSTDALC
                     {
                         sbSave.Append(objEntity.Status + "= 'Read'");
                         sbSave.Append(" WHERE ID = @ID");
-                        SqlParameter Param = cmd.Parameters.Add(clsDatabaseUtil.AddParameter("@ID", id, SqlDbType.BigInt));
+                        cmd.Parameters.Add(clsDatabaseUtil.AddParameter("@ID", id, SqlDbType.BigInt));
                         cmd.CommandType = CommandType.Text;
                         cmd.CommandText = sbSave.ToString() + " SELECT " + id.ToString() + " AS NEWID";
                         sbSave = null;
@@ -626,7 +623,7 @@ namespace GSTDALC
                     try
                     {
                         sbSave.Append(" WHERE ID = @ID");
-                        SqlParameter Param = cmd.Parameters.Add(clsDatabaseUtil.AddParameter("@ID", id, SqlDbType.BigInt));
+                        cmd.Parameters.Add(clsDatabaseUtil.AddParameter("@ID", id, SqlDbType.BigInt));
                         cmd.CommandType = CommandType.Text;
                         cmd.CommandText = sbSave.ToString() + " SELECT " + id.ToString() + " AS NEWID";
                         sbSave = null;
@@ -640,7 +637,7 @@ namespace GSTDALC
                 else
                 {
                     sbSave.Append("UPDATE " + objEntity.mTableName + " set ");
-                    bool fCont = objEntity.GetFirstKey();
+                    objEntity.GetFirstKey();
                     int x = 0;
                     try
                     {
@@ -689,7 +686,7 @@ namespace GSTDALC
                         while (objEntity.GetLastKey());
 
                         sbSave.Append(" WHERE ID = @ID");
-                        SqlParameter Param = cmd.Parameters.Add(clsDatabaseUtil.AddParameter("@ID", id, SqlDbType.BigInt));
+                        cmd.Parameters.Add(clsDatabaseUtil.AddParameter("@ID", id, SqlDbType.BigInt));
                         cmd.CommandType = CommandType.Text;
                         cmd.CommandText = sbSave.ToString() + " SELECT " + id.ToString() + " AS NEWID";
                         sbSave = null;
@@ -722,19 +719,17 @@ namespace GSTDALC
         {
             bool fStatus = false;
             System.Text.StringBuilder sbDelete = new System.Text.StringBuilder();
-            System.Text.StringBuilder sbParam = new System.Text.StringBuilder();
             WebtelException.WebtelException webEx = new WebtelException.WebtelException();
             if (objEntity.Id != 0)
             {
-                long id = 0;
-                id = Convert.ToInt64(objEntity.GetPropertyValue("Id"));
+                long id = Convert.ToInt64(objEntity.GetPropertyValue("Id"));
                 if (objEntity.GetType() != (int)EntityTableTypes.Error && objEntity.GetType() == (int)EntityTableTypes.TaskInstanceRequestDetail)
                 {
                     sbDelete.Append("Delete from " + objEntity.mTableName);
                     try
                     {
                         sbDelete.Append(" where Id = @ID");
-                        SqlParameter param = cmd.Parameters.Add(clsDatabaseUtil.AddParameter("@ID", id, SqlDbType.BigInt));
+                        cmd.Parameters.Add(clsDatabaseUtil.AddParameter("@ID", id, SqlDbType.BigInt));
                         cmd.CommandType = CommandType.Text;
                         cmd.CommandText = sbDelete.ToString();
                         sbDelete = null;
@@ -758,7 +753,7 @@ namespace GSTDALC
             try
             {
                 sbDelete.Append(" where " + objEntity.ParentId + " = @ID");
-                SqlParameter param = cmd.Parameters.Add(clsDatabaseUtil.AddParameter("@ID", id, SqlDbType.BigInt));
+                cmd.Parameters.Add(clsDatabaseUtil.AddParameter("@ID", id, SqlDbType.BigInt));
                 cmd.CommandType = CommandType.Text;
                 cmd.CommandText = sbDelete.ToString();
                 sbDelete = null;
@@ -822,15 +817,14 @@ namespace GSTDALC
         {
             bool fStatus = false;
             System.Text.StringBuilder sbSave = new System.Text.StringBuilder();
-            System.Text.StringBuilder sbParam = new System.Text.StringBuilder();
             WebtelException.WebtelException webEx = new WebtelException.WebtelException();
             Object Obj = null;
             sbSave.Append("UPDATE " + objEntity.mTableName + " set ");
-            bool fCont = objEntity.GetFirstKey();
+            objEntity.GetFirstKey();
             int x = 0;
             try
             {
-                long id = 0; id = Convert.ToInt64(objEntity.GetPropertyValue("Id"));
+                long id = Convert.ToInt64(objEntity.GetPropertyValue("Id"));
                 do
                 {
                     if (objEntity.PropertyName().Trim() != "Id")
@@ -867,13 +861,13 @@ namespace GSTDALC
                             Obj = objEntity.GetMember();
                         }
 
-                        SqlParameter param = cmd.Parameters.Add(clsDatabaseUtil.AddParameter("@" + objEntity.PropertyName(), Obj
+                        cmd.Parameters.Add(clsDatabaseUtil.AddParameter("@" + objEntity.PropertyName(), Obj
                                                                             , objEntity.GetKeyDataType(objEntity.PropertyName())));
                     }
                 }
                 while (objEntity.GetLastKey());
                 sbSave.Append(" WHERE ID = @ID");
-                SqlParameter idParam = cmd.Parameters.Add(clsDatabaseUtil.AddParameter("@ID", id, SqlDbType.BigInt));
+                cmd.Parameters.Add(clsDatabaseUtil.AddParameter("@ID", id, SqlDbType.BigInt));
                 cmd.CommandType = CommandType.Text;
                 cmd.CommandText = sbSave.ToString() + " SELECT " + id.ToString() + " AS NEWID";
                 sbSave = null;

@@ -377,7 +377,7 @@ namespace GSTDALC
 
                     // On any failure the partly or wholly empty DataSet is still returned, and the
                     // error is left only in the global exception.
-                    int row = new MySqlDataAdapter(Command).Fill(ds);
+                    new MySqlDataAdapter(Command).Fill(ds);
                 }
                 catch (Exception Ex)
                 {
@@ -416,7 +416,7 @@ namespace GSTDALC
                     for (short i = 0; i <= Querylist.Count - 1; i++)
                     {
                         adap.SelectCommand.CommandText = Querylist[i];
-                        int row = adap.Fill(ds, QueryTableName[i]);
+                        adap.Fill(ds, QueryTableName[i]);
                     }
                 }
                 catch (Exception Ex)
@@ -446,7 +446,7 @@ namespace GSTDALC
                     foreach (string key in lstQuery.Keys)
                     {
                         adap.SelectCommand.CommandText = lstQuery[key];
-                        int row = adap.Fill(ds, key);
+                        adap.Fill(ds, key);
                     }
                     // This resets the global exception after a fully successful fill. A failure
                     // leaves the error set by ErrorLog in place.
@@ -602,7 +602,7 @@ namespace GSTDALC
 
                     foreach (MySqlParameter _Parameters in _ParameterList)
                     {
-                        MySqlParameter _newParam = Command.Parameters.Add(_Parameters);
+                        Command.Parameters.Add(_Parameters);
                     }
                     
                     if (TransactionStarted)

@@ -413,8 +413,7 @@ namespace GSTDALC
         /// </summary>
         public static bool CreateAndRegisterConnection(string DatabaseServerName, string UID, string Pwd, string DatabaseName)
         {
-            string localConnectionString = "";
-            localConnectionString = string.Concat(new string[] { "Provider=SQLOLEDB.1;Integrated Security=SSPI;Persist Security Info=False;Data Source=",
+            string localConnectionString = string.Concat(new string[] { "Provider=SQLOLEDB.1;Integrated Security=SSPI;Persist Security Info=False;Data Source=",
                                                                  DatabaseServerName,
                                                                  "; Initial Catalog=",
                                                                  DatabaseName,
@@ -548,7 +547,7 @@ namespace GSTDALC
                     for (short i = 0; i <= Querylist.Count - 1; i++)
                     {
                         adap.SelectCommand.CommandText = Querylist[i];
-                        int row = adap.Fill(ds, QueryTableName[i]);
+                        adap.Fill(ds, QueryTableName[i]);
                     }
                 }
                 catch (Exception Ex)
