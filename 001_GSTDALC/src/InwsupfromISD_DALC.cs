@@ -73,7 +73,7 @@ namespace GSTDALC
         public bool DeleteInwsupfromISD( double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
             bool retVal = false;
-            string retId = "";
+            string deleteStatement = "";
             string from = "P.Inwsupfrom_ISD";
             // This dictionary is built but not passed to ExecuteSQL; the statement text alone is
             // run.
@@ -81,9 +81,9 @@ namespace GSTDALC
 
             try
             {
-                retId = "delete from " + from + " where assesseeid=" + Assesseeid + " and premiseid=" + PremiseId + "";
+                deleteStatement = "delete from " + from + " where assesseeid=" + Assesseeid + " and premiseid=" + PremiseId + "";
 
-                retVal = ExecuteSQL(retId, ref webexception);
+                retVal = ExecuteSQL(deleteStatement, ref webexception);
                 SetStatusMessage(webexception, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)

@@ -72,13 +72,13 @@ namespace GSTDALC
         public bool DeleteSaleRegister(ref BrasatiaException.BrasatiaException webexception)
         {
             bool retVal = false;
-            string retId = "";
+            string deleteStatement = "";
 
             try
             {
-                retId = "P.DeleteSaleRegister";
+                deleteStatement = "P.DeleteSaleRegister";
 
-                retVal = ExecuteSQL(retId, ref webexception);
+                retVal = ExecuteSQL(deleteStatement, ref webexception);
                 SetStatusMessage(webexception, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
@@ -188,14 +188,14 @@ namespace GSTDALC
         public bool DeleteSaleByInvoiceId(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
             bool retVal = false;
-            string retId = "";
+            string deleteStatement = "";
 
             try
             {
                 // InvoiceId is numeric, so the id cannot alter the statement text.
-                retId = "delete from GST_TransactionMaster where id=" + InvoiceId + "; delete from GST_TransCharges where transactionMasterId=" + InvoiceId + "";
+                deleteStatement = "delete from GST_TransactionMaster where id=" + InvoiceId + "; delete from GST_TransCharges where transactionMasterId=" + InvoiceId + "";
 
-                retVal = ExecuteSQL(retId, ref webexception);
+                retVal = ExecuteSQL(deleteStatement, ref webexception);
                 SetStatusMessage(webexception, "DALC: SQL Query formation completed successfully");
             }
             catch (Exception e)
