@@ -29,12 +29,11 @@ namespace GSTDALC
         public bool DeleteAllNotes1A(ref BrasatiaException.BrasatiaException webexception)
         {
             bool Success = true;
-            string deleteStatements = "";
             try
             {
                 // Two statements go in one command string, so they only run if the connection
                 // accepts multiple statements per command.
-                deleteStatements = "Delete from gst_debitcreditnotemaster1A; Delete from gst_debitcreditnotedetails1A";
+                string deleteStatements = "Delete from gst_debitcreditnotemaster1A; Delete from gst_debitcreditnotedetails1A";
                 
                 Success = Delete(deleteStatements, ref webexception);
                 webex.Message = "Success";

@@ -23,10 +23,9 @@ namespace GSTDALC
         public bool DeleteSaleRegister1A(ref BrasatiaException.BrasatiaException webexception)
         {            
             bool blnRes = false;
-            String strSel = "";
             try
             {
-                strSel = GSTUtility.clsGlobal.SaleRegisterProcDelete;
+                String strSel = GSTUtility.clsGlobal.SaleRegisterProcDelete;
                 blnRes = ExecuteNonQueryUsingSQLString(strSel, ref webexception);
 
                 // The global exception is reset on success. Errors are recorded through webex from

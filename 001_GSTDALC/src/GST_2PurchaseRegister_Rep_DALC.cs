@@ -39,11 +39,10 @@ namespace GSTDALC
         public bool DeletePurchageRegisterR2(ref BrasatiaException.BrasatiaException webexception)
         {
             bool result = false;
-            string strQuery = "";
             try
             {
                 // The procedure name comes from a constant, not from any caller input.
-                strQuery = StoredProcConstants.SP_DWConnectionString__R2_DeletePurchageRegisterR2.ToString();
+                string strQuery = StoredProcConstants.SP_DWConnectionString__R2_DeletePurchageRegisterR2.ToString();
 
                 result = CommDALC.ExecQuery(this, strQuery, ref webexception);
                 webex.PrintLogMessage(CommonConstants.EXIT);

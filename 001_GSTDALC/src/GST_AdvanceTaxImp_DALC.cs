@@ -60,10 +60,9 @@ namespace GSTDALC
         public bool DeleteAllAdvances(ref BrasatiaException.BrasatiaException webexception)
         {
             bool isSuccess = false;
-            string procedureName = "";
             try
             {
-                procedureName = "[SP_DeleteAdvance]";
+                string procedureName = "[SP_DeleteAdvance]";
 
                 isSuccess = base.ExecuteProcedure(procedureName, ref webexception);
 
@@ -117,14 +116,13 @@ namespace GSTDALC
         public bool DeleteRecordById(long AdvanceId, ref BrasatiaException.BrasatiaException webexception)
         {
             bool isSuccess = false;
-            string whereQuery = "";
 
             try
             {
 
                 // The subquery keeps the header delete from running while a sale register entry
                 // still uses this advance.
-                whereQuery = "Where Id='" + AdvanceId + "' and Id not in (SELECT AdvanceId from GST_SaleRegister)";
+                string whereQuery = "Where Id='" + AdvanceId + "' and Id not in (SELECT AdvanceId from GST_SaleRegister)";
 
                 gen_tbl_IdentityInfo info = new gen_tbl_IdentityInfo();
                 gen_tbl_QueryParams queryparams = new gen_tbl_QueryParams();

@@ -57,10 +57,9 @@ namespace GSTDALC
         public bool DeleteAllAdvancesR2(ref BrasatiaException.BrasatiaException webexception)
         {
             bool isSuccess = false;
-            string procedureName = "";
             try
             {
-                procedureName = "[SP_DeleteAdvanceR2]";
+                string procedureName = "[SP_DeleteAdvanceR2]";
 
                 isSuccess = base.ExecuteProcedure(procedureName, ref webexception);
 
@@ -128,12 +127,11 @@ namespace GSTDALC
         public bool DeleteAdvanceTaxR2ById(long id, ref BrasatiaException.BrasatiaException webexception)
         {
             bool isSuccess = false;
-            string whereQuery = "";
             try
             {
                 // The subquery is limited to this id, so the header is kept whenever any sale
                 // register row links to it.
-                whereQuery = " Where id not in (SELECT AdvanceId from GST_SaleRegister where Advanceid =" + id + ") and id=" + id + ""; 
+                string whereQuery = " Where id not in (SELECT AdvanceId from GST_SaleRegister where Advanceid =" + id + ") and id=" + id + ""; 
 
                 gen_tbl_IdentityInfo info = new gen_tbl_IdentityInfo();
                 gen_tbl_QueryParams queryparams = new gen_tbl_QueryParams();

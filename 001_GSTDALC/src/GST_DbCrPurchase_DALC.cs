@@ -39,13 +39,12 @@ namespace GSTDALC
         public bool DeleteAllNotes(ref BrasatiaException.BrasatiaException webexception)
         {
             bool bStatus = true;
-            string sQuery = "";
             try
             {
                 // Both statements go in one string, so Delete must accept several statements. It
                 // empties the master and details tables without any filter, across every taxpayer
                 // and month.
-                sQuery = "Delete from gst_debitcreditnotemaster;Delete from gst_debitcreditnotedetails";
+                string sQuery = "Delete from gst_debitcreditnotemaster;Delete from gst_debitcreditnotedetails";
                 bStatus = Delete(sQuery, ref webexception);
                 webex.Message = "Success";
             }

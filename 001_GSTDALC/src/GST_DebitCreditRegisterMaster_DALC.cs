@@ -34,12 +34,11 @@ namespace GSTDALC
         public bool DeleteAllNotes(ref BrasatiaException.BrasatiaException webexception)
         {
             bool bStatus = true;
-            string sQuery = "";
             try
             {
                 // One unfiltered statement pair that clears all notes and all their detail lines
                 // in a single call.
-                sQuery = "Delete from gst_debitcreditnotemaster;Delete from gst_debitcreditnotedetails";
+                string sQuery = "Delete from gst_debitcreditnotemaster;Delete from gst_debitcreditnotedetails";
                 bStatus = Delete(sQuery, ref webexception);
                 webex.Message = "Success";
             }
@@ -109,12 +108,11 @@ namespace GSTDALC
         public bool DeleteNoteByNoteId(long NoteId, ref BrasatiaException.BrasatiaException webexception)
         {
             bool bStatus = true;
-            string sQuery = "";
             try
             {
                 // Removes the master row and the detail rows that point to it; a NoteId with no
                 // match deletes nothing and still returns what Delete reports.
-                sQuery = "Delete from gst_debitcreditnotemaster where Id=" + NoteId + "; Delete from gst_debitcreditnotedetails where DebitCreditNoteMasterId=" + NoteId + "";
+                string sQuery = "Delete from gst_debitcreditnotemaster where Id=" + NoteId + "; Delete from gst_debitcreditnotedetails where DebitCreditNoteMasterId=" + NoteId + "";
                 bStatus = Delete(sQuery, ref webexception);
                 webex.Message = "Success";
             }

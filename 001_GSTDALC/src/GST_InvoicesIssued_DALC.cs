@@ -107,12 +107,11 @@ namespace GSTDALC
         public Boolean DeleteInvoicesIssued(double Id, ref BrasatiaException.BrasatiaException webexception)
         {
             Boolean result = false;
-            string situation = "";
             try
             {
                 // Only active rows (StatusFld 'A') are deleted. An id whose row has any other
                 // status is left in place.
-                situation = UTILITIES.DBHelper.MakeParam(UTILITIES.Constants.situation.SITUATION_DELETE, "delete from GST_schGST_InvoicesIssued where  StatusFld = 'A' and GSTDetailIDFld = " + Id);
+                string situation = UTILITIES.DBHelper.MakeParam(UTILITIES.Constants.situation.SITUATION_DELETE, "delete from GST_schGST_InvoicesIssued where  StatusFld = 'A' and GSTDetailIDFld = " + Id);
                 // The result reflects only what the helper returns for this one statement.
                 result = DBHelper.ExecuteBoolWithString(this, situation, ref webexception);
                 Audit.AuditWriter.AuditTrailLog(webex, UTILITIES.Constants.AuditTrailSuccess);

@@ -66,12 +66,11 @@ namespace GSTDALC
         public Boolean DeleteImportdata(Int64 AssesseeId, Int64 PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
             Boolean result = false;
-            string situation = "";
             try
             {
                 // Eight delete statements go to the database as one string, clearing a single
                 // assessee, premise, year and month from every table filled by an import.
-                situation = DBHelper.MakeParam(Constants.situation.SITUATION_DELETE, "delete from GST_schGST_ITC_Reversal where AssesseeCode=" + AssesseeId + " and PremiseCode=" + PremiseId + " and FYear = " + Fyear + " and MonthValue = " + MonthId + ";" +
+                string situation = DBHelper.MakeParam(Constants.situation.SITUATION_DELETE, "delete from GST_schGST_ITC_Reversal where AssesseeCode=" + AssesseeId + " and PremiseCode=" + PremiseId + " and FYear = " + Fyear + " and MonthValue = " + MonthId + ";" +
                                                                                        "delete from GST_schGST_ITC_ReversalR2 where AssesseeCode=" + AssesseeId + " and PremiseCode=" + PremiseId + " and FYear = " + Fyear + " and MonthValue = " + MonthId + ";" +
                                                                                        "delete from GST_schGST_ITC_ReversalR3 where AssesseeCode=" + AssesseeId + " and PremiseCode=" + PremiseId + " and FYear = " + Fyear + " and MonthValue = " + MonthId + ";" +
                                                                                        "delete from GST_schGST_InputCredit where AssesseeCodeFld=" + AssesseeId + " and PremiseCodeFld=" + PremiseId + " and  FYearFld = " + Fyear + " and MonthIdFld = " + MonthId + ";" +

@@ -50,10 +50,9 @@ namespace GSTDALC
         {
 
             bool resultSucccess = false;
-            string deleteQuery = "";
             try
             {
-                deleteQuery = "delete FROM  m_GST_bussinessdetail where  m_GST_bussinessdetail.Assesseeid = " + Assesseeid + " and m_GST_bussinessdetail.PremiseId = " + PremiseId + "";
+                string deleteQuery = "delete FROM  m_GST_bussinessdetail where  m_GST_bussinessdetail.Assesseeid = " + Assesseeid + " and m_GST_bussinessdetail.PremiseId = " + PremiseId + "";
                 resultSucccess = ExecuteBasicQuery(deleteQuery, ref webexception);
                 Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }

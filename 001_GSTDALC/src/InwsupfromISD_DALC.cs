@@ -73,7 +73,6 @@ namespace GSTDALC
         public bool DeleteInwsupfromISD( double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
             bool retVal = false;
-            string deleteStatement = "";
             string from = "P.Inwsupfrom_ISD";
             // This dictionary is built but not passed to ExecuteSQL; the statement text alone is
             // run.
@@ -81,7 +80,7 @@ namespace GSTDALC
 
             try
             {
-                deleteStatement = "delete from " + from + " where assesseeid=" + Assesseeid + " and premiseid=" + PremiseId + "";
+                string deleteStatement = "delete from " + from + " where assesseeid=" + Assesseeid + " and premiseid=" + PremiseId + "";
 
                 retVal = ExecuteSQL(deleteStatement, ref webexception);
                 SetStatusMessage(webexception, "DALC: SQL Query formation completed successfully");

@@ -101,10 +101,9 @@ namespace GSTDALC
         public bool DeletePartyMaster(double Assesseeid, double PremiseId, ref BrasatiaException.BrasatiaException webexception)
         {
             bool blnStatus = false;
-            string StrProc = "";
             try
             {
-                StrProc = "Sp_PartyMaster_Delete!" + "@AssesseeID" + "!" + Assesseeid + "!" + "@PREMISEID" + "!" + PremiseId;
+                string StrProc = "Sp_PartyMaster_Delete!" + "@AssesseeID" + "!" + Assesseeid + "!" + "@PREMISEID" + "!" + PremiseId;
                 blnStatus = BaseDAC.Delete(this, StrProc, ref webexception);
                 webex.BrasatiaInformation(MessageInfo.GS00024.ToString());
             }

@@ -37,12 +37,11 @@ namespace GSTDALC
         public bool DeletePurchageRegister(ref BrasatiaException.BrasatiaException webexception)
         {
             bool bStatus = true;
-            string sQuery = "";
             try
             {
                 // Clears every purchase invoice and every item line with no filter; the two
                 // statements go together in one string.
-                sQuery = "Delete from gst_purchaseRegisterMaster;Delete from gst_itemwisepurchaseregister";
+                string sQuery = "Delete from gst_purchaseRegisterMaster;Delete from gst_itemwisepurchaseregister";
                 bStatus = Delete(sQuery, ref webexception);
                 webex.Message = "Success";
             }

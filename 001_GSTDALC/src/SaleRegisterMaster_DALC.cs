@@ -72,11 +72,10 @@ namespace GSTDALC
         public bool DeleteSaleRegister(ref BrasatiaException.BrasatiaException webexception)
         {
             bool retVal = false;
-            string deleteStatement = "";
 
             try
             {
-                deleteStatement = "P.DeleteSaleRegister";
+                string deleteStatement = "P.DeleteSaleRegister";
 
                 retVal = ExecuteSQL(deleteStatement, ref webexception);
                 SetStatusMessage(webexception, "DALC: SQL Query formation completed successfully");
@@ -188,12 +187,11 @@ namespace GSTDALC
         public bool DeleteSaleByInvoiceId(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
             bool retVal = false;
-            string deleteStatement = "";
 
             try
             {
                 // InvoiceId is numeric, so the id cannot alter the statement text.
-                deleteStatement = "delete from GST_TransactionMaster where id=" + InvoiceId + "; delete from GST_TransCharges where transactionMasterId=" + InvoiceId + "";
+                string deleteStatement = "delete from GST_TransactionMaster where id=" + InvoiceId + "; delete from GST_TransCharges where transactionMasterId=" + InvoiceId + "";
 
                 retVal = ExecuteSQL(deleteStatement, ref webexception);
                 SetStatusMessage(webexception, "DALC: SQL Query formation completed successfully");
