@@ -34,7 +34,7 @@ Public Class frm_ClientUpdate
         End Try
     End Sub
 
-    Private Sub frm_gstlu_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frm_ClientUpdate_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If File.Exists(Application.StartupPath & "\CUFail.txt") Then
             Try
                 File.Delete(Application.StartupPath & "\CUFail.txt")

@@ -40,13 +40,13 @@ Public Class frm_LiveUpdate
     Private IsMove As Boolean = False
     Private TopItem As ListViewItem
     Private _iContentLength As Long = 0
-    Private Delegate Sub dPayrollUpdate()
+    Private Delegate Sub VersionInfoInvoker()
     Private Delegate Sub BarInvoker(ByVal KbCount As Integer)
     Private CurentDLFPath As String = ""
     Private extensions As List(Of IExtension)
 
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frm_LiveUpdate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ClearLog()
             lblInfo.Text = ""
@@ -544,7 +544,7 @@ Public Class frm_LiveUpdate
     End Function
 
 
-    Private Sub Form1_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub frm_LiveUpdate_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
 
         Dim DlgResOuter As DialogResult
         DlgResOuter = MessageBox.Show("Do you want to Exit?", ProjectName & " LiveUpdate", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
@@ -567,15 +567,15 @@ Public Class frm_LiveUpdate
 
     Private Function compareXML() As Boolean
 
-        Dim xDcNew As String
-        xDcNew = ApplicationPath & "Config\" & xmlFileName
-        Dim xDcExisting As String
-        xDcExisting = TempFolder & "\" & xmlFileName
+        Dim installedXmlPath As String
+        installedXmlPath = ApplicationPath & "Config\" & xmlFileName
+        Dim downloadedXmlPath As String
+        downloadedXmlPath = TempFolder & "\" & xmlFileName
 
-        Dim DsNew As New XmlDocument
-        Dim DsExisting As New XmlDocument
-        DsNew.XmlResolver = Nothing
-        DsExisting.XmlResolver = Nothing
+        Dim installedXml As New XmlDocument
+        Dim downloadedXml As New XmlDocument
+        installedXml.XmlResolver = Nothing
+        downloadedXml.XmlResolver = Nothing
         Dim nodes As XmlNodeList
         Dim nodesClient As XmlNodeList
         Dim nodesServer As XmlNodeList
@@ -589,21 +589,21 @@ Public Class frm_LiveUpdate
         Dim nodesOtherUtil As XmlNodeList
         'load the updates xml file and take it's revision and token no.
         Try
-            DsExisting.Load(xDcExisting)
+            downloadedXml.Load(downloadedXmlPath)
         Catch ex As Exception
             Return False
         End Try
 
 
         'load the revision no. and token no. of updates.xml(latest version info on the server)into veriables RevisionS n TokenS
-        nodes = DsExisting.GetElementsByTagName("maxrevisionno")
+        nodes = downloadedXml.GetElementsByTagName("maxrevisionno")
         RevisionS = Integer.Parse(nodes(0).InnerText)
-        nodes = DsExisting.GetElementsByTagName("minrevisionno")
+        nodes = downloadedXml.GetElementsByTagName("minrevisionno")
         TokenS = Integer.Parse(nodes(0).InnerText)
 
 
-        If File.Exists(ApplicationPath & "Direct.txt") Then GoTo Line1
-Line0:
+        If File.Exists(ApplicationPath & "Direct.txt") Then GoTo CompareWithInstalled
+MarkAllForUpdate:
         'if updated is not initiated directly but automatically, mark every component for update
         boolclient = True
         boolServer = True
@@ -638,7 +638,7 @@ Line0:
         Return True
 
 
-Line1:
+CompareWithInstalled:
 
         Try
             'if update found deleting it we dont need it as we already loaded it  
@@ -648,17 +648,17 @@ Line1:
 
 
         End Try
-        'load the updates.xml in the application directory into DsNew
+        'load the updates.xml in the application directory into installedXml
         Try
-            DsNew.Load(xDcNew)
+            installedXml.Load(installedXmlPath)
         Catch ex As Exception
             Return False
         End Try
         'take revision no. and token no. of the installed application
         'put it in the variables RevisionC and TokenC
-        nodes = DsNew.GetElementsByTagName("maxrevisionno")
+        nodes = installedXml.GetElementsByTagName("maxrevisionno")
         RevisionC = Integer.Parse(nodes(0).InnerText)
-        nodes = DsNew.GetElementsByTagName("minrevisionno")
+        nodes = installedXml.GetElementsByTagName("minrevisionno")
         TokenC = Integer.Parse(nodes(0).InnerText)
 
         glb_RevisionNo = RevisionC
@@ -670,14 +670,14 @@ Line1:
             'scann the xml elementwise for release of Every component.
             'check wheteher the specified component's Current version is new than installed
             'for Client
-            nodesClient = DsExisting.GetElementsByTagName("client")
-            Dim valueClientC As Double = Double.Parse(nodesClient(0).InnerText)
-            nodes = DsNew.GetElementsByTagName("client")
-            Dim valueClientS As Double = Double.Parse(nodes(0).InnerText)
+            nodesClient = downloadedXml.GetElementsByTagName("client")
+            Dim downloadedClientVersion As Double = Double.Parse(nodesClient(0).InnerText)
+            nodes = installedXml.GetElementsByTagName("client")
+            Dim installedClientVersion As Double = Double.Parse(nodes(0).InnerText)
             If Not File.Exists(LocalUpdateFolder + "WGST.zip") Then
-                GoTo Line0
+                GoTo MarkAllForUpdate
             End If
-            If valueClientC > valueClientS Then
+            If downloadedClientVersion > installedClientVersion Then
                 boolclient = True
                 Dim lviClient As ListViewItem
                 lviClient = List_status.Items.Add(ProjectName + " Update")
@@ -690,17 +690,17 @@ Line1:
 
             'for Server
 
-            nodesServer = DsExisting.GetElementsByTagName("server")
-            Dim valueServerC As Double = Double.Parse(nodesServer(0).InnerText)
-            nodes = DsNew.GetElementsByTagName("server")
-            Dim valueServerS As Double = Double.Parse(nodes(0).InnerText)
+            nodesServer = downloadedXml.GetElementsByTagName("server")
+            Dim downloadedServerVersion As Double = Double.Parse(nodesServer(0).InnerText)
+            nodes = installedXml.GetElementsByTagName("server")
+            Dim installedServerVersion As Double = Double.Parse(nodes(0).InnerText)
 
 
             If Not File.Exists(LocalUpdateFolder + "WGSTSRV.zip") Then
-                GoTo Line0
+                GoTo MarkAllForUpdate
             End If
 
-            If valueServerC > valueServerS Then
+            If downloadedServerVersion > installedServerVersion Then
                 boolServer = True
                 Dim lviServer As ListViewItem
                 lviServer = List_status.Items.Add(ProjectName + " Server Update")
@@ -711,17 +711,17 @@ Line1:
             End If
 
             'for DALC
-            nodesDALC = DsExisting.GetElementsByTagName("dalc")
-            Dim valueDALCC As Double = Double.Parse(nodesDALC(0).InnerText)
-            nodes = DsNew.GetElementsByTagName("dalc")
-            Dim valueDALCS As Double = Double.Parse(nodes(0).InnerText)
+            nodesDALC = downloadedXml.GetElementsByTagName("dalc")
+            Dim downloadedDalcVersion As Double = Double.Parse(nodesDALC(0).InnerText)
+            nodes = installedXml.GetElementsByTagName("dalc")
+            Dim installedDalcVersion As Double = Double.Parse(nodes(0).InnerText)
 
 
             If Not File.Exists(LocalUpdateFolder + "GSTDALC.zip") Then
-                GoTo Line0
+                GoTo MarkAllForUpdate
             End If
 
-            If valueDALCC > valueDALCS Then
+            If downloadedDalcVersion > installedDalcVersion Then
                 booldalc = True
                 Dim lviDALC As ListViewItem
                 lviDALC = List_status.Items.Add(ProjectName + " Data Access Component Update")
@@ -731,17 +731,17 @@ Line1:
                 Application.DoEvents()
             End If
             'for Entity
-            nodesEntity = DsExisting.GetElementsByTagName("entity")
-            Dim valueEntityC As Double = Double.Parse(nodesEntity(0).InnerText)
-            nodes = DsNew.GetElementsByTagName("entity")
-            Dim valueEntityS As Double = Double.Parse(nodes(0).InnerText)
+            nodesEntity = downloadedXml.GetElementsByTagName("entity")
+            Dim downloadedEntityVersion As Double = Double.Parse(nodesEntity(0).InnerText)
+            nodes = installedXml.GetElementsByTagName("entity")
+            Dim installedEntityVersion As Double = Double.Parse(nodes(0).InnerText)
 
 
             If Not File.Exists(LocalUpdateFolder + "GSTEntity.zip") Then
-                GoTo Line0
+                GoTo MarkAllForUpdate
             End If
 
-            If valueEntityC > valueEntityS Then
+            If downloadedEntityVersion > installedEntityVersion Then
                 boolentity = True
                 Dim lviEntity As ListViewItem
                 lviEntity = List_status.Items.Add(ProjectName + " Entity Update")
@@ -752,17 +752,17 @@ Line1:
             End If
 
             'for BLL
-            nodesBLL = DsExisting.GetElementsByTagName("bll")
-            Dim valueBLLC As Double = Double.Parse(nodesBLL(0).InnerText)
-            nodes = DsNew.GetElementsByTagName("bll")
-            Dim valueBLLS As Double = Double.Parse(nodes(0).InnerText)
+            nodesBLL = downloadedXml.GetElementsByTagName("bll")
+            Dim downloadedBllVersion As Double = Double.Parse(nodesBLL(0).InnerText)
+            nodes = installedXml.GetElementsByTagName("bll")
+            Dim installedBllVersion As Double = Double.Parse(nodes(0).InnerText)
 
 
             If Not File.Exists(LocalUpdateFolder + "GSTBLL.zip") Then
-                GoTo Line0
+                GoTo MarkAllForUpdate
             End If
 
-            If valueBLLC > valueBLLS Then
+            If downloadedBllVersion > installedBllVersion Then
                 boolbll = True
                 Dim lviBLL As ListViewItem
                 lviBLL = List_status.Items.Add(ProjectName + " BLL Update")
@@ -773,17 +773,17 @@ Line1:
             End If
 
             'for WebControlCS
-            nodesWebControlCS = DsExisting.GetElementsByTagName("webcontrolcs")
-            Dim valueWebControlCSC As Double = Double.Parse(nodesWebControlCS(0).InnerText)
-            nodes = DsNew.GetElementsByTagName("webcontrolcs")
-            Dim valueWebControlCSS As Double = Double.Parse(nodes(0).InnerText)
+            nodesWebControlCS = downloadedXml.GetElementsByTagName("webcontrolcs")
+            Dim downloadedWebControlCSVersion As Double = Double.Parse(nodesWebControlCS(0).InnerText)
+            nodes = installedXml.GetElementsByTagName("webcontrolcs")
+            Dim installedWebControlCSVersion As Double = Double.Parse(nodes(0).InnerText)
 
 
             If Not File.Exists(LocalUpdateFolder + "WebControlCS.zip") Then
-                GoTo Line0
+                GoTo MarkAllForUpdate
             End If
 
-            If valueWebControlCSC > valueWebControlCSS Then
+            If downloadedWebControlCSVersion > installedWebControlCSVersion Then
                 boolWebControlCS = True
                 Dim lviWebControlCS As ListViewItem
                 lviWebControlCS = List_status.Items.Add(ProjectName + " WebControlCS Update")
@@ -794,17 +794,17 @@ Line1:
             End If
 
             'for WebControl
-            nodesWebControlVB = DsExisting.GetElementsByTagName("webcontrol")
-            Dim valueWebControlVBC As Double = Double.Parse(nodesWebControlVB(0).InnerText)
-            nodes = DsNew.GetElementsByTagName("webcontrol")
-            Dim valueWebControlVBS As Double = Double.Parse(nodes(0).InnerText)
+            nodesWebControlVB = downloadedXml.GetElementsByTagName("webcontrol")
+            Dim downloadedWebControlVBVersion As Double = Double.Parse(nodesWebControlVB(0).InnerText)
+            nodes = installedXml.GetElementsByTagName("webcontrol")
+            Dim installedWebControlVBVersion As Double = Double.Parse(nodes(0).InnerText)
 
 
             If Not File.Exists(LocalUpdateFolder + "WebControl.zip") Then
-                GoTo Line0
+                GoTo MarkAllForUpdate
             End If
 
-            If valueWebControlVBC > valueWebControlVBS Then
+            If downloadedWebControlVBVersion > installedWebControlVBVersion Then
                 boolWebControlVB = True
                 Dim lviWebControlVB As ListViewItem
                 lviWebControlVB = List_status.Items.Add(ProjectName + " WebControl Update")
@@ -814,17 +814,17 @@ Line1:
                 Application.DoEvents()
             End If
             'for templet
-            nodesTemplet = DsExisting.GetElementsByTagName("templets")
-            Dim valueTempletC As Double = Double.Parse(nodesTemplet(0).InnerText)
-            nodes = DsNew.GetElementsByTagName("templets")
-            Dim valueTempletS As Double = Double.Parse(nodes(0).InnerText)
+            nodesTemplet = downloadedXml.GetElementsByTagName("templets")
+            Dim downloadedTempletVersion As Double = Double.Parse(nodesTemplet(0).InnerText)
+            nodes = installedXml.GetElementsByTagName("templets")
+            Dim installedTempletVersion As Double = Double.Parse(nodes(0).InnerText)
 
 
             If Not File.Exists(LocalUpdateFolder + "templets.zip") Then
-                GoTo Line0
+                GoTo MarkAllForUpdate
             End If
 
-            If valueTempletC > valueTempletS Then
+            If downloadedTempletVersion > installedTempletVersion Then
                 boolTemplet = True
                 Dim lviTemplet As ListViewItem
                 lviTemplet = List_status.Items.Add(ProjectName + " Template Update")
@@ -836,17 +836,17 @@ Line1:
 
             'for LiveUpdate
 
-            nodesLiveUpdate = DsExisting.GetElementsByTagName("GSTliveupdate")
-            Dim valuenodesLiveUpdateC As Double = Double.Parse(nodesLiveUpdate(0).InnerText)
-            nodes = DsNew.GetElementsByTagName("GSTliveupdate")
-            Dim valuenodesLiveUpdateS As Double = Double.Parse(nodes(0).InnerText)
+            nodesLiveUpdate = downloadedXml.GetElementsByTagName("GSTliveupdate")
+            Dim downloadedLiveUpdateVersion As Double = Double.Parse(nodesLiveUpdate(0).InnerText)
+            nodes = installedXml.GetElementsByTagName("GSTliveupdate")
+            Dim installedLiveUpdateVersion As Double = Double.Parse(nodes(0).InnerText)
 
 
             If Not File.Exists(LocalUpdateFolder + "DALNOVO.zip") Then
-                GoTo Line0
+                GoTo MarkAllForUpdate
             End If
 
-            If valuenodesLiveUpdateC > valuenodesLiveUpdateS Then
+            If downloadedLiveUpdateVersion > installedLiveUpdateVersion Then
                 boolLiveUpdate = True
                 Dim lviLiveUpdate As ListViewItem
                 lviLiveUpdate = List_status.Items.Add(ProjectName + " Live Update")
@@ -857,17 +857,17 @@ Line1:
             End If
 
             'for OtherUtil
-            nodesOtherUtil = DsExisting.GetElementsByTagName("otherutil")
-            Dim valueOtherUtilC As Double = Double.Parse(nodesOtherUtil(0).InnerText)
-            nodes = DsNew.GetElementsByTagName("otherutil")
-            Dim valueOtherUtilS As Double = Double.Parse(nodes(0).InnerText)
+            nodesOtherUtil = downloadedXml.GetElementsByTagName("otherutil")
+            Dim downloadedOtherUtilVersion As Double = Double.Parse(nodesOtherUtil(0).InnerText)
+            nodes = installedXml.GetElementsByTagName("otherutil")
+            Dim installedOtherUtilVersion As Double = Double.Parse(nodes(0).InnerText)
 
 
             If Not File.Exists(LocalUpdateFolder + "OtherUtil.zip") Then
-                GoTo Line0
+                GoTo MarkAllForUpdate
             End If
 
-            If valueOtherUtilC > valueOtherUtilS Then
+            If downloadedOtherUtilVersion > installedOtherUtilVersion Then
                 boolOtherUtil = True
                 Dim lviOtherUtil As ListViewItem
                 lviOtherUtil = List_status.Items.Add(ProjectName + " OtherUtil Update")
@@ -1541,9 +1541,9 @@ Line1:
         Try
             If compareXML() Then
                 If Me.InvokeRequired Then
-                    Me.Invoke(New dPayrollUpdate(AddressOf VersionInfo))
+                    Me.Invoke(New VersionInfoInvoker(AddressOf VersionInfo))
                 Else
-                    Me.BeginInvoke(New dPayrollUpdate(AddressOf VersionInfo))
+                    Me.BeginInvoke(New VersionInfoInvoker(AddressOf VersionInfo))
                 End If
 
                 Timer1.Enabled = True

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Sender and receiver share UDP port 9050, so changing it on one side alone stops discovery.
 ''' </summary>
-Public Class cls_BrdMessage11
+Public Class cls_BroadcastMessage
     'สำหรับ สร้าง Message และส่ง BroadCast
     Public Sub SendMessage(ByVal servername As String, ByVal port As Integer, ByVal prototype As Integer)
         Try
