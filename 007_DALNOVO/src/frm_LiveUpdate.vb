@@ -619,17 +619,16 @@ MarkAllForUpdate:
         RevisionC = 1
         TokenC = 0
         List_status.Items.Clear()
-        Dim lvi As ListViewItem
-        lvi = List_status.Items.Add(ProjectName + " Update")
-        lvi = List_status.Items.Add(ProjectName + " Server Update")
-        lvi = List_status.Items.Add(ProjectName + " Data Access Component Update")
-        lvi = List_status.Items.Add(ProjectName + " Entity Update")
-        lvi = List_status.Items.Add(ProjectName + " BLL Update")
-        lvi = List_status.Items.Add(ProjectName + " WebControlCS Update")
-        lvi = List_status.Items.Add(ProjectName + " WebControl Update")
-        lvi = List_status.Items.Add(ProjectName + " Template Update")
-        lvi = List_status.Items.Add(ProjectName + " Live Update")
-        lvi = List_status.Items.Add(ProjectName + " OtherUtil Update")
+        List_status.Items.Add(ProjectName + " Update")
+        List_status.Items.Add(ProjectName + " Server Update")
+        List_status.Items.Add(ProjectName + " Data Access Component Update")
+        List_status.Items.Add(ProjectName + " Entity Update")
+        List_status.Items.Add(ProjectName + " BLL Update")
+        List_status.Items.Add(ProjectName + " WebControlCS Update")
+        List_status.Items.Add(ProjectName + " WebControl Update")
+        List_status.Items.Add(ProjectName + " Template Update")
+        List_status.Items.Add(ProjectName + " Live Update")
+        List_status.Items.Add(ProjectName + " OtherUtil Update")
         Me.Refresh()
         Application.DoEvents()
         List_status.Refresh()
@@ -679,8 +678,7 @@ CompareWithInstalled:
             End If
             If downloadedClientVersion > installedClientVersion Then
                 boolclient = True
-                Dim lviClient As ListViewItem
-                lviClient = List_status.Items.Add(ProjectName + " Update")
+                List_status.Items.Add(ProjectName + " Update")
                 Me.Refresh()
                 Application.DoEvents()
                 List_status.Refresh()
@@ -702,8 +700,7 @@ CompareWithInstalled:
 
             If downloadedServerVersion > installedServerVersion Then
                 boolServer = True
-                Dim lviServer As ListViewItem
-                lviServer = List_status.Items.Add(ProjectName + " Server Update")
+                List_status.Items.Add(ProjectName + " Server Update")
                 Me.Refresh()
                 Application.DoEvents()
                 List_status.Refresh()
@@ -723,8 +720,7 @@ CompareWithInstalled:
 
             If downloadedDalcVersion > installedDalcVersion Then
                 booldalc = True
-                Dim lviDALC As ListViewItem
-                lviDALC = List_status.Items.Add(ProjectName + " Data Access Component Update")
+                List_status.Items.Add(ProjectName + " Data Access Component Update")
                 Me.Refresh()
                 Application.DoEvents()
                 List_status.Refresh()
@@ -743,8 +739,7 @@ CompareWithInstalled:
 
             If downloadedEntityVersion > installedEntityVersion Then
                 boolentity = True
-                Dim lviEntity As ListViewItem
-                lviEntity = List_status.Items.Add(ProjectName + " Entity Update")
+                List_status.Items.Add(ProjectName + " Entity Update")
                 Me.Refresh()
                 Application.DoEvents()
                 List_status.Refresh()
@@ -764,8 +759,7 @@ CompareWithInstalled:
 
             If downloadedBllVersion > installedBllVersion Then
                 boolbll = True
-                Dim lviBLL As ListViewItem
-                lviBLL = List_status.Items.Add(ProjectName + " BLL Update")
+                List_status.Items.Add(ProjectName + " BLL Update")
                 Me.Refresh()
                 Application.DoEvents()
                 List_status.Refresh()
@@ -785,8 +779,7 @@ CompareWithInstalled:
 
             If downloadedWebControlCSVersion > installedWebControlCSVersion Then
                 boolWebControlCS = True
-                Dim lviWebControlCS As ListViewItem
-                lviWebControlCS = List_status.Items.Add(ProjectName + " WebControlCS Update")
+                List_status.Items.Add(ProjectName + " WebControlCS Update")
                 Me.Refresh()
                 Application.DoEvents()
                 List_status.Refresh()
@@ -806,8 +799,7 @@ CompareWithInstalled:
 
             If downloadedWebControlVBVersion > installedWebControlVBVersion Then
                 boolWebControlVB = True
-                Dim lviWebControlVB As ListViewItem
-                lviWebControlVB = List_status.Items.Add(ProjectName + " WebControl Update")
+                List_status.Items.Add(ProjectName + " WebControl Update")
                 Me.Refresh()
                 Application.DoEvents()
                 List_status.Refresh()
@@ -826,8 +818,7 @@ CompareWithInstalled:
 
             If downloadedTempletVersion > installedTempletVersion Then
                 boolTemplet = True
-                Dim lviTemplet As ListViewItem
-                lviTemplet = List_status.Items.Add(ProjectName + " Template Update")
+                List_status.Items.Add(ProjectName + " Template Update")
                 Me.Refresh()
                 Application.DoEvents()
                 List_status.Refresh()
@@ -848,8 +839,7 @@ CompareWithInstalled:
 
             If downloadedLiveUpdateVersion > installedLiveUpdateVersion Then
                 boolLiveUpdate = True
-                Dim lviLiveUpdate As ListViewItem
-                lviLiveUpdate = List_status.Items.Add(ProjectName + " Live Update")
+                List_status.Items.Add(ProjectName + " Live Update")
                 Me.Refresh()
                 Application.DoEvents()
                 List_status.Refresh()
@@ -869,8 +859,7 @@ CompareWithInstalled:
 
             If downloadedOtherUtilVersion > installedOtherUtilVersion Then
                 boolOtherUtil = True
-                Dim lviOtherUtil As ListViewItem
-                lviOtherUtil = List_status.Items.Add(ProjectName + " OtherUtil Update")
+                List_status.Items.Add(ProjectName + " OtherUtil Update")
                 Me.Refresh()
                 Application.DoEvents()
                 List_status.Refresh()
