@@ -82,7 +82,7 @@ Public Class frm_LiveUpdate
         Try
 
             WriteLog("Fetching Proxy Sttings")
-            'fetching proxy settings(FS-26702)
+            'fetching proxy settings
             getproxySetting(Application.StartupPath, proxy, proxyPort, proxyUserName, proxyPassword)
             'setting proxy for download(LAN or WAN proxy both)
             'below if-condition confirms whether to write proxy or remove it
@@ -251,7 +251,7 @@ Public Class frm_LiveUpdate
 
 
     Sub getproxySetting(ByVal path As String, ByRef name As String, ByRef port As Integer, ByRef uname As String, ByRef pwd As String)
-        'FS-26702 this method will check if proxy setting file exist or not
+        'this method will check if proxy setting file exist or not
         Dim pStrFileName As String = path + "\Settings\proxySetting.xml"
         Try
             If System.IO.File.Exists(pStrFileName) Then
