@@ -144,22 +144,20 @@ namespace GSTFormResizer
             // infinite or NaN.
             int ScrenHgt = DHgt;
             int ScreenWdth = DWdth;
-            int FrmWidth;
-            int FrmHeight;
+            int workingAreaHeight;
+            int workingAreaWidth;
             Rectangle FrmRect = (System.Windows.Forms.Screen.PrimaryScreen).WorkingArea;
-            // This local holds the working-area height, despite its name.
-            FrmWidth = FrmRect.Height;
+            workingAreaHeight = FrmRect.Height;
 
             FrmRect = (System.Windows.Forms.Screen.PrimaryScreen).WorkingArea;
-            // This local holds the working-area width, despite its name.
-            FrmHeight = (FrmRect.Width);
+            workingAreaWidth = (FrmRect.Width);
 
             // Vertical ratio is working-area height over design height; for example 768 over 720
             // gives about 1.067.
-            FrmHgt = (float)FrmWidth / ScrenHgt;
+            FrmHgt = (float)workingAreaHeight / ScrenHgt;
             // Horizontal ratio is working-area width over design width; 1366 over 1024 gives about
             // 1.334. Columns are scaled by this value only.
-            FrmWdt = (float)FrmHeight / ScreenWdth;
+            FrmWdt = (float)workingAreaWidth / ScreenWdth;
 
             try {
                 objWebFrm.AutoScaleMode = AutoScaleMode.Dpi;

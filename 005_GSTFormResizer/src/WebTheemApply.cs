@@ -65,8 +65,8 @@ namespace GSTFormResizer
                         if (WebIDTheem == EnmThemeType.Client_Theem)
                         {
                             WebFormCaption HedObj = (WebFormCaption)ControlObj;
-                            HedObj.GradientStartColor = MileStone_Console_Settings.BackColour();
-                            HedObj.GradientEndColor = Client_Footer_Controller.BackColour();
+                            HedObj.GradientStartColor = CaptionGradientStartColour.BackColour();
+                            HedObj.GradientEndColor = CaptionGradientEndColour.BackColour();
                             HedObj.GradientMode = System.Drawing.Drawing2D.LinearGradientMode.Vertical;
                         }
                         else if (WebIDTheem == EnmThemeType.Admin_Theem)
@@ -159,8 +159,8 @@ namespace GSTFormResizer
                             if (Tid == EnmThemeType.Client_Theem)
                             {
                                 WebFormCaption HedObj = (WebFormCaption)ControlObj;
-                                HedObj.GradientStartColor = MileStone_Console_Settings.BackColour();
-                                HedObj.GradientEndColor = Client_Footer_Controller.BackColour();
+                                HedObj.GradientStartColor = CaptionGradientStartColour.BackColour();
+                                HedObj.GradientEndColor = CaptionGradientEndColour.BackColour();
                                 HedObj.GradientMode = System.Drawing.Drawing2D.LinearGradientMode.Horizontal;
                             }
                             else if (Tid == EnmThemeType.Admin_Theem)

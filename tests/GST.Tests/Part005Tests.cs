@@ -73,8 +73,8 @@ namespace GST.Tests
                 Assert.Equal(WebColourSettings.HeaderColour(), form.Panel.GradientStartColor);
                 Assert.Equal(LinearGradientMode.Vertical, form.Panel.GradientMode);
                 Assert.Equal(LinearGradientMode.Horizontal, form.NestedPanel.GradientMode);
-                Assert.Equal(MileStone_Console_Settings.BackColour(), form.Caption.GradientStartColor);
-                Assert.Equal(Client_Footer_Controller.BackColour(), form.Caption.GradientEndColor);
+                Assert.Equal(CaptionGradientStartColour.BackColour(), form.Caption.GradientStartColor);
+                Assert.Equal(CaptionGradientEndColour.BackColour(), form.Caption.GradientEndColor);
                 Assert.Equal(DefaultBackGroundController.GetDefaultTextColour(), form.Label.ForeColor);
                 Assert.Equal(DefaultBackGroundController.GetDefaultTextColour(), form.NestedRadio.ForeColor);
                 Assert.Equal(10f, form.Label.Font.SizeInPoints);

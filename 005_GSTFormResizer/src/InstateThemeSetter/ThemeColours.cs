@@ -27,7 +27,7 @@ namespace InstateThemeSetter
     /// <summary>
     /// Where the client theme's caption gradient starts.
     /// </summary>
-    public class MileStone_Console_Settings
+    public class CaptionGradientStartColour
     {
         public static Color BackColour()
         {
@@ -38,7 +38,7 @@ namespace InstateThemeSetter
     /// <summary>
     /// Where the client theme's caption gradient ends.
     /// </summary>
-    public class Client_Footer_Controller
+    public class CaptionGradientEndColour
     {
         public static Color BackColour()
         {
