@@ -142,22 +142,19 @@ namespace GSTFormResizer
         {
             // DWdth and DHgt are the design-time screen size. A zero value makes the ratios below
             // infinite or NaN.
-            int ScrenHgt = DHgt;
-            int ScreenWdth = DWdth;
             int workingAreaHeight;
             int workingAreaWidth;
             Rectangle FrmRect = (System.Windows.Forms.Screen.PrimaryScreen).WorkingArea;
             workingAreaHeight = FrmRect.Height;
 
-            FrmRect = (System.Windows.Forms.Screen.PrimaryScreen).WorkingArea;
             workingAreaWidth = (FrmRect.Width);
 
             // Vertical ratio is working-area height over design height; for example 768 over 720
             // gives about 1.067.
-            FrmHgt = (float)workingAreaHeight / ScrenHgt;
+            FrmHgt = (float)workingAreaHeight / DHgt;
             // Horizontal ratio is working-area width over design width; 1366 over 1024 gives about
             // 1.334. Columns are scaled by this value only.
-            FrmWdt = (float)workingAreaWidth / ScreenWdth;
+            FrmWdt = (float)workingAreaWidth / DWdth;
 
             try {
                 objWebFrm.AutoScaleMode = AutoScaleMode.Dpi;
