@@ -84,11 +84,11 @@ namespace GSTBLL
     }
 
     /// <summary>The advance tax of the inward supplies (GSTR-2).</summary>
-    public class da_AdvancetaxImpV4
+    public class da_AdvanceTaxR2
     {
         readonly GetRemotClassObject remote;
 
-        public da_AdvancetaxImpV4(GetRemotClassObject remoteObject)
+        public da_AdvanceTaxR2(GetRemotClassObject remoteObject)
         {
             remote = remoteObject;
         }

@@ -12,7 +12,7 @@ namespace GSTBLL
 
     /// <summary>
     /// Same build-and-send flow as GST_AdvanceTaxImp_BLL, but on the R2 entity types and talking to
-    /// da_AdvancetaxImpV4. Call order: master, details, then AddAdvancetaxRecord per record.
+    /// da_AdvanceTaxR2. Call order: master, details, then AddAdvancetaxRecord per record.
     /// </summary>
     public class GST_AdvanceTaxR2_BLL : bll_UtilFunction
     {
@@ -82,7 +82,7 @@ namespace GSTBLL
                 {
                     byte[] gzipData = CompressString(lstEPC);
                     remoteProxy = new Context();
-                    retValue = new da_AdvancetaxImpV4(remoteProxy).InsertRegisterData(gzipData, out webexception);
+                    retValue = new da_AdvanceTaxR2(remoteProxy).InsertRegisterData(gzipData, out webexception);
                     context.CloseConnection(remoteProxy);
                     // break leaves the loop without testing a stale Yes from a previous failed
                     // attempt.
@@ -107,7 +107,7 @@ namespace GSTBLL
         }
 
         /// <summary>
-        /// No key and no payload are sent. Which rows go is decided by da_AdvancetaxImpV4.
+        /// No key and no payload are sent. Which rows go is decided by da_AdvanceTaxR2.
         /// </summary>
         public bool DeleteAdvanceTaxRegister(out BrasatiaException webexception)
         {
@@ -119,7 +119,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = new Context();
-                    retValue = new da_AdvancetaxImpV4(remoteProxy).DeleteRegisterData(out webexception);
+                    retValue = new da_AdvanceTaxR2(remoteProxy).DeleteRegisterData(out webexception);
                     context.CloseConnection(remoteProxy);
                     break;
                 }
@@ -151,7 +151,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = new Context();
-                    dsResult = new da_AdvancetaxImpV4(remoteProxy).GetInvoicedata(InvoiceId, out webexception);
+                    dsResult = new da_AdvanceTaxR2(remoteProxy).GetInvoicedata(InvoiceId, out webexception);
                     context.CloseConnection(remoteProxy);
                     break;
                 }
@@ -185,7 +185,7 @@ namespace GSTBLL
                 {
                     byte[] gzipData = CompressString(lstEPC);
                     remoteProxy = new Context();
-                    retValue = new da_AdvancetaxImpV4(remoteProxy).UpdateRegisterData(gzipData, out webexception);
+                    retValue = new da_AdvanceTaxR2(remoteProxy).UpdateRegisterData(gzipData, out webexception);
                     context.CloseConnection(remoteProxy);
                     break;
                 }
@@ -217,7 +217,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = new Context();
-                    dsResults = new da_AdvancetaxImpV4(remoteProxy).GetAdvanceList(AssesseeId, PremiseId, Fyear, MonthId, out webexception);
+                    dsResults = new da_AdvanceTaxR2(remoteProxy).GetAdvanceList(AssesseeId, PremiseId, Fyear, MonthId, out webexception);
                     context.CloseConnection(remoteProxy);
                     break;
                 }
@@ -249,7 +249,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = new Context();
-                    retValue = new da_AdvancetaxImpV4(remoteProxy).DeleteRegisterData(Id, out webexception);
+                    retValue = new da_AdvanceTaxR2(remoteProxy).DeleteRegisterData(Id, out webexception);
                     context.CloseConnection(remoteProxy);
                     break;
                 }
@@ -280,7 +280,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = new Context();
-                    dsResults = new da_AdvancetaxImpV4(remoteProxy).GetCurrentMonthData(AssesseeId, PremiseId, Fyear, MonthId, out webexception);
+                    dsResults = new da_AdvanceTaxR2(remoteProxy).GetCurrentMonthData(AssesseeId, PremiseId, Fyear, MonthId, out webexception);
                     context.CloseConnection(remoteProxy);
                     break;
                 }
@@ -311,7 +311,7 @@ namespace GSTBLL
                 try
                 {
                     remoteProxy = new Context();
-                    dsResults = new da_AdvancetaxImpV4(remoteProxy).GetCurrentYearData(AssesseeId, PremiseId, Fyear, out webexception);
+                    dsResults = new da_AdvanceTaxR2(remoteProxy).GetCurrentYearData(AssesseeId, PremiseId, Fyear, out webexception);
                     context.CloseConnection(remoteProxy);
                     break;
                 }

@@ -127,13 +127,13 @@ namespace GSTBLL
 			{
 				if(Util.File.Exists(CFG_ClientFolder + CFG_ServerConfigXML_FileName) && Util.File.Exists(CFG_UpdateTempFolder + CFG_ServerConfigXML_FileName))
 				{
-					XmlDocument xmlServer = new XmlDocument();
-					XmlDocument xmlClient = new XmlDocument();
+					XmlDocument installedConfig = new XmlDocument();
+					XmlDocument downloadedConfig = new XmlDocument();
 					webex = Util.Exception();
 
 					try
 					{
-						Util.File.LoadXml(xmlClient, CFG_UpdateTempFolder + CFG_ServerConfigXML_FileName);
+						Util.File.LoadXml(downloadedConfig, CFG_UpdateTempFolder + CFG_ServerConfigXML_FileName);
 					}
 					catch (Exception ex)
 					{
@@ -144,7 +144,7 @@ namespace GSTBLL
 
 					try
 					{
-						Util.File.LoadXml(xmlServer, CFG_ClientFolder + CFG_ServerConfigXML_FileName);
+						Util.File.LoadXml(installedConfig, CFG_ClientFolder + CFG_ServerConfigXML_FileName);
 					}
 					catch (Exception ex)
 					{
@@ -155,7 +155,7 @@ namespace GSTBLL
 
 					// Runs even if a load above failed; a document left empty makes the version
 					// lookups throw, which is not caught here.
-					retVal = TransferZipFileFromServerToClient(xmlClient, xmlServer);
+					retVal = TransferZipFileFromServerToClient(downloadedConfig, installedConfig);
 				}
 			}
 			return retVal;
@@ -165,16 +165,12 @@ namespace GSTBLL
 		/// Modules are visited in hashtable order, which is not the order they were added; a module
 		/// that fails stops the remaining ones.
 		/// </summary>
-		private bool TransferZipFileFromServerToClient(XmlDocument xmlClient, XmlDocument xmlServer)
+		private bool TransferZipFileFromServerToClient(XmlDocument downloadedConfig, XmlDocument installedConfig)
 		{
 			bool retVal = false;
 			GetRemotClassObject bmm = new GetRemotClassObject();
 
-			// The names are crossed: xmlZip holds the client-folder copy and xmlSvr the downloaded
-			// server copy, so xmlCVersion is the server version.
-			XmlDocument xmlZip = xmlServer;
-			XmlDocument xmlSvr = xmlClient;
-			double xmlSVersion = Convert.ToDouble(0);
+			double installedModuleVersion = Convert.ToDouble(0);
 			byte[] Temp = null;
 
 			int retry = 0;
@@ -183,11 +179,11 @@ namespace GSTBLL
 			{
 				string val = Convert.ToString(Update_Files[key]);
 				// Throws if the element for a key is missing from either settings file.
-				double xmlCVersion = Util.DLblForParseDouble(xmlSvr.GetElementsByTagName(key).Item(0).InnerText);
-				xmlSVersion = Util.DLblForParseDouble(xmlZip.GetElementsByTagName(key).Item(0).InnerText);
+				double serverModuleVersion = Util.DLblForParseDouble(downloadedConfig.GetElementsByTagName(key).Item(0).InnerText);
+				installedModuleVersion = Util.DLblForParseDouble(installedConfig.GetElementsByTagName(key).Item(0).InnerText);
 				// Equal versions skip the download; retVal then keeps its earlier value, so a
 				// first module that is already current ends the loop as a failure.
-				if (xmlCVersion > xmlSVersion)
+				if (serverModuleVersion > installedModuleVersion)
 				{
 					Temp = null;
 					retry = 1;

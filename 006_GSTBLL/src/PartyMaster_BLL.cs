@@ -66,8 +66,8 @@ namespace GSTBLL
         private bool CallFunctionToInsertData(out BrasatiaException webexception)
         {
             bool flag = false;
-            long iD = 0L;
-            long num2 = 0L;
+            long vendorRecordId = 0L;
+            long vendorGstinRecordId = 0L;
             webexception = new BrasatiaException();
             this.DataGST_PartyMaster = new GST_PartyMaster();
             foreach (EntityPChild child in this.listPartyParty)
@@ -95,8 +95,8 @@ namespace GSTBLL
                     this.listPartyParty = new List<EntityPChild>();
                     this.DataGST_VendorGSTINMaster.VendorGSTIN = this.DataGST_PartyMaster.Vendor_GSTIN;
                     this.DataGST_VendorGSTINMaster.VendorCode = this.DataGST_PartyMaster.VendorCode;
-                    iD = Convert.ToInt64(_webcontrol.ObjectToString(webexception.ErrorValue));
-                    this.DataGST_VendorGSTINMaster.Vendor_Record_Id = iD;
+                    vendorRecordId = Convert.ToInt64(_webcontrol.ObjectToString(webexception.ErrorValue));
+                    this.DataGST_VendorGSTINMaster.Vendor_Record_Id = vendorRecordId;
                     this.DataGST_VendorGSTINMaster.VendorName = this.DataGST_PartyMaster.VendorName;
                     this.DataGST_VendorGSTINMaster.AccountCode = this.DataGST_PartyMaster.AccountCode;
                     this.DataGST_VendorGSTINMaster.RegistrationTypeDesc = this.DataGST_PartyMaster.RegistrationTypeDesc;
@@ -132,10 +132,10 @@ namespace GSTBLL
                         flag = true;
                         this.ObjPartyParty = new EntityPChild();
                         this.listPartyParty = new List<EntityPChild>();
-                        num2 = Convert.ToInt64(_webcontrol.ObjectToString(webexception.ErrorValue));
+                        vendorGstinRecordId = Convert.ToInt64(_webcontrol.ObjectToString(webexception.ErrorValue));
                         this.DataGST_VendorUNITMaster.UnitCode = this.DataGST_PartyMaster.UnitCode;
-                        this.DataGST_VendorUNITMaster.Vendor_Record_Id = iD;
-                        this.DataGST_VendorUNITMaster.VendorUnitGSTIN_Record_Id = num2;
+                        this.DataGST_VendorUNITMaster.Vendor_Record_Id = vendorRecordId;
+                        this.DataGST_VendorUNITMaster.VendorUnitGSTIN_Record_Id = vendorGstinRecordId;
                         this.DataGST_VendorUNITMaster.VendorGSTIN = this.DataGST_PartyMaster.Vendor_GSTIN;
                         this.DataGST_VendorUNITMaster.VendorCode = this.DataGST_PartyMaster.VendorCode;
                         this.DataGST_VendorUNITMaster.VendorName = this.DataGST_PartyMaster.VendorName;
