@@ -14,7 +14,7 @@ namespace GSTBLL.Example
         {
             if (args.Length > 0 && args[0] == "server")
             {
-                int port = args.Length > 1 ? int.Parse(args[1]) : 8078, seats = args.Length > 3 ? int.Parse(args[3]) : 1;
+                int port = args.Length > 1 ? int.Parse(args[1]) : Constants.Port, seats = args.Length > 3 ? int.Parse(args[3]) : 1;
                 string database = args.Length > 2 ? args[2] : "gstbll_example";
                 if (!new ServerHost().Publish(port, database, seats))
                     return 1;

@@ -49,7 +49,7 @@ namespace GSTBLL
         public void AddGST_SaleRegisterMaster1A()
         {
             // The master becomes the parent of ObjEPC1A.
-            ObjClassConversion.ConvertToEntityPChild(ObjEPC1A, (object)DataGSTR1A_SaleRegisterMaster);
+            ObjClassConversion.ConvertToEntityPChild(ObjEPC1A, DataGSTR1A_SaleRegisterMaster);
             DataGSTR1A_SaleRegisterMaster = ObjGSTR1A_SaleRegisterMaster_DALC.GetDataEntity();
         }
         /// <summary>
@@ -58,7 +58,7 @@ namespace GSTBLL
         /// </summary>
         public void AddGST_ItemwiseSaleRegister1A()
         {
-            ObjClassConversion.ConvertToEntityPC(ObjClassConversion.GetOBJChild(ObjEPC1A), (object)DataGSTR1A_ItemwiseSaleRegister);
+            ObjClassConversion.ConvertToEntityPC(ObjClassConversion.GetOBJChild(ObjEPC1A), DataGSTR1A_ItemwiseSaleRegister);
             DataGSTR1A_ItemwiseSaleRegister = ObjGSTR1A_ItemwiseSaleRegister_DALC.GetDataEntity();
         }
         /// <summary>

@@ -34,7 +34,7 @@ namespace GSTBLL
         /// </summary>
         public void AddDataEntGSTR2A_TDSCredit_ToObjEPC_Parent()
         {
-            ObjClassConversion.ConvertToEntityPChild(this.ObjEPC, (object)this.DataEntGSTR2A_TDSCredit);
+            ObjClassConversion.ConvertToEntityPChild(this.ObjEPC, this.DataEntGSTR2A_TDSCredit);
             DataEntGSTR2A_TDSCredit = ObjGSTR2A_TDSCreditDALC.GetDataEntGSTR2A_TDSCredit();
         }
         /// <summary>

@@ -43,7 +43,7 @@ namespace GSTBLL
         /// </summary>
         public void AddGST_DebitCreditNoteRegisterMaster()
         {
-            ObjClassConversion.ConvertToEntityPChild(ObjEPC, (object)DataGST2_DbCrPurchaseMaster);
+            ObjClassConversion.ConvertToEntityPChild(ObjEPC, DataGST2_DbCrPurchaseMaster);
             DataGST2_DbCrPurchaseMaster = ObjGST2_DbCrPurchaseRegister_DALC.GetDataEntity();
         }
         /// <summary>
@@ -51,7 +51,7 @@ namespace GSTBLL
         /// </summary>
         public void AddGST_DebitCreditNoteDetails()
         {
-            ObjClassConversion.ConvertToEntityPC(ObjClassConversion.GetOBJChild(ObjEPC), (object)DataGST2_DbCrPurchaseDetails);
+            ObjClassConversion.ConvertToEntityPC(ObjClassConversion.GetOBJChild(ObjEPC), DataGST2_DbCrPurchaseDetails);
 
             DataGST2_DbCrPurchaseDetails = ObjGST2_DbCrPurchaseDetails_DALC.GetDataEntity();
         }
@@ -71,7 +71,7 @@ namespace GSTBLL
         /// </summary>
         public void AddGST_DebitCreditNoteRegister_dup()
         {
-            ObjClassConversion.ConvertToEntityPChild(ObjEPC, (object)DataGST2_DbCrPurchaseRegister_dup);
+            ObjClassConversion.ConvertToEntityPChild(ObjEPC, DataGST2_DbCrPurchaseRegister_dup);
             DataGST2_DbCrPurchaseRegister_dup = ObjGST2_DbCrPurchaseRegister_dup_DALC.GetDataEntity();
         }
         /// <summary>
@@ -79,7 +79,7 @@ namespace GSTBLL
         /// </summary>
         public void AddGST_DebitCreditNoteDetails_dup()
         {
-            ObjClassConversion.ConvertToEntityPC(ObjClassConversion.GetOBJChild(ObjEPC), (object)DataGST2_DbCrPurchaseDetails_dup);
+            ObjClassConversion.ConvertToEntityPC(ObjClassConversion.GetOBJChild(ObjEPC), DataGST2_DbCrPurchaseDetails_dup);
 
             DataGST2_DbCrPurchaseDetails_dup = ObjGST2_DbCrPurchaseDetails_dup_DALC.GetDataEntity();
         }

@@ -235,11 +235,11 @@ namespace GSTBLL
 				}
 				try
 				{
-					BinaryWriter LBinaryWriterFile = Util.File.CreateBinaryWriterFile(Util.File.OpenReadWriteFile(CFG_UpdateTempFolder + sZipFileName, (FileMode)FileMode.OpenOrCreate, (FileAccess)FileAccess.Write));
+					BinaryWriter LBinaryWriterFile = Util.File.CreateBinaryWriterFile(Util.File.OpenReadWriteFile(CFG_UpdateTempFolder + sZipFileName, FileMode.OpenOrCreate, FileAccess.Write));
 					LBinaryWriterFile.Write(AppZipTemp);
 					Util.File.DisposeAll(LBinaryWriterFile);
 
-					Util.File.AssignFileSetAttributes(CFG_UpdateTempFolder + sZipFileName, (FileAttributes)FileAttributes.Hidden);
+					Util.File.AssignFileSetAttributes(CFG_UpdateTempFolder + sZipFileName, FileAttributes.Hidden);
 					returnflg = true;
 					webex = Util.Exception();
 				}
@@ -268,11 +268,11 @@ namespace GSTBLL
 				}
 				try
 				{
-					BinaryWriter LBinaryWriterFile = Util.File.CreateBinaryWriterFile(Util.File.OpenReadWriteFile(CFG_UpdateTempFolder + CFG_ServerConfigXML_FileName, (FileMode)FileMode.OpenOrCreate, (FileAccess)FileAccess.Write));
+					BinaryWriter LBinaryWriterFile = Util.File.CreateBinaryWriterFile(Util.File.OpenReadWriteFile(CFG_UpdateTempFolder + CFG_ServerConfigXML_FileName, FileMode.OpenOrCreate, FileAccess.Write));
 					LBinaryWriterFile.Write(AppZipTemp);
 					Util.File.DisposeAll(LBinaryWriterFile);
 
-					Util.File.AssignFileSetAttributes(CFG_UpdateTempFolder + CFG_ServerConfigXML_FileName, (FileAttributes)FileAttributes.Normal);
+					Util.File.AssignFileSetAttributes(CFG_UpdateTempFolder + CFG_ServerConfigXML_FileName, FileAttributes.Normal);
 					returnflg = true;
 					webex = Util.Exception();
 				}
@@ -316,10 +316,9 @@ namespace GSTBLL
 			{
 				if (Util.File.Exists(sZipFileName))
 				{
-					BinaryReader LBinaryReaderFile = Util.File.OpenBinaryReaderFile(Util.File.OpenReadWriteFile(sZipFileName, (FileMode)FileMode.Open, (FileAccess)FileAccess.Read));
-					Util.Bool_SafeBinaryReader(Util.File.ReturnMemoryIndependentBinaryReader(LBinaryReaderFile), (int)0);
-					BinaryReader LBinaryReader_1 = LBinaryReaderFile;
-					LReturnByteFromLBinaryReaderFile = Util.File.ReturnByteFromLBinaryReaderAsByte(LBinaryReader_1, Util.File.LengthByte(LBinaryReader_1));
+					BinaryReader LBinaryReaderFile = Util.File.OpenBinaryReaderFile(Util.File.OpenReadWriteFile(sZipFileName, FileMode.Open, FileAccess.Read));
+					Util.Bool_SafeBinaryReader(Util.File.ReturnMemoryIndependentBinaryReader(LBinaryReaderFile), 0);
+					LReturnByteFromLBinaryReaderFile = Util.File.ReturnByteFromLBinaryReaderAsByte(LBinaryReaderFile, Util.File.LengthByte(LBinaryReaderFile));
 
 					Util.File.Dispose(LBinaryReaderFile);
 
@@ -504,7 +503,7 @@ namespace GSTBLL
 		{
 			bool retVal = false;
 			// The result is not used here; the call runs only for its effects.
-			bool Checkuploadonce = BackupDBDataExcessMoreThanPointZeroOne(this);
+			BackupDBDataExcessMoreThanPointZeroOne(this);
 			IEnumerator myEnumerator = Update_Files.Keys.GetEnumerator();
 
 
