@@ -266,8 +266,7 @@ namespace GST_API_WindowsService
             if (AppDatabasetype == DatabaseType.MySQLServer)
             {
                 // DBOrganisation names the organisation database that the helper classes connect
-                // to. The method named CreateMySQLConnection is also the one the Oracle branch
-                // below calls on clsOracleDatabaseUtil.
+                // to.
                 clsMySQLDatabaseUtil.CreateMySQLConnection(GSTApplicatationClass.DBOrganisation);
                 mdl_dbname = GSTApplicatationClass.DBOrganisation;
                 mysqlcon = new clsMySQLDatabaseUtil(GSTApplicatationClass.DBOrganisation);
@@ -280,7 +279,7 @@ namespace GST_API_WindowsService
             }
             else if (AppDatabasetype == DatabaseType.ORACLE)
             {
-                clsOracleDatabaseUtil.CreateMySQLConnection(GSTApplicatationClass.DBOrganisation);
+                clsOracleDatabaseUtil.CreateOracleConnection(GSTApplicatationClass.DBOrganisation);
                 mdl_dbname = GSTApplicatationClass.DBOrganisation;
                 Oraclecon = new clsOracleDatabaseUtil(GSTApplicatationClass.DBOrganisation);
             }
@@ -307,7 +306,7 @@ namespace GST_API_WindowsService
             }
             else if (AppDatabasetype == DatabaseType.ORACLE)
             {
-                clsOracleDatabaseUtil.CreateMySQLConnection(GSTApplicatationClass.DBOrganisation);
+                clsOracleDatabaseUtil.CreateOracleConnection(GSTApplicatationClass.DBOrganisation);
                 mdl_dbname = GSTApplicatationClass.DBOrganisation;
                 Oraclecon = new clsOracleDatabaseUtil(GSTApplicatationClass.DBOrganisation);
             }
@@ -346,7 +345,7 @@ namespace GST_API_WindowsService
             else if (AppDatabasetype == DatabaseType.ORACLE)
             {
                 mdl_dbname = GSTApplicatationClass.DBComp + compId.ToString();
-                clsOracleDatabaseUtil.CreateMySQLConnection(mdl_dbname);
+                clsOracleDatabaseUtil.CreateOracleConnection(mdl_dbname);
                 Oraclecon = new clsOracleDatabaseUtil(GSTApplicatationClass.DBOrganisation);
             }
             mdl_dbname = GSTApplicatationClass.DBComp + compId.ToString();

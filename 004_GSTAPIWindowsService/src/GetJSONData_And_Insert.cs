@@ -127,7 +127,7 @@ namespace GST_API_WindowsService
             UtilityFunction.WriteErrorLog("PURCHASES JSON DATA INSERT : CALLED");
             try
             {
-                Purchase_BLL objSales_BLL = new Purchase_BLL();
+                Purchase_BLL objPurchase_BLL = new Purchase_BLL();
                 BrasatiaException.BrasatiaException webex;
 
                 using (WebClient wc = new WebClient())
@@ -138,14 +138,12 @@ namespace GST_API_WindowsService
                     // Code for Insert Sales
                     foreach (var item in rootItems)
                     {
-                        objSales_BLL.DataGST_Purchase = item;
-                        // The method names match the sales BLL, but they are called on
-                        // Purchase_BLL and act on DataGST_Purchase.
-                        objSales_BLL.AddGST_Sales();
-                        objSales_BLL.AddSalesRecord();
+                        objPurchase_BLL.DataGST_Purchase = item;
+                        objPurchase_BLL.AddGST_Purchase();
+                        objPurchase_BLL.AddPurchaseRecord();
                     }
                 }
-                if (objSales_BLL.InsertPurchaseRegister(out webex))
+                if (objPurchase_BLL.InsertPurchaseRegister(out webex))
                 {
                     UtilityFunction.WriteErrorLog("PURCHASES JSON DATA INSERT ** SUCCESSFULLY ** : END");
                 }
@@ -202,7 +200,7 @@ namespace GST_API_WindowsService
             UtilityFunction.WriteErrorLog("ADVANCE TAX SALES JSON DATA INSERT : CALLED");
             try
             {
-                AdvanceTax_BLL objDrCrNote_BLL = new AdvanceTax_BLL();
+                AdvanceTax_BLL objAdvanceTax_BLL = new AdvanceTax_BLL();
                 BrasatiaException.BrasatiaException webex;
 
                 using (WebClient wc = new WebClient())
@@ -213,13 +211,13 @@ namespace GST_API_WindowsService
                     // Code for Insert Sales
                     foreach (var item in rootItems)
                     {
-                        objDrCrNote_BLL.DataGST_Advancetax = item;
-                        objDrCrNote_BLL.AddGST_Advance();
-                        objDrCrNote_BLL.AddAdvancetaxRecord();
+                        objAdvanceTax_BLL.DataGST_Advancetax = item;
+                        objAdvanceTax_BLL.AddGST_Advance();
+                        objAdvanceTax_BLL.AddAdvancetaxRecord();
                     }
                 }
 
-                if (objDrCrNote_BLL.InsertAdvanceTaxRegister(out webex))
+                if (objAdvanceTax_BLL.InsertAdvanceTaxRegister(out webex))
                 {
                     UtilityFunction.WriteErrorLog("ADVANCE TAX SALES JSON DATA INSERT ** SUCCESSFULLY ** : END");
                 }
@@ -275,7 +273,7 @@ namespace GST_API_WindowsService
             UtilityFunction.WriteErrorLog("ADVANCE TAX PURCHASES JSON DATA INSERT : CALLED");
             try
             {
-                AdvanceTaxPurchase_BLL objDrCrNote_BLL = new AdvanceTaxPurchase_BLL();
+                AdvanceTaxPurchase_BLL objAdvanceTaxPurchase_BLL = new AdvanceTaxPurchase_BLL();
                 BrasatiaException.BrasatiaException webex;
 
                 using (WebClient wc = new WebClient())
@@ -286,13 +284,13 @@ namespace GST_API_WindowsService
                     // Code for Insert Sales
                     foreach (var item in rootItems)
                     {
-                        objDrCrNote_BLL.DataGST_Advancetaxpurchase = item;
-                        objDrCrNote_BLL.AddGST_Advance();
-                        objDrCrNote_BLL.AddAdvancetaxRecord();
+                        objAdvanceTaxPurchase_BLL.DataGST_Advancetaxpurchase = item;
+                        objAdvanceTaxPurchase_BLL.AddGST_Advance();
+                        objAdvanceTaxPurchase_BLL.AddAdvancetaxRecord();
                     }
                 }
 
-                if (objDrCrNote_BLL.InsertAdvanceTaxRegister(out webex))
+                if (objAdvanceTaxPurchase_BLL.InsertAdvanceTaxRegister(out webex))
                 {
                     UtilityFunction.WriteErrorLog("ADVANCE TAX PURCHASES JSON DATA INSERT ** SUCCESSFULLY ** : END");
                 }

@@ -246,23 +246,23 @@ namespace GST_API_WindowsService
                         String invoiceNo = dtnew.Rows[dtnew.Rows.Count - 1]["InvoiceNo"].ToString().Replace("'", "''");
                         // These are the rows after the batch. If there are none, this batch is the
                         // last one and is sent whole.
-                        var rows1 = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
-                        if (rows1.Count() > 0)
+                        var remainingRows = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
+                        if (remainingRows.Count() > 0)
                         {
-                            DataTable dt1 = rows1.CopyToDataTable();
+                            DataTable remainder = remainingRows.CopyToDataTable();
                             // For example, with RecordCount 2000 and invoice 500 on rows 1998 to
                             // 2003, rows 1998 and 1999 are moved out. The batch sends 1998 rows,
                             // and invoice 500 is sent complete in the next batch.
-                            if (dt1.Select("InvoiceNo ='" + invoiceNo + "'").Length != 0)
+                            if (remainder.Select("InvoiceNo ='" + invoiceNo + "'").Length != 0)
                             {
-                                DataRow[] rows2 = dtnew.Select("InvoiceNo='" + invoiceNo + "'");
+                                DataRow[] lastDocumentRows = dtnew.Select("InvoiceNo='" + invoiceNo + "'");
 
-                                foreach (DataRow row123 in rows2)
+                                foreach (DataRow lastDocumentRow in lastDocumentRows)
                                 {
-                                    // ImportRow copies the row into dt1 before it is removed from
+                                    // ImportRow copies the row into remainder before it is removed from
                                     // dtnew. Swapping these two lines would lose the row.
-                                    dt1.ImportRow(row123);
-                                    dtnew.Rows.Remove(row123);
+                                    remainder.ImportRow(lastDocumentRow);
+                                    dtnew.Rows.Remove(lastDocumentRow);
                                 }
                             }
                             dsnew.Tables.Add(dtnew);
@@ -273,7 +273,7 @@ namespace GST_API_WindowsService
                             // InvoiceNo. The moved rows were appended at the end and must rejoin
                             // the other lines of their invoice. Invoice numbers are compared as
                             // the column's type, so a text column sorts as text.
-                            ds.Tables.Add(dt1.Select("1=1", "InvoiceNo ASC").CopyToDataTable());
+                            ds.Tables.Add(remainder.Select("1=1", "InvoiceNo ASC").CopyToDataTable());
                             UploadSalesRecursive(ds);
                         }
                         else
@@ -297,13 +297,13 @@ namespace GST_API_WindowsService
                 {
                     var groups = ds.Tables[0]
                   .AsEnumerable()
-                  .GroupBy(r => new { Col1 = r.Field<int>("Year"), Col2 = r.Field<int>("Month") })
+                  .GroupBy(r => new { Year = r.Field<int>("Year"), Month = r.Field<int>("Month") })
                   .ToList();
                     string json = string.Empty;
                     foreach (var grp in groups)
                     {
-                        int _Year = grp.Key.Col1;
-                        int _Month = grp.Key.Col2;
+                        int _Year = grp.Key.Year;
+                        int _Month = grp.Key.Month;
                         // Year and Month are integers, so they can be placed directly into the
                         // filter text without quoting.
                         DataTable dtnew = ds.Tables[0].Select("Year=" + _Year + " AND Month=" + _Month + "").CopyToDataTable();
@@ -430,18 +430,18 @@ namespace GST_API_WindowsService
                     {
                         // Quotes are doubled for the Select filter literal.
                         String invoiceNo = dtnew.Rows[dtnew.Rows.Count - 1]["InvoiceNo"].ToString().Replace("'", "''");
-                        var rows1 = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
-                        if (rows1.Count() > 0)
+                        var remainingRows = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
+                        if (remainingRows.Count() > 0)
                         {
-                            DataTable dt1 = rows1.CopyToDataTable();
-                            if (dt1.Select("InvoiceNo ='" + invoiceNo + "'").Length != 0)
+                            DataTable remainder = remainingRows.CopyToDataTable();
+                            if (remainder.Select("InvoiceNo ='" + invoiceNo + "'").Length != 0)
                             {
-                                DataRow[] rows2 = dtnew.Select("InvoiceNo='" + invoiceNo + "'");
+                                DataRow[] lastDocumentRows = dtnew.Select("InvoiceNo='" + invoiceNo + "'");
 
-                                foreach (DataRow row123 in rows2)
+                                foreach (DataRow lastDocumentRow in lastDocumentRows)
                                 {
-                                    dt1.ImportRow(row123);
-                                    dtnew.Rows.Remove(row123);
+                                    remainder.ImportRow(lastDocumentRow);
+                                    dtnew.Rows.Remove(lastDocumentRow);
                                 }
                             }
                             dsnew.Tables.Add(dtnew);
@@ -450,7 +450,7 @@ namespace GST_API_WindowsService
                             ds = new DataSet();
                             // The remainder is re-sorted so that rows moved back join the rest of
                             // their invoice.
-                            ds.Tables.Add(dt1.Select("1=1", "InvoiceNo ASC").CopyToDataTable());
+                            ds.Tables.Add(remainder.Select("1=1", "InvoiceNo ASC").CopyToDataTable());
                             Upload_PurchaseRecursive(ds);
                         }
                         else
@@ -474,13 +474,13 @@ namespace GST_API_WindowsService
                 {
                     var groups = ds.Tables[0]
                   .AsEnumerable()
-                  .GroupBy(r => new { Col1 = r.Field<int>("Year"), Col2 = r.Field<int>("Month") })
+                  .GroupBy(r => new { Year = r.Field<int>("Year"), Month = r.Field<int>("Month") })
                   .ToList();
                     string json = string.Empty;
                     foreach (var grp in groups)
                     {
-                        int _Year = grp.Key.Col1;
-                        int _Month = grp.Key.Col2;
+                        int _Year = grp.Key.Year;
+                        int _Month = grp.Key.Month;
                         DataTable dtnew = ds.Tables[0].Select("Year=" + _Year + " AND Month=" + _Month + "").CopyToDataTable();
 
                         String allIds = GetIds(dtnew);
@@ -606,18 +606,18 @@ namespace GST_API_WindowsService
                         // The variable name says invoice, but it holds the NoteNum of the last
                         // row, with quotes doubled for Select.
                         String invoiceNo = dtnew.Rows[dtnew.Rows.Count - 1]["NoteNum"].ToString().Replace("'", "''");
-                        var rows1 = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
-                        if (rows1.Count() > 0)
+                        var remainingRows = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
+                        if (remainingRows.Count() > 0)
                         {
-                            DataTable dt1 = rows1.CopyToDataTable();
-                            if (dt1.Select("NoteNum ='" + invoiceNo + "'").Length != 0)
+                            DataTable remainder = remainingRows.CopyToDataTable();
+                            if (remainder.Select("NoteNum ='" + invoiceNo + "'").Length != 0)
                             {
-                                DataRow[] rows2 = dtnew.Select("NoteNum='" + invoiceNo + "'");
+                                DataRow[] lastDocumentRows = dtnew.Select("NoteNum='" + invoiceNo + "'");
 
-                                foreach (DataRow row123 in rows2)
+                                foreach (DataRow lastDocumentRow in lastDocumentRows)
                                 {
-                                    dt1.ImportRow(row123);
-                                    dtnew.Rows.Remove(row123);
+                                    remainder.ImportRow(lastDocumentRow);
+                                    dtnew.Rows.Remove(lastDocumentRow);
                                 }
                             }
                             dsnew.Tables.Add(dtnew);
@@ -626,7 +626,7 @@ namespace GST_API_WindowsService
                             ds = new DataSet();
                             // Re-sorts by NoteNum so moved rows sit next to the rest of their
                             // note.
-                            ds.Tables.Add(dt1.Select("1=1", "NoteNum ASC").CopyToDataTable());
+                            ds.Tables.Add(remainder.Select("1=1", "NoteNum ASC").CopyToDataTable());
                             Upload_DrCrNoteSalesRecursive(ds);
                         }
                         else
@@ -650,13 +650,13 @@ namespace GST_API_WindowsService
                 {
                     var groups = ds.Tables[0]
                   .AsEnumerable()
-                  .GroupBy(r => new { Col1 = r.Field<int>("Year"), Col2 = r.Field<int>("Month") })
+                  .GroupBy(r => new { Year = r.Field<int>("Year"), Month = r.Field<int>("Month") })
                   .ToList();
                     string json = string.Empty;
                     foreach (var grp in groups)
                     {
-                        int _Year = grp.Key.Col1;
-                        int _Month = grp.Key.Col2;
+                        int _Year = grp.Key.Year;
+                        int _Month = grp.Key.Month;
                         DataTable dtnew = ds.Tables[0].Select("Year=" + _Year + " AND Month=" + _Month + "").CopyToDataTable();
                         String allIds = GetIds(dtnew);
 
@@ -776,18 +776,18 @@ namespace GST_API_WindowsService
                         // NoteNum of the last batch row, with quotes doubled for the Select
                         // literal.
                         String invoiceNo = dtnew.Rows[dtnew.Rows.Count - 1]["NoteNum"].ToString().Replace("'", "''");
-                        var rows1 = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
-                        if (rows1.Count() > 0)
+                        var remainingRows = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
+                        if (remainingRows.Count() > 0)
                         {
-                            DataTable dt1 = rows1.CopyToDataTable();
-                            if (dt1.Select("NoteNum ='" + invoiceNo + "'").Length != 0)
+                            DataTable remainder = remainingRows.CopyToDataTable();
+                            if (remainder.Select("NoteNum ='" + invoiceNo + "'").Length != 0)
                             {
-                                DataRow[] rows2 = dtnew.Select("NoteNum='" + invoiceNo + "'");
+                                DataRow[] lastDocumentRows = dtnew.Select("NoteNum='" + invoiceNo + "'");
 
-                                foreach (DataRow row123 in rows2)
+                                foreach (DataRow lastDocumentRow in lastDocumentRows)
                                 {
-                                    dt1.ImportRow(row123);
-                                    dtnew.Rows.Remove(row123);
+                                    remainder.ImportRow(lastDocumentRow);
+                                    dtnew.Rows.Remove(lastDocumentRow);
                                 }
                             }
                             dsnew.Tables.Add(dtnew);
@@ -795,7 +795,7 @@ namespace GST_API_WindowsService
                             ds = null;
                             ds = new DataSet();
                             // Re-sorts by NoteNum so moved rows follow their note.
-                            ds.Tables.Add(dt1.Select("1=1", "NoteNum ASC").CopyToDataTable());
+                            ds.Tables.Add(remainder.Select("1=1", "NoteNum ASC").CopyToDataTable());
                             Upload_DrCrNotePurchaseRecursive(ds);
                         }
                         else
@@ -819,13 +819,13 @@ namespace GST_API_WindowsService
                 {
                     var groups = ds.Tables[0]
                   .AsEnumerable()
-                  .GroupBy(r => new { Col1 = r.Field<int>("Year"), Col2 = r.Field<int>("Month") })
+                  .GroupBy(r => new { Year = r.Field<int>("Year"), Month = r.Field<int>("Month") })
                   .ToList();
                     string json = string.Empty;
                     foreach (var grp in groups)
                     {
-                        int _Year = grp.Key.Col1;
-                        int _Month = grp.Key.Col2;
+                        int _Year = grp.Key.Year;
+                        int _Month = grp.Key.Month;
                         DataTable dtnew = ds.Tables[0].Select("Year=" + _Year + " AND Month=" + _Month + "").CopyToDataTable();
                         String allIds = GetIds(dtnew);
 
@@ -940,18 +940,18 @@ namespace GST_API_WindowsService
                 {
                     // DocumentNo of the last batch row, with quotes doubled for Select.
                     String invoiceNo = dtnew.Rows[dtnew.Rows.Count - 1]["DocumentNo"].ToString().Replace("'", "''");
-                    var rows1 = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
-                    if (rows1.Count() > 0)
+                    var remainingRows = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
+                    if (remainingRows.Count() > 0)
                     {
-                        DataTable dt1 = rows1.CopyToDataTable();
-                        if (dt1.Select("DocumentNo ='" + invoiceNo + "'").Length != 0)
+                        DataTable remainder = remainingRows.CopyToDataTable();
+                        if (remainder.Select("DocumentNo ='" + invoiceNo + "'").Length != 0)
                         {
-                            DataRow[] rows2 = dtnew.Select("DocumentNo='" + invoiceNo + "'");
+                            DataRow[] lastDocumentRows = dtnew.Select("DocumentNo='" + invoiceNo + "'");
 
-                            foreach (DataRow row123 in rows2)
+                            foreach (DataRow lastDocumentRow in lastDocumentRows)
                             {
-                                dt1.ImportRow(row123);
-                                dtnew.Rows.Remove(row123);
+                                remainder.ImportRow(lastDocumentRow);
+                                dtnew.Rows.Remove(lastDocumentRow);
                             }
                         }
                         dsnew.Tables.Add(dtnew);
@@ -959,7 +959,7 @@ namespace GST_API_WindowsService
                         ds = null;
                         ds = new DataSet();
                         // Re-sorts by DocumentNo so moved rows follow their document.
-                        ds.Tables.Add(dt1.Select("1=1", "DocumentNo ASC").CopyToDataTable());
+                        ds.Tables.Add(remainder.Select("1=1", "DocumentNo ASC").CopyToDataTable());
                         Upload_AdvanceTaxRecursive(ds);
                     }
                     else
@@ -982,13 +982,13 @@ namespace GST_API_WindowsService
                 {
                     var groups = ds.Tables[0]
                   .AsEnumerable()
-                  .GroupBy(r => new { Col1 = r.Field<int>("Year"), Col2 = r.Field<int>("Month") })
+                  .GroupBy(r => new { Year = r.Field<int>("Year"), Month = r.Field<int>("Month") })
                   .ToList();
                     string json = string.Empty;
                     foreach (var grp in groups)
                     {
-                        int _Year = grp.Key.Col1;
-                        int _Month = grp.Key.Col2;
+                        int _Year = grp.Key.Year;
+                        int _Month = grp.Key.Month;
                         DataTable dtnew = ds.Tables[0].Select("Year=" + _Year + " AND Month=" + _Month + "").CopyToDataTable();
                         String allIds = GetIds(dtnew);
 
@@ -1102,18 +1102,18 @@ namespace GST_API_WindowsService
                     if (dtnew != null && dtnew.Rows.Count > 0)
                     {
                         String invoiceNo = dtnew.Rows[dtnew.Rows.Count - 1]["DocumentNo"].ToString().Replace("'", "''");
-                        var rows1 = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
-                        if (rows1.Count() > 0)
+                        var remainingRows = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
+                        if (remainingRows.Count() > 0)
                         {
-                            DataTable dt1 = rows1.CopyToDataTable();
-                            if (dt1.Select("DocumentNo ='" + invoiceNo + "'").Length != 0)
+                            DataTable remainder = remainingRows.CopyToDataTable();
+                            if (remainder.Select("DocumentNo ='" + invoiceNo + "'").Length != 0)
                             {
-                                DataRow[] rows2 = dtnew.Select("DocumentNo='" + invoiceNo + "'");
+                                DataRow[] lastDocumentRows = dtnew.Select("DocumentNo='" + invoiceNo + "'");
 
-                                foreach (DataRow row123 in rows2)
+                                foreach (DataRow lastDocumentRow in lastDocumentRows)
                                 {
-                                    dt1.ImportRow(row123);
-                                    dtnew.Rows.Remove(row123);
+                                    remainder.ImportRow(lastDocumentRow);
+                                    dtnew.Rows.Remove(lastDocumentRow);
                                 }
                             }
                             dsnew.Tables.Add(dtnew);
@@ -1121,7 +1121,7 @@ namespace GST_API_WindowsService
                             ds = null;
                             ds = new DataSet();
                             // Re-sorts by DocumentNo so moved rows follow their document.
-                            ds.Tables.Add(dt1.Select("1=1", "DocumentNo ASC").CopyToDataTable());
+                            ds.Tables.Add(remainder.Select("1=1", "DocumentNo ASC").CopyToDataTable());
                             Upload_AdvanceTaxPurchaseRecursive(ds);
                         }
                         else
@@ -1145,13 +1145,13 @@ namespace GST_API_WindowsService
                 {
                     var groups = ds.Tables[0]
                   .AsEnumerable()
-                  .GroupBy(r => new { Col1 = r.Field<int>("Year"), Col2 = r.Field<int>("Month") })
+                  .GroupBy(r => new { Year = r.Field<int>("Year"), Month = r.Field<int>("Month") })
                   .ToList();
                     string json = string.Empty;
                     foreach (var grp in groups)
                     {
-                        int _Year = grp.Key.Col1;
-                        int _Month = grp.Key.Col2;
+                        int _Year = grp.Key.Year;
+                        int _Month = grp.Key.Month;
                         DataTable dtnew = ds.Tables[0].Select("Year=" + _Year + " AND Month=" + _Month + "").CopyToDataTable();
                         String allIds = GetIds(dtnew);
 

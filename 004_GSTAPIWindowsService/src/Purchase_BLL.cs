@@ -9,8 +9,7 @@ using GST_Utility;
 namespace GST_API_WindowsService
 {
     /// <summary>
-    /// Collects purchase records for upload and writes results back. Its builder methods are named
-    /// AddGST_Sales and AddSalesRecord, yet they act on purchase data.
+    /// Collects purchase records for upload and writes results back.
     /// </summary>
     class Purchase_BLL
     {
@@ -115,16 +114,16 @@ namespace GST_API_WindowsService
             return result;
         }
 
-        public void AddGST_Sales()
+        public void AddGST_Purchase()
         {
             // Attach, then replace, so the attached record keeps its own instance.
             PurchaseMasters.Parents = (EntityBaseNew)DataGST_Purchase;
             DataGST_Purchase = new GST_PushDataPurchase();
         }
 
-        public void AddSalesRecord()
+        public void AddPurchaseRecord()
         {
-            // Call AddGST_Sales first, or Parents is left unset on the added record.
+            // Call AddGST_Purchase first, or Parents is left unset on the added record.
             PurchaseMasterList.Add(PurchaseMasters);
             PurchaseMasters = new EntityPChild();
         }

@@ -15,7 +15,7 @@ namespace GST_API_WindowsService
     {
         /// <summary>
         /// A separate cache from the MySQL class, so names must be registered through this class's
-        /// CreateMySQLConnection.
+        /// CreateOracleConnection.
         /// </summary>
         private static Hashtable HS_glbCon = new Hashtable();
         private string localcon = "";
@@ -220,13 +220,12 @@ namespace GST_API_WindowsService
         }
 
         /// <summary>
-        /// Despite its name, this registers an Oracle connection string, test-opening it through
-        /// OracleConnection.
+        /// Registers an Oracle connection string, test-opening it through OracleConnection.
         /// </summary>
-        public static bool CreateMySQLConnection(String DatabaseName)
+        public static bool CreateOracleConnection(String DatabaseName)
         {
             bool retvalue;
-            String stringConn = GetMySqlConnectionString(DatabaseName);
+            String stringConn = GetOracleConnectionString(DatabaseName);
             retvalue = SetGlobalConnection(stringConn, DatabaseName);
             return retvalue;
         }
@@ -235,7 +234,7 @@ namespace GST_API_WindowsService
         /// Adds type "4" on top of the MySQL version. Only that branch produces a string
         /// OracleConnection accepts. The DatabaseName argument is ignored.
         /// </summary>
-        public static string GetMySqlConnectionString(string DatabaseName)
+        public static string GetOracleConnectionString(string DatabaseName)
         {
             string retvalue = "";
             string SystemIP = "";
