@@ -31,7 +31,6 @@ namespace GST_API_WindowsService
             DataSet ds = new DataSet();
             try
             {
-                ds = new DataSet();
                 AdvanceTaxPurchase_DALC oAdvancetaxpurchaseDALC = new AdvanceTaxPurchase_DALC();
                 ds = oAdvancetaxpurchaseDALC.GetDataAdvanceTaxPurchaselist();
             }
@@ -98,7 +97,7 @@ namespace GST_API_WindowsService
         {
             // Attach the current object, then replace it, so the record already attached is not
             // changed by later edits.
-            AdvancetaxMasters.Parents = (EntityBaseNew)DataGST_Advancetaxpurchase;
+            AdvancetaxMasters.Parents = DataGST_Advancetaxpurchase;
             DataGST_Advancetaxpurchase = new GST_PushAdvanceTaxRegisterPurchase();
         }
 

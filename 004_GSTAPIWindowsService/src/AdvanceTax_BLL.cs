@@ -29,7 +29,6 @@ namespace GST_API_WindowsService
             DataSet ds = new DataSet();
             try
             {
-                ds = new DataSet();
                 AdvanceTax_DALC oAdvancetaxDALC = new AdvanceTax_DALC();
                 ds = oAdvancetaxDALC.GetDataAdvanceTaxlist();
             }
@@ -95,7 +94,7 @@ namespace GST_API_WindowsService
         {
             // Attach the filled object, then replace it, so later writes do not reach the attached
             // record.
-            AdvancetaxMasters.Parents = (EntityBaseNew)DataGST_Advancetax;
+            AdvancetaxMasters.Parents = DataGST_Advancetax;
             DataGST_Advancetax = new GST_PushAdvanceTaxRegister();
         }
 

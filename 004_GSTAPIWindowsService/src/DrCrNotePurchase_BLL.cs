@@ -118,7 +118,7 @@ namespace GST_API_WindowsService
         public void AddGST_CrDrPurchase()
         {
             // Attach, then swap in a new object, so the record added next keeps its own parent.
-            CrDrPurchase.Parents = (EntityBaseNew)DataGST_CrDrPurchase;
+            CrDrPurchase.Parents = DataGST_CrDrPurchase;
             DataGST_CrDrPurchase = new GST_PushCreditDebitNoteRegisterPurchase();
         }
 

@@ -115,7 +115,7 @@ namespace GST_API_WindowsService
         {
             // Attach the current object, then replace it, so later edits apply only to the next
             // record.
-            CrDrSales.Parents = (EntityBaseNew)DataGST_CrDrSales;
+            CrDrSales.Parents = DataGST_CrDrSales;
             DataGST_CrDrSales = new GST_PushCreditDebitNoteRegister();
         }
 

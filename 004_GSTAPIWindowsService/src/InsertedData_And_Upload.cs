@@ -73,7 +73,6 @@ namespace GST_API_WindowsService
             int flag = 0;
             UtilityFunction.WriteErrorLog("UPLOAD DATA PARTY MASTER : CALLED");
             ds = new DataSet();
-            DataSet dsTemp = new DataSet();
             PartyMaster_BLL PartyBal = new PartyMaster_BLL();
             ds = PartyBal.GetDataPartylist();
             // ds.Tables is never null on a DataSet the code can reach here, so the else branch is
@@ -158,12 +157,11 @@ namespace GST_API_WindowsService
                     UtilityFunction.WriteErrorLog(DateTime.Now + " Response Get" + response.IsSuccessStatusCode.ToString());
                     if (response.IsSuccessStatusCode)
                     {
-                        Result objResult = new Result();
                         // The body is first read as a JSON string and then deserialized again into
                         // Result. The API therefore returns the Result JSON wrapped inside a
                         // string value.
                         Task<object> readTask = response.Content.ReadAsAsync(typeof(string));
-                        objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
+                        Result objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
                         // A non-blank Error means the whole call was rejected. In that case
                         // nothing is marked as sent, and the rows keep their current state.
                         if (objResult.Error.Trim() == "")
@@ -202,13 +200,13 @@ namespace GST_API_WindowsService
         private void UpdatePartyMasterSet(string allIds)
         {
             PartyMaster_BLL PBLL = new PartyMaster_BLL();
-            int i = PBLL.UpdatePartyMasterSet(allIds);
+            PBLL.UpdatePartyMasterSet(allIds);
         }
 
         private void UpdatePartyMasterResult(List<Push_ErrorList> objErrorList)
         {
             PartyMaster_BLL PBLL = new PartyMaster_BLL();
-            int i = PBLL.UpdatePartyMasterResult(objErrorList);
+            PBLL.UpdatePartyMasterResult(objErrorList);
         }
 
         ////////---------------------------------------SALE----------------------------//////////////////////////
@@ -338,9 +336,8 @@ namespace GST_API_WindowsService
                             HttpResponseMessage response = client.PostAsync("api/UploadData/Sale", str).Result;
                             if (response.IsSuccessStatusCode)
                             {
-                                Result objResult = new Result();
                                 Task<object> readTask = response.Content.ReadAsAsync(typeof(string));
-                                objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
+                                Result objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
                                 if (objResult.Error.Trim() == "")
                                 {
                                     // Marks the whole group as sent before storing any per-row
@@ -381,7 +378,7 @@ namespace GST_API_WindowsService
         private void UpdateSaleResult(List<Push_ErrorList> objErrorList, int year, int month)
         {
             Sales_BLL SBLL = new Sales_BLL();
-            int i = SBLL.UpdateSaleResult(objErrorList, year, month);
+            SBLL.UpdateSaleResult(objErrorList, year, month);
         }
 
         /// <summary>
@@ -390,13 +387,13 @@ namespace GST_API_WindowsService
         private void UpdateSaleResult(int year, int month)
         {
             Sales_BLL SBLL = new Sales_BLL();
-            int i = SBLL.UpdateSaleResult(year, month);
+            SBLL.UpdateSaleResult(year, month);
         }
 
         private void UpdateSaleSet(string AllIds)
         {
             Sales_BLL SBLL = new Sales_BLL();
-            int i = SBLL.UpdateSaleSet(AllIds);
+            SBLL.UpdateSaleSet(AllIds);
         }
 
         ///////////------------------------------PURCHASE\-----------------------------///////////////////////
@@ -513,9 +510,8 @@ namespace GST_API_WindowsService
                             UtilityFunction.WriteErrorLog("Purchase Api Response" + response.IsSuccessStatusCode.ToString());
                             if (response.IsSuccessStatusCode)
                             {
-                                Result objResult = new Result();
                                 Task<object> readTask = response.Content.ReadAsAsync(typeof(string));
-                                objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
+                                Result objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
                                 if (objResult.Error.Trim() == "")
                                 {
                                     UtilityFunction.WriteErrorLog("Purchase Api Update Purchase Data Set To 1");
@@ -556,19 +552,19 @@ namespace GST_API_WindowsService
         private void UpdatePurchaseResult(List<Push_ErrorList> objErrorList, int year, int month)
         {
             Purchase_BLL PBLL = new Purchase_BLL();
-            int i = PBLL.UpdatePurchaseResult(objErrorList, year, month);
+            PBLL.UpdatePurchaseResult(objErrorList, year, month);
         }
 
         private void UpdatePurchaseResult(int year, int month)
         {
             Purchase_BLL PBLL = new Purchase_BLL();
-            int i = PBLL.UpdatePurchaseResult(year, month);
+            PBLL.UpdatePurchaseResult(year, month);
         }
 
         private void UpdatePurchaseSet(string AllIds)
         {
             Purchase_BLL PBLL = new Purchase_BLL();
-            int i = PBLL.UpdatePurchaseSet(AllIds);
+            PBLL.UpdatePurchaseSet(AllIds);
         }
 
         /// <summary>
@@ -686,9 +682,8 @@ namespace GST_API_WindowsService
                             HttpResponseMessage response = client.PostAsync("api/UploadData/Crdrnote", str).Result;
                             if (response.IsSuccessStatusCode)
                             {
-                                Result objResult = new Result();
                                 Task<object> readTask = response.Content.ReadAsAsync(typeof(string));
-                                objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
+                                Result objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
                                 if (objResult.Error.Trim() == "")
                                 {
                                     // Marks the group as sent, then stores any per-row errors
@@ -726,19 +721,19 @@ namespace GST_API_WindowsService
         private void UpdateDrCrNoteResult(List<Push_ErrorList> objErrorList, int year, int month)
         {
             DrCrNote_BLL DBLL = new DrCrNote_BLL();
-            int i = DBLL.UpdateDrCrNoteResult(objErrorList, year, month);
+            DBLL.UpdateDrCrNoteResult(objErrorList, year, month);
         }
 
         private void UpdateDrCrNoteResult(int year, int month)
         {
             DrCrNote_BLL DBLL = new DrCrNote_BLL();
-            int i = DBLL.UpdateDrCrNoteResult(year, month);
+            DBLL.UpdateDrCrNoteResult(year, month);
         }
 
         private void UpdateDrCrNoteSet(string AllIds)
         {
             DrCrNote_BLL DBLL = new DrCrNote_BLL();
-            int i = DBLL.UpdateDrCrNoteSet(AllIds);
+            DBLL.UpdateDrCrNoteSet(AllIds);
         }
 
         /// <summary>
@@ -854,9 +849,8 @@ namespace GST_API_WindowsService
                             HttpResponseMessage response = client.PostAsync("api/UploadData/CrdrnotePurchase", str).Result;
                             if (response.IsSuccessStatusCode)
                             {
-                                Result objResult = new Result();
                                 Task<object> readTask = response.Content.ReadAsAsync(typeof(string));
-                                objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
+                                Result objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
                                 if (objResult.Error.Trim() == "")
                                 {
                                     // Marks the group as sent before storing per-row errors.
@@ -893,19 +887,19 @@ namespace GST_API_WindowsService
         private void UpdateDrCrNotePurchaseResult(List<Push_ErrorList> objErrorList, int year, int month)
         {
             DrCrNotePurchase_BLL DBLL = new DrCrNotePurchase_BLL();
-            int i = DBLL.UpdateDrCrNotePurchaseResult(objErrorList, year, month);
+            DBLL.UpdateDrCrNotePurchaseResult(objErrorList, year, month);
         }
 
         private void UpdateDrCrNotePurchaseResult(int year, int month)
         {
             DrCrNotePurchase_BLL DBLL = new DrCrNotePurchase_BLL();
-            int i = DBLL.UpdateDrCrNotePurchaseResult(year, month);
+            DBLL.UpdateDrCrNotePurchaseResult(year, month);
         }
 
         private void UpdateDrCrNotePurchaseSet(string AllIds)
         {
             DrCrNotePurchase_BLL DBLL = new DrCrNotePurchase_BLL();
-            int i = DBLL.UpdateDrCrNotePurchaseSet(AllIds);
+            DBLL.UpdateDrCrNotePurchaseSet(AllIds);
         }
 
         /// <summary>
@@ -1016,9 +1010,8 @@ namespace GST_API_WindowsService
                             HttpResponseMessage response = client.PostAsync("api/UploadData/AdvanceTax", str).Result;
                             if (response.IsSuccessStatusCode)
                             {
-                                Result objResult = new Result();
                                 Task<object> readTask = response.Content.ReadAsAsync(typeof(string));
-                                objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
+                                Result objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
                                 if (objResult.Error.Trim() == "")
                                 {
                                     // Marks the group as sent before storing per-row errors.
@@ -1054,19 +1047,19 @@ namespace GST_API_WindowsService
         private void UpdateAdvanceTaxResult(List<Push_ErrorList> objErrorList, int year, int month)
         {
             AdvanceTax_BLL ABLL = new AdvanceTax_BLL();
-            int i = ABLL.UpdateAdvanceTaxResult(objErrorList, year, month);
+            ABLL.UpdateAdvanceTaxResult(objErrorList, year, month);
         }
 
         private void UpdateAdvanceTaxResult(int year, int month)
         {
             AdvanceTax_BLL ABLL = new AdvanceTax_BLL();
-            int i = ABLL.UpdateAdvanceTaxResult(year, month);
+            ABLL.UpdateAdvanceTaxResult(year, month);
         }
 
         private void UpdateAdvanceTaxSet(string AllIds)
         {
             AdvanceTax_BLL ABLL = new AdvanceTax_BLL();
-            int i = ABLL.UpdateAdvanceTaxSet(AllIds);
+            ABLL.UpdateAdvanceTaxSet(AllIds);
         }
 
         /// <summary>
@@ -1179,9 +1172,8 @@ namespace GST_API_WindowsService
                             HttpResponseMessage response = client.PostAsync("api/UploadData/AdvanceTaxPurchase", str).Result;
                             if (response.IsSuccessStatusCode)
                             {
-                                Result objResult = new Result();
                                 Task<object> readTask = response.Content.ReadAsAsync(typeof(string));
-                                objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
+                                Result objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
                                 if (objResult.Error.Trim() == "")
                                 {
                                     // Marks the group as sent before storing per-row errors.
@@ -1217,19 +1209,19 @@ namespace GST_API_WindowsService
         private void UpdateAdvanceTaxPurchaseResult(List<Push_ErrorList> objErrorList, int year, int month)
         {
             AdvanceTaxPurchase_BLL ABLL = new AdvanceTaxPurchase_BLL();
-            int i = ABLL.UpdateAdvanceTaxPurchaseResult(objErrorList, year, month);
+            ABLL.UpdateAdvanceTaxPurchaseResult(objErrorList, year, month);
         }
 
         private void UpdateAdvanceTaxPurchaseResult(int year, int month)
         {
             AdvanceTaxPurchase_BLL ABLL = new AdvanceTaxPurchase_BLL();
-            int i = ABLL.UpdateAdvanceTaxPurchaseResult(year, month);
+            ABLL.UpdateAdvanceTaxPurchaseResult(year, month);
         }
 
         private void UpdateAdvanceTaxPurchaseSet(string AllIds)
         {
             AdvanceTaxPurchase_BLL ABLL = new AdvanceTaxPurchase_BLL();
-            int i = ABLL.UpdateAdvanceTaxPurchaseSet(AllIds);
+            ABLL.UpdateAdvanceTaxPurchaseSet(AllIds);
         }
 
         /// <summary>

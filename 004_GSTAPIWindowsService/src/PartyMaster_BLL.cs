@@ -100,7 +100,7 @@ namespace GST_API_WindowsService
         {
             // Attach first, then replace with a fresh object. Later edits to DataGST_PartyMaster
             // then cannot change the record already attached.
-            PartyMasters.Parents = (EntityBaseNew)DataGST_PartyMaster;
+            PartyMasters.Parents = DataGST_PartyMaster;
             DataGST_PartyMaster = new GST_PushPartyMaster();
         }
 

@@ -117,7 +117,7 @@ namespace GST_API_WindowsService
         public void AddGST_Purchase()
         {
             // Attach, then replace, so the attached record keeps its own instance.
-            PurchaseMasters.Parents = (EntityBaseNew)DataGST_Purchase;
+            PurchaseMasters.Parents = DataGST_Purchase;
             DataGST_Purchase = new GST_PushDataPurchase();
         }
 

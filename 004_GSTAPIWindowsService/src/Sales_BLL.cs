@@ -31,7 +31,6 @@ namespace GST_API_WindowsService
             DataSet ds = new DataSet();
             try
             {
-                ds = new DataSet();
                 Sales_DALC oSalesDALC = new Sales_DALC();
                 ds = oSalesDALC.GetDataSaleslist();
             }
@@ -119,7 +118,7 @@ namespace GST_API_WindowsService
         {
             // Attach the filled object, then start a fresh one, so later field writes do not alter
             // the attached record.
-            SalesMasters.Parents = (EntityBaseNew)DataGST_Sale;
+            SalesMasters.Parents = DataGST_Sale;
             DataGST_Sale = new GST_PushDataSale();
         }
 
