@@ -124,7 +124,7 @@ namespace GSTSETUPIIS
             string strDiveLetter = "C";
             string tmpDiveLetter = strDiveLetter;
             string fullMySqlPath = "";
-            string mysqlIniDestPath = "";
+            string programFilesFolder = "";
 
             //Check if file name "mytemp.ini" present in folder
 
@@ -169,7 +169,7 @@ namespace GSTSETUPIIS
             }
             // This value decides the msi below: "C:\Program Files (x86)" selects mysql64.msi,
             // anything else selects mysql.msi.
-            mysqlIniDestPath = tmpDiveLetter;
+            programFilesFolder = tmpDiveLetter;
 
             if (Environment.Is64BitOperatingSystem == false)
             {
@@ -211,10 +211,10 @@ namespace GSTSETUPIIS
                 string datapath = null;
                 string sinstalldir = null;
                 string datapath32 = fullMySqlPath + "\\data";
-                string pathm32 = fullMySqlPath + "\\";
+                string mySqlInstallDir = fullMySqlPath + "\\";
                 string p32 = fullMySqlPath;
                 string tempQuery = "GRANT ALL PRIVILEGES ON *.* TO 'root'@'%' IDENTIFIED BY 'ROOT_PASSWORD_PLACEHOLDER' WITH GRANT OPTION;";
-                if (mysqlIniDestPath == strDiveLetter + ":\\Program Files (x86)")
+                if (programFilesFolder == strDiveLetter + ":\\Program Files (x86)")
                 {
                     Source = Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\Tools\\mysql64.msi";
                 }
@@ -229,10 +229,10 @@ namespace GSTSETUPIIS
                     Utility.WriteLog("InstallMySql", "Install MySQL msi File");
                     // The path logged for the msi log differs from the one actually passed: the
                     // real log goes under the GSTWinService subfolder.
-                    Utility.WriteLog("InstallMySql", "/i \"" + Source + "\" /qn INSTALLDIR=\"" + pathm32 + "\" /L \"" + Application.StartupPath + "\\MSI-MySQL-Log.txt\"");
+                    Utility.WriteLog("InstallMySql", "/i \"" + Source + "\" /qn INSTALLDIR=\"" + mySqlInstallDir + "\" /L \"" + Application.StartupPath + "\\MSI-MySQL-Log.txt\"");
 
                     aProcess.StartInfo.FileName = "msiexec";
-                    aProcess.StartInfo.Arguments = "/i \"" + Source + "\" /qn INSTALLDIR=\"" + pathm32 + "\" /L \"" + Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\MSI-MySQL-Log.txt\"";
+                    aProcess.StartInfo.Arguments = "/i \"" + Source + "\" /qn INSTALLDIR=\"" + mySqlInstallDir + "\" /L \"" + Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\MSI-MySQL-Log.txt\"";
                     aProcess.Start();
                     // Each external step waits for its process to exit, because the next step
                     // needs the files it creates; exit codes are not checked, so only a failure to
@@ -250,14 +250,14 @@ namespace GSTSETUPIIS
                 {
                     if (blnmsifileInstall == true)
                     {
-                        Utility.WriteLog("InstallMySql", "Move My ini file to " + pathm32);
+                        Utility.WriteLog("InstallMySql", "Move My ini file to " + mySqlInstallDir);
                         if (File.Exists(Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\Tools\\mytemp.ini"))
                         {
                             try
                             {
                                 // The copy does not overwrite, so an my.ini already written by the
                                 // msi makes this throw and stops all later steps.
-                                File.Copy(Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\Tools\\mytemp.ini", pathm32 + "\\my.ini");
+                                File.Copy(Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\Tools\\mytemp.ini", mySqlInstallDir + "\\my.ini");
                             }
                             catch (System.Exception ex)
                             {
@@ -285,10 +285,10 @@ namespace GSTSETUPIIS
                         //'Run mysqlinstanceconfig.exe for InstanceInstall
                         Utility.WriteLog("InstallMySql", "Install MySQL Instance File");
                         aProcess = new System.Diagnostics.Process();
-                        aProcess.StartInfo.FileName = pathm32 + "bin\\mysqlinstanceconfig.exe";
+                        aProcess.StartInfo.FileName = mySqlInstallDir + "bin\\mysqlinstanceconfig.exe";
                         // The instance tool configures port 3312; the port in ConfigFile.xml has
                         // to match this, or the connection checks fail.
-                        aProcess.StartInfo.Arguments = "-i -q \" - l" + Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\mysql_install_log.txt\" \"-nMySQL Server 5.5\" \"-p" + p32 + "\" -v5.5.56 \" - c" + pathm32 + "my.ini\" ServerType=DEVELOPMENT DatabaseType=INNODB  ConnectionUsage=DSS Port=3312 ServiceName=WEBTELGST RootPassword=ROOT_PASSWORD_PLACEHOLDER";
+                        aProcess.StartInfo.Arguments = "-i -q \" - l" + Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\mysql_install_log.txt\" \"-nMySQL Server 5.5\" \"-p" + p32 + "\" -v5.5.56 \" - c" + mySqlInstallDir + "my.ini\" ServerType=DEVELOPMENT DatabaseType=INNODB  ConnectionUsage=DSS Port=3312 ServiceName=WEBTELGST RootPassword=ROOT_PASSWORD_PLACEHOLDER";
                         aProcess.Start();
                         aProcess.WaitForExit();
                         Utility.WriteLog("InstallMySql", "Install MySQL Instance File Completed");
@@ -306,7 +306,7 @@ namespace GSTSETUPIIS
                     {
                         Utility.WriteLog("InstallMySql", "Set Password and Services to MySQL");
                         aProcess = new System.Diagnostics.Process();
-                        aProcess.StartInfo.FileName = pathm32 + "bin\\mysql.exe";
+                        aProcess.StartInfo.FileName = mySqlInstallDir + "bin\\mysql.exe";
                         // The grant lets root log in from any host with the configured password,
                         // and it only works once the instance step has set that password.
                         aProcess.StartInfo.Arguments = "-uroot -pROOT_PASSWORD_PLACEHOLDER -e \"" + tempQuery + "\"";
