@@ -43,7 +43,6 @@ namespace GSTSETUPIIS
         private bool CheckDbConnection()
         {
             bool result = false;
-            string ConString = string.Empty;
 
             Utility.WriteLog("GSTApplicatationClass/CheckDbConnection", "Method is called.");
 
@@ -55,9 +54,7 @@ namespace GSTSETUPIIS
 
             try
             {
-                MySqlConnection myConnection = null;
-
-                myConnection = new MySqlConnection(conStr);
+                MySqlConnection myConnection = new MySqlConnection(conStr);
 
                 myConnection.Open();
                 myConnection.Close();
@@ -208,11 +205,7 @@ namespace GSTSETUPIIS
                 Utility.WriteLog("InstallMySql", "Installed MySql in case of Single User");
                 bool blnmsifileInstall = true;
                 string Source = null;
-                string datapath = null;
-                string sinstalldir = null;
-                string datapath32 = fullMySqlPath + "\\data";
                 string mySqlInstallDir = fullMySqlPath + "\\";
-                string p32 = fullMySqlPath;
                 string tempQuery = "GRANT ALL PRIVILEGES ON *.* TO 'root'@'%' IDENTIFIED BY 'ROOT_PASSWORD_PLACEHOLDER' WITH GRANT OPTION;";
                 if (programFilesFolder == strDiveLetter + ":\\Program Files (x86)")
                 {
@@ -222,7 +215,6 @@ namespace GSTSETUPIIS
                 {
                     Source = Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\Tools\\mysql.msi";
                 }
-                sinstalldir = "BrasatiaGST";
                 System.Diagnostics.Process aProcess = new System.Diagnostics.Process();
                 try
                 {
@@ -288,7 +280,7 @@ namespace GSTSETUPIIS
                         aProcess.StartInfo.FileName = mySqlInstallDir + "bin\\mysqlinstanceconfig.exe";
                         // The instance tool configures port 3312; the port in ConfigFile.xml has
                         // to match this, or the connection checks fail.
-                        aProcess.StartInfo.Arguments = "-i -q \" - l" + Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\mysql_install_log.txt\" \"-nMySQL Server 5.5\" \"-p" + p32 + "\" -v5.5.56 \" - c" + mySqlInstallDir + "my.ini\" ServerType=DEVELOPMENT DatabaseType=INNODB  ConnectionUsage=DSS Port=3312 ServiceName=WEBTELGST RootPassword=ROOT_PASSWORD_PLACEHOLDER";
+                        aProcess.StartInfo.Arguments = "-i -q \" - l" + Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\mysql_install_log.txt\" \"-nMySQL Server 5.5\" \"-p" + fullMySqlPath + "\" -v5.5.56 \" - c" + mySqlInstallDir + "my.ini\" ServerType=DEVELOPMENT DatabaseType=INNODB  ConnectionUsage=DSS Port=3312 ServiceName=WEBTELGST RootPassword=ROOT_PASSWORD_PLACEHOLDER";
                         aProcess.Start();
                         aProcess.WaitForExit();
                         Utility.WriteLog("InstallMySql", "Install MySQL Instance File Completed");
@@ -426,7 +418,6 @@ namespace GSTSETUPIIS
         private bool CheckDatabase(string dbName)
         {
             bool result = false;
-            string ConString = string.Empty;
 
             Utility.WriteLog("GSTApplicatationClass/CheckDatabase", "Method is called with Database Name: " + dbName);
 
@@ -436,9 +427,7 @@ namespace GSTSETUPIIS
 
             try
             {
-                MySqlConnection myConnection = null;
-
-                myConnection = new MySqlConnection(conStr);
+                MySqlConnection myConnection = new MySqlConnection(conStr);
 
                 myConnection.Open();
                 myConnection.Close();
@@ -531,8 +520,8 @@ namespace GSTSETUPIIS
             try
             {
 
-                MySqlConnection myConnection = new MySqlConnection();
-                MySqlCommand myCommand = new MySqlCommand();
+                MySqlConnection myConnection;
+                MySqlCommand myCommand;
                 string tmpDDLquery = null;
                 int xmlTableNodeCounter = 0;
                 XmlDocument xmldoc = new XmlDocument();

@@ -83,8 +83,7 @@ namespace GSTSETUPIIS
             {
                 sttemp = null;
             }
-            ServiceStatus ss = ReturnResult;
-            return ss;
+            return ReturnResult;
         }
         /// <summary>
         /// Reads the status cached in MyServiceSc; it stays unchanged until CheckServiceExist
