@@ -302,8 +302,8 @@ Public Class frm_Splash
         Processinfo("Activating Server...", 80, 200)
         Processinfo("Server Activated Successfully....", 100, 200)
 
-        Dim ipAddress As String = System.Net.Dns.GetHostName
-        NotifyIcon1.Text = "Running [" & ipAddress & " : " & Port.ToString() & "]  :: WEB GST Server"
+        Dim hostName As String = System.Net.Dns.GetHostName
+        NotifyIcon1.Text = "Running [" & hostName & " : " & Port.ToString() & "]  :: WEB GST Server"
         NotifyIcon1.Visible = True
 
         tmr_Hide.Enabled = True
@@ -413,13 +413,13 @@ Public Class frm_Splash
             End Try
         End If
     End Sub
-    Private Function ActivateServer(ByVal port1 As Integer) As Boolean
+    Private Function ActivateServer(ByVal port As Integer) As Boolean
         Dim blnStatus As Boolean
         Try
             If File.Exists(Application.StartupPath & "\tcpchannel.dll") Then
-                ChannelServices.RegisterChannel(New System.Runtime.Remoting.Channels.Tcp.TcpChannel(port1), False)
+                ChannelServices.RegisterChannel(New System.Runtime.Remoting.Channels.Tcp.TcpChannel(port), False)
             Else
-                ChannelServices.RegisterChannel(New System.Runtime.Remoting.Channels.Http.HttpChannel(port1), False)
+                ChannelServices.RegisterChannel(New System.Runtime.Remoting.Channels.Http.HttpChannel(port), False)
             End If
             System.Runtime.Remoting.RemotingConfiguration.CustomErrorsMode = System.Runtime.Remoting.CustomErrorsModes.Off
             RemotingConfiguration.RegisterWellKnownServiceType(GetType(GSTDALC.GetRemotClassObject), "WGSTServer", WellKnownObjectMode.Singleton)
@@ -692,16 +692,16 @@ Public Class frm_Splash
 #Region "Const Defs"
 
     Private Function GetPort() As Integer
-        Dim strPort As Integer = 8078
+        Dim port As Integer = 8078
         Dim doc As New XmlDocument
         Try
             doc.Load(Application.StartupPath + "\Config\portset.xml")
-            strPort = Val(doc.GetElementsByTagName("serverport").Item(0).InnerText)
+            port = Val(doc.GetElementsByTagName("serverport").Item(0).InnerText)
         Catch ex As Exception
 
         End Try
 
-        Return strPort
+        Return port
     End Function
 #End Region
 
@@ -879,27 +879,27 @@ Public Class frm_Splash
     Private Function compareXMLAPIFiles() As Boolean
         Dim _xmlChanged As Boolean = False
 
-        Dim FilePath1 As String = Application.StartupPath & "\Config\APILiveUpdate.xml"
-        Dim FilePath2 As String = Application.StartupPath & "\APItemp\APILiveUpdate.xml"
+        Dim localVersionFile As String = Application.StartupPath & "\Config\APILiveUpdate.xml"
+        Dim serverVersionFile As String = Application.StartupPath & "\APItemp\APILiveUpdate.xml"
 
-        Dim doc1 As New XmlDocument
-        Dim doc2 As New XmlDocument
-        doc2.XmlResolver = Nothing
+        Dim localDoc As New XmlDocument
+        Dim serverDoc As New XmlDocument
+        serverDoc.XmlResolver = Nothing
 
         Try
-            doc2.Load(FilePath2)
+            serverDoc.Load(serverVersionFile)
         Catch ex As Exception
             Return False
         End Try
 
         Try
-            doc1.Load(FilePath1)
+            localDoc.Load(localVersionFile)
         Catch ex As Exception
             Return False
         End Try
 
-        Dim varVerServer As Double = Double.Parse(doc2.GetElementsByTagName("Ver").Item(0).InnerText)
-        Dim varVerLocal As Double = Double.Parse(doc1.GetElementsByTagName("Ver").Item(0).InnerText)
+        Dim varVerServer As Double = Double.Parse(serverDoc.GetElementsByTagName("Ver").Item(0).InnerText)
+        Dim varVerLocal As Double = Double.Parse(localDoc.GetElementsByTagName("Ver").Item(0).InnerText)
 
         If varVerLocal < varVerServer Then
             Return True
