@@ -877,8 +877,6 @@ Public Class frm_Splash
     End Sub
 
     Private Function compareXMLAPIFiles() As Boolean
-        Dim _xmlChanged As Boolean = False
-
         Dim localVersionFile As String = Application.StartupPath & "\Config\APILiveUpdate.xml"
         Dim serverVersionFile As String = Application.StartupPath & "\APItemp\APILiveUpdate.xml"
 
