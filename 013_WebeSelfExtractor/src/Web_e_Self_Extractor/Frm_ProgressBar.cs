@@ -17,8 +17,8 @@ public partial class Frm_ProgressBar : Form
     string ExtractFolder = "";
     string AppDir = "";
     string ErrorMessages = "";
-    ArrayList Processes2Kill;
-    ArrayList CleaupDirs;
+    ArrayList ProcessesToKill;
+    ArrayList ProgramsToStart;
 	
 	public Frm_ProgressBar()
 	{
@@ -89,11 +89,11 @@ public partial class Frm_ProgressBar : Form
     {
         try
         {
-            Processes2Kill = new ArrayList();
+            ProcessesToKill = new ArrayList();
             int i = 1;
             while (ConfigurationManager.AppSettings["KillProcess" + i.ToString()] != null)
             {
-                Processes2Kill.Add(ConfigurationManager.AppSettings["KillProcess" + i.ToString()]);
+                ProcessesToKill.Add(ConfigurationManager.AppSettings["KillProcess" + i.ToString()]);
                 i += 1;
             }
         }
@@ -112,11 +112,11 @@ public partial class Frm_ProgressBar : Form
         }
         try
         {
-            CleaupDirs = new ArrayList();
+            ProgramsToStart = new ArrayList();
             int j = 1;
             while (ConfigurationManager.AppSettings["StartProcess" + j.ToString()] != null)
             {
-                CleaupDirs.Add(ConfigurationManager.AppSettings["StartProcess" + j.ToString()]);
+                ProgramsToStart.Add(ConfigurationManager.AppSettings["StartProcess" + j.ToString()]);
                 j += 1;
             }
         }
@@ -156,28 +156,28 @@ public partial class Frm_ProgressBar : Form
                 AppDir = Args[3];
                 string PrepMSG = ("Do You  want To Keep This Application and Continue Unpacking?");
                 ArrayList plist = new ArrayList();
-                bool f = false;
+                bool anyRunning = false;
                 // The first pass only lists the running configured processes for the prompt.
                 // Nothing is killed unless the user answers Yes.
-                foreach (string P in Processes2Kill)
+                foreach (string P in ProcessesToKill)
                 {
                     Process[] Pc = Process.GetProcessesByName(P);
                     if (Pc.Length > 0)
                     {
-                        f = true;
+                        anyRunning = true;
                         PrepMSG = PrepMSG + P + "  ,";
                     }
                 }
-                if (f == true)
+                if (anyRunning == true)
                 {
-                    DialogResult _with1 = MessageBox.Show(PrepMSG + " Because Have Some Old Opened Files", "Web-e-SE Self Extractor", MessageBoxButtons.YesNo, MessageBoxIcon.Question);
-                    if (_with1 == DialogResult.No)
+                    DialogResult answer = MessageBox.Show(PrepMSG + " Because Have Some Old Opened Files", "Web-e-SE Self Extractor", MessageBoxButtons.YesNo, MessageBoxIcon.Question);
+                    if (answer == DialogResult.No)
                     {
                         CloseDocManage();
                         return;
                     }
                     IncrementPBar("Closing Opened Files Before Start Unpack...", 5, 15);
-                    foreach (string P in Processes2Kill)
+                    foreach (string P in ProcessesToKill)
                     {
                         IncrementPBar("Checking the " + P + "........", 3, 18);
                         Process[] Pc = Process.GetProcessesByName(P);
@@ -272,21 +272,21 @@ public partial class Frm_ProgressBar : Form
             {
                 WriteLog("Exception Error In Unpack Zip File : " + tx.Message);
             }
-            Ionic.Zip.ZipFile _with1 = Ionic.Zip.ZipFile.Read(Application.StartupPath + "\\HostApp.zip");
+            Ionic.Zip.ZipFile archive = Ionic.Zip.ZipFile.Read(Application.StartupPath + "\\HostApp.zip");
             // The range is entry count plus 10 because counting starts at 10, which leaves the
             // first part of the bar for the steps before extraction. Example: with 50 entries the
             // maximum is 60 and the last entry brings the value to 60.
-            ShowPBar(0, _with1.Entries.Count + 10);
-            _with1.ZipError += new EventHandler<ZipErrorEventArgs>(Error);
+            ShowPBar(0, archive.Entries.Count + 10);
+            archive.ZipError += new EventHandler<ZipErrorEventArgs>(Error);
             int PbarVal = 10;
 
-            foreach (ZipEntry e in _with1)
+            foreach (ZipEntry e in archive)
             {
                 PbarVal += 1;
                 try
                 {
                     // A target of 0 means "add IncBy", so each entry moves the bar up by one.
-                    IncrementPBar("Please Wait..." + Convert.ToString(e.FileName) + "(" + PbarVal.ToString() + "\\" + _with1.Entries.Count.ToString() + ")", 1, 0);
+                    IncrementPBar("Please Wait..." + Convert.ToString(e.FileName) + "(" + PbarVal.ToString() + "\\" + archive.Entries.Count.ToString() + ")", 1, 0);
                     // An entry that fails the folder check is thrown as an IOException, so it is
                     // recorded in ErrorMessages like any other failed file and extraction moves on
                     // to the next entry.
@@ -296,15 +296,15 @@ public partial class Frm_ProgressBar : Form
                     }
                     e.Extract(Application.StartupPath, Ionic.Zip.ExtractExistingFileAction.OverwriteSilently);
                 }
-                catch (Exception folder)
+                catch (Exception entryError)
                 {
 
-                    WriteLog("Error Unpack File Where File Folder is  : " + Convert.ToString(folder.Message));
-                    ErrorMessages = ErrorMessages + e.FileName + "  " + Convert.ToString(folder.Message) + Environment.NewLine;
+                    WriteLog("Error Unpack File Where File Folder is  : " + Convert.ToString(entryError.Message));
+                    ErrorMessages = ErrorMessages + e.FileName + "  " + Convert.ToString(entryError.Message) + Environment.NewLine;
                 }
             }
-            _with1.Dispose();
-            _with1 = null;
+            archive.Dispose();
+            archive = null;
             MessageBox.Show("Unpack Complete Now Start Setup Procedure");
         }
         catch (Exception ex)
@@ -413,7 +413,7 @@ public partial class Frm_ProgressBar : Form
     private void ProcessStart()
     {
         UnpackZip(AppDir);
-        foreach (string P in CleaupDirs)
+        foreach (string P in ProgramsToStart)
         {
 
             try
