@@ -217,8 +217,7 @@ public partial class Frm_ProgressBar : Form
     {
         try
         {
-            Process[] Processes = null;
-            Processes = Process.GetProcessesByName("docmgt_websvr");
+            Process[] Processes = Process.GetProcessesByName("docmgt_websvr");
             foreach (Process prc in Processes)
             {
                 if (prc.HasExited == false)
@@ -256,7 +255,6 @@ public partial class Frm_ProgressBar : Form
         try
         {
             WriteLog("Unpack Zip File ");
-            string zip = zippath;
             try
             {
                 IncrementPBar("Check Server Files", 10, 20);
@@ -264,7 +262,7 @@ public partial class Frm_ProgressBar : Form
                 // The source is first copied to HostApp.tmp and only then to HostApp.zip, so the
                 // zip is only replaced by a copy that has already been read in full. If either
                 // copy fails, the old HostApp.zip, if there is one, is still read below.
-                File.Copy(zip, Application.StartupPath + "\\HostApp.tmp", true);
+                File.Copy(zippath, Application.StartupPath + "\\HostApp.tmp", true);
                 File.Copy(Application.StartupPath + "\\HostApp.tmp", Application.StartupPath + "\\HostApp.zip", true);
                 WriteLog("Found the HostApp.zip file");
             }
@@ -286,7 +284,7 @@ public partial class Frm_ProgressBar : Form
                 try
                 {
                     // A target of 0 means "add IncBy", so each entry moves the bar up by one.
-                    IncrementPBar("Please Wait..." + Convert.ToString(e.FileName) + "(" + PbarVal.ToString() + "\\" + archive.Entries.Count.ToString() + ")", 1, 0);
+                    IncrementPBar("Please Wait..." + e.FileName + "(" + PbarVal.ToString() + "\\" + archive.Entries.Count.ToString() + ")", 1, 0);
                     // An entry that fails the folder check is thrown as an IOException, so it is
                     // recorded in ErrorMessages like any other failed file and extraction moves on
                     // to the next entry.
@@ -299,8 +297,8 @@ public partial class Frm_ProgressBar : Form
                 catch (Exception entryError)
                 {
 
-                    WriteLog("Error Unpack File Where File Folder is  : " + Convert.ToString(entryError.Message));
-                    ErrorMessages = ErrorMessages + e.FileName + "  " + Convert.ToString(entryError.Message) + Environment.NewLine;
+                    WriteLog("Error Unpack File Where File Folder is  : " + entryError.Message);
+                    ErrorMessages = ErrorMessages + e.FileName + "  " + entryError.Message + Environment.NewLine;
                 }
             }
             archive.Dispose();
@@ -331,7 +329,7 @@ public partial class Frm_ProgressBar : Form
         try
         {
             WriteLog("Error While Unpack File : " + e.FileName);
-            ErrorMessages = ErrorMessages + e.FileName + "  " + Convert.ToString(e.Exception.Message) + Environment.NewLine;
+            ErrorMessages = ErrorMessages + e.FileName + "  " + e.Exception.Message + Environment.NewLine;
             // Skip lets DotNetZip carry on with the remaining entries after this one fails,
             // instead of aborting the whole extraction.
             e.CurrentEntry.ZipErrorAction = Ionic.Zip.ZipErrorAction.Skip;
@@ -339,7 +337,7 @@ public partial class Frm_ProgressBar : Form
         }
         catch (Exception ex)
         {
-            WriteLog("Exception From Error  : " + Convert.ToString(ex.Message));
+            WriteLog("Exception From Error  : " + ex.Message);
         }
     }
 
@@ -421,7 +419,7 @@ public partial class Frm_ProgressBar : Form
                 IncrementPBar("Kill Some Opened Process (" + P + "........", 5, 40);
                 // Each StartProcess entry is a path relative to the startup folder. A failure to
                 // start one does not stop the others.
-                Process PC = Process.Start(Application.StartupPath + "\\" + P);
+                Process.Start(Application.StartupPath + "\\" + P);
             }
             catch (Exception)
             {
@@ -429,7 +427,7 @@ public partial class Frm_ProgressBar : Form
         }
         if (ErrorMessages.Trim() != "")
         {
-            MessageBox.Show("SE regsvr32 Event Errors : " + Environment.NewLine + Convert.ToString(ErrorMessages), "Web-e-SE Self Extractor By Contoso", MessageBoxButtons.OK);
+            MessageBox.Show("SE regsvr32 Event Errors : " + Environment.NewLine + ErrorMessages, "Web-e-SE Self Extractor By Contoso", MessageBoxButtons.OK);
         }
         CloseDocManage();
     }
