@@ -35,7 +35,7 @@ namespace Web_e_Self_Extractor
             //
             //PictureBox1
             //
-            this.PictureBox1.Image = global::SelfExtractor.Internal.Resources2.loading_2;
+            this.PictureBox1.Image = global::Web_e_Self_Extractor.ProgressBarResources.loading_2;
             this.PictureBox1.Location = new System.Drawing.Point(4, 8);
             this.PictureBox1.Name = "PictureBox1";
             this.PictureBox1.Size = new System.Drawing.Size(13, 17);

@@ -1,16 +1,16 @@
-namespace SelfExtractor.Internal {
+namespace Web_e_Self_Extractor {
     [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
     [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "4.0.0.0")]
-    internal class Resources2 {
+    internal class ProgressBarResources {
         private static global::System.Resources.ResourceManager resourceMan;
         private static global::System.Globalization.CultureInfo resourceCulture;
-        internal Resources2() {
+        internal ProgressBarResources() {
         }
         [global::System.ComponentModel.EditorBrowsableAttribute(global::System.ComponentModel.EditorBrowsableState.Advanced)]
         internal static global::System.Resources.ResourceManager ResourceManager {
             get {
                 if ((object.ReferenceEquals(resourceMan, null))) {
-                    global::System.Resources.ResourceManager temp = new global::System.Resources.ResourceManager("Web_e_Self_Extractor.Frm_ProgressBar", typeof(Resources2).Assembly);
+                    global::System.Resources.ResourceManager temp = new global::System.Resources.ResourceManager("Web_e_Self_Extractor.Frm_ProgressBar", typeof(ProgressBarResources).Assembly);
                     resourceMan = temp;
                 }
                 return resourceMan;
