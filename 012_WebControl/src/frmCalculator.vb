@@ -5,14 +5,14 @@ Public Class frmCalculator
     Private showAgain As Boolean
     Private Shared msgString As String
     Private result As Boolean = False
-    Private Shared drs As String
+    Private Shared answerText As String
     Private oldValue As Decimal
-    Private result2 As Decimal
+    Private answer As Decimal
     ''' <summary>
     ''' One shared form instance is created on first use and reused by every call, so state left on
     ''' it carries over between calls.
     ''' </summary>
-    Private Shared calFrom As frmCalculator
+    Private Shared sharedForm As frmCalculator
     Private Shared calledWithoutField As Boolean = False
     Sub New()
 
@@ -45,31 +45,31 @@ Public Class frmCalculator
             msgString = msg
         End If
 
-        If calFrom Is Nothing Then
-            calFrom = New frmCalculator()
+        If sharedForm Is Nothing Then
+            sharedForm = New frmCalculator()
         End If
-        calFrom.WindowState = FormWindowState.Normal
-        calFrom.TopMost = True
-        calFrom.FormBorderStyle = FormBorderStyle.FixedToolWindow
-        calFrom.StartPosition = FormStartPosition.CenterScreen
-        calFrom.txtData.Text = value.ToString()
+        sharedForm.WindowState = FormWindowState.Normal
+        sharedForm.TopMost = True
+        sharedForm.FormBorderStyle = FormBorderStyle.FixedToolWindow
+        sharedForm.StartPosition = FormStartPosition.CenterScreen
+        sharedForm.txtData.Text = value.ToString()
 
-        Dim dialog As DialogResult = calFrom.ShowDialog()
-        ' drs is assigned on Enter and by each operator key (calculate1); closing any other way
+        Dim dialog As DialogResult = sharedForm.ShowDialog()
+        ' answerText is assigned on Enter and by each operator key (ApplyOperator); closing any other way
         ' returns whatever the last of them stored.
-        Return drs
+        Return answerText
 
     End Function
 
 
-    Private Sub getDataValue(ByVal c As Object, ByVal e As EventArgs) Handles MyBase.Activated
+    Private Sub frmCalculator_Activated(ByVal c As Object, ByVal e As EventArgs) Handles MyBase.Activated
 
         ' Val reads the leading number and yields 0 for empty text; appending "" keeps a Nothing
         ' Text from reaching it.
         oldValue = CDec(Val(txtData.Text & ""))
 
 
-        result2 = oldValue
+        answer = oldValue
     End Sub
 
     Private Sub KeyPressing(ByVal c As Object, ByVal e As KeyEventArgs) Handles MyBase.KeyDown
@@ -78,53 +78,53 @@ Public Class frmCalculator
         ' first matching branch wins, so 56 and 53 are taken as digits before the later branches
         ' that also test them.
         If e.KeyCode = 105 OrElse e.KeyCode = 57 Then
-            getDataValue("9"c)
+            AddChar("9"c)
         ElseIf e.KeyCode = 104 OrElse e.KeyCode = 56 Then
-            getDataValue("8"c)
+            AddChar("8"c)
         ElseIf e.KeyCode = 103 OrElse e.KeyCode = 55 Then
-            getDataValue("7"c)
+            AddChar("7"c)
         ElseIf e.KeyCode = 102 OrElse e.KeyCode = 54 Then
-            getDataValue("6"c)
+            AddChar("6"c)
         ElseIf e.KeyCode = 101 OrElse e.KeyCode = 53 Then
-            getDataValue("5"c)
+            AddChar("5"c)
         ElseIf e.KeyCode = 100 OrElse e.KeyCode = 52 Then
-            getDataValue("4"c)
+            AddChar("4"c)
         ElseIf e.KeyCode = 99 OrElse e.KeyCode = 51 Then
-            getDataValue("3"c)
+            AddChar("3"c)
         ElseIf e.KeyCode = 98 OrElse e.KeyCode = 50 Then
-            getDataValue("2"c)
+            AddChar("2"c)
         ElseIf e.KeyCode = 97 OrElse e.KeyCode = 49 Then
-            getDataValue("1"c)
+            AddChar("1"c)
         ElseIf e.KeyCode = 96 OrElse e.KeyCode = 48 Then
-            getDataValue("0"c)
+            AddChar("0"c)
         ElseIf e.KeyCode = 110 Or e.KeyCode = 190 Then
-            getDataValue("."c)
+            AddChar("."c)
         ElseIf e.KeyCode = 13 Then
-            drs = result2.ToString()
+            answerText = answer.ToString()
             Me.Text = ""
             Me.Close()
         ElseIf e.KeyCode = 109 OrElse (e.KeyCode = 189 OrElse e.Control AndAlso e.KeyCode = 83) Then
             showAgain = True
-            calculate1(oldValue, CDec(Val(txtData.Text)), "-"c)
+            ApplyOperator(oldValue, CDec(Val(txtData.Text)), "-"c)
             txtData.Text = ""
             result = True
         ElseIf e.KeyCode = 111 OrElse (e.KeyCode = 191 OrElse e.KeyCode = 68) Then
             showAgain = True
-            calculate1(oldValue, CDec(Val(txtData.Text)), "/"c)
+            ApplyOperator(oldValue, CDec(Val(txtData.Text)), "/"c)
             txtData.Text = ""
             result = True
         ElseIf e.KeyCode = 106 OrElse (e.KeyCode = 56 OrElse e.Control AndAlso e.KeyCode = 67) Then
             showAgain = True
-            calculate1(oldValue, CDec(Val(txtData.Text)), "*"c)
+            ApplyOperator(oldValue, CDec(Val(txtData.Text)), "*"c)
             txtData.Text = ""
             result = True
         ElseIf e.KeyCode = 107 OrElse e.KeyCode = 187 Then
             showAgain = True
-            calculate1(oldValue, CDec(Val(txtData.Text)), "+"c)
+            ApplyOperator(oldValue, CDec(Val(txtData.Text)), "+"c)
             txtData.Text = ""
             result = True
         ElseIf e.KeyCode = 80 OrElse e.KeyCode = 53 Then
-            calculate1(oldValue, CDec(Val(txtData.Text)), "%"c)
+            ApplyOperator(oldValue, CDec(Val(txtData.Text)), "%"c)
             If Not calledWithoutField Then
                 Me.Close()
             End If
@@ -166,24 +166,24 @@ Public Class frmCalculator
 
     ''' <summary>
     ''' Adds a digit or the point to the entry ("0" is replaced, a second point is ignored) and keeps
-    ''' result2, the total that Enter returns, up to date with the entry.
+    ''' answer, the total that Enter returns, up to date with the entry.
     ''' </summary>
-    Private Sub getDataValue(ByVal c As Char)
+    Private Sub AddChar(ByVal c As Char)
         If txtData.Text = "0" Then txtData.Text = ""
         If c = "."c AndAlso txtData.Text.Contains(".") Then Return
         txtData.Text &= c
-        result2 = Compute(oldValue, msgString, CDec(Val(txtData.Text)))
+        answer = Compute(oldValue, msgString, CDec(Val(txtData.Text)))
     End Sub
 
     ''' <summary>
     ''' An operator key: the pending operator joins the total num1 and the entry num2, the total is
     ''' kept as the answer, and oper becomes the pending operator.
     ''' </summary>
-    Private Sub calculate1(ByVal num1 As Decimal, ByVal num2 As Decimal, ByVal oper As Char)
-        result2 = Compute(num1, msgString, num2, oper)
-        oldValue = result2
+    Private Sub ApplyOperator(ByVal num1 As Decimal, ByVal num2 As Decimal, ByVal oper As Char)
+        answer = Compute(num1, msgString, num2, oper)
+        oldValue = answer
         msgString = oper
-        drs = result2.ToString()
+        answerText = answer.ToString()
     End Sub
 
     ''' <summary>
