@@ -54,7 +54,7 @@ Public Class frmCalculator
         sharedForm.StartPosition = FormStartPosition.CenterScreen
         sharedForm.txtData.Text = value.ToString()
 
-        Dim dialog As DialogResult = sharedForm.ShowDialog()
+        sharedForm.ShowDialog()
         ' answerText is assigned on Enter and by each operator key (ApplyOperator); closing any other way
         ' returns whatever the last of them stored.
         Return answerText
