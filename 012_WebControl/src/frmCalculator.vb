@@ -75,60 +75,60 @@ Public Class frmCalculator
     Private Sub KeyPressing(ByVal c As Object, ByVal e As KeyEventArgs) Handles MyBase.KeyDown
 
         ' Key codes follow the Keys enum: 96-105 are numpad digits, 48-57 top-row digits. The
-        ' first matching branch wins, so 56 and 53 are taken as digits before the later branches
+        ' first matching branch wins, so D8 and D5 are taken as digits before the later branches
         ' that also test them.
-        If e.KeyCode = 105 OrElse e.KeyCode = 57 Then
+        If e.KeyCode = Keys.NumPad9 OrElse e.KeyCode = Keys.D9 Then
             AddChar("9"c)
-        ElseIf e.KeyCode = 104 OrElse e.KeyCode = 56 Then
+        ElseIf e.KeyCode = Keys.NumPad8 OrElse e.KeyCode = Keys.D8 Then
             AddChar("8"c)
-        ElseIf e.KeyCode = 103 OrElse e.KeyCode = 55 Then
+        ElseIf e.KeyCode = Keys.NumPad7 OrElse e.KeyCode = Keys.D7 Then
             AddChar("7"c)
-        ElseIf e.KeyCode = 102 OrElse e.KeyCode = 54 Then
+        ElseIf e.KeyCode = Keys.NumPad6 OrElse e.KeyCode = Keys.D6 Then
             AddChar("6"c)
-        ElseIf e.KeyCode = 101 OrElse e.KeyCode = 53 Then
+        ElseIf e.KeyCode = Keys.NumPad5 OrElse e.KeyCode = Keys.D5 Then
             AddChar("5"c)
-        ElseIf e.KeyCode = 100 OrElse e.KeyCode = 52 Then
+        ElseIf e.KeyCode = Keys.NumPad4 OrElse e.KeyCode = Keys.D4 Then
             AddChar("4"c)
-        ElseIf e.KeyCode = 99 OrElse e.KeyCode = 51 Then
+        ElseIf e.KeyCode = Keys.NumPad3 OrElse e.KeyCode = Keys.D3 Then
             AddChar("3"c)
-        ElseIf e.KeyCode = 98 OrElse e.KeyCode = 50 Then
+        ElseIf e.KeyCode = Keys.NumPad2 OrElse e.KeyCode = Keys.D2 Then
             AddChar("2"c)
-        ElseIf e.KeyCode = 97 OrElse e.KeyCode = 49 Then
+        ElseIf e.KeyCode = Keys.NumPad1 OrElse e.KeyCode = Keys.D1 Then
             AddChar("1"c)
-        ElseIf e.KeyCode = 96 OrElse e.KeyCode = 48 Then
+        ElseIf e.KeyCode = Keys.NumPad0 OrElse e.KeyCode = Keys.D0 Then
             AddChar("0"c)
-        ElseIf e.KeyCode = 110 Or e.KeyCode = 190 Then
+        ElseIf e.KeyCode = Keys.Decimal Or e.KeyCode = Keys.OemPeriod Then
             AddChar("."c)
-        ElseIf e.KeyCode = 13 Then
+        ElseIf e.KeyCode = Keys.Enter Then
             answerText = answer.ToString()
             Me.Text = ""
             Me.Close()
-        ElseIf e.KeyCode = 109 OrElse (e.KeyCode = 189 OrElse e.Control AndAlso e.KeyCode = 83) Then
+        ElseIf e.KeyCode = Keys.Subtract OrElse (e.KeyCode = Keys.OemMinus OrElse e.Control AndAlso e.KeyCode = Keys.S) Then
             showAgain = True
             ApplyOperator(oldValue, CDec(Val(txtData.Text)), "-"c)
             txtData.Text = ""
             result = True
-        ElseIf e.KeyCode = 111 OrElse (e.KeyCode = 191 OrElse e.KeyCode = 68) Then
+        ElseIf e.KeyCode = Keys.Divide OrElse (e.KeyCode = Keys.OemQuestion OrElse e.KeyCode = Keys.D) Then
             showAgain = True
             ApplyOperator(oldValue, CDec(Val(txtData.Text)), "/"c)
             txtData.Text = ""
             result = True
-        ElseIf e.KeyCode = 106 OrElse (e.KeyCode = 56 OrElse e.Control AndAlso e.KeyCode = 67) Then
+        ElseIf e.KeyCode = Keys.Multiply OrElse (e.KeyCode = Keys.D8 OrElse e.Control AndAlso e.KeyCode = Keys.C) Then
             showAgain = True
             ApplyOperator(oldValue, CDec(Val(txtData.Text)), "*"c)
             txtData.Text = ""
             result = True
-        ElseIf e.KeyCode = 107 OrElse e.KeyCode = 187 Then
+        ElseIf e.KeyCode = Keys.Add OrElse e.KeyCode = Keys.Oemplus Then
             showAgain = True
             ApplyOperator(oldValue, CDec(Val(txtData.Text)), "+"c)
             txtData.Text = ""
             result = True
-        ElseIf e.KeyCode = 80 OrElse e.KeyCode = 53 Then
+        ElseIf e.KeyCode = Keys.P OrElse e.KeyCode = Keys.D5 Then
             ApplyOperator(oldValue, CDec(Val(txtData.Text)), "%"c)
             If Not calledWithoutField Then
                 Me.Close()
             End If
-        ElseIf e.KeyCode = 8 Then
+        ElseIf e.KeyCode = Keys.Back Then
 
             ' Trims one character while more than one remains and the value is non-zero, e.g.
             ' "125" becomes "12"; a single character or a zero value such as "0.0" clears the box.
