@@ -2,10 +2,10 @@ Partial Public Class frmCalculator
     Dim IsUsed As Boolean
     Shared op As String
     Dim IsDoted As Boolean = False
-    Shared Ops As String
-    Dim cNum, tNum As Decimal
-    Shared tts As frmCalculator
-    Shared IsWFBuild As Boolean = False
+    Shared answerText As String
+    Dim runningTotal, answer As Decimal
+    Shared sharedForm As frmCalculator
+    Shared calledWithoutField As Boolean = False
 
     Public Sub New()
         InitializeComponent()
@@ -28,33 +28,33 @@ Partial Public Class frmCalculator
     End Sub
 
     Public Shared Function dispalyCal(ByVal msg As Char, Optional ByVal value As Decimal = 0, Optional ByVal withoutField As Boolean = False) As String
-        IsWFBuild = withoutField
+        calledWithoutField = withoutField
         ' op is Shared and is only replaced when a nonzero value is passed, so a call with 0 keeps
         ' the operator from the previous call.
         If value <> 0 Then
             op = msg
         End If
-        ' One shared form instance is reused by every call, so instance fields such as cNum, tNum
+        ' One shared form instance is reused by every call, so instance fields such as runningTotal, answer
         ' and IsDoted carry over between calls.
-        If tts Is Nothing Then
-            tts = New frmCalculator()
+        If sharedForm Is Nothing Then
+            sharedForm = New frmCalculator()
         End If
         ' These are reapplied on each call because the reused form may have been left minimized.
-        tts.WindowState = FormWindowState.Normal
-        tts.ShowInTaskbar = True
-        tts.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
-        tts.StartPosition = FormStartPosition.CenterScreen
-        tts.txtData.Text = CStr(value)
-        tts.ShowDialog()
-        ' Ops is Shared and is not cleared here, so closing without Enter or an operator key
+        sharedForm.WindowState = FormWindowState.Normal
+        sharedForm.ShowInTaskbar = True
+        sharedForm.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
+        sharedForm.StartPosition = FormStartPosition.CenterScreen
+        sharedForm.txtData.Text = CStr(value)
+        sharedForm.ShowDialog()
+        ' answerText is Shared and is not cleared here, so closing without Enter or an operator key
         ' (Calculate) returns whatever an earlier call left in it.
-        Return Ops
+        Return answerText
     End Function
 
     Private Sub frmCalculator_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Val reads only "." as the decimal separator and returns 0 for empty text.
-        cNum = CDec(Val(txtData.Text))
-        tNum = cNum
+        runningTotal = CDec(Val(txtData.Text))
+        answer = runningTotal
     End Sub
 
     Private Sub frmCalculator_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
@@ -82,35 +82,35 @@ Partial Public Class frmCalculator
             AddChar("."c)
         ElseIf e.KeyCode = Keys.Enter Then
             ' The result goes back as text, so the caller must parse it.
-            Ops = CStr(tNum)
+            answerText = CStr(answer)
             Me.Text = "Sucessfully Inserted"
             Me.Close()
         ElseIf e.KeyCode = Keys.Divide OrElse (e.KeyCode = Keys.OemQuestion OrElse e.Shift AndAlso e.KeyCode = Keys.D7) Then
             IsUsed = True
-            Calculate(cNum, CDec(Val(txtData.Text)), "/"c)
+            Calculate(runningTotal, CDec(Val(txtData.Text)), "/"c)
             ' The display restarts at "0" and the point flag is cleared so the next operand can
             ' take its own decimal point.
             txtData.Text = "0"
             IsDoted = False
         ElseIf e.KeyCode = Keys.Multiply OrElse e.KeyCode = Keys.X OrElse e.KeyCode = Keys.M Then
             IsUsed = True
-            Calculate(cNum, CDec(Val(txtData.Text)), "*"c)
+            Calculate(runningTotal, CDec(Val(txtData.Text)), "*"c)
             txtData.Text = "0"
             IsDoted = False
         ElseIf e.KeyCode = Keys.Add OrElse (e.KeyCode = Keys.A OrElse e.Shift AndAlso e.KeyCode = Keys.Oemplus) Then
             IsUsed = True
-            Calculate(cNum, CDec(Val(txtData.Text)), "+"c)
+            Calculate(runningTotal, CDec(Val(txtData.Text)), "+"c)
             txtData.Text = "0"
             IsDoted = False
         ElseIf e.KeyCode = Keys.Subtract OrElse e.KeyCode = Keys.OemMinus Then
             IsUsed = True
-            Calculate(cNum, CDec(Val(txtData.Text)), "-"c)
+            Calculate(runningTotal, CDec(Val(txtData.Text)), "-"c)
             txtData.Text = "0"
             IsDoted = False
         ElseIf e.KeyCode = Keys.Oemplus OrElse e.KeyCode = Keys.Space Then
-            Calculate(cNum, CDec(Val(txtData.Text)), "="c)
+            Calculate(runningTotal, CDec(Val(txtData.Text)), "="c)
             ' In withoutField mode the dialog stays open after "=".
-            If Not IsWFBuild Then
+            If Not calledWithoutField Then
                 Me.Close()
                 Exit Sub
             End If
@@ -138,15 +138,15 @@ Partial Public Class frmCalculator
             Case "-" : frmCalculator_KeyDown(sender, New KeyEventArgs(Keys.Subtract))
             Case "+" : frmCalculator_KeyDown(sender, New KeyEventArgs(Keys.Add))
             Case "%"
-                Calculate(cNum, CDec(Val(txtData.Text)), "%"c)
-                If Not IsWFBuild Then Me.Close()
+                Calculate(runningTotal, CDec(Val(txtData.Text)), "%"c)
+                If Not calledWithoutField Then Me.Close()
             Case Else : AddChar(CChar(CType(sender, Button).Text))
         End Select
     End Sub
 
     ''' <summary>
     ''' Adds a digit or the point to the entry ("0" is replaced, a second point is ignored) and keeps
-    ''' tNum, the total that Enter returns, up to date with the entry.
+    ''' answer, the total that Enter returns, up to date with the entry.
     ''' </summary>
     Private Sub AddChar(ByVal c As Char)
         If c = "."c Then
@@ -156,7 +156,7 @@ Partial Public Class frmCalculator
             txtData.Text = ""
         End If
         txtData.Text &= c
-        tNum = WebControl.frmCalculator.Compute(cNum, op, CDec(Val(txtData.Text)))
+        answer = WebControl.frmCalculator.Compute(runningTotal, op, CDec(Val(txtData.Text)))
     End Sub
 
     ''' <summary>
@@ -165,10 +165,10 @@ Partial Public Class frmCalculator
     ''' becomes the pending operator.
     ''' </summary>
     Private Sub Calculate(ByVal num1 As Decimal, ByVal num2 As Decimal, ByVal oper As Char)
-        tNum = WebControl.frmCalculator.Compute(num1, op, num2, oper)
-        cNum = tNum
+        answer = WebControl.frmCalculator.Compute(num1, op, num2, oper)
+        runningTotal = answer
         op = oper
-        Ops = CStr(tNum)
-        txtData.Text = CStr(tNum)
+        answerText = CStr(answer)
+        txtData.Text = CStr(answer)
     End Sub
 End Class
