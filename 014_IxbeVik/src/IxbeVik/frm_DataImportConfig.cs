@@ -69,12 +69,12 @@ namespace IxbeVik
         {
             if (this.btnOk_Validate())
             {
-                this.SaveDBConfigInformation();
+                this.SavePackageChoice();
                 MessageBox.Show("Connection details are saved successfully.", GlobalVeriable.ApplicationName, MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
         }
 
-        private void SaveDBConfigInformation()
+        private void SavePackageChoice()
         {
             // Text is one of the enum names bound in SendOption, so parsing it back cannot fail
             // for a listed entry.
@@ -118,7 +118,7 @@ namespace IxbeVik
 
         private void frm_DataImportConfig_Load(object sender, EventArgs e)
         {
-            this.LoadCompanysDetails();
+            this.LoadSavedPackage();
         }
 
         protected override void Dispose(bool disposing)
@@ -213,7 +213,7 @@ namespace IxbeVik
         /// Restores the saved package; a missing file, a missing key or an unparsable value leaves
         /// the combo at its default because every failure is swallowed.
         /// </summary>
-        private void LoadCompanysDetails()
+        private void LoadSavedPackage()
         {
             try
             {

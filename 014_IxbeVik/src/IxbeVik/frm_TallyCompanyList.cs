@@ -57,7 +57,7 @@ namespace IxbeVik
             this.BindCompanyeDetails();
         }
 
-        private void ShowFormValue_Click(object sender, EventArgs e)
+        private void OkButton_Click(object sender, EventArgs e)
         {
             if (this.cboTallyCompanyList.SelectedIndex >= 0)
             {
@@ -70,7 +70,7 @@ namespace IxbeVik
         /// Closes only after the user confirms; answering No keeps the dialog open with nothing
         /// changed.
         /// </summary>
-        private void btnExcel_Click(object sender, EventArgs e)
+        private void CancelButton_Click(object sender, EventArgs e)
         {
             if (MessageBox.Show("Are you sure you want to cancel the company selection?", "Confirm", MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes)
             {
@@ -102,7 +102,7 @@ namespace IxbeVik
             this.CancelButton.TabIndex = 278;
             this.CancelButton.Text = "Cancel";
             this.CancelButton.UseVisualStyleBackColor = true;
-            this.CancelButton.Click += new EventHandler(this.btnExcel_Click);
+            this.CancelButton.Click += new EventHandler(this.CancelButton_Click);
             this.OkButton.TextAlign = ContentAlignment.MiddleCenter;
             this.OkButton.Location = new Point(168, 110);
             this.OkButton.Name = "btnTally";
@@ -110,7 +110,7 @@ namespace IxbeVik
             this.OkButton.TabIndex = 208;
             this.OkButton.Text = "Ok";
             this.OkButton.UseVisualStyleBackColor = true;
-            this.OkButton.Click += new EventHandler(this.ShowFormValue_Click);
+            this.OkButton.Click += new EventHandler(this.OkButton_Click);
             this.PromptLabel.AutoSize = true;
             this.PromptLabel.BackColor = Color.Transparent;
             this.PromptLabel.Font = new Font("Microsoft Sans Serif", 8.25f, FontStyle.Regular, GraphicsUnit.Point, ((byte) (0)));

@@ -81,7 +81,7 @@ namespace IxbeVik
         /// Validates the server name, port and tally path text boxes
         /// </summary>
         /// <returns></returns>
-        private bool ValidatePort()
+        private bool ValidateInputs()
         {
             // The checks run in order: server name, port, path, then tally.exe. Only the first
             // failing field gets a message and the focus.
@@ -137,7 +137,7 @@ namespace IxbeVik
         private void btn_Ok_Click(object sender, System.EventArgs e)
         {
             // Nothing is written unless all fields pass validation.
-            if (ValidatePort())
+            if (ValidateInputs())
             {
                 setInfoINXML();
                 DialogResult dr = MessageBox.Show("Tally configuration saved successfully.", "TallyBridge", MessageBoxButtons.OK);
@@ -150,15 +150,15 @@ namespace IxbeVik
         /// </summary>
         private void setInfoINXML()
         {
-            System.Text.StringBuilder strSQL = new StringBuilder();
-            // Each Append returns the same builder, so these locals all refer to strSQL. The
+            System.Text.StringBuilder configXml = new StringBuilder();
+            // Each Append returns the same builder, so these locals all refer to configXml. The
             // document is built in that one buffer.
-            StringBuilder TallyDataXML = strSQL.Append("<?xml version=\"1.0\" standalone='no' ?>" + "\r\n");
-            strSQL.Append("<TallyConfiguration>" + "\r\n");
-            StringBuilder serverName = strSQL.Append("<TallyServerName>" + txt_ServerNameFirst.Text + "</TallyServerName>" + "\r\n");
-            StringBuilder Port1 = strSQL.Append("<TallyPort1>" + txt_PortFirst.Text + "</TallyPort1>" + "\r\n");
-            strSQL.Append("<TallyPath>" + txt_Path.Text + "</TallyPath>" + "\r\n");
-            StringBuilder TallyConfiguration = strSQL.Append("</TallyConfiguration>");
+            StringBuilder TallyDataXML = configXml.Append("<?xml version=\"1.0\" standalone='no' ?>" + "\r\n");
+            configXml.Append("<TallyConfiguration>" + "\r\n");
+            StringBuilder serverName = configXml.Append("<TallyServerName>" + txt_ServerNameFirst.Text + "</TallyServerName>" + "\r\n");
+            StringBuilder Port1 = configXml.Append("<TallyPort1>" + txt_PortFirst.Text + "</TallyPort1>" + "\r\n");
+            configXml.Append("<TallyPath>" + txt_Path.Text + "</TallyPath>" + "\r\n");
+            StringBuilder TallyConfiguration = configXml.Append("</TallyConfiguration>");
 
             try
             {
@@ -177,7 +177,7 @@ namespace IxbeVik
                         File.Delete(SettingFolderpath + "\\" + configPath);
                     }
                     //Create Configuration XML File
-                    File.WriteAllText(SettingFolderpath + "\\" + configPath, strSQL.ToString());
+                    File.WriteAllText(SettingFolderpath + "\\" + configPath, configXml.ToString());
                     IsSelectionCancel = false;
                     // Close does not leave this method, so the port file below is still written
                     // after the form closes.
@@ -231,8 +231,8 @@ namespace IxbeVik
         /// <param name="e"></param>
         private void btn_Browse_Click(object sender, System.EventArgs e)
         {
-            String str1 = "";
-            String str2 = "";
+            String fullPath = "";
+            String fileName = "";
             // "tally.exe" is preset as the file name so the user can confirm it directly.
             _OpenFileDialog_1.FileName = ("tally.exe");
             _OpenFileDialog_1.Filter = ("Tally.ERP9 Files (.exe)|*.exe|All Files (*.*)|*.*");
@@ -240,19 +240,19 @@ namespace IxbeVik
             if (Convert.ToInt32(DialogResult.OK) == (int)_OpenFileDialog_1.ShowDialog())
             {
                 // SafeFileNames holds names without folders. Only the last name is kept.
-                foreach (String s1 in _OpenFileDialog_1.SafeFileNames)
+                foreach (String safeFileName in _OpenFileDialog_1.SafeFileNames)
                 {
-                    str2 = s1;
+                    fileName = safeFileName;
                 }
-                foreach (String s2 in _OpenFileDialog_1.FileNames)
+                foreach (String selectedFile in _OpenFileDialog_1.FileNames)
                 {
-                    str1 = s2;
-                    if (str1.Contains(str2))
+                    fullPath = selectedFile;
+                    if (fullPath.Contains(fileName))
                     {
                         // The file name is cut off the full path, leaving the folder with its
                         // trailing separator. For example, "C:\Tally\tally.exe" minus "tally.exe"
                         // gives "C:\Tally\".
-                        txt_Path.Text = str1.Substring(0, str1.Length - str2.Length);
+                        txt_Path.Text = fullPath.Substring(0, fullPath.Length - fileName.Length);
                     }
                 }
             }

@@ -7,7 +7,7 @@ namespace App.Resources
     /// P/Invoke declarations for user32 window functions. Handles are declared as int, so they
     /// carry only 32-bit values.
     /// </summary>
-    internal sealed class NativeWindow
+    internal sealed class User32
     {
         public static int ValueUp;
         public static int ValueUq;

@@ -574,7 +574,7 @@ namespace IxbeVik.Tally
         #region ReadCooperation
 
         /// <summary>
-        /// Reads the Tally server and port from an XML settings file into TallSerever and returns
+        /// Reads the Tally server and port from an XML settings file into TallyServer and returns
         /// whether it is enabled. The settings are reset first, so a missing file, an unreadable
         /// file, or one with fewer than two ITEMS nodes leaves the feature disabled with empty
         /// values. Exceptions are swallowed.
@@ -583,9 +583,9 @@ namespace IxbeVik.Tally
         {
             try
             {
-                TallSerever.IsEnabled = false;
-                TallSerever.Server = "";
-                TallSerever.Port = "";
+                TallyServer.IsEnabled = false;
+                TallyServer.Server = "";
+                TallyServer.Port = "";
 
                 if (clsCommon.fnc_CheckExistFile(FilePath))
                 {
@@ -600,9 +600,9 @@ namespace IxbeVik.Tally
                         // left-trimmed.
                         if (clsCommon.ConvertToInt32(xmlNodeList.Count) >= 2)
                         {
-                            TallSerever.IsEnabled = true;
-                            TallSerever.Server = clsCommon.LTrim(clsCommon.VNOnly(clsCommon.fnc_RemoveStringBySubString(xmlNodeList[0].InnerText, "Server:")));
-                            TallSerever.Port = clsCommon.LTrim(clsCommon.VNOnly(clsCommon.fnc_RemoveStringBySubString(xmlNodeList[1].InnerText, "Port:")));
+                            TallyServer.IsEnabled = true;
+                            TallyServer.Server = clsCommon.LTrim(clsCommon.VNOnly(clsCommon.fnc_RemoveStringBySubString(xmlNodeList[0].InnerText, "Server:")));
+                            TallyServer.Port = clsCommon.LTrim(clsCommon.VNOnly(clsCommon.fnc_RemoveStringBySubString(xmlNodeList[1].InnerText, "Port:")));
                         }
                     }
                 }
@@ -610,13 +610,13 @@ namespace IxbeVik.Tally
             catch
             {
             }
-            return TallSerever.IsEnabled;
+            return TallyServer.IsEnabled;
         }
 
         /// <summary>
         /// Process-wide settings filled by ReadTallyConfig. Every read of the file overwrites them.
         /// </summary>
-        public static class TallSerever
+        public static class TallyServer
         {
             public static bool IsEnabled { get; set; }
             public static string Server { get; set; }
