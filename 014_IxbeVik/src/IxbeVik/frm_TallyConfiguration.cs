@@ -96,14 +96,14 @@ namespace IxbeVik
             else if (txt_PortFirst.Text.Trim().Length <= 0)
             {
 
-                DialogResult dr = MessageBox.Show(ClsCommon.MSG_PORT_EMPTY, "TallyBridge", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(ClsCommon.MSG_PORT_EMPTY, "TallyBridge", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 txt_PortFirst.Focus();
 
                 return Isvalid;
             }
             else if (txt_Path.Text.Trim().Length <= 0)
             {
-                DialogResult dr = MessageBox.Show(ClsCommon.MSG_PATH_EMPTY, "TallyBridge", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(ClsCommon.MSG_PATH_EMPTY, "TallyBridge", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 txt_Path.Focus();
 
                 return Isvalid;
@@ -111,9 +111,8 @@ namespace IxbeVik
             else if (!System.IO.File.Exists(txt_Path.Text.Trim() + "\\tally.exe"))
             {
                 System.Windows.Forms.DialogResult dr = MessageBox.Show(ClsCommon.MSG_TALLY_NOT_EXIST, "TallyBridge", MessageBoxButtons.YesNo, MessageBoxIcon.Question);
-                // This integer comparison is the same as dr == DialogResult.Yes. Answering Yes
-                // accepts a folder without tally.exe.
-                if (Convert.ToInt32(System.Windows.Forms.DialogResult.Yes) == (int)dr)
+                // Answering Yes accepts a folder without tally.exe.
+                if (dr == DialogResult.Yes)
                 {
                    Isvalid = true;
                 }
@@ -140,7 +139,7 @@ namespace IxbeVik
             if (ValidateInputs())
             {
                 setInfoINXML();
-                DialogResult dr = MessageBox.Show("Tally configuration saved successfully.", "TallyBridge", MessageBoxButtons.OK);
+                MessageBox.Show("Tally configuration saved successfully.", "TallyBridge", MessageBoxButtons.OK);
             }
         }
 
@@ -151,14 +150,12 @@ namespace IxbeVik
         private void setInfoINXML()
         {
             System.Text.StringBuilder configXml = new StringBuilder();
-            // Each Append returns the same builder, so these locals all refer to configXml. The
-            // document is built in that one buffer.
-            StringBuilder TallyDataXML = configXml.Append("<?xml version=\"1.0\" standalone='no' ?>" + "\r\n");
+            configXml.Append("<?xml version=\"1.0\" standalone='no' ?>" + "\r\n");
             configXml.Append("<TallyConfiguration>" + "\r\n");
-            StringBuilder serverName = configXml.Append("<TallyServerName>" + txt_ServerNameFirst.Text + "</TallyServerName>" + "\r\n");
-            StringBuilder Port1 = configXml.Append("<TallyPort1>" + txt_PortFirst.Text + "</TallyPort1>" + "\r\n");
+            configXml.Append("<TallyServerName>" + txt_ServerNameFirst.Text + "</TallyServerName>" + "\r\n");
+            configXml.Append("<TallyPort1>" + txt_PortFirst.Text + "</TallyPort1>" + "\r\n");
             configXml.Append("<TallyPath>" + txt_Path.Text + "</TallyPath>" + "\r\n");
-            StringBuilder TallyConfiguration = configXml.Append("</TallyConfiguration>");
+            configXml.Append("</TallyConfiguration>");
 
             try
             {
@@ -166,7 +163,7 @@ namespace IxbeVik
                 // The settings folder is created on first save.
                 if (!Directory.Exists(SettingFolderpath))
                 {
-                    DirectoryInfo dir = Directory.CreateDirectory(SettingFolderpath);
+                    Directory.CreateDirectory(SettingFolderpath);
                 }
                 if (Directory.Exists(SettingFolderpath))
                 {
@@ -236,8 +233,7 @@ namespace IxbeVik
             // "tally.exe" is preset as the file name so the user can confirm it directly.
             _OpenFileDialog_1.FileName = ("tally.exe");
             _OpenFileDialog_1.Filter = ("Tally.ERP9 Files (.exe)|*.exe|All Files (*.*)|*.*");
-            // This integer comparison is the same as ShowDialog() == DialogResult.OK.
-            if (Convert.ToInt32(DialogResult.OK) == (int)_OpenFileDialog_1.ShowDialog())
+            if (_OpenFileDialog_1.ShowDialog() == DialogResult.OK)
             {
                 // SafeFileNames holds names without folders. Only the last name is kept.
                 foreach (String safeFileName in _OpenFileDialog_1.SafeFileNames)
