@@ -88,7 +88,7 @@ namespace IxbeVik
             bool Isvalid = false;
             if (txt_ServerNameFirst.Text.Trim().Length <= 0)
             {
-                MessageBox.Show("Server name cannot be empty.", "TallyBridge", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show("Server name cannot be empty.", GlobalVeriable.ApplicationName, MessageBoxButtons.OK, MessageBoxIcon.Error);
                 txt_ServerNameFirst.Focus();
 
                 return Isvalid;
@@ -96,21 +96,21 @@ namespace IxbeVik
             else if (txt_PortFirst.Text.Trim().Length <= 0)
             {
 
-                MessageBox.Show(ClsCommon.MSG_PORT_EMPTY, "TallyBridge", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(ClsCommon.MSG_PORT_EMPTY, GlobalVeriable.ApplicationName, MessageBoxButtons.OK, MessageBoxIcon.Error);
                 txt_PortFirst.Focus();
 
                 return Isvalid;
             }
             else if (txt_Path.Text.Trim().Length <= 0)
             {
-                MessageBox.Show(ClsCommon.MSG_PATH_EMPTY, "TallyBridge", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(ClsCommon.MSG_PATH_EMPTY, GlobalVeriable.ApplicationName, MessageBoxButtons.OK, MessageBoxIcon.Error);
                 txt_Path.Focus();
 
                 return Isvalid;
             }
             else if (!System.IO.File.Exists(txt_Path.Text.Trim() + "\\tally.exe"))
             {
-                System.Windows.Forms.DialogResult dr = MessageBox.Show(ClsCommon.MSG_TALLY_NOT_EXIST, "TallyBridge", MessageBoxButtons.YesNo, MessageBoxIcon.Question);
+                System.Windows.Forms.DialogResult dr = MessageBox.Show(ClsCommon.MSG_TALLY_NOT_EXIST, GlobalVeriable.ApplicationName, MessageBoxButtons.YesNo, MessageBoxIcon.Question);
                 // Answering Yes accepts a folder without tally.exe.
                 if (dr == DialogResult.Yes)
                 {
@@ -139,7 +139,7 @@ namespace IxbeVik
             if (ValidateInputs())
             {
                 setInfoINXML();
-                MessageBox.Show("Tally configuration saved successfully.", "TallyBridge", MessageBoxButtons.OK);
+                MessageBox.Show("Tally configuration saved successfully.", GlobalVeriable.ApplicationName, MessageBoxButtons.OK);
             }
         }
 
@@ -213,7 +213,7 @@ namespace IxbeVik
         {
             // The form closes only after the user confirms. DialogResult is not set here, so
             // callers should read IsSelectionCancel.
-            if (System.Windows.Forms.DialogResult.Yes == MessageBox.Show(ClsCommon.MSG_CONFIRM_CANCEL, "TallyBridge", MessageBoxButtons.YesNo, MessageBoxIcon.Question))
+            if (System.Windows.Forms.DialogResult.Yes == MessageBox.Show(ClsCommon.MSG_CONFIRM_CANCEL, GlobalVeriable.ApplicationName, MessageBoxButtons.YesNo, MessageBoxIcon.Question))
             {
                 IsSelectionCancel = true;
                 this.Close();
