@@ -47,7 +47,6 @@ namespace IxbeVik
 
         private bool btnOk_Validate()
         {
-            bool flag = true;
             if (this.wcAccountingPackage.SelectedIndex <= -1)
             {
                 MessageBox.Show("Please select the accounting package.", GlobalVeriable.ApplicationName, MessageBoxButtons.OK, MessageBoxIcon.Warning);
@@ -62,7 +61,7 @@ namespace IxbeVik
                 this.wcAccountingPackage.Focus();
                 return false;
             }
-            return flag;
+            return true;
         }
 
         private void btnOk_Click(object sender, EventArgs e)
@@ -217,15 +216,14 @@ namespace IxbeVik
         {
             try
             {
-                string str = "";
-                str = Path.Combine(this._rootDirectoryPath, "Files", this._settingFileName);
+                string str = Path.Combine(this._rootDirectoryPath, "Files", this._settingFileName);
                 if (File.Exists(str))
                 {
                     XmlDocument document = new XmlDocument();
                     // No resolver, so the file cannot pull in external DTDs or entities while
                     // loading.
                     document.XmlResolver = null;
-                    document.Load(Path.Combine(str));
+                    document.Load(str);
                     if (document != null)
                     {
                         XmlNodeList list = document.SelectNodes("configuration/appSettings");

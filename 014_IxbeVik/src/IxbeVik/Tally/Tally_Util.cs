@@ -554,7 +554,7 @@ namespace IxbeVik.Tally
             {
                 if (!clsCommon.fnc_CheckExistDir(Path))
                 {
-                    var CreateInfo = Directory.CreateDirectory(Path);
+                    Directory.CreateDirectory(Path);
                 }
                 // The file name is joined with a backslash, so Path should not already end in one.
                 Path = clsCommon.NZ(Path) + @"\" + FileName;
@@ -598,7 +598,7 @@ namespace IxbeVik.Tally
                         // The first ITEMS node is taken as the server and the second as the port.
                         // Each has its "Server:" or "Port:" label stripped and is then
                         // left-trimmed.
-                        if (clsCommon.ConvertToInt32(xmlNodeList.Count) >= 2)
+                        if (xmlNodeList.Count >= 2)
                         {
                             TallyServer.IsEnabled = true;
                             TallyServer.Server = clsCommon.LTrim(clsCommon.VNOnly(clsCommon.fnc_RemoveStringBySubString(xmlNodeList[0].InnerText, "Server:")));
@@ -636,7 +636,7 @@ namespace IxbeVik.Tally
             {
                 // An empty TallyPath is rejected before the file check, so "\TBS.TDL" is never
                 // probed at the drive root.
-                if (clsCommon.ConvertToInt32(TallyPath.Length) == 0 || !clsCommon.fnc_CheckExistFile(TallyPath + @"\TBS.TDL"))
+                if (TallyPath.Length == 0 || !clsCommon.fnc_CheckExistFile(TallyPath + @"\TBS.TDL"))
                 {
                     clsCommon.WriteErrorLog($"{StartUpPath}\\Log{clsCommon.MMYYYY(DateTime.Now)}.txt", "Không ghi được file TBS.TDL vào thư mục Tally, do Tally chưa cài đặt hoặc đường dẫn đến Tally chưa đúng!\r\nKhông thể in ấn được, chỉ có thể gửi dữ liệu đến Tally");
                     return false;
