@@ -164,7 +164,7 @@ namespace GSTWebApp
         /// <returns></returns>
         public static string GetHeader()
         {
-            string strM = "";
+            string headerText = "";
             SqlConnection objConn = new SqlConnection(getconstring());
             SqlCommand objComm = new SqlCommand();
             SqlDataAdapter objAdapter = new SqlDataAdapter();
@@ -175,9 +175,9 @@ namespace GSTWebApp
             objAdapter.Fill(dtReturn);
             if (dtReturn != null)
             {
-                strM = dtReturn.Rows[0][0].ToString();
+                headerText = dtReturn.Rows[0][0].ToString();
             }
-            return strM;
+            return headerText;
         }
 
         #region save jpeg
@@ -230,8 +230,8 @@ namespace GSTWebApp
 
                 MailMessage mail = new MailMessage(fromMail, emailTo, subject, strBody);
                 mail.Priority = MailPriority.High;
-                MailAddress fromMAil = new MailAddress(emailTo);
-                mail.ReplyToList.Add(fromMAil);
+                MailAddress replyTo = new MailAddress(emailTo);
+                mail.ReplyToList.Add(replyTo);
                 mail.IsBodyHtml = true;
                 mail.Priority = MailPriority.High;
                 smtp.Send(mail);

@@ -13,11 +13,11 @@ namespace GSTWebApp.Controllers
     {
         List<OtherSuppliesDetail> OtherSupplyDetail(string ReturnType, long MonthlyDetailId)
         {
-            List<OtherSuppliesDetail> ORD = new List<OtherSuppliesDetail>();
+            List<OtherSuppliesDetail> otherSupplies = new List<OtherSuppliesDetail>();
             try
             {
-                var detOH = dbContext.entFormHeads.Where(f => f.DelFlag == 0 && f.HeadType == 3 && f.ReturnType == ReturnType);
-                ORD = detOH.SelectMany(fm => (from ot in dbContext.entOtherSuppliesDetail
+                var otherSupplyHeads = dbContext.entFormHeads.Where(f => f.DelFlag == 0 && f.HeadType == 3 && f.ReturnType == ReturnType);
+                otherSupplies = otherSupplyHeads.SelectMany(fm => (from ot in dbContext.entOtherSuppliesDetail
                                              where ot.DelFlag == 0 && ot.MRDId == MonthlyDetailId && fm.HeadCode == ot.OtherSupplies
                                              select new
                                              {
@@ -66,7 +66,7 @@ namespace GSTWebApp.Controllers
                                              }).ToList();
             }
             catch (Exception) { }
-            return ORD;
+            return otherSupplies;
         }
 
         [HttpPost]

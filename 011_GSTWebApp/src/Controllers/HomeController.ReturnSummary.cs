@@ -40,7 +40,7 @@ namespace GSTWebApp.Controllers
                 else if (ReturnType == "GSTR-3")
                 {
                     List<ReturnSummaryDetail> ReturnSummaryDetailList = new List<ReturnSummaryDetail>();
-                    ReturnSummaryDetailList = ReturnSummaryDetail(ReturnType, MonthlyDetailId);
+                    ReturnSummaryDetailList = GetReturnSummaryDetails(ReturnType, MonthlyDetailId);
                     return View("ReturnSummaryGSTR3", ReturnSummaryDetailList);
                 }
             }
@@ -69,14 +69,14 @@ namespace GSTWebApp.Controllers
                 {
                     ViewBag.Heading = "Summary of Details of Outward Supplies";
                     List<ReturnSummaryDetail> ReturnSummaryDetailList = new List<ReturnSummaryDetail>();
-                    ReturnSummaryDetailList = ReturnSummaryDetail(ReturnType, MonthlyDetailId);
+                    ReturnSummaryDetailList = GetReturnSummaryDetails(ReturnType, MonthlyDetailId);
                     return View("SummaryDetailGSTR1", ReturnSummaryDetailList); ;
                 }
                 else if (ReturnType == "GSTR-2")
                 {
                     ViewBag.Heading = "Summary of Details of Inward Supplies";
                     List<ReturnSummaryDetail> ReturnSummaryDetailList = new List<ReturnSummaryDetail>();
-                    ReturnSummaryDetailList = ReturnSummaryDetail(ReturnType, MonthlyDetailId);
+                    ReturnSummaryDetailList = GetReturnSummaryDetails(ReturnType, MonthlyDetailId);
                     return View("SummaryDetailGSTR2", ReturnSummaryDetailList); ;
                 }
             }

@@ -9,9 +9,9 @@ namespace GSTWebApp.Controllers
     public partial class HomeController : Controller
     {
 
-        private List<ReturnSummaryDetail> ReturnSummaryDetail(string ReturnType, long MonthlyDetailId)
+        private List<ReturnSummaryDetail> GetReturnSummaryDetails(string ReturnType, long MonthlyDetailId)
         {
-            var vr = new List<ReturnSummaryDetail>();
+            var details = new List<ReturnSummaryDetail>();
 
             try
             {
@@ -20,7 +20,7 @@ namespace GSTWebApp.Controllers
                 // Only heads of type 2 for this return type that are not deleted take part. A
                 // summary row appears only if its Particulars equals such a head's HeadCode, so
                 // rows with no matching head are dropped.
-                var v = from fm in dbContext.entFormHeads
+                var query = from fm in dbContext.entFormHeads
                         where fm.HeadType == 2 && fm.DelFlag == 0 && fm.ReturnType == ReturnType
                         from r in dbContext.entReturnSummaryDetail
                       where r.MRDId==MonthlyDetailId && r.DelFlag == 0 && r.Particulars == fm.HeadCode
@@ -50,7 +50,7 @@ namespace GSTWebApp.Controllers
                 // Two-step build: the query runs in the database as an anonymous projection, then
                 // AsEnumerable switches to memory so the rows can be turned into
                 // ReturnSummaryDetail objects. Sorting by DisplayOrder happens in memory too.
-                vr =(from rs in v.AsEnumerable()
+                details =(from rs in query.AsEnumerable()
                           select new ReturnSummaryDetail
                            {
                                Id = rs.Id,
@@ -79,9 +79,9 @@ namespace GSTWebApp.Controllers
             {
                 // Any exception, including a failed connection or query, yields an empty list and
                 // is never rethrown.
-                vr = new List<ReturnSummaryDetail>();
+                details = new List<ReturnSummaryDetail>();
             }
-            return vr;
+            return details;
         }
 
 

@@ -35,9 +35,9 @@ namespace GSTWebApp.Controllers
                         // all of its rows in parties.
                         var groupedList = parties.GroupBy(p => new
                         {
-                            f1 = (decimal)p.PartyId,
-                            f2 = (decimal)p.PremiseId,
-                            f3 = p.PartyName
+                            PartyId = (decimal)p.PartyId,
+                            PremiseId = (decimal)p.PremiseId,
+                            PartyName = p.PartyName
                         }).Select(g => g.First());
 
                         foreach (var party in groupedList)
@@ -110,9 +110,9 @@ namespace GSTWebApp.Controllers
 
                     if (ReturnType != "0")//Uploaded/Returns For Approval
                     {
-                        var groupedList = parties.GroupBy(p => new { f1 = (decimal)p.PartyId,
-                                                                     f2 = (decimal)p.PremiseId,
-                                                                     f3 = p.PartyName
+                        var groupedList = parties.GroupBy(p => new { PartyId = (decimal)p.PartyId,
+                                                                     PremiseId = (decimal)p.PremiseId,
+                                                                     PartyName = p.PartyName
                                                                    }).Select(g => g.First());
 
                         foreach (var party in groupedList)

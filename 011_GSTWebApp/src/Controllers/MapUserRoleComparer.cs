@@ -18,12 +18,12 @@ namespace GSTWebApp.Controllers
     public class MapUserRoleComparer : IEqualityComparer<MapUserRole>
     {
         // Entries are equal if party, premise, party name and GSTN are equal.
-        public bool Equals(MapUserRole Code1, MapUserRole Code2)
+        public bool Equals(MapUserRole x, MapUserRole y)
         {
 
 
-            if (Code1.PartyId == Code2.PartyId && Code1.PremiseId == Code2.PremiseId && Code1.PartyName == Code2.PartyName
-                 && Code1.GSTN == Code2.GSTN)
+            if (x.PartyId == y.PartyId && x.PremiseId == y.PremiseId && x.PartyName == y.PartyName
+                 && x.GSTN == y.GSTN)
             {
                 return true;
             }
@@ -33,12 +33,12 @@ namespace GSTWebApp.Controllers
         // If Equals() returns true for a pair of objects
         // then GetHashCode() must return the same value for these objects.
 
-        public int GetHashCode(MapUserRole Code1)
+        public int GetHashCode(MapUserRole obj)
         {
             // Hashing only PartyId stays consistent with Equals, since equal entries always share
             // PartyId. Entries for one party with different premises land in the same bucket and
             // are separated by Equals.
-            return Code1.PartyId.GetHashCode();
+            return obj.PartyId.GetHashCode();
         }
     }
 

@@ -71,10 +71,10 @@ namespace GSTWebApp.Controllers
                        }).OrderBy(x => x.FlagC1).ToList();
 
 
-                var isMapped = (from x in map where x.FlagN1 == 1 select x).FirstOrDefault();
+                var mappedDealerType = (from x in map where x.FlagN1 == 1 select x).FirstOrDefault();
 
-                ViewBag.ApplicableMonth = ApplicableMonth(isMapped == null ? 0 : isMapped.ApplicableFromMonth);
-                ViewBag.ApplicableYear = ApplicableYear(isMapped == null ? 0 : isMapped.ApplicableFromYear);
+                ViewBag.ApplicableMonth = ApplicableMonth(mappedDealerType == null ? 0 : mappedDealerType.ApplicableFromMonth);
+                ViewBag.ApplicableYear = ApplicableYear(mappedDealerType == null ? 0 : mappedDealerType.ApplicableFromYear);
                 ViewBag.Note = DealerTypeReturnTypeMapping();
 
             }
@@ -187,7 +187,7 @@ namespace GSTWebApp.Controllers
         private string DealerTypeReturnTypeMapping()
         {
             dbContext = new GSTContext();
-            var waymap = (from ps in dbContext.entDealerTypeReturnTypeMap.Where(x => x.DelFlag == 0)
+            var dealerReturnTypeMaps = (from ps in dbContext.entDealerTypeReturnTypeMap.Where(x => x.DelFlag == 0)
                           join pr in dbContext.entDealerTypeMaster.Where(y => y.DelFlag == 0)
                               on ps.DealerTypeId equals pr.Id
                           from t in dbContext.entReturnTypeMaster.Where(z => z.DelFlag == 0 && z.Id == ps.ReturnTypeId)
@@ -208,7 +208,7 @@ namespace GSTWebApp.Controllers
 
 
             string note = "";
-            ILookup<string, DealerTypeReturnTypeMap> results = waymap.ToLookup(x => x.FlagC1);
+            ILookup<string, DealerTypeReturnTypeMap> results = dealerReturnTypeMaps.ToLookup(x => x.FlagC1);
             foreach (var result in results)
             {
                 note += "<br/><b>" + result.Key + " -</b> ";
@@ -259,8 +259,8 @@ namespace GSTWebApp.Controllers
 
                         if (party != null && premise != null)
                         {
-                            int c = dbContext.entPartyPremise.Where(p => p.ProvisinalNumber.ToLower() == objPartyMaster.ProvisinalNumber.ToLower() && p.ID != PremiseId && p.Delflag == 0).Count();
-                            if (c > 0)
+                            int duplicateCount = dbContext.entPartyPremise.Where(p => p.ProvisinalNumber.ToLower() == objPartyMaster.ProvisinalNumber.ToLower() && p.ID != PremiseId && p.Delflag == 0).Count();
+                            if (duplicateCount > 0)
                             {
                                 ModelState.AddModelError("", "This provisional number is already exist....");
                             }
@@ -291,8 +291,8 @@ namespace GSTWebApp.Controllers
                     }
                     else
                     {
-                        int j = dbContext.entPartyPremise.Where(p => p.ProvisinalNumber.ToLower() == objPartyMaster.ProvisinalNumber.ToLower() && p.Delflag == 0).Count();
-                        if (j > 0)
+                        int duplicateCount = dbContext.entPartyPremise.Where(p => p.ProvisinalNumber.ToLower() == objPartyMaster.ProvisinalNumber.ToLower() && p.Delflag == 0).Count();
+                        if (duplicateCount > 0)
                         {
                             ModelState.AddModelError("", "This provisional number is already exist....");
                         }
@@ -357,9 +357,9 @@ namespace GSTWebApp.Controllers
             return View(objPartyMaster);
         }
 
-        private List<SelectListItem> GetWard(string id, string WardName)
+        private List<SelectListItem> GetWard(string stateCode, string WardName)
         {
-            return Utility.GetWard(id).Tables[0].Rows.Cast<DataRow>()
+            return Utility.GetWard(stateCode).Tables[0].Rows.Cast<DataRow>()
                             .Select(Row => new SelectListItem()
                             {
                                 Value = Row["WardCode"].ToString(),
@@ -372,8 +372,8 @@ namespace GSTWebApp.Controllers
         public JsonResult BindDropdownWard(string id)
         {
             var findWard = GetWard(id, "");
-            SelectList objState = new SelectList(findWard, "Value", "Text", JsonRequestBehavior.AllowGet);
-            return Json(objState);
+            SelectList wards = new SelectList(findWard, "Value", "Text", JsonRequestBehavior.AllowGet);
+            return Json(wards);
         }
     }
 }

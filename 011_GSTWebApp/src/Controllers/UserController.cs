@@ -528,10 +528,10 @@ namespace GSTWebApp.Controllers
                    }
                    else if (temptype == 2)
                    {
-                       var ss = dbContext.entPartyMasterLogin.Where(c => c.partyid == eid).FirstOrDefault();
-                       if (ss != null && ss.password == OldPassword)
+                       var partyLogin = dbContext.entPartyMasterLogin.Where(c => c.partyid == eid).FirstOrDefault();
+                       if (partyLogin != null && partyLogin.password == OldPassword)
                        { 
-                           uname = ss.username;
+                           uname = partyLogin.username;
                            isoldpassverify = true;
                        }
 
