@@ -216,8 +216,7 @@ namespace GSTWebApp
         public static bool SendMailtoContact(string msg, string email, string subject)
         {
             bool status = false;
-            string strBody = "";
-            strBody = "<html><head></head><body><p></p>" + msg + "</body></html>";
+            string strBody = "<html><head></head><body><p></p>" + msg + "</body></html>";
 
             try
             {

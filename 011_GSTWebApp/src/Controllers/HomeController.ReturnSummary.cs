@@ -27,20 +27,17 @@ namespace GSTWebApp.Controllers
                 dbContext = new GSTContext();
                 if (ReturnType == "GSTR-1")
                 {
-                    List<ReturnSummary> ReturnSummaryList = new List<ReturnSummary>();
-                    ReturnSummaryList = ReturnSummaryGSTR(ReturnType, MonthlyDetailId);
+                    List<ReturnSummary> ReturnSummaryList = ReturnSummaryGSTR(ReturnType, MonthlyDetailId);
                     return View("ReturnSummaryGSTR1", ReturnSummaryList);
                 }
                 else if (ReturnType == "GSTR-2")
                 {
-                    List<ReturnSummary> ReturnSummaryList = new List<ReturnSummary>();
-                    ReturnSummaryList = ReturnSummaryGSTR(ReturnType, MonthlyDetailId);
+                    List<ReturnSummary> ReturnSummaryList = ReturnSummaryGSTR(ReturnType, MonthlyDetailId);
                     return View("ReturnSummaryGSTR2", ReturnSummaryList);
                 }
                 else if (ReturnType == "GSTR-3")
                 {
-                    List<ReturnSummaryDetail> ReturnSummaryDetailList = new List<ReturnSummaryDetail>();
-                    ReturnSummaryDetailList = GetReturnSummaryDetails(ReturnType, MonthlyDetailId);
+                    List<ReturnSummaryDetail> ReturnSummaryDetailList = GetReturnSummaryDetails(ReturnType, MonthlyDetailId);
                     return View("ReturnSummaryGSTR3", ReturnSummaryDetailList);
                 }
             }
@@ -68,15 +65,13 @@ namespace GSTWebApp.Controllers
                 if (ReturnType == "GSTR-1")
                 {
                     ViewBag.Heading = "Summary of Details of Outward Supplies";
-                    List<ReturnSummaryDetail> ReturnSummaryDetailList = new List<ReturnSummaryDetail>();
-                    ReturnSummaryDetailList = GetReturnSummaryDetails(ReturnType, MonthlyDetailId);
+                    List<ReturnSummaryDetail> ReturnSummaryDetailList = GetReturnSummaryDetails(ReturnType, MonthlyDetailId);
                     return View("SummaryDetailGSTR1", ReturnSummaryDetailList); ;
                 }
                 else if (ReturnType == "GSTR-2")
                 {
                     ViewBag.Heading = "Summary of Details of Inward Supplies";
-                    List<ReturnSummaryDetail> ReturnSummaryDetailList = new List<ReturnSummaryDetail>();
-                    ReturnSummaryDetailList = GetReturnSummaryDetails(ReturnType, MonthlyDetailId);
+                    List<ReturnSummaryDetail> ReturnSummaryDetailList = GetReturnSummaryDetails(ReturnType, MonthlyDetailId);
                     return View("SummaryDetailGSTR2", ReturnSummaryDetailList); ;
                 }
             }
@@ -102,14 +97,12 @@ namespace GSTWebApp.Controllers
                 dbContext = new GSTContext();
                 if (ReturnType == "GSTR-1")
                 {
-                    List<OtherSuppliesDetail> OtherDetailList = new List<OtherSuppliesDetail>();
-                    OtherDetailList = OtherSupplyDetail(ReturnType, MonthlyDetailId);
+                    List<OtherSuppliesDetail> OtherDetailList = OtherSupplyDetail(ReturnType, MonthlyDetailId);
                     return PartialView("_GetOtherDetailGSTR1", OtherDetailList);
                 }
                 else if (ReturnType == "GSTR-2")
                 {
-                    List<OtherSuppliesDetail> OtherDetailList = new List<OtherSuppliesDetail>();
-                    OtherDetailList = OtherSupplyDetail(ReturnType, MonthlyDetailId);
+                    List<OtherSuppliesDetail> OtherDetailList = OtherSupplyDetail(ReturnType, MonthlyDetailId);
                     return PartialView("_GetOtherDetailGSTR2", OtherDetailList);
                 }
             }

@@ -11,7 +11,7 @@ namespace GSTWebApp.Controllers
 
         private List<ReturnSummaryDetail> GetReturnSummaryDetails(string ReturnType, long MonthlyDetailId)
         {
-            var details = new List<ReturnSummaryDetail>();
+            List<ReturnSummaryDetail> details;
 
             try
             {

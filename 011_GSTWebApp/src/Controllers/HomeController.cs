@@ -35,8 +35,8 @@ namespace GSTWebApp.Controllers
                         // all of its rows in parties.
                         var groupedList = parties.GroupBy(p => new
                         {
-                            PartyId = (decimal)p.PartyId,
-                            PremiseId = (decimal)p.PremiseId,
+                            PartyId = p.PartyId,
+                            PremiseId = p.PremiseId,
                             PartyName = p.PartyName
                         }).Select(g => g.First());
 
@@ -110,8 +110,8 @@ namespace GSTWebApp.Controllers
 
                     if (ReturnType != "0")//Uploaded/Returns For Approval
                     {
-                        var groupedList = parties.GroupBy(p => new { PartyId = (decimal)p.PartyId,
-                                                                     PremiseId = (decimal)p.PremiseId,
+                        var groupedList = parties.GroupBy(p => new { PartyId = p.PartyId,
+                                                                     PremiseId = p.PremiseId,
                                                                      PartyName = p.PartyName
                                                                    }).Select(g => g.First());
 

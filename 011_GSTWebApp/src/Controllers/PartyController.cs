@@ -129,8 +129,7 @@ namespace GSTWebApp.Controllers
                         }
 
                         dbContext.entPartyDealerTypeMap.Add(objModel);
-                        List<PartyReturnTypeMap> typeMap = new List<PartyReturnTypeMap>();
-                        typeMap = (from r in dbContext.entDealerTypeReturnTypeMap.Where(x => x.DelFlag == 0 && x.DealerTypeId == objModel.DealerTypeId)
+                        List<PartyReturnTypeMap> typeMap = (from r in dbContext.entDealerTypeReturnTypeMap.Where(x => x.DelFlag == 0 && x.DealerTypeId == objModel.DealerTypeId)
                                    select new { r.ReturnTypeId })
                  .AsEnumerable()
                  .Select(s => new PartyReturnTypeMap()

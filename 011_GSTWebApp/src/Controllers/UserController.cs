@@ -36,8 +36,7 @@ namespace GSTWebApp.Controllers
 
                 if (ClientUserRoleList.Count > 0)
                 {
-                    List<ManageUserRole> AssignedClients = new List<ManageUserRole>();
-                    AssignedClients = (from r in dbContext.entUserRole where (r.Delflag == 0 && r.EmpId == eid) select new ManageUserRole { PartyId = r.PartyMasterID, GSTN = r.ProvisinalNumber }).Distinct().ToList();
+                    List<ManageUserRole> AssignedClients = (from r in dbContext.entUserRole where (r.Delflag == 0 && r.EmpId == eid) select new ManageUserRole { PartyId = r.PartyMasterID, GSTN = r.ProvisinalNumber }).Distinct().ToList();
                     ViewBag.SelectedClient = Json(AssignedClients, JsonRequestBehavior.AllowGet);
                 }
                 ViewBag.EmpName = dbContext.entEmployeeMaster.Where(c => c.EmployeeID == eid).Select(c => c.FirstName + " " + (c.MiddleName + " " + c.LastName).Trim()).FirstOrDefault();
@@ -323,8 +322,6 @@ namespace GSTWebApp.Controllers
            List<SelectListItem> items = new List<SelectListItem>();
            try
            {
-               DataTable EmployeeMasterTypeList = new DataTable();
-
                items = Utility.GetEmployeeType(CompId).Tables[0].Rows.Cast<System.Data.DataRow>().Select(row => new SelectListItem
                {
                    Value = row["EmployeeTypeId"].ToString(),
@@ -346,9 +343,8 @@ namespace GSTWebApp.Controllers
            try
            {
                dbContext = new GSTContext();
-               DataTable objtable = new DataTable();
                
-               objtable = Utility.GetAdminMasterList(CompId).Tables[0];
+               DataTable objtable = Utility.GetAdminMasterList(CompId).Tables[0];
                if (objtable.Rows.Count > 0)
                {
                    objAdminlst = objtable.Rows.Cast<System.Data.DataRow>().Select(row => new AdminMaster
