@@ -19,7 +19,7 @@ namespace GstRegistration
         gstrcomp2Entities1 ent;
         Validation objValidation;
 
-        System.Data.EntityClient.EntityConnection ob = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
+        System.Data.EntityClient.EntityConnection connection = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
 
         /// <summary>
         /// The master page can be set only in PreInit. Admin and employee users get the admin
@@ -28,7 +28,7 @@ namespace GstRegistration
         /// </summary>
         protected void Page_PreInit(object sender, EventArgs e)
         {
-            ent = new gstrcomp2Entities1(ob);
+            ent = new gstrcomp2Entities1(connection);
             if (Session["USERTYPE"] != null)
             {
                 if (Session["USERTYPE"].ToString().ToLower() == "admin" || Session["USERTYPE"].ToString().ToLower() == "employee")
@@ -105,10 +105,10 @@ namespace GstRegistration
         private void BindGrid_onPageLod()
         {
            // delflag 0 means active. Deleted entries stay in the table with delflag 1.
-           var object1 = ent.PartyAdditionalPlaces.Where(p => (p.PartyID == partyid)&& (p.PartyPremiseID == partypremiseid) && (p.delflag == 0));
-            int _total = object1.Count();
+           var activePlaces = ent.PartyAdditionalPlaces.Where(p => (p.PartyID == partyid)&& (p.PartyPremiseID == partypremiseid) && (p.delflag == 0));
+            int _total = activePlaces.Count();
             RadPanelBar1.Items[0].Text = "Additional Places Of Business - [ Total Record : " + _total + " ] Click Here To Expand ";
-            gridPossession.DataSource = object1;
+            gridPossession.DataSource = activePlaces;
             gridPossession.DataBind();  
 
         }
@@ -556,9 +556,9 @@ namespace GstRegistration
             result.delflag = 1;
             ent.SaveChanges();
 
-            var result2 = ent.AdditionalPlaceBusinesses.Where(p => p.AdditionalPlaceID == AdditionalPlacesID && (p.delflag == 0)).ToList();
+            var placeBusinesses = ent.AdditionalPlaceBusinesses.Where(p => p.AdditionalPlaceID == AdditionalPlacesID && (p.delflag == 0)).ToList();
 
-            foreach (var prod in result2)
+            foreach (var prod in placeBusinesses)
             {
                 prod.delflag = 1;
                 ent.SaveChanges();

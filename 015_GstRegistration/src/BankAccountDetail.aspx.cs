@@ -24,12 +24,12 @@ namespace GstRegistration
         decimal partyid, partypremiseid;
         Validation objValidation;
 
-        EntityConnection ob = new EntityConnection(Utility.getconstr());
+        EntityConnection connection = new EntityConnection(Utility.getconstr());
         gstrcomp2Entities1 ent;
 
         protected void Page_PreInit(Object sender, EventArgs e)
         {
-            ent = new gstrcomp2Entities1(ob);
+            ent = new gstrcomp2Entities1(connection);
 
             if (Session["USERTYPE"] != null)
             {

@@ -24,20 +24,20 @@ namespace GstRegistration
                         msg.InnerText = "Please enter valid Login Id "; return;
                     }
 
-                    gstrcomp2Entities1 Pobj = new gstrcomp2Entities1(new System.Data.EntityClient.EntityConnection(Utility.getconstr()));
+                    gstrcomp2Entities1 entities = new gstrcomp2Entities1(new System.Data.EntityClient.EntityConnection(Utility.getconstr()));
 
-                    var obj = (from s in Pobj.checkavailabilityofuseridgst(compid,Request.Form["uid"]) select s).FirstOrDefault();
+                    var obj = (from s in entities.checkavailabilityofuseridgst(compid,Request.Form["uid"]) select s).FirstOrDefault();
 
                     if (obj != null)
                     {
-                        string tome = "";
-                        tome = obj.email;
-                        if (!string.IsNullOrEmpty(tome) && tome.Trim() != "")
+                        string recipientEmail = "";
+                        recipientEmail = obj.email;
+                        if (!string.IsNullOrEmpty(recipientEmail) && recipientEmail.Trim() != "")
                         {
 
-                            Encryption64 ob1 = new Encryption64();
-                            string forgotLink = "http://" + Request.Url.Host + "/partyregistration.aspx?uname=" + ob1.Encrypt(Request.Form["uid"].ToString(), "!#$a54?3") + "&type=" + ob1.Encrypt(obj.type.ToString(), "!#$a54?3");
-                            if (Utility.SendMailtoContact( "<div width='600' ><h3>Forgot Password</h3><p> Hi " + Request.Form["uid"] + ",<br/>You requested a password reset for your account at " + Request.Url.Host + " .</p><p> You can do this by clicking the Link below.</p><p> <a href='" + forgotLink + "' >Click Here To Reset Password </a> </p> </div>", tome, "Reset Password Link "))
+                            Encryption64 encryption = new Encryption64();
+                            string forgotLink = "http://" + Request.Url.Host + "/partyregistration.aspx?uname=" + encryption.Encrypt(Request.Form["uid"].ToString(), "!#$a54?3") + "&type=" + encryption.Encrypt(obj.type.ToString(), "!#$a54?3");
+                            if (Utility.SendMailtoContact( "<div width='600' ><h3>Forgot Password</h3><p> Hi " + Request.Form["uid"] + ",<br/>You requested a password reset for your account at " + Request.Url.Host + " .</p><p> You can do this by clicking the Link below.</p><p> <a href='" + forgotLink + "' >Click Here To Reset Password </a> </p> </div>", recipientEmail, "Reset Password Link "))
                             {
                                 msgSuccess.InnerText = "Reset Password link succesfully sent to your Registered Email ID...";
                             }

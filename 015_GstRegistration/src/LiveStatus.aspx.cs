@@ -11,11 +11,11 @@ namespace GstRegistration
     public partial class LiveStatus : System.Web.UI.Page
     {
         gstrcomp2Entities1 ent;
-        EntityConnection ob = new EntityConnection(Utility.getconstr());
+        EntityConnection connection = new EntityConnection(Utility.getconstr());
         AutoPostRequest.GstRegistration objGstRegistration;
         protected void Page_Load(object sender, EventArgs e)
         {
-            ent = new gstrcomp2Entities1(ob);
+            ent = new gstrcomp2Entities1(connection);
             if (Session["LOGINNAME"] != null && Session["PASSWORD"] != null && Session["USERTYPE"] != null)
             {
                 if (!IsPostBack)

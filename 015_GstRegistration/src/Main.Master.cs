@@ -8,7 +8,7 @@ namespace GstRegistration
 {
     public partial class Main : System.Web.UI.MasterPage
     {
-        EntityConnection ob = new EntityConnection(Utility.getconstr());
+        EntityConnection connection = new EntityConnection(Utility.getconstr());
         gstrcomp2Entities1 obj;
         decimal partyid, PremiseID;
 
@@ -52,7 +52,7 @@ namespace GstRegistration
 
         private void BindValidateImages()
         {
-            obj = new gstrcomp2Entities1(ob);
+            obj = new gstrcomp2Entities1(connection);
             usp_GetIsValidated_Result model = obj.usp_GetIsValidated(partyid, PremiseID).FirstOrDefault();
             if (model.PARTY_IsVerified == 1)
             {

@@ -10,7 +10,7 @@ namespace GstRegistration
 {
     public partial class MainIris : System.Web.UI.MasterPage
     {
-        System.Data.EntityClient.EntityConnection ob = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
+        System.Data.EntityClient.EntityConnection connection = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
 
         private gstrcomp2Entities1 obj;
 
@@ -55,7 +55,7 @@ namespace GstRegistration
 
         private void BindValidateImages()
         {
-            obj = new gstrcomp2Entities1(ob);
+            obj = new gstrcomp2Entities1(connection);
 
             var PartyPremise = obj.usp_GetIsValidated(partyid, PremiseID).FirstOrDefault();
             if (PartyPremise.PARTY_IsVerified == 1)

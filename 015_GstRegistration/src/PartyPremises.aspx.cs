@@ -16,7 +16,7 @@ namespace GstRegistration
     public class PartyPremises : System.Web.UI.Page
     {
         gstrcomp2Entities1 ent;
-        System.Data.EntityClient.EntityConnection ob = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
+        System.Data.EntityClient.EntityConnection connection = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
 
         decimal partyid;
         decimal partypremiseid;
@@ -46,7 +46,7 @@ namespace GstRegistration
 
         protected void Page_Load(object sender, EventArgs e)
         {
-            ent = new gstrcomp2Entities1(ob);
+            ent = new gstrcomp2Entities1(connection);
             drp_CommCode.ServerChange += new EventHandler(drp_CommCode_ServerChange);
             drp_Division.ServerChange += new EventHandler(drp_Division_ServerChange);
 

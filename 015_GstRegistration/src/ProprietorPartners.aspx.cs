@@ -19,11 +19,11 @@ namespace GstRegistration
         private decimal partypremiseid;
         private string ProprietorPartnersID = "";
         gstrcomp2Entities1 Entity;
-        EntityConnection ob = new EntityConnection(Utility.getconstr());
+        EntityConnection connection = new EntityConnection(Utility.getconstr());
         Validation objValidation;
         protected void Page_PreInit(object sender, EventArgs e)
         {
-            Entity = new gstrcomp2Entities1(ob);
+            Entity = new gstrcomp2Entities1(connection);
             if (Session["USERTYPE"] != null && (Session["USERTYPE"].ToString().ToLower() == "admin" || Session["USERTYPE"].ToString().ToLower() == "employee"))
             {
                 if (Utility.IsDealerSite())
@@ -1069,7 +1069,7 @@ namespace GstRegistration
 
         private void SetIsVerified(decimal partyid, decimal partypremiseid, decimal kmpId)
         {
-            Entity = new gstrcomp2Entities1(ob);
+            Entity = new gstrcomp2Entities1(connection);
             objValidation = new Validation();
 
             var objKMP = Entity.KMPs.Where(kmp => kmp.PartyMasterID == partyid && kmp.PremiseID == partypremiseid && kmp.ID == kmpId && kmp.delflag == 0).FirstOrDefault();

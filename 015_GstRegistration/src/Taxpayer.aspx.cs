@@ -18,14 +18,14 @@ namespace GstRegistration
 {
     public partial class WebForm1 : System.Web.UI.Page
     {
-        System.Data.EntityClient.EntityConnection ob = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
+        System.Data.EntityClient.EntityConnection connection = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
 
 
         gstrcomp2Entities1 ent;
         Validation objValidation;
         protected void Page_PreInit(object sender, EventArgs e)
         {
-            ent = new gstrcomp2Entities1(ob);
+            ent = new gstrcomp2Entities1(connection);
             if (Session["USERTYPE"] != null)
             {
 
@@ -58,7 +58,7 @@ namespace GstRegistration
         }
         protected void Page_Load(object sender, EventArgs e)
         {
-            ent = new gstrcomp2Entities1(ob);
+            ent = new gstrcomp2Entities1(connection);
             this.drp_state.ServerChange += new EventHandler(this.drp_state_ServerChange);
             this.drp_constitution.ServerChange += new EventHandler(this.drp_constitution_ServerChange);
             this.drp_CommCode.ServerChange += new EventHandler(this.drp_CommCode_ServerChange);
@@ -478,12 +478,12 @@ namespace GstRegistration
                 this.drp_Proof.Items.Clear();
                 if (Convert.ToInt32(this.drp_constitution.Value) != 14)
                 {
-                    var tbl4 = from r in ent.DocumentTypes
+                    var proofDocumentTypes = from r in ent.DocumentTypes
                                where r.DocumentCategory == 1
                                select r;
                     this.drp_Proof.DataTextField = "TypeOfDocument";
                     this.drp_Proof.DataValueField = "DocValue";
-                    this.drp_Proof.DataSource = tbl4;
+                    this.drp_Proof.DataSource = proofDocumentTypes;
                     this.drp_Proof.DataBind();
                     this.drp_Proof.Items.Insert(0, new System.Web.UI.WebControls.ListItem("Select", "Select"));
 

@@ -22,7 +22,7 @@ namespace GstRegistration
         /// One EntityConnection per Validation instance is shared by every context created in the
         /// methods below.
         /// </summary>
-        EntityConnection ob = new EntityConnection(Utility.getconstr());
+        EntityConnection connection = new EntityConnection(Utility.getconstr());
         gstrcomp2Entities1 obj;
         /// <summary>
         /// Returns 1 only when the party row exists and every taxpayer, jurisdiction,
@@ -32,7 +32,7 @@ namespace GstRegistration
         public int Check_TaxPayerDetail(decimal partyid, decimal premiseid)
         {
             int retval = 1;
-            obj = new gstrcomp2Entities1(ob);
+            obj = new gstrcomp2Entities1(connection);
             PartyMaster objParty = obj.PartyMasters.Where(party => party.ID == partyid).FirstOrDefault();
             // The premise is looked up without a Delflag filter, unlike Check_PartyPremise.
             PartyPremise objPremise = obj.PartyPremises.Where(pp => pp.PartyMasterID == partyid && pp.ID == premiseid).FirstOrDefault();
@@ -197,7 +197,7 @@ namespace GstRegistration
         public int Check_PartyPremise(decimal partyid, decimal premiseid)
         {
             int retval = 1;
-            obj = new gstrcomp2Entities1(ob);
+            obj = new gstrcomp2Entities1(connection);
             // Only a premise with Delflag 0 counts. A deleted premise gives 0 even when every
             // field is filled.
             PartyPremise objPar = obj.PartyPremises.Where(party => party.PartyMasterID == partyid && party.ID == premiseid && party.Delflag == 0).FirstOrDefault();
@@ -285,7 +285,7 @@ namespace GstRegistration
         public int Check_AdditionalBusiness(decimal partyid, decimal premiseid, decimal AdditionalPlacesID)
         {
             int retval = 1;
-            obj = new gstrcomp2Entities1(ob);
+            obj = new gstrcomp2Entities1(connection);
             PartyAdditionalPlace objAdd = obj.PartyAdditionalPlaces.Where(APB => APB.PartyID == partyid && APB.PartyPremiseID == premiseid && APB.ID == AdditionalPlacesID && APB.delflag == 0).FirstOrDefault();
 
 
@@ -365,7 +365,7 @@ namespace GstRegistration
         /// </summary>
         public int Check_GoodsAndServices(decimal partyid, decimal premiseid)
         {
-            obj = new gstrcomp2Entities1(ob);
+            obj = new gstrcomp2Entities1(connection);
             int retval = 1;
             List<GoodsServiceMaster> lstGoodsService = obj.GoodsServiceMasters.Where(APB => APB.PartyId == partyid && APB.PartyPremiseId == premiseid && APB.IsActive == 1).ToList();
 
@@ -404,7 +404,7 @@ namespace GstRegistration
         /// </summary>
         public int Check_BankAccountDetail(decimal partyid, decimal premiseid,decimal BankId)
         {
-            obj = new gstrcomp2Entities1(ob);
+            obj = new gstrcomp2Entities1(connection);
             int retval = 1;
             BankAccountDetail objBank = obj.BankAccountDetails.Where(APB => APB.PartyID == partyid && APB.PartyPremiseID == premiseid && APB.ID == BankId && APB.delflag == 0).FirstOrDefault();
 
@@ -450,7 +450,7 @@ namespace GstRegistration
         /// </summary>
         public int Check_ProprietorAllPartners(decimal partyid, decimal premiseid, decimal kmpId)
         {
-            obj = new gstrcomp2Entities1(ob);
+            obj = new gstrcomp2Entities1(connection);
             // KMPType 0 restricts the lookup to proprietor or partner rows. Passing a signatory's
             // id gives 0.
             int retval = 1; KMP objKMPP = obj.KMPs.Where(kmp => kmp.PartyMasterID == partyid && kmp.PremiseID == premiseid && kmp.ID == kmpId && kmp.KMPType == 0 && kmp.delflag == 0).FirstOrDefault();
@@ -554,7 +554,7 @@ namespace GstRegistration
         /// </summary>
         public int Check_PrimaryAuthorized(decimal partyid, decimal premiseid, decimal kmpId)
         {
-            obj = new gstrcomp2Entities1(ob);
+            obj = new gstrcomp2Entities1(connection);
             int retval = 1;
             KMP objKMPP = obj.KMPs.Where(kmp => kmp.PartyMasterID == partyid && kmp.PremiseID == premiseid && kmp.ID == kmpId && kmp.KMPType == 1 && kmp.delflag == 0).FirstOrDefault();
             if (objKMPP != null)
@@ -694,7 +694,7 @@ namespace GstRegistration
         /// </summary>
         public int Check_Verification(decimal partyid, decimal premiseid)
         {
-            obj = new gstrcomp2Entities1(ob);
+            obj = new gstrcomp2Entities1(connection);
             int retval = 1;
             VerificationGST objVARI = obj.VerificationGSTs.Where(vari => vari.PartyMasterID == partyid && vari.PremiseID == premiseid).FirstOrDefault();
             if (objVARI != null)
@@ -739,7 +739,7 @@ namespace GstRegistration
         public int Check_Validated(decimal partyid, decimal premiseid)
         {
             int IsValidated = 0;
-            obj = new gstrcomp2Entities1(ob);
+            obj = new gstrcomp2Entities1(connection);
             usp_GetIsValidated_Result objIsValidatedProp = obj.usp_GetIsValidated(partyid, premiseid).AsEnumerable().FirstOrDefault();
             if (objIsValidatedProp != null)
             {

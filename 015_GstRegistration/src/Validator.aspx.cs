@@ -17,7 +17,7 @@ namespace GstRegistration
         /// Utility.getconstr(). Page_Load wraps it in a new context, so every Check_ method queries
         /// through that one context.
         /// </summary>
-        EntityConnection ob = new EntityConnection(Utility.getconstr());
+        EntityConnection connection = new EntityConnection(Utility.getconstr());
         gstrcomp2Entities1 obj;
         /// <summary>
         /// This table collects one row per section that has gaps. Its columns exist only after the
@@ -40,7 +40,7 @@ namespace GstRegistration
         /// </summary>
         protected void Page_Load(object sender, EventArgs e)
         {
-            obj = new gstrcomp2Entities1(ob);
+            obj = new gstrcomp2Entities1(connection);
 
             // The pop-up is hidden on every request. rg_party_ItemCommand turns it back on only
             // for the postback that asks for a section form.

@@ -10,7 +10,7 @@ namespace GstRegistration
     {
         gstrcomp2Entities1 Entity;
         AutoPostRequest.GstRegistration objGstRegistration;
-        System.Data.EntityClient.EntityConnection ob1 = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
+        System.Data.EntityClient.EntityConnection connection = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
 
         Validation objValidation;
 
@@ -31,7 +31,7 @@ namespace GstRegistration
         {
             // The context is created in PreInit so it exists before Page_Load and the event
             // handlers use it.
-            Entity = new gstrcomp2Entities1(ob1);
+            Entity = new gstrcomp2Entities1(connection);
             // With no USERTYPE in session, no master page is chosen here. Admin and employee users
             // (case-insensitive) get an admin master; everyone else gets a main master. Each has a
             // separate variant for the dealer site.
@@ -129,35 +129,35 @@ namespace GstRegistration
         {
             if (objVar != null)
             {
-                bool val = true;
+                bool allFieldsPresent = true;
                 // A null or 0 IsAccept counts as not accepted.
                 if (objVar.IsAccept == null || objVar.IsAccept == 0)
                 {
                     chk_Confirm.Attributes.Add("style", "border:1px solid red;");
-                    val = false;
+                    allFieldsPresent = false;
                 }
                 if (objVar.AuthorizedSignatoryID == null || objVar.AuthorizedSignatoryID == 0)
                 {
                     drp_Name.Attributes.Add("style", "border:1px solid red;");
-                    val = false;
+                    allFieldsPresent = false;
                 }
                 if (objVar.Place == null || objVar.Place.Trim() == string.Empty)
                 {
                     txt_Place.Attributes.Add("style", "border:1px solid red;");
-                    val = false;
+                    allFieldsPresent = false;
                 }
                 if (objVar.Designation == null || objVar.Designation.Trim() == string.Empty)
                 {
                     txt_Designation.Attributes.Add("style", "border:1px solid red;");
-                    val = false;
+                    allFieldsPresent = false;
                 }
                 // A null or 0 date number counts as no date.
                 if (objVar.varDate == null || objVar.varDate == 0)
                 {
                     txt_Date.Attributes.Add("style", "border:1px solid red;");
-                    val = false;
+                    allFieldsPresent = false;
                 }
-                if (val)
+                if (allFieldsPresent)
                 {
                     // The modal is closed only when all five fields are present on the stored
                     // record.

@@ -81,11 +81,11 @@ namespace GstRegistration
 
         private string PrimaryAuthorizedID = "";
 
-        EntityConnection ob = new EntityConnection(Utility.getconstr());
+        EntityConnection connection = new EntityConnection(Utility.getconstr());
         protected void Page_PreInit(object sender, EventArgs e)
         {
 
-            Entity = new gstrcomp2Entities1(ob);
+            Entity = new gstrcomp2Entities1(connection);
 
             if (Session["USERTYPE"] != null)
             {

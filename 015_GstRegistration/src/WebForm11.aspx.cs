@@ -17,7 +17,7 @@ namespace GstRegistration
 {
     public partial class WebForm11 : System.Web.UI.Page
     {
-        System.Data.EntityClient.EntityConnection ob = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
+        System.Data.EntityClient.EntityConnection connection = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
         private gstrcomp2Entities1 obj;
 
 
@@ -65,7 +65,7 @@ namespace GstRegistration
 
         {
             int serverid = 1;
-            obj = new gstrcomp2Entities1(ob);
+            obj = new gstrcomp2Entities1(connection);
             try
             {
                 ArrayList colheader = new ArrayList();
@@ -131,12 +131,12 @@ namespace GstRegistration
 
 
 
-                                int uc = 1;
+                                int isCenterJurisdiction = 1;
                                 obj.usp_PartyMasterInsert(0, item["ClientName"].ToString(), item["PAN"].ToString().Trim(), "",
                                           "", 0, 0, "", statecode,
                                           item["Provisional Number"].ToString().Trim(), item["Legal Name (As per State)"].ToString().Trim(), "", "", "", Convert.ToDecimal(serverid),
                                           0, item["Email"].ToString().Trim(), item["Mobile No"].ToString(),
-                                          item["Gstloginname"].ToString().Trim(), item["GStPassword"].ToString().Trim(), uc, "", "", "");
+                                          item["Gstloginname"].ToString().Trim(), item["GStPassword"].ToString().Trim(), isCenterJurisdiction, "", "", "");
 
 
                                 File.WriteAllText(Server.MapPath("~/log.txt"), Environment.NewLine + " row success insert" + dt.Rows.Count.ToString());

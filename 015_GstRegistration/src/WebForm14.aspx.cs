@@ -13,7 +13,7 @@ namespace GstRegistration
     public partial class WebForm14 : System.Web.UI.Page
     {
       
-        EntityConnection ob = new EntityConnection(Utility.getconstr());
+        EntityConnection connection = new EntityConnection(Utility.getconstr());
         
         gstrcomp2Entities1 ent;
 
@@ -39,7 +39,7 @@ namespace GstRegistration
         }
         protected void Page_Load(object sender, EventArgs e)
         {
-            ent = new gstrcomp2Entities1(ob);
+            ent = new gstrcomp2Entities1(connection);
             drp_state.ServerChange += drp_state_ServerChange;
             if (Session["LOGINNAME"] != null && Session["PASSWORD"] != null && Session["USERTYPE"] != null)
             {
@@ -58,7 +58,7 @@ namespace GstRegistration
                         }
                     }
 
-                    binddtaa();
+                    BindFormData();
                     if (Session["upload"] != null && Convert.ToInt32(Session["upload"]) == 1)
                     {
                         btnSave.Visible = false;
@@ -87,7 +87,7 @@ namespace GstRegistration
         {
         }
 
-        void binddtaa() 
+        void BindFormData() 
         {
             drp_state.DataTextField = "State";
             drp_state.DataValueField = "StateCode";
@@ -298,8 +298,8 @@ namespace GstRegistration
                     ent.SavingChanges += new EventHandler(obj_SavingChanges);
                     try
                     {
-                        int ctr = 0; if (chkIsCenter.Checked) { ctr = 1; }
-                        ent.usp_PartyMasterInsert(0, pname.Value.Trim(), PAN.Value.Trim(), propname.Value.Trim(), tradename.Value.Trim(), 0, Convert.ToInt32(drp_constitution.Value), "", drp_state.Value, Pnumber.Value.Trim(), legalname2.Value.Trim(), drp_Ward.Value, centerj.Value.Trim(), reason.Value.Trim(), RegSource, 0, email.Value.Trim()  ,mobile.Value.Trim(),logName.Value.Trim(),pwd.Value.Trim(), ctr,"","","");
+                        int isCenterJurisdiction = 0; if (chkIsCenter.Checked) { isCenterJurisdiction = 1; }
+                        ent.usp_PartyMasterInsert(0, pname.Value.Trim(), PAN.Value.Trim(), propname.Value.Trim(), tradename.Value.Trim(), 0, Convert.ToInt32(drp_constitution.Value), "", drp_state.Value, Pnumber.Value.Trim(), legalname2.Value.Trim(), drp_Ward.Value, centerj.Value.Trim(), reason.Value.Trim(), RegSource, 0, email.Value.Trim()  ,mobile.Value.Trim(),logName.Value.Trim(),pwd.Value.Trim(), isCenterJurisdiction,"","","");
                         Session["PARTYID"] = Convert.ToDecimal(ent.PartyMasters.OrderByDescending(r => r.ID).FirstOrDefault().ID);
                         Session["PREMISEID"] = Convert.ToDecimal(ent.PartyPremises.OrderByDescending(r => r.ID).FirstOrDefault().ID);
 

@@ -14,7 +14,7 @@ namespace GstRegistration
     public partial class WebForm15 : System.Web.UI.Page
     {
         gstrcomp2Entities1 obj;
-        EntityConnection ob = new EntityConnection(Utility.getconstr());
+        EntityConnection connection = new EntityConnection(Utility.getconstr());
         protected void Page_PreInit(object sender, EventArgs e)
         {
             if (Utility.IsDealerSite())
@@ -28,7 +28,7 @@ namespace GstRegistration
             Encryption64 en = new Encryption64();
 
 
-            obj = new gstrcomp2Entities1(ob);
+            obj = new gstrcomp2Entities1(connection);
             if (Request["logid"] != null && Request["aaa"] != null && Request["uid"] != null && Request["ut"] != null && Request["cid"] != null)
             {
                 if (Request["logid"] != "" && Request["aaa"] != "" && Request["uid"] != "" && Request["ut"] != "" && Request["cid"] != "")
@@ -87,31 +87,31 @@ namespace GstRegistration
                     PartyID = Convert.ToDecimal(((GridEditableItem)gr).GetDataKeyValue("ID"));
                     PremiseID = Convert.ToDecimal(((GridEditableItem)gr).GetDataKeyValue("premiseid"));
 
-                    System.Web.UI.HtmlControls.HtmlGenericControl img1 = e.Item.FindControl("img1") as System.Web.UI.HtmlControls.HtmlGenericControl;
+                    System.Web.UI.HtmlControls.HtmlGenericControl progressBar = e.Item.FindControl("img1") as System.Web.UI.HtmlControls.HtmlGenericControl;
                     e.Item.FindControl("EditButton1");
-                    System.Web.UI.HtmlControls.HtmlGenericControl img = e.Item.FindControl("img") as System.Web.UI.HtmlControls.HtmlGenericControl;
-                    ImageButton gdelte = e.Item.FindControl("DeleteButton1") as ImageButton;
+                    System.Web.UI.HtmlControls.HtmlGenericControl statusText = e.Item.FindControl("img") as System.Web.UI.HtmlControls.HtmlGenericControl;
+                    ImageButton deleteButton = e.Item.FindControl("DeleteButton1") as ImageButton;
                     ImageButton btnupdate = e.Item.FindControl("btnupdatestatus") as ImageButton;
                   if(Session["USERTYPE"].ToString()=="Employee")
                   { 
-                    gdelte.Visible = false;
+                    deleteButton.Visible = false;
                   }
 
                     if(CheckUploaded(PartyID,PremiseID)==1)
                     {
-                        img.InnerHtml = "<center> " + "Uploaded" + " </center>";
-                        img1.Style.Add(HtmlTextWriterStyle.Width, "100%");
-                        img.Style.Add(HtmlTextWriterStyle.FontWeight, "bold");
-                        img.Style.Add(HtmlTextWriterStyle.Color, "#04B404");
-                        gdelte.Visible = false;
+                        statusText.InnerHtml = "<center> " + "Uploaded" + " </center>";
+                        progressBar.Style.Add(HtmlTextWriterStyle.Width, "100%");
+                        statusText.Style.Add(HtmlTextWriterStyle.FontWeight, "bold");
+                        statusText.Style.Add(HtmlTextWriterStyle.Color, "#04B404");
+                        deleteButton.Visible = false;
                         btnupdate.Visible = true;
                      
                     }
                     else if(CheckVarified(PartyID,PremiseID)==1)
                     {
-                        img.InnerHtml = "<center>" + "Verified" + " </center>";
-                        img.Style.Add(HtmlTextWriterStyle.FontWeight, "bold");
-                        img.Style.Add(HtmlTextWriterStyle.Color, "#2E2EFE");
+                        statusText.InnerHtml = "<center>" + "Verified" + " </center>";
+                        statusText.Style.Add(HtmlTextWriterStyle.FontWeight, "bold");
+                        statusText.Style.Add(HtmlTextWriterStyle.Color, "#2E2EFE");
                     }
                     else
                     {
@@ -160,11 +160,11 @@ namespace GstRegistration
                         }
                         }
 
-                         var varifyPSr1 = from prty in obj.VerificationGSTs
+                         var verifiedDeclarations = from prty in obj.VerificationGSTs
                                         where (prty.PartyMasterID == PartyID && prty.PremiseID == PremiseID && prty.IsVerified==1)
                                         select prty;
-                         if(varifyPSr1!=null)
-                        { if (varifyPSr1.Count() > 0)
+                         if(verifiedDeclarations!=null)
+                        { if (verifiedDeclarations.Count() > 0)
                         {
                                 cnt = cnt + 13;
                          }
@@ -198,10 +198,10 @@ namespace GstRegistration
                                 }
 
 
-                        img1.Style.Add(HtmlTextWriterStyle.Width, cnt.ToString()+"%");
-                        img.InnerHtml = "<center>"+ cnt.ToString() + "% Completed </center>";
-                        img1.Style.Add(HtmlTextWriterStyle.BackgroundColor, "#FACC2E");
-                        img.Style.Add(HtmlTextWriterStyle.FontWeight, "bold");
+                        progressBar.Style.Add(HtmlTextWriterStyle.Width, cnt.ToString()+"%");
+                        statusText.InnerHtml = "<center>"+ cnt.ToString() + "% Completed </center>";
+                        progressBar.Style.Add(HtmlTextWriterStyle.BackgroundColor, "#FACC2E");
+                        statusText.Style.Add(HtmlTextWriterStyle.FontWeight, "bold");
                         
                     }
 

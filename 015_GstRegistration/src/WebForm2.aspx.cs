@@ -11,7 +11,7 @@ namespace GstRegistration
 {
     public partial class WebForm2 : System.Web.UI.Page
     {
-        EntityConnection ob = new EntityConnection(Utility.getconstr());
+        EntityConnection connection = new EntityConnection(Utility.getconstr());
         gstrcomp2Entities1 Entity;
         /// <summary>
         /// The master page can only be assigned during PreInit, which is why the choice is made
@@ -22,7 +22,7 @@ namespace GstRegistration
         {
             // The context is created before any other page event so that Load and the click
             // handlers share one context.
-            Entity = new gstrcomp2Entities1(ob);
+            Entity = new gstrcomp2Entities1(connection);
             if (Session["USERTYPE"] != null)
             {
                 if (Session["USERTYPE"].ToString().ToLower() == "admin" || Session["USERTYPE"].ToString().ToLower() == "employee")

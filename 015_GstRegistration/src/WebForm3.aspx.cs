@@ -18,10 +18,10 @@ namespace GstRegistration
     {
         gstrcomp2Entities1 Entity;
         Validation objValidation;
-        EntityConnection ob = new EntityConnection(Utility.getconstr());
+        EntityConnection connection = new EntityConnection(Utility.getconstr());
         protected void Page_PreInit(object sender, EventArgs e)
         {
-            Entity = new gstrcomp2Entities1(ob);
+            Entity = new gstrcomp2Entities1(connection);
             // Admins and employees get the admin master pages and other logged-in users get the
             // main ones. Without USERTYPE, the master page in the markup stays.
             if (Session["USERTYPE"] != null && (Session["USERTYPE"].ToString().ToLower() == "admin" || Session["USERTYPE"].ToString().ToLower() == "employee"))

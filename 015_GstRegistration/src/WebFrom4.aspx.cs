@@ -11,7 +11,7 @@ namespace GstRegistration
 {
     public partial class WebForm4 : System.Web.UI.Page
     {
-        EntityConnection ob1 = new EntityConnection(Utility.getconstr());
+        EntityConnection connection = new EntityConnection(Utility.getconstr());
         gstrcomp2Entities1 Entity;
         /// <summary>
         /// The master page can only be switched in PreInit, so the admin layout for admin and
@@ -19,7 +19,7 @@ namespace GstRegistration
         /// </summary>
         protected void Page_PreInit(object sender, EventArgs e)
         {
-            Entity = new gstrcomp2Entities1(ob1);
+            Entity = new gstrcomp2Entities1(connection);
             if (Session["USERTYPE"] != null)
             {
                 if (Session["USERTYPE"].ToString().ToLower() == "admin" || Session["USERTYPE"].ToString().ToLower() == "employee")

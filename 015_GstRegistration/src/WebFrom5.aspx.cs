@@ -11,14 +11,14 @@ namespace GstRegistration
 {
     public partial class WebForm5 : System.Web.UI.Page
     {
-        EntityConnection ob = new EntityConnection(Utility.getconstr());
+        EntityConnection connection = new EntityConnection(Utility.getconstr());
         gstrcomp2Entities1 Entity;
         /// <summary>
         /// Admin and employee users always get admin.master here, whatever kind of site is running.
         /// </summary>
         protected void Page_PreInit(object sender, EventArgs e)
         {
-            Entity = new gstrcomp2Entities1(ob);
+            Entity = new gstrcomp2Entities1(connection);
             if (Session["USERTYPE"] != null)
             {
                 if (Session["USERTYPE"].ToString().ToLower() == "admin" || Session["USERTYPE"].ToString().ToLower() == "employee")

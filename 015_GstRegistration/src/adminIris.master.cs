@@ -30,7 +30,7 @@ namespace GstRegistration
 
         gstrcomp2Entities1 ent;
         decimal partyid, PremiseID;
-        System.Data.EntityClient.EntityConnection ob = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
+        System.Data.EntityClient.EntityConnection connection = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
         protected void Page_Load(object sender, EventArgs e)
         {
             if (Session["LOGINNAME"] != null)
@@ -38,7 +38,7 @@ namespace GstRegistration
                 partyid = Convert.ToDecimal(Session["PartyId"]);
                 PremiseID = Convert.ToDecimal(Session["PREMISEID"]);
 
-                ent = new gstrcomp2Entities1(ob);
+                ent = new gstrcomp2Entities1(connection);
                 lblUserName.InnerText = "Login as " + Session["LOGINNAME"].ToString();
                 BindPremiseName();
 

@@ -9,9 +9,9 @@ using System.Configuration;
 namespace GstRegistration {
     public partial class changepassword : System.Web.UI.Page {
         gstrcomp2Entities1 ent;
-        EntityConnection ob = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
+        EntityConnection connection = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
         protected void Page_Load(object sender, EventArgs e) {
-            ent = new gstrcomp2Entities1(ob);
+            ent = new gstrcomp2Entities1(connection);
             if (Session["header"] == null) {
                 Session["header"] = Utility.GetHeader();
             }

@@ -9,9 +9,9 @@ using System.Data.EntityClient;
 namespace GstRegistration {
     public partial class changepasswordiris : System.Web.UI.Page {
         gstrcomp2Entities1 ent;
-        EntityConnection ob = new EntityConnection(Utility.getconstr());
+        EntityConnection connection = new EntityConnection(Utility.getconstr());
         protected void Page_Load(object sender, EventArgs e) {
-            ent = new gstrcomp2Entities1(ob);
+            ent = new gstrcomp2Entities1(connection);
             if (Session["LOGINNAME"] != null && Session["PASSWORD"] != null && Session["USERTYPE"] != null) {
                 txtUserId.Value = Session["LOGINNAME"].ToString();
             } else { Response.Redirect(Utility.GetPageUrl("login")); }

@@ -14,7 +14,7 @@ namespace GstRegistration
 {
     public partial class Dashboard : System.Web.UI.Page
     {
-        System.Data.EntityClient.EntityConnection ob = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
+        System.Data.EntityClient.EntityConnection connection = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
         private gstrcomp2Entities1 ent;
         protected void Page_PreInit(object sender, EventArgs e)
         {
@@ -27,7 +27,7 @@ namespace GstRegistration
 
         protected void Page_Load(object sender, EventArgs e)
         {
-            ent = new gstrcomp2Entities1(ob);
+            ent = new gstrcomp2Entities1(connection);
             if (Session["LOGINNAME"] != null && Session["PASSWORD"] != null && Session["USERTYPE"] != null)
             {
                 if (!IsPostBack)

@@ -9,10 +9,10 @@ namespace GstRegistration
     {
         private AutoPostRequest.GstRegistration objGstRegistration;
         private gstrcomp2Entities1 ent;
-        System.Data.EntityClient.EntityConnection ob = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
+        System.Data.EntityClient.EntityConnection connection = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
         protected void Page_PreInit(object sender, EventArgs e)
         {
-            ent = new gstrcomp2Entities1(ob);
+            ent = new gstrcomp2Entities1(connection);
             if (Session["USERTYPE"] != null && (Session["USERTYPE"].ToString().ToLower() == "admin" || Session["USERTYPE"].ToString().ToLower() == "employee"))
                 this.MasterPageFile ="~/admin.master";
         }

@@ -10,14 +10,14 @@ namespace GstRegistration
     public partial class signup : System.Web.UI.Page
     {
         gstrcomp2Entities1 ent;
-        EntityConnection obj = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
+        EntityConnection connection = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
         
         int id = 0;
         int partyid = 0;
         protected void Page_Load(object sender, EventArgs e)
         {
            
-            ent = new gstrcomp2Entities1(obj);
+            ent = new gstrcomp2Entities1(connection);
             Encryption64 e1 = new Encryption64();
 
             if (IsPostBack)
@@ -59,18 +59,18 @@ namespace GstRegistration
                     msg.Style.Add(HtmlTextWriterStyle.FontWeight, "bolder"); return; }
 
 
-                partymasterlogin partmasloginob = new partymasterlogin();
-                partmasloginob.partyid = (decimal)partyid;
-                partmasloginob.premiseid = (decimal)id;
-                partmasloginob.username = uid.Value.Trim();
-                partmasloginob.password = pwd.Value.Trim();
-                partmasloginob.dateofcreation = DateTime.Now.ToString();
-                ent.partymasterlogins.AddObject(partmasloginob);
+                partymasterlogin newLogin = new partymasterlogin();
+                newLogin.partyid = (decimal)partyid;
+                newLogin.premiseid = (decimal)id;
+                newLogin.username = uid.Value.Trim();
+                newLogin.password = pwd.Value.Trim();
+                newLogin.dateofcreation = DateTime.Now.ToString();
+                ent.partymasterlogins.AddObject(newLogin);
                 ent.SaveChanges();
-                var ls = (from ob in ent.partymasterlogins where ob.username==uid.Value.Trim() && ob.partyid==0 select ob).FirstOrDefault();
-                if (ls != null)
+                var createdLogin = (from ob in ent.partymasterlogins where ob.username==uid.Value.Trim() && ob.partyid==0 select ob).FirstOrDefault();
+                if (createdLogin != null)
                 {
-                    ent.inserttempemail(txtemail.Value.Trim(), Convert.ToInt32(ls.Id));
+                    ent.inserttempemail(txtemail.Value.Trim(), Convert.ToInt32(createdLogin.Id));
                     
 
                 }

@@ -13,12 +13,12 @@ namespace GstRegistration
     public partial class WebForm7 : System.Web.UI.Page
     {
         decimal partyid; decimal partypremiseid;
-        EntityConnection ob = new EntityConnection(Utility.getconstr());
+        EntityConnection connection = new EntityConnection(Utility.getconstr());
         protected void Page_PreInit(Object sender, EventArgs e)
         {
             // The context is created in PreInit, which runs before Page_Load and the button
             // handlers that use ent.
-            ent = new gstrcomp2Entities1(ob);
+            ent = new gstrcomp2Entities1(connection);
             // The master page can only be set in PreInit. Admin and employee users get the admin
             // layout, and everyone else gets the main one, each with a dealer-site variant. With
             // no USERTYPE, the default master page from the markup stays in place.

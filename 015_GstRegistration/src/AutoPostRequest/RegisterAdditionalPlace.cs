@@ -10,7 +10,7 @@ namespace AutoPostRequest
     {
         gstrcomp2Entities1 ent;
         List<PartyAdditionalPlace> objPlaceList;
-        System.Data.EntityClient.EntityConnection ob = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
+        System.Data.EntityClient.EntityConnection connection = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
         public RegisterAdditionalPlace(ExecuteRequest exreq)
         {
             this.cookies = exreq.cookies;
@@ -21,7 +21,7 @@ namespace AutoPostRequest
         public string RegAddtinalPlace(decimal partyid, decimal partypremiseid, ref string res)
         {
             string returntext = string.Empty;
-            ent = new gstrcomp2Entities1(ob);
+            ent = new gstrcomp2Entities1(connection);
             // Only rows with delflag 0 are active; soft-deleted places are excluded.
             objPlaceList = ent.PartyAdditionalPlaces.Where(p => p.PartyID == partyid && p.PartyPremiseID == partypremiseid && p.delflag == 0).ToList();
             if (objPlaceList != null && objPlaceList.Count > 0)
