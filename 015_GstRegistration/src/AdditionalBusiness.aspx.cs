@@ -574,8 +574,7 @@ namespace GstRegistration
             try
             {
                 drp_Dis.Items.Clear();
-                DataSet ds = new DataSet();
-                ds = Utility.GetDistrict(state);
+                DataSet ds = Utility.GetDistrict(state);
                 if (ds != null)
                 {
                     drp_Dis.DataSource = ds;

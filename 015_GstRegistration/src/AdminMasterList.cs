@@ -93,8 +93,7 @@ namespace GstRegistration
         }
         protected void gridAdmin_NeedDataSource(object source, GridNeedDataSourceEventArgs e)
         {
-            DataTable dt = new DataTable();
-            dt = (DataTable)Session["AdminList"];
+            DataTable dt = (DataTable)Session["AdminList"];
             gridAdmin.DataSource = dt;
         }
 

@@ -84,8 +84,7 @@ namespace GstRegistration
         }
         protected void gridEmployee_NeedDataSource(object source, Telerik.Web.UI.GridNeedDataSourceEventArgs e)
         {
-            DataTable dt1 = new DataTable();
-            dt1 = (DataTable)Session["EmployeeList"];
+            DataTable dt1 = (DataTable)Session["EmployeeList"];
             gridEmployee.DataSource = dt1;
         }
         protected void btnAdd_Click(object sender, EventArgs e)

@@ -30,8 +30,7 @@ namespace GstRegistration
 
                     if (obj != null)
                     {
-                        string recipientEmail = "";
-                        recipientEmail = obj.email;
+                        string recipientEmail = obj.email;
                         if (!string.IsNullOrEmpty(recipientEmail) && recipientEmail.Trim() != "")
                         {
 

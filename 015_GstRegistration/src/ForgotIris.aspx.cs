@@ -36,9 +36,8 @@ namespace GstRegistration
 
                     if (obj != null)
                     {
-                        string recipientEmail = "";
 
-                        recipientEmail = obj.email;
+                        string recipientEmail = obj.email;
                         if (string.IsNullOrEmpty(recipientEmail))
                         {
 

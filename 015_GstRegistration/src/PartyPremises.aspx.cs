@@ -98,8 +98,7 @@ namespace GstRegistration
         }
 
         private void BindCommCode(string selected = "") {
-            DataSet ds = new System.Data.DataSet();
-            ds = Utility.GetCommCode();
+            DataSet ds = Utility.GetCommCode();
             if (ds != null)
             {
                 drp_CommCode.DataTextField = "CommText";
@@ -112,8 +111,7 @@ namespace GstRegistration
         }
 
         private void BindDivision(string commCode, string selected = "") {
-            DataSet ds = new System.Data.DataSet();
-            ds = Utility.GetDivision(commCode);
+            DataSet ds = Utility.GetDivision(commCode);
             if (ds != null)
             {
                 drp_Division.DataTextField = "DivText";
@@ -126,8 +124,7 @@ namespace GstRegistration
         }
 
         private void BindRange(string divisionCode, string selected = "") {
-            DataSet ds = new System.Data.DataSet();
-            ds = Utility.GetRange(divisionCode);
+            DataSet ds = Utility.GetRange(divisionCode);
             if (ds != null)
             {
                 drp_Range.DataTextField = "RangeText";

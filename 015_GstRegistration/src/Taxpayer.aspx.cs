@@ -161,8 +161,7 @@ namespace GstRegistration
             {
                 this.drp_Ward.Items.Clear();
 
-                DataSet ds = new DataSet();
-                ds = Utility.GetWard(state);
+                DataSet ds = Utility.GetWard(state);
                 if (ds != null)
                 {
                     this.drp_Ward.DataSource = ds;
@@ -503,8 +502,7 @@ namespace GstRegistration
 
         private void BindCommCode(string selected = "")
         {
-            DataSet ds = new DataSet();
-            ds = Utility.GetCommCode();
+            DataSet ds = Utility.GetCommCode();
             if (ds != null)
             {
                 this.drp_CommCode.DataTextField = "CommText";
@@ -518,8 +516,7 @@ namespace GstRegistration
 
         private void BindDivision(string commCode, string selected = "")
         {
-            DataSet ds = new DataSet();
-            ds = Utility.GetDivision(commCode);
+            DataSet ds = Utility.GetDivision(commCode);
             if (ds != null)
             {
                 this.drp_Division.DataTextField = "DivText";
@@ -533,8 +530,7 @@ namespace GstRegistration
 
         private void BindRange(string divisionCode, string selected = "")
         {
-            DataSet ds = new DataSet();
-            ds = Utility.GetRange(divisionCode);
+            DataSet ds = Utility.GetRange(divisionCode);
             if (ds != null)
             {
                 this.drp_Range.DataTextField = "RangeText";

@@ -361,8 +361,7 @@ namespace GstRegistration
             if (drp_Name.SelectedValue != "0")
             {
                 decimal id = Convert.ToInt32(drp_Name.SelectedValue);
-                KMP obj = new KMP();
-                obj = (from d in Entity.KMPs
+                KMP obj = (from d in Entity.KMPs
                        where d.ID == id
                        select d).FirstOrDefault();
                 // Designation is prefilled from the chosen KMP's desig field. The user can still

@@ -346,8 +346,7 @@ namespace GstRegistration
             try
             {
                 drp_Ward.Items.Clear();
-                DataSet ds = new DataSet();
-                ds = Utility.GetWard(state);
+                DataSet ds = Utility.GetWard(state);
 
                     if (ds != null)
                     {

@@ -606,8 +606,7 @@ namespace GstRegistration
             try
             {
                 drp_Dis.Items.Clear();
-                DataSet DistrictData = new DataSet();
-                DistrictData = Utility.GetDistrict(state);
+                DataSet DistrictData = Utility.GetDistrict(state);
                 if (DistrictData != null)
                 {
                     drp_Dis.DataSource = DistrictData;

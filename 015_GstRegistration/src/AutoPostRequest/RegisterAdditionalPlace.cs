@@ -46,10 +46,9 @@ namespace AutoPostRequest
 
         private string GetPostString(PartyAdditionalPlace objPartyAdditionalPlace, ref string res)
         {
-            string returnvalue = string.Empty;
             // Field values are concatenated without escaping, so a quote or backslash in any
             // address or contact field ends up unescaped in the output.
-            returnvalue = "\"add\":{\"stcd\":\"" + objPartyAdditionalPlace.StateCode + "\",\"bno\":\"" + objPartyAdditionalPlace.BuildingNo + "\",\"flno\":\"" + objPartyAdditionalPlace.FloorNo + "\",\"bnm\":\"" + objPartyAdditionalPlace.BuildingName + "\",\"st\":\"" + objPartyAdditionalPlace.StreetRoad + "\",\"loc\":\"" + objPartyAdditionalPlace.Area + "\",\"dst\":\"" + objPartyAdditionalPlace.City + "\",\"pncd\":\"" + objPartyAdditionalPlace.PIN + "\"}," +
+            string returnvalue = "\"add\":{\"stcd\":\"" + objPartyAdditionalPlace.StateCode + "\",\"bno\":\"" + objPartyAdditionalPlace.BuildingNo + "\",\"flno\":\"" + objPartyAdditionalPlace.FloorNo + "\",\"bnm\":\"" + objPartyAdditionalPlace.BuildingName + "\",\"st\":\"" + objPartyAdditionalPlace.StreetRoad + "\",\"loc\":\"" + objPartyAdditionalPlace.Area + "\",\"dst\":\"" + objPartyAdditionalPlace.City + "\",\"pncd\":\"" + objPartyAdditionalPlace.PIN + "\"}," +
                "\"contdtls\":{\"em\":\"" + objPartyAdditionalPlace.Email + "\",\"mbno\":\"" + objPartyAdditionalPlace.Mobile + "\",\"tlphno\":\"" + objPartyAdditionalPlace.PhoneNo + "\",\"fxno\":\"" + objPartyAdditionalPlace.FAXNo + "\"}," +
                "\"psnt\":\"" + GetValue(objPartyAdditionalPlace, "psnt") + "\",\"ntbz\":[" + GetValue(objPartyAdditionalPlace, "ntbz") + "]";
             return returnvalue;
