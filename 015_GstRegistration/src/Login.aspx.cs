@@ -141,7 +141,7 @@ namespace GstRegistration
                 if (Request.QueryString["uname"] != null && Request.QueryString["uname"].Trim() != "")
                 {
                     Encryption64 enc1 = new Encryption64();
-                    loginid.Value = enc1.Decrypt(Request.QueryString["uname"].Trim(), "CHANGEME");
+                    loginid.Value = enc1.Decrypt(Request.QueryString["uname"].Trim(), Utility.Encriptdecriptkey);
                     loginid.Disabled = true;
 
                     msg.InnerText = "Party Premise Already Exist. Enter password to Login.";

@@ -33,11 +33,11 @@ namespace GstRegistration
             {
                 if (Request["logid"] != "" && Request["aaa"] != "" && Request["uid"] != "" && Request["ut"] != "" && Request["cid"] != "")
                 {
-                    Session.Add("LOGINNAME", en.Decrypt(Request["logid"].ToString(), "CHANGEME"));
-                    Session.Add("PASSWORD", en.Decrypt(Request["aaa"].ToString(), "CHANGEME"));
-                    Session.Add("USERID", en.Decrypt(Request["uid"].ToString(), "CHANGEME"));
-                    Session.Add("USERTYPE", en.Decrypt(Request["ut"].ToString(), "CHANGEME"));
-                    Session.Add("CompanyID", en.Decrypt(Request["cid"].ToString(), "CHANGEME"));
+                    Session.Add("LOGINNAME", en.Decrypt(Request["logid"].ToString(), Utility.Encriptdecriptkey));
+                    Session.Add("PASSWORD", en.Decrypt(Request["aaa"].ToString(), Utility.Encriptdecriptkey));
+                    Session.Add("USERID", en.Decrypt(Request["uid"].ToString(), Utility.Encriptdecriptkey));
+                    Session.Add("USERTYPE", en.Decrypt(Request["ut"].ToString(), Utility.Encriptdecriptkey));
+                    Session.Add("CompanyID", en.Decrypt(Request["cid"].ToString(), Utility.Encriptdecriptkey));
                 }
             }
 
@@ -84,8 +84,8 @@ namespace GstRegistration
                     
                     GridDataItem gr = (GridDataItem)e.Item;
 
-                    PartyID = Convert.ToDecimal(((GridEditableItem)gr).GetDataKeyValue("ID"));
-                    PremiseID = Convert.ToDecimal(((GridEditableItem)gr).GetDataKeyValue("premiseid"));
+                    PartyID = Convert.ToDecimal(gr.GetDataKeyValue("ID"));
+                    PremiseID = Convert.ToDecimal(gr.GetDataKeyValue("premiseid"));
 
                     System.Web.UI.HtmlControls.HtmlGenericControl progressBar = e.Item.FindControl("img1") as System.Web.UI.HtmlControls.HtmlGenericControl;
                     e.Item.FindControl("EditButton1");
