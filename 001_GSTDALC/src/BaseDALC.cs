@@ -335,11 +335,11 @@ namespace GSTDALC
             {
                 MasterId = objEntity.MasterRef;
             }
-            else if (MySqlDatabaseSetup.BuildModifyCommand(objEntity, ref mysqlcmd))
+            else if (MySqlEntityCommandBuilder.BuildModifyCommand(objEntity, ref mysqlcmd))
             {
                 // Only the out value is used. The boolean from represent_long is ignored, and a
                 // failed parse shows up as MasterId staying 0.
-                bool RowCount = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
+                Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
             }
 
             if (MasterId > 0)
@@ -395,7 +395,7 @@ namespace GSTDALC
             {
                 // Only the out value matters. A null or non-numeric scalar leaves MasterId at 0,
                 // which counts as failure.
-                bool RowCount = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
+                Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
             }
 
             if (MasterId > 0)
@@ -466,11 +466,11 @@ namespace GSTDALC
                                     // If the builder returns false, that master and its details
                                     // are skipped silently, and the flag keeps the value from the
                                     // previous master.
-                                    if (MySqlDatabaseSetup.BuildModifyCommand(objChild, ref mysqlcmd))
+                                    if (MySqlEntityCommandBuilder.BuildModifyCommand(objChild, ref mysqlcmd))
                                     {
                                         // Only the out value is used. A null, non-numeric or zero
                                         // scalar leaves MasterId at 0 and fails the batch.
-                                        bool RowCount = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
+                                        Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
                                         if (MasterId > 0)
                                         {
                                             // A successful master sets the flag to 92 and records
@@ -485,9 +485,9 @@ namespace GSTDALC
                                                 // created.
                                                 child.MasterRef = MasterId;
                                                 mysqlcmd = new MySqlCommand();
-                                                if (MySqlDatabaseSetup.BuildModifyCommand(child, ref mysqlcmd))
+                                                if (MySqlEntityCommandBuilder.BuildModifyCommand(child, ref mysqlcmd))
                                                 {
-                                                    bool RowCount1 = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
+                                                    Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
 
                                                     // A detail that returns id 0 sets flag 1 and stops
                                                     // the remaining details. The outer check then stops
@@ -550,7 +550,7 @@ namespace GSTDALC
                     }
                     // The helper is closed and released, so this instance cannot run another
                     // operation.
-                    bool res = this.mysqlcon.mysqlConnectionClose();
+                    this.mysqlcon.mysqlConnectionClose();
                     this.mysqlcon = null;
                     this.mysqlcmd = null;
 
@@ -578,7 +578,7 @@ namespace GSTDALC
                                     if (clsDatabaseUtil.GetInsertQuery(objChild, ref cmd))
                                     {
                                         // Only the out value is used. A zero id fails the batch.
-                                        bool RowCount = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
+                                        Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
                                         if (MasterId > 0)
                                         {
                                             webex.WSet(92);
@@ -592,7 +592,7 @@ namespace GSTDALC
                                                 cmd = new SqlCommand();
                                                 if (clsDatabaseUtil.GetInsertQuery(child, ref cmd))
                                                 {
-                                                    bool RowCount1 = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
+                                                    Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
 
                                                     // A detail id of 0 sets flag 1 and breaks. The outer
                                                     // flag check then ends the batch.
@@ -658,13 +658,13 @@ namespace GSTDALC
             return result;
         }
         #endregion
-        #region function InsertNew1
+        #region function InsertNewFromArrayList
         /// <summary>
         /// Same two-level save as InsertNew, but it takes an untyped ArrayList. Every element must
         /// be castable to EntityPChild and then to EntityBaseNew. Any other element throws inside
         /// the loop, sets flag 1 and causes a rollback.
         /// </summary>
-        public bool InsertNew1(System.Collections.ArrayList objEntity, ref BrasatiaException.BrasatiaException webexception)
+        public bool InsertNewFromArrayList(System.Collections.ArrayList objEntity, ref BrasatiaException.BrasatiaException webexception)
         {
 
             long MasterId, ChildId;
@@ -692,10 +692,10 @@ namespace GSTDALC
                                 if (objChild != null)
                                 {
                                     mysqlcmd = new MySqlCommand();
-                                    if (MySqlDatabaseSetup.BuildModifyCommand(objChild, ref mysqlcmd))
+                                    if (MySqlEntityCommandBuilder.BuildModifyCommand(objChild, ref mysqlcmd))
                                     {
                                         // Only the out value is used. A zero id aborts the batch.
-                                        bool RowCount = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
+                                        Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
                                         if (MasterId > 0)
                                         {
                                             webex.WSet(92);
@@ -707,9 +707,9 @@ namespace GSTDALC
                                                 // built.
                                                 child.MasterRef = MasterId;
                                                 mysqlcmd = new MySqlCommand();
-                                                if (MySqlDatabaseSetup.BuildModifyCommand(child, ref mysqlcmd))
+                                                if (MySqlEntityCommandBuilder.BuildModifyCommand(child, ref mysqlcmd))
                                                 {
-                                                    bool RowCount1 = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
+                                                    Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
 
                                                     // A zero detail id stops the details and, through
                                                     // the outer check, the batch.
@@ -766,7 +766,7 @@ namespace GSTDALC
                     }
                     // The helper is closed and released, so this instance cannot run another
                     // operation.
-                    bool res = this.mysqlcon.mysqlConnectionClose();
+                    this.mysqlcon.mysqlConnectionClose();
                     this.mysqlcon = null;
                     this.mysqlcmd = null;
 
@@ -795,7 +795,7 @@ namespace GSTDALC
                                     if (clsDatabaseUtil.GetInsertQuery(objChild, ref cmd))
                                     {
                                         // A zero or unparsable master id aborts the batch.
-                                        bool RowCount = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
+                                        Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
                                        
 
                                         if (MasterId > 0)
@@ -811,7 +811,7 @@ namespace GSTDALC
                                                 cmd = new SqlCommand();
                                                 if (clsDatabaseUtil.GetInsertQuery(child, ref cmd))
                                                 {
-                                                    bool RowCount1 = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
+                                                    Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
 
                                                     // A zero detail id sets the failure flag and stops
                                                     // the details.
@@ -910,10 +910,10 @@ namespace GSTDALC
                                     // BuildSaveCommand builds the master's command on MySQL. If it
                                     // returns false, the master is skipped and the flag keeps its
                                     // previous value.
-                                    if (MySqlDatabaseSetup.BuildSaveCommand(objChild, ref mysqlcmd))
+                                    if (MySqlEntityCommandBuilder.BuildSaveCommand(objChild, ref mysqlcmd))
                                     {
                                         // Only the out value is used. A zero id aborts the batch.
-                                        bool RowCount = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
+                                        Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
                                         if (MasterId > 0)
                                         {
                                             webex.WSet(92);
@@ -925,9 +925,9 @@ namespace GSTDALC
                                                 // command is built.
                                                 child.MasterRef = MasterId;
                                                 mysqlcmd = new MySqlCommand();
-                                                if (MySqlDatabaseSetup.BuildSaveCommand(child, ref mysqlcmd))
+                                                if (MySqlEntityCommandBuilder.BuildSaveCommand(child, ref mysqlcmd))
                                                 {
-                                                    bool RowCount1 = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
+                                                    Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
 
                                                     // A zero detail id sets the failure flag and stops
                                                     // the details.
@@ -983,7 +983,7 @@ namespace GSTDALC
                     }
                     // The helper is closed and released, so this instance cannot run another
                     // operation.
-                    bool res = this.mysqlcon.mysqlConnectionClose();
+                    this.mysqlcon.mysqlConnectionClose();
                     this.mysqlcon = null;
                     this.mysqlcmd = null;
 
@@ -1012,7 +1012,7 @@ namespace GSTDALC
                                     if (clsDatabaseUtil.GetInsertQuery(objChild, ref cmd))
                                     {
                                         // A zero or unparsable master id aborts the batch.
-                                        bool RowCount = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
+                                        Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
                                         if (MasterId > 0)
                                         {
                                             webex.WSet(92);
@@ -1026,7 +1026,7 @@ namespace GSTDALC
                                                 cmd = new SqlCommand();
                                                 if (clsDatabaseUtil.GetInsertQuery(child, ref cmd))
                                                 {
-                                                    bool RowCount1 = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
+                                                    Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
 
                                                     // A zero detail id sets the failure flag and stops
                                                     // the details.
@@ -1127,7 +1127,7 @@ namespace GSTDALC
                                 if (objParentBase != null)
                                 {
                                     mysqlcmd = new MySqlCommand();
-                                    if (MySqlDatabaseSetup.BuildRemoveCommand(objParentBase, ref mysqlcmd))
+                                    if (MySqlEntityCommandBuilder.BuildRemoveCommand(objParentBase, ref mysqlcmd))
                                     {
                                         // The affected-row count is the only success test for the
                                         // master. A master that is already gone therefore fails
@@ -1152,12 +1152,12 @@ namespace GSTDALC
                                                     mysqlcmd = new MySqlCommand();
                                                     // Detail removal is built from the master id and not
                                                     // from each detail's own key.
-                                                    if (MySqlDatabaseSetup.BuildCommandWithId(child, ref mysqlcmd, MasterId))
+                                                    if (MySqlEntityCommandBuilder.BuildCommandWithId(child, ref mysqlcmd, MasterId))
                                                     {
                                                         // The detail count is not checked. Removing zero
                                                         // detail rows is accepted, and only an exception
                                                         // fails the batch.
-                                                        int Count = Clib.MySqlQuery(mysqlcon, mysqlcmd);
+                                                        Clib.MySqlQuery(mysqlcon, mysqlcmd);
 
                                                         // Nothing in this inner loop sets flag 1, so this
                                                         // break is reached only if the flag was already 1 on
@@ -1263,7 +1263,7 @@ namespace GSTDALC
                                                     {
                                                         // The detail result is ignored. Only an exception
                                                         // fails the batch.
-                                                        int Count = con.ExecuteDeleteQuery(cmd);
+                                                        con.ExecuteDeleteQuery(cmd);
 
                                                         if (webex.WFlag == 1)
                                                         {
@@ -1349,7 +1349,7 @@ namespace GSTDALC
                         Clib.set_cmd_type(mysqlcmd, CommandType.Text);
                         // The statement text is used exactly as given, with no parameters, so
                         // callers must build it fully.
-                        Clib.cmd_get_query(mysqlcmd, Query);
+                        Clib.SetCommandText(mysqlcmd, Query);
                         if (mysqlcon.ExecuteNonQuery(mysqlcmd) > 0)
                         {
                             webex.WSet(92);
@@ -1383,7 +1383,7 @@ namespace GSTDALC
                     {
                         cmd = new SqlCommand();
                         Clib.set_cmd_type(cmd, CommandType.Text);
-                        Clib.cmd_get_query(cmd, Query);
+                        Clib.SetCommandText(cmd, Query);
                         // Zero affected rows returns false and leaves the flag unchanged.
                         if (con.ExecuteNonQuery(cmd) > 0)
                         {
@@ -1432,7 +1432,7 @@ namespace GSTDALC
                             {
                                 mysqlcmd = new MySqlCommand();
                                 Clib.set_cmd_type(mysqlcmd, CommandType.Text);
-                                Clib.cmd_get_query(mysqlcmd, Query);
+                                Clib.SetCommandText(mysqlcmd, Query);
                                 // The loop does not stop on a statement that affects zero rows.
                                 // Later statements still run.
                                 if (mysqlcon.ExecuteNonQuery(mysqlcmd) > 0)
@@ -1487,7 +1487,7 @@ namespace GSTDALC
                             {
                                 cmd = new SqlCommand();
                                 Clib.set_cmd_type(cmd, CommandType.Text);
-                                Clib.cmd_get_query(cmd, Query);
+                                Clib.SetCommandText(cmd, Query);
                                 // The SQL Server branch follows the same last-statement rule as
                                 // the MySQL branch.
                                 if (con.ExecuteNonQuery(cmd) > 0)
@@ -1628,9 +1628,9 @@ namespace GSTDALC
                     {
                         mysqlcmd = new MySqlCommand();
                         Clib.set_cmd_type(mysqlcmd, CommandType.Text);
-                        // The dictionary is passed whole to Clib.SqlExecSeqQueryObject, which
+                        // The dictionary is passed whole to Clib.GetNamedQueriesDataSet, which
                         // returns the DataSet for this branch.
-                        result = Clib.SqlExecSeqQueryObject(mysqlcon, mysqlcmd, lstQuery);
+                        result = Clib.GetNamedQueriesDataSet(mysqlcon, mysqlcmd, lstQuery);
                     }
                 }
                 catch (Exception e)
@@ -1699,7 +1699,7 @@ namespace GSTDALC
                         Clib.set_cmd_type(mysqlcmd, CommandType.StoredProcedure);
                         // With CommandType.StoredProcedure, the command text must be the procedure
                         // name alone.
-                        Clib.cmd_get_query(mysqlcmd, ProcName);
+                        Clib.SetCommandText(mysqlcmd, ProcName);
                         result = mysqlcon.GetDataSet(mysqlcmd);
 
 
@@ -1730,7 +1730,7 @@ namespace GSTDALC
                     {
                         cmd = new SqlCommand();
                         Clib.set_cmd_type(cmd, CommandType.StoredProcedure);
-                        Clib.cmd_get_query(cmd, ProcName);
+                        Clib.SetCommandText(cmd, ProcName);
                         result = con.GetDataSet(cmd);
                         webex.WSet(92);
                     }
@@ -1861,11 +1861,11 @@ namespace GSTDALC
                                 if (objChild != null)
                                 {
                                     mysqlcmd = new MySqlCommand();
-                                    if (MySqlDatabaseSetup.BuildRecordCommand(objChild, ref mysqlcmd))
+                                    if (MySqlEntityCommandBuilder.BuildRecordCommand(objChild, ref mysqlcmd))
                                     {
                                         // Only the out value is used. A zero or unparsable master
                                         // id aborts the batch.
-                                        bool RowCount = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
+                                        Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out MasterId);
                                         if (MasterId > 0)
                                         {
                                             webex.WSet(92);
@@ -1875,9 +1875,9 @@ namespace GSTDALC
                                             {
 
                                                 mysqlcmd = new MySqlCommand();
-                                                if (MySqlDatabaseSetup.BuildRecordCommand(child, ref mysqlcmd))
+                                                if (MySqlEntityCommandBuilder.BuildRecordCommand(child, ref mysqlcmd))
                                                 {
-                                                    bool RowCount1 = Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
+                                                    Clib.represent_long(Clib.MySqlQueryScalar(mysqlcon, mysqlcmd, Clib.SCALAR_QUERY), out ChildId);
 
                                                     // A zero detail result sets the failure flag, stops
                                                     // the details and causes a rollback.
@@ -1932,7 +1932,7 @@ namespace GSTDALC
                     }
                     // The helper is closed and released, so this instance cannot run another
                     // operation.
-                    bool res = this.mysqlcon.mysqlConnectionClose();
+                    this.mysqlcon.mysqlConnectionClose();
                     this.mysqlcon = null;
                     this.mysqlcmd = null;
 
@@ -1960,7 +1960,7 @@ namespace GSTDALC
                                     if (clsDatabaseUtil.GetUpdateQuretyNew(objChild, ref cmd))
                                     {
                                         // A zero or unparsable master id aborts the batch.
-                                        bool RowCount = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
+                                        Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out MasterId);
                                         if (MasterId > 0)
                                         {
                                             webex.WSet(92);
@@ -1972,7 +1972,7 @@ namespace GSTDALC
                                                 cmd = new SqlCommand();
                                                 if (clsDatabaseUtil.GetUpdateQuretyNew(child, ref cmd))
                                                 {
-                                                    bool RowCount1 = Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
+                                                    Clib.represent_long(Clib.SqlQueryScalar(con, cmd), out ChildId);
 
                                                     // A zero detail id sets the failure flag and stops
                                                     // the details.
@@ -2092,7 +2092,7 @@ namespace GSTDALC
                     {
                         mysqlcmd = new MySqlCommand();
                         Clib.set_cmd_type(mysqlcmd, CommandType.Text);
-                        Clib.cmd_get_query(mysqlcmd, Query);
+                        Clib.SetCommandText(mysqlcmd, Query);
                         // An update that matches rows but changes nothing may report zero affected
                         // rows, depending on the server's affected-rows setting.
                         if (mysqlcon.ExecuteNonQuery(mysqlcmd) > 0)
@@ -2126,7 +2126,7 @@ namespace GSTDALC
                     {
                         cmd = new SqlCommand();
                         Clib.set_cmd_type(cmd, CommandType.Text);
-                        Clib.cmd_get_query(cmd, Query);
+                        Clib.SetCommandText(cmd, Query);
                         // The SQL Server branch uses the same affected-row rule.
                         if (con.ExecuteNonQuery(cmd) > 0)
                         {

@@ -67,7 +67,7 @@ namespace GSTDALC
         }
 
         /// <summary>Records the error on the holder; the data class goes on to return its empty result.</summary>
-        public static void ThrowException(WebtelException.WebtelException holder, string exceptionId)
+        public static void RecordError(WebtelException.WebtelException holder, string exceptionId)
         {
             holder.ConstructBrasatiaException(exceptionId);
         }
@@ -99,8 +99,8 @@ namespace GSTDALC
 
     public static class General
     {
-        public const string DEBUG_MESSAGE3 = "DALC: query completed";
-        public const string DEBUG_MESSAGE4 = "DALC: query failed";
+        public const string QUERY_COMPLETED = "DALC: query completed";
+        public const string QUERY_FAILED = "DALC: query failed";
 
         public static void AddDebugMessageList(WebtelException.WebtelException holder, string message)
         {
@@ -203,7 +203,7 @@ namespace GSTDALC
     /// <summary>The application database's connection and the premise procedure's command on either engine.</summary>
     public static class Queryhelper
     {
-        public static string GetConnectionString()
+        public static string GetDatabaseName()
         {
             return Commonvariables.MYSQLDBNAME;
         }
@@ -213,7 +213,7 @@ namespace GSTDALC
             return new MySqlCommand("SP_GST_PremiseMaster");
         }
 
-        public static SqlCommand GetNpOracleCommand()
+        public static SqlCommand GetSqlServerCommand()
         {
             return new SqlCommand("SP_GST_PremiseMaster");
         }
@@ -323,7 +323,7 @@ namespace GSTDALC
             return value.ToString(System.Globalization.CultureInfo.InvariantCulture);
         }
 
-        public void perr_mes(WebtelException.WebtelException holder, string message)
+        public void SetStatusMessage(WebtelException.WebtelException holder, string message)
         {
             holder.WMessage(message);
         }

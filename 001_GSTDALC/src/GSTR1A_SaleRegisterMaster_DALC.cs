@@ -23,10 +23,9 @@ namespace GSTDALC
         public bool DeleteSaleRegister1A(ref BrasatiaException.BrasatiaException webexception)
         {            
             bool blnRes = false;
-            String strSel = "";
             try
             {
-                strSel = GSTUtility.clsGlobal.SaleRegisterProcDelete;
+                String strSel = GSTUtility.clsGlobal.SaleRegisterProcDelete;
                 blnRes = ExecuteNonQueryUsingSQLString(strSel, ref webexception);
 
                 // The global exception is reset on success. Errors are recorded through webex from
@@ -54,14 +53,14 @@ namespace GSTDALC
                 if (ApplicationRegistration_DALC.GlobalPartyMasterType == GSTUtility.PartyMasterType.Normal)
                 {
                     dicQuery.Add(GSTUtility.clsGlobal.prms_Select_list,
-                                 string.Concat(GSTUtility.clsGlobal.strProcuedreOuputOppParameter,
+                                 string.Concat(GSTUtility.clsGlobal.GetInvoiceDataCallStart,
                                                InvoiceId,
                                                GSTUtility.clsGlobal.strProcedureEndQuote));
                 }
                 else
                 {
                     dicQuery.Add(GSTUtility.clsGlobal.prms_Select_list,
-                                 string.Concat(GSTUtility.clsGlobal.strProcuedreOuputOppParameterWithTPDId,
+                                 string.Concat(GSTUtility.clsGlobal.GetInvoiceDataCallStartWithTPDId,
                                                InvoiceId,
                                                GSTUtility.clsGlobal.strProcedureEndQuote));
                 }
@@ -69,7 +68,7 @@ namespace GSTDALC
                 // Three result sets are filled under fixed table keys: the master row, the line
                 // details and the additional cess details. Callers read the tables by these keys.
                 dicQuery.Add(GSTUtility.clsGlobal.Inv_Details,
-                             string.Format(GSTUtility.clsGlobalComponents.strInvoiceDetailFiveParameter, InvoiceId));
+                             string.Format(GSTUtility.clsGlobalComponents.FillInvoiceDetailsCallFormat, InvoiceId));
 
                 dicQuery.Add(GSTUtility.clsGlobal.prmsAddCessInvoiceDetails,
                              string.Format("GST1A_FillAddCessInvoiceDetails({0})", InvoiceId));

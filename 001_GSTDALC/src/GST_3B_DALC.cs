@@ -34,7 +34,7 @@ namespace GSTDALC
             // AppDatabasetype picks the provider. 1 goes through the MySQL helper and 2 through
             // the SQL Server helper. Any other value runs neither, so the empty DataSet created
             // above is returned.
-            if ((int)AppDatabasetype == 1)
+            if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
             {
                 // The parameter names must match the procedure's declared parameter names exactly,
                 // prefix included, so renaming one here means renaming it in the procedure too.
@@ -46,7 +46,7 @@ namespace GSTDALC
                 param_list.Add(new MySqlParameter("pi_gstpremise_id", GSTPremiseId));
                 ds = BrasaTiaUtility.MyDALCHelper.ExecuteDataSet(this, ProcName, param_list, ref webexception);
             }
-            else if ((int)AppDatabasetype == 2)
+            else if (AppDatabasetype == GSTUtility.DatabaseType.mssql)
             {
                 // Same five keys and names as the MySQL branch, so one procedure name can be
                 // served by either backend as long as both procedures share the signature.
@@ -178,7 +178,7 @@ namespace GSTDALC
         /// integrated, central, state and cess amounts, in that order. The five text and five
         /// numeric flags are extra slots passed through to the procedure unchanged.
         /// </summary>
-        public bool Insertgst_3boutsuptoreverse(int Fyear, int Month, string ProcName, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception, decimal a_totaltaxval, decimal a_inttax, decimal a_centax, decimal a_statetax, decimal a_cess, decimal b_totaltaxval, decimal b_inttax, decimal b_centax, decimal b_statetax, decimal b_cess, decimal c_totaltaxval, decimal c_inttax, decimal c_centax, decimal c_statetax, decimal c_cess, decimal d_totaltaxval, decimal d_inttax, decimal ad_centax, decimal d_statetax, decimal d_cess, decimal e_totaltaxval, decimal e_inttax, decimal e_centax, decimal e_statetax, decimal e_cess, string FlagC1, string FlagC2, string FlagC3, string FlagC4, string FlagC5, decimal FlagN1, decimal FlagN2, decimal FlagN3, decimal FlagN4, decimal FlagN5)
+        public bool Insertgst_3boutsuptoreverse(int Fyear, int Month, string ProcName, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception, decimal a_totaltaxval, decimal a_inttax, decimal a_centax, decimal a_statetax, decimal a_cess, decimal b_totaltaxval, decimal b_inttax, decimal b_centax, decimal b_statetax, decimal b_cess, decimal c_totaltaxval, decimal c_inttax, decimal c_centax, decimal c_statetax, decimal c_cess, decimal d_totaltaxval, decimal d_inttax, decimal d_centax, decimal d_statetax, decimal d_cess, decimal e_totaltaxval, decimal e_inttax, decimal e_centax, decimal e_statetax, decimal e_cess, string FlagC1, string FlagC2, string FlagC3, string FlagC4, string FlagC5, decimal FlagN1, decimal FlagN2, decimal FlagN3, decimal FlagN4, decimal FlagN5)
         {
             // Starts true and is replaced only by the helper's result, so a path that never calls
             // the helper reports success.
@@ -186,7 +186,7 @@ namespace GSTDALC
             try
             {
                 // Only the MySQL provider is handled in this and the following save methods.
-                if ((int)AppDatabasetype == 1)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     List<MySqlParameter> paramlist = new List<MySqlParameter>();
                     // Parameters are matched by name, but each one must still exist in the
@@ -214,8 +214,8 @@ namespace GSTDALC
                     MyDALCHelper.AddDecParamToMySqlPrmtrLst(ref paramlist, "pi_c_cess", c_cess);
                     MyDALCHelper.AddDecParamToMySqlPrmtrLst(ref paramlist, "pi_d_totaltaxval", d_totaltaxval);
                     MyDALCHelper.AddDecParamToMySqlPrmtrLst(ref paramlist, "pi_d_inttax", d_inttax);
-                    // The d-row central tax value is taken from the ad_centax argument.
-                    MyDALCHelper.AddDecParamToMySqlPrmtrLst(ref paramlist, "pi_d_centax", ad_centax);
+                    // The d-row central tax value is taken from the d_centax argument.
+                    MyDALCHelper.AddDecParamToMySqlPrmtrLst(ref paramlist, "pi_d_centax", d_centax);
                     MyDALCHelper.AddDecParamToMySqlPrmtrLst(ref paramlist, "pi_d_statetax", d_statetax);
                     MyDALCHelper.AddDecParamToMySqlPrmtrLst(ref paramlist, "pi_d_cess", d_cess);
                     MyDALCHelper.AddDecParamToMySqlPrmtrLst(ref paramlist, "pi_e_totaltaxval", e_totaltaxval);
@@ -259,7 +259,7 @@ namespace GSTDALC
             bool Result = true;
             try
             {
-                if ((int)AppDatabasetype == 1)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     List<MySqlParameter> paramlist = new List<MySqlParameter>();
                     MyDALCHelper.AddIntParamToMySqlPrmtrLst(ref paramlist, "pi_month", Month);
@@ -302,7 +302,7 @@ namespace GSTDALC
             bool Result = true;
             try
             {
-                if ((int)AppDatabasetype == 1)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     List<MySqlParameter> paramlist = new List<MySqlParameter>();
                     MyDALCHelper.AddIntParamToMySqlPrmtrLst(ref paramlist, "pi_month", Month);
@@ -342,7 +342,7 @@ namespace GSTDALC
             bool Result = true;
             try
             {
-                if ((int)AppDatabasetype == 1)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     List<MySqlParameter> paramlist = new List<MySqlParameter>();
                     MyDALCHelper.AddIntParamToMySqlPrmtrLst(ref paramlist, "pi_month", Month);
@@ -384,7 +384,7 @@ namespace GSTDALC
             bool Result = true;
             try
             {
-                if ((int)AppDatabasetype == 1)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     List<MySqlParameter> paramlist = new List<MySqlParameter>();
                     MyDALCHelper.AddIntParamToMySqlPrmtrLst(ref paramlist, "pi_month", Month);
@@ -465,7 +465,7 @@ namespace GSTDALC
             bool Result = true;
             try
             {
-                if ((int)AppDatabasetype == 1)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     List<MySqlParameter> paramlist = new List<MySqlParameter>();
                     MyDALCHelper.AddIntParamToMySqlPrmtrLst(ref paramlist, "pi_month", Month);
@@ -509,7 +509,7 @@ namespace GSTDALC
             bool Result = true;
             try
             {
-                if ((int)AppDatabasetype == 1)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     List<MySqlParameter> paramlist = new List<MySqlParameter>();
                     MyDALCHelper.AddIntParamToMySqlPrmtrLst(ref paramlist, "pi_month", Month);
@@ -587,7 +587,7 @@ namespace GSTDALC
             bool Result = true;
             try
             {
-                if ((int)AppDatabasetype == 1)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     List<MySqlParameter> paramlist = new List<MySqlParameter>();
                     MyDALCHelper.AddIntParamToMySqlPrmtrLst(ref paramlist, "pi_month", Month);
@@ -633,7 +633,7 @@ namespace GSTDALC
             bool Result = true;
             try
             {
-                if ((int)AppDatabasetype == 1)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     List<MySqlParameter> paramlist = new List<MySqlParameter>();
                     MyDALCHelper.AddIntParamToMySqlPrmtrLst(ref paramlist, "pi_month", Month);

@@ -47,9 +47,9 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                // The empty DataSet is returned only if ThrowException returns instead of
-                // throwing.
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                // RecordError records the error and returns, so the empty DataSet is
+                // returned.
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return ds;
         }
@@ -57,15 +57,14 @@ namespace GSTDALC
         /// Runs a procedure that takes no arguments, so the delete is not narrowed to any record by
         /// this code.
         /// </summary>
-        public bool DeleteSaleRegister(ref BrasatiaException.BrasatiaException webexception)
+        public bool DeleteAllAdvances(ref BrasatiaException.BrasatiaException webexception)
         {
             bool isSuccess = false;
-            string whereQuery = "";
             try
             {
-                whereQuery = "[SP_DeleteAdvance]";
+                string procedureName = "[SP_DeleteAdvance]";
 
-                isSuccess = base.ExecuteProcedure(whereQuery, ref webexception);
+                isSuccess = base.ExecuteProcedure(procedureName, ref webexception);
 
                 webex.funname = Global.FILE_FUNCTION_SUCC;
 
@@ -74,7 +73,7 @@ namespace GSTDALC
             {
                 isSuccess = false;
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return isSuccess;
         }
@@ -105,7 +104,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return ds;
         }
@@ -117,14 +116,13 @@ namespace GSTDALC
         public bool DeleteRecordById(long AdvanceId, ref BrasatiaException.BrasatiaException webexception)
         {
             bool isSuccess = false;
-            string whereQuery = "";
 
             try
             {
 
                 // The subquery keeps the header delete from running while a sale register entry
                 // still uses this advance.
-                whereQuery = "Where Id='" + AdvanceId + "' and Id not in (SELECT AdvanceId from GST_SaleRegister)";
+                string whereQuery = "Where Id='" + AdvanceId + "' and Id not in (SELECT AdvanceId from GST_SaleRegister)";
 
                 gen_tbl_IdentityInfo info = new gen_tbl_IdentityInfo();
                 gen_tbl_QueryParams queryparams = new gen_tbl_QueryParams();
@@ -161,7 +159,7 @@ namespace GSTDALC
 
                 webex.funname = Global.FILE_FUNCTION_FAIL;
 
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return isSuccess;
         }
@@ -187,7 +185,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return ds;
         }
@@ -211,7 +209,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return ds;
         }
@@ -236,7 +234,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return result;
         }
@@ -259,7 +257,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return ds;
         }
@@ -280,7 +278,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return ds;
         }

@@ -47,22 +47,21 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return ds;
         }
         /// <summary>
         /// Runs SP_DeleteAdvanceR2 without any argument that would narrow it to one record.
         /// </summary>
-        public bool DeleteSaleRegister(ref BrasatiaException.BrasatiaException webexception)
+        public bool DeleteAllAdvancesR2(ref BrasatiaException.BrasatiaException webexception)
         {
             bool isSuccess = false;
-            string whereQuery = "";
             try
             {
-                whereQuery = "[SP_DeleteAdvanceR2]";
+                string procedureName = "[SP_DeleteAdvanceR2]";
 
-                isSuccess = base.ExecuteProcedure(whereQuery, ref webexception);
+                isSuccess = base.ExecuteProcedure(procedureName, ref webexception);
 
                 webex.funname = Global.FILE_FUNCTION_SUCC;
             }
@@ -70,7 +69,7 @@ namespace GSTDALC
             {
                 isSuccess = false;
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return isSuccess;
         }
@@ -96,7 +95,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return ds;
         }
@@ -116,7 +115,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return ds;
         }
@@ -128,12 +127,11 @@ namespace GSTDALC
         public bool DeleteAdvanceTaxR2ById(long id, ref BrasatiaException.BrasatiaException webexception)
         {
             bool isSuccess = false;
-            string whereQuery = "";
             try
             {
                 // The subquery is limited to this id, so the header is kept whenever any sale
                 // register row links to it.
-                whereQuery = " Where id not in (SELECT AdvanceId from GST_SaleRegister where Advanceid =" + id + ") and id=" + id + ""; 
+                string whereQuery = " Where id not in (SELECT AdvanceId from GST_SaleRegister where Advanceid =" + id + ") and id=" + id + ""; 
 
                 gen_tbl_IdentityInfo info = new gen_tbl_IdentityInfo();
                 gen_tbl_QueryParams queryparams = new gen_tbl_QueryParams();
@@ -166,7 +164,7 @@ namespace GSTDALC
 
                 webex.funname = Global.FILE_FUNCTION_FAIL;
 
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return isSuccess;
         }
@@ -188,7 +186,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return ds;
         }
@@ -210,7 +208,7 @@ namespace GSTDALC
             catch (Exception ex)
             {
                 webex.funname = Global.FILE_FUNCTION_FAIL;
-                ErrorHandler.ThrowException(webex, ErrorHandler.GetExceptionID(ex));
+                ErrorHandler.RecordError(webex, ErrorHandler.GetExceptionID(ex));
             }
             return ds;
         }

@@ -43,11 +43,11 @@ namespace GSTDALC
                         IspanExist = true;
                     }
                 }
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webexception.expMessage = _ex.Message;
             }
             return IspanExist;
@@ -73,11 +73,11 @@ namespace GSTDALC
                         dt = ds.Tables["GetAssesseeList"].Copy();
                     }
                 }
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webex.expMessage = _ex.Message;
             }
             return dt;
@@ -103,11 +103,11 @@ namespace GSTDALC
                     }
                 }
 
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webex.expMessage = _ex.Message;
             }
             return dt;
@@ -126,11 +126,11 @@ namespace GSTDALC
 
                 LstQuery["GetPremiseData"] = "select * from m_GST_premises where delflag= 'N' and PremiseId= " + objdbutility.GetOptDouble(ref PremiseID) + " ";
                 ds = PerformDataOperation(LstQuery, ref webexception);
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webex.expMessage = _ex.Message;
             }
             return ds;
@@ -155,11 +155,11 @@ namespace GSTDALC
                 
 
                 IsSuccess = ExecuteBasicQuery(quryList, ref webexception);
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webexception.expMessage = _ex.Message;
             }
             return IsSuccess;
@@ -172,7 +172,7 @@ namespace GSTDALC
         /// </summary>
         public bool IsAssesseeUsed(long AssesseeId, ref BrasatiaException.BrasatiaException webexception, ref string res)
         {
-            bool deleteSuccess = false;
+            bool isUsed = false;
             DataSet ds =utilityobject.GetDataSet();
             Dictionary<string, string> lstQuery = objDALCQuery.GetObject();
 
@@ -201,19 +201,19 @@ namespace GSTDALC
 
                     // Each of the three checks also requires that the first table in the dataset
                     // has rows.
-                    if ((ds.Tables.Count > 0 && Convert.ToInt32(ds.Tables[0].Rows.Count) > 0))
+                    if ((ds.Tables.Count > 0 && ds.Tables[0].Rows.Count > 0))
                     {
-                        if ((ds.Tables["m_gst_premises"] != null && Convert.ToInt32(ds.Tables["m_gst_premises"].Rows.Count) > 0))
+                        if ((ds.Tables["m_gst_premises"] != null && ds.Tables["m_gst_premises"].Rows.Count > 0))
                         {
-                            deleteSuccess = true;
+                            isUsed = true;
                             res = GSTConstants.VaildateAssesseeData;
                         }
                     }
-                    if ((ds.Tables.Count > 0 && Convert.ToInt32(ds.Tables[0].Rows.Count) > 0))
+                    if ((ds.Tables.Count > 0 && ds.Tables[0].Rows.Count > 0))
                     {
-                        if ((ds.Tables["m_gst_company_uidmapping"] != null && Convert.ToInt32(ds.Tables["m_gst_company_uidmapping"].Rows.Count) > 0))
+                        if ((ds.Tables["m_gst_company_uidmapping"] != null && ds.Tables["m_gst_company_uidmapping"].Rows.Count > 0))
                         {
-                            deleteSuccess = true;
+                            isUsed = true;
                             // The first reference found sets the full standalone message. Later
                             // ones append their shorter suffix message.
                             if (res == "")
@@ -224,11 +224,11 @@ namespace GSTDALC
                                 res = res + GSTConstants.Vaildateuidmapping;
                         }
                     }
-                    if ((ds.Tables.Count > 0 && Convert.ToInt32(ds.Tables[0].Rows.Count) > 0))
+                    if ((ds.Tables.Count > 0 && ds.Tables[0].Rows.Count > 0))
                     {
-                        if ((ds.Tables["t_gst_user"] != null && Convert.ToInt32(ds.Tables["t_gst_user"].Rows.Count) > 0))
+                        if ((ds.Tables["t_gst_user"] != null && ds.Tables["t_gst_user"].Rows.Count > 0))
                         {
-                            deleteSuccess = true;
+                            isUsed = true;
                             if (res == "")
                             {
                                 res = GSTConstants.VaildateUserData;
@@ -244,14 +244,14 @@ namespace GSTDALC
                         res = Utilityobj.ReplaceMessageString(GSTConstants.VaildateAssessee, res, GSTConstants.endmsg);
                     }
                 }
-                Utilityobj.perr_mes(webex, Constants.DALC_SUCCESS);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_SUCCESS);
             }
             catch (Exception _ex)
             {
-                Utilityobj.perr_mes(webex, Constants.DALC_EXCEP);
+                Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webexception.expMessage = _ex.Message;
             }
-            return deleteSuccess;
+            return isUsed;
         }
     }
 }

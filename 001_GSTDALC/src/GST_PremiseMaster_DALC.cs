@@ -32,16 +32,14 @@ namespace GSTDALC
             ht = new Dictionary<string, string>();
             try
             {
-                // This call passes the literal key "P_TYPE" where the other lookups use
-                // Common.P_TYPR, so both names must stay understood by LoadData.
-                AddParameters.AddPara(ht, "P_TYPE", "BIND");
+                AddParameters.AddPara(ht, Common.P_TYPR, "BIND");
                 ds = LoadData(ht, ref webexception);                
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
 
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 // LoadData errors are logged to webexception first and then rethrown through
                 // BoException, so callers see both the debug entry and the exception.
                 BrasatiaException.BoException.Throw(webexception, exception);
@@ -62,13 +60,13 @@ namespace GSTDALC
             {
                 // The id is appended straight onto the query key, e.g. prmId 12 gives
                 // "BINDBYID12". A fractional Double would print as "12.5", so pass whole numbers.
-                AddParameters.AddPara(htById, "P_TYPE", "BINDBYID" + prmId);
+                AddParameters.AddPara(htById, Common.P_TYPR, "BINDBYID" + prmId);
                 ds = LoadData(htById, ref webexception);
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return ds;
@@ -86,11 +84,11 @@ namespace GSTDALC
             {
                 AddParameters.AddPara(htList, Common.P_TYPR, "BINDALLWITHASSIGNEE");
                 ds = LoadData(htList, ref webexception);
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return ds;
@@ -112,11 +110,11 @@ namespace GSTDALC
                 // are returned.
                 AddParameters.AddPara(htList, Common.P_TYPR, "GETALLWITHASSIGNEE" + AssesseeId + " AND IS_PRIMARY_GSTIN=1 ");
                 ds = LoadData(htList, ref webexception);
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return ds;
@@ -147,17 +145,17 @@ namespace GSTDALC
                     // false.
                     if (ds.Tables[Constants.TABLE1] != null)
                     {
-                        if (Convert.ToInt64(ds.Tables[Constants.TABLE1].Rows.Count) > Constants.Zero_Value)
+                        if (ds.Tables[Constants.TABLE1].Rows.Count > Constants.Zero_Value)
                         {
                             result = true;
                         }
                     }
                 }
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return result;
@@ -189,17 +187,17 @@ namespace GSTDALC
                     {
                         // Any returned row means the GSTIN is already in use, so a duplicate gives
                         // true.
-                        if (Convert.ToInt64(ds.Tables[Constants.TABLE1].Rows.Count) > Constants.Zero_Value)
+                        if (ds.Tables[Constants.TABLE1].Rows.Count > Constants.Zero_Value)
                         {
                             result = true;
                         }
                     }
                 }
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return result;
@@ -215,7 +213,7 @@ namespace GSTDALC
             // branches and returns false.
             if (Common.AppDatabasetype == ConstantAppDbType.MYSQL)
             {
-                clsMySQLDatabaseUtil mySQLDatabaseUtil = DatabaseConnection.DBase(Queryhelper.GetConnectionString());
+                clsMySQLDatabaseUtil mySQLDatabaseUtil = DatabaseConnection.DBase(Queryhelper.GetDatabaseName());
                 try
                 {
                     if (mySQLDatabaseUtil.mysqlConnectionOpen())
@@ -242,12 +240,12 @@ namespace GSTDALC
             }
             else if (Common.AppDatabasetype == ConstantAppDbType.SQLSERVER)
             {
-                clsDatabaseUtil sqlDatabaseUtil = DBUtilConnecton.DBase(Queryhelper.GetConnectionString());
+                clsDatabaseUtil sqlDatabaseUtil = DBUtilConnecton.DBase(Queryhelper.GetDatabaseName());
                 try
                 {
                     if (sqlDatabaseUtil.Open())
                     {
-                        SqlCommand sqlCommand = Queryhelper.GetNpOracleCommand();
+                        SqlCommand sqlCommand = Queryhelper.GetSqlServerCommand();
                         sqlCommand.CommandType = CommandType.StoredProcedure;
                         // The SQL Server branch sends the auditor query key, not
                         // Queries.CheckPremiseExist, so the two providers run different queries
@@ -277,7 +275,7 @@ namespace GSTDALC
             bool result = false;
             if (Common.AppDatabasetype == ConstantAppDbType.MYSQL)
             {
-                clsMySQLDatabaseUtil mySQLDatabaseUtil = DatabaseConnection.DBase(Queryhelper.GetConnectionString());
+                clsMySQLDatabaseUtil mySQLDatabaseUtil = DatabaseConnection.DBase(Queryhelper.GetDatabaseName());
                 try
                 {
                     if (mySQLDatabaseUtil.mysqlConnectionOpen())
@@ -302,12 +300,12 @@ namespace GSTDALC
             }
             else if (Common.AppDatabasetype == ConstantAppDbType.SQLSERVER)
             {
-                clsDatabaseUtil sqlDatabaseUtil = DBUtilConnecton.DBase(Queryhelper.GetConnectionString());
+                clsDatabaseUtil sqlDatabaseUtil = DBUtilConnecton.DBase(Queryhelper.GetDatabaseName());
                 try
                 {
                     if (sqlDatabaseUtil.Open())
                     {
-                        SqlCommand sqlCommand = Queryhelper.GetNpOracleCommand();
+                        SqlCommand sqlCommand = Queryhelper.GetSqlServerCommand();
                         sqlCommand.CommandType = CommandType.StoredProcedure;
                         sqlCommand.Parameters.AddWithValue(Constants.MySql_Param_Q_Type, Queries.CheckPremiseExistForAuditor);
                         int count = Convert.ToInt32(sqlDatabaseUtil.ExecuteScalar(sqlCommand));
@@ -349,11 +347,11 @@ namespace GSTDALC
                 }
                 AddParameters.AddPara(htList, Common.P_TYPR, "BINDALLWITHASSIGNEE" + userCondition);
                 ds = LoadData(htList, ref webexception);
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return ds;
@@ -374,11 +372,11 @@ namespace GSTDALC
                 // becomes 'AB''C' after the key.
                 AddParameters.AddPara(ht, Common.P_TYPR, "GetPremiseDataByGSTIN" + Constants.SINGLE_INVERTED_COMMA + EscapeSqlValue(GSTIN) + Constants.SINGLE_INVERTED_COMMA);
                 ds = LoadData(ht, ref webexception);
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return ds;
@@ -398,11 +396,11 @@ namespace GSTDALC
                 // The vertical code is quoted and escaped the same way as the GSTIN lookups.
                 AddParameters.AddPara(ht, Common.P_TYPR, "GetPremiseDataByBusVirticalCode" + Constants.SINGLE_INVERTED_COMMA + EscapeSqlValue(BusVerticalCode) + Constants.SINGLE_INVERTED_COMMA);
                 ds = LoadData(ht, ref webexception);
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return ds;
@@ -429,7 +427,7 @@ namespace GSTDALC
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BoException.Throw(webexception, exception);
             }
             return result;
@@ -443,7 +441,7 @@ namespace GSTDALC
         /// <returns></returns>
         public bool IsBusinessVerticalUsed(long BusinessVerticalId, ref BrasatiaException.BrasatiaException webexception, ref string res)
         {
-            bool CanBeDeleted = false;
+            bool isUsed = false;
             DataSet ds = new DataSet();
             Dictionary<string, string> htList = new Dictionary<string, string>();
             try
@@ -459,25 +457,25 @@ namespace GSTDALC
                     // res is cleared only when a DataSet comes back. If ds is null, the caller's
                     // value is left unchanged.
                     res = "";
-                    if (Convert.ToInt64(ds.Tables.Count) > Constants.Zero_Value)
+                    if (ds.Tables.Count > Constants.Zero_Value)
                     {
                         if (ds.Tables[Constants.TABLE] != null)
                         {
                             // RTO is checked first, so its message leads. The later ones use their
                             // *_FIRST variants because text is already present.
-                            if (Convert.ToInt64(ds.Tables[Constants.TABLE].Rows.Count) > Constants.Zero_Value)
+                            if (ds.Tables[Constants.TABLE].Rows.Count > Constants.Zero_Value)
                             {
-                                CanBeDeleted = true;
+                                isUsed = true;
                                 res = GSTMessages.USED_IN_RTO;
                             }
                         }
-                        if (Convert.ToInt64(ds.Tables.Count) > Constants.Zero_Value)
+                        if (ds.Tables.Count > Constants.Zero_Value)
                         {
                             if (ds.Tables[Constants.TABLE1] != null)
                             {
-                                if (Convert.ToInt64(ds.Tables[Constants.TABLE1].Rows.Count) > Constants.Zero_Value)
+                                if (ds.Tables[Constants.TABLE1].Rows.Count > Constants.Zero_Value)
                                 {
-                                    CanBeDeleted = true;
+                                    isUsed = true;
                                     if (res == "")
                                     {
                                         res = GSTMessages.USED_IN_TRASACTION;
@@ -489,13 +487,13 @@ namespace GSTDALC
                                 }
                             }
                         }
-                        if (Convert.ToInt64(ds.Tables.Count) > Constants.Zero_Value)
+                        if (ds.Tables.Count > Constants.Zero_Value)
                         {
                             if (ds.Tables[Constants.TABLE2] != null)
                             {
-                                if (Convert.ToInt64(ds.Tables[Constants.TABLE2].Rows.Count) > Constants.Zero_Value)
+                                if (ds.Tables[Constants.TABLE2].Rows.Count > Constants.Zero_Value)
                                 {
-                                    CanBeDeleted = true;
+                                    isUsed = true;
                                     if (res == "")
                                     {
                                         res = GSTMessages.USED_IN_B2B;
@@ -515,14 +513,14 @@ namespace GSTDALC
                         }
                     }
                 }
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
-            return CanBeDeleted;
+            return isUsed;
         }
 
         /// <summary>
@@ -540,11 +538,11 @@ namespace GSTDALC
                 // Same quoting as GetPremiseDataByGSTIN, but it sends the API query key.
                 AddParameters.AddPara(ht, Common.P_TYPR, "GetPremiseData_ForAPI" + Constants.SINGLE_INVERTED_COMMA + EscapeSqlValue(GSTIN) + Constants.SINGLE_INVERTED_COMMA);
                 ds = LoadData(ht, ref webexception);
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE3);
+                General.AddDebugMessageList(webexception, General.QUERY_COMPLETED);
             }
             catch (Exception exception)
             {
-                General.AddDebugMessageList(webexception, General.DEBUG_MESSAGE4);
+                General.AddDebugMessageList(webexception, General.QUERY_FAILED);
                 BrasatiaException.BoException.Throw(webexception, exception);
             }
             return ds;

@@ -29,7 +29,7 @@ namespace GSTDALC
             try
             {
                 /*****MySql*******/
-                if ((long)AppDatabasetype == (long)Constants.Appdatabase.MySQL)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
                 {
                     sqlParam = UTILITIES.Utility.CreateDictionary();
                     // Only imports that recorded at least one row (TotRecord > 0) are listed,
@@ -37,7 +37,7 @@ namespace GSTDALC
                     sqlParam.Add("Qry", "select GSTINFld,AssesseeIdFld,PremiseIdFld,UniqueSerialNumberMasterIDFld,Period,TallyYear,TransactionType,Type,PlaceOfSupply,PlaceOfSupplyCode,TotRecord,FileSheetName,UploadFilePath,UploadOriginalFile from GST_schGST_TallyImportSettingMas where AssesseeIdFld=" + AssesseeId + " and PremiseIdFld = " + PremiseId + " and TotRecord>0 order by Id DESC;");
                 }
                 /*****SqlServer*******/
-                if ((long)AppDatabasetype == (long)Constants.Appdatabase.SqlServer)
+                if (AppDatabasetype == GSTUtility.DatabaseType.mssql)
                 {
                     // The SQL Server text is the same as the MySQL one, so a change to the query
                     // has to be made in both branches.
@@ -66,12 +66,11 @@ namespace GSTDALC
         public Boolean DeleteImportdata(Int64 AssesseeId, Int64 PremiseId, int Fyear, int MonthId, ref BrasatiaException.BrasatiaException webexception)
         {
             Boolean result = false;
-            string situation = "";
             try
             {
                 // Eight delete statements go to the database as one string, clearing a single
                 // assessee, premise, year and month from every table filled by an import.
-                situation = DBHelper.MakeParam(Constants.situation.SITUATION_DELETE, "delete from GST_schGST_ITC_Reversal where AssesseeCode=" + AssesseeId + " and PremiseCode=" + PremiseId + " and FYear = " + Fyear + " and MonthValue = " + MonthId + ";" +
+                string situation = DBHelper.MakeParam(Constants.situation.SITUATION_DELETE, "delete from GST_schGST_ITC_Reversal where AssesseeCode=" + AssesseeId + " and PremiseCode=" + PremiseId + " and FYear = " + Fyear + " and MonthValue = " + MonthId + ";" +
                                                                                        "delete from GST_schGST_ITC_ReversalR2 where AssesseeCode=" + AssesseeId + " and PremiseCode=" + PremiseId + " and FYear = " + Fyear + " and MonthValue = " + MonthId + ";" +
                                                                                        "delete from GST_schGST_ITC_ReversalR3 where AssesseeCode=" + AssesseeId + " and PremiseCode=" + PremiseId + " and FYear = " + Fyear + " and MonthValue = " + MonthId + ";" +
                                                                                        "delete from GST_schGST_InputCredit where AssesseeCodeFld=" + AssesseeId + " and PremiseCodeFld=" + PremiseId + " and  FYearFld = " + Fyear + " and MonthIdFld = " + MonthId + ";" +

@@ -49,14 +49,14 @@ namespace GSTDALC
             bool ret = false;
             if (FileUtility.FileExists(XmlName))
             {
-                XmlDocument myid = new XmlDocument();
+                XmlDocument versionDocument = new XmlDocument();
                 // Setting the resolver to null stops the document from resolving external entities
                 // or DTDs while it loads.
-                myid.XmlResolver = null;
-                XmlUtility.LoadXMLDocument(myid, XmlName);
+                versionDocument.XmlResolver = null;
+                XmlUtility.LoadXMLDocument(versionDocument, XmlName);
 
-                int iMajor = NumberUtility.ToInt32(myid.GetElementsByTagName("Major")[0].InnerText);
-                int iMinor = NumberUtility.ToInt32(myid.GetElementsByTagName("Minor")[0].InnerText);
+                int iMajor = NumberUtility.ToInt32(versionDocument.GetElementsByTagName("Major")[0].InnerText);
+                int iMinor = NumberUtility.ToInt32(versionDocument.GetElementsByTagName("Minor")[0].InnerText);
                 // The middle part is always 0. For example, Major 3 and Minor 7 give "3.0.7".
                 XmlVersion = iMajor.ToString() + ".0." + iMinor.ToString();
                 ret = true;
@@ -134,7 +134,7 @@ namespace GSTDALC
                     FileUtility.GetFileLength(setupsourcereader.BaseStream);
                     sourcedata = setupsourcereader.ReadBytes(NumberUtility.ToInt32(setupsourcereader.BaseStream.Length));
                     FileUtility.CloseFileStream(setupsourcereader);
-                    FileUtility.ReleaseComObject();
+                    FileUtility.WaitForPendingFinalizers();
                     FileUtility.GarbageCollection();
 
                     webexception.Set_Success(true);
@@ -172,7 +172,7 @@ namespace GSTDALC
                     FileUtility.GetFileLength(myzipreader.BaseStream);
                     sourcedata = myzipreader.ReadBytes(NumberUtility.ToInt32(myzipreader.BaseStream.Length));
                     FileUtility.CloseFileStream(myzipreader);
-                    FileUtility.ReleaseComObject();
+                    FileUtility.WaitForPendingFinalizers();
                     FileUtility.GarbageCollection();
 
                     webexception.Set_Success(true);
@@ -263,7 +263,7 @@ namespace GSTDALC
         public bool CloseServerandUpdate(ref BrasatiaException webexception)
         {
             bool ret = false;
-            StopServerAppDRATETRA();
+            StopWServerIIS();
             try
             {
                 try
@@ -301,7 +301,7 @@ namespace GSTDALC
         {
             try
             {
-                Process[] prolist = ProcessUtility.GetProcessesById("DRATETRARoute");
+                Process[] prolist = ProcessUtility.GetProcessesByName("DRATETRARoute");
                 foreach (Process pp in prolist)
                 {
                     ProcessUtility.CloseMainWindow(pp);
@@ -314,7 +314,7 @@ namespace GSTDALC
             catch (Exception)
             { }
         }
-        void StopServerAppDRATETRA()
+        void StopWServerIIS()
         {
             try
             {
@@ -322,7 +322,7 @@ namespace GSTDALC
                 // process.
                 if (IsProcessOpen())
                 {
-                    Process[] prolist = ProcessUtility.GetProcessesById("WServerIIS");
+                    Process[] prolist = ProcessUtility.GetProcessesByName("WServerIIS");
                     foreach (Process pp in prolist)
                     {
                         bool kil = ProcessUtility.CloseMainWindow(pp);
@@ -349,8 +349,7 @@ namespace GSTDALC
         private bool IsProcessOpen()
         {
             bool ret = false;
-            ret  =false;
-            if (ProcessUtility.GetProcessesById("WServerIIS").Length > 1)
+            if (ProcessUtility.GetProcessesByName("WServerIIS").Length > 1)
                 ret = true;
             return ret;
         }

@@ -40,10 +40,10 @@ namespace GSTDALC
                     }
                     else
                     {
-                        // Resets the exception type ID, which later carries the generated key.
-                        GLOBALFUNCTIONS.SetException(webex, 0);
+                        // Resets the inserted id, which later carries the generated key.
+                        GLOBALFUNCTIONS.SetInsertedId(webex, 0);
 
-                        long lExceptionValue;
+                        long newParentId;
                         EntityBaseNew objParentEntity;
 
                         foreach (EntityPChild objSelectedPArents in objEntity)
@@ -54,39 +54,39 @@ namespace GSTDALC
                             {
                                 mysqlcmd = new MySqlCommand();
 
-                                if (MySqlDatabaseSetup.BuildSaveCommand(objParentEntity, ref mysqlcmd))
+                                if (MySqlEntityCommandBuilder.BuildSaveCommand(objParentEntity, ref mysqlcmd))
                                 {
-                                    // The execution result is parsed into lExceptionValue, which
+                                    // The execution result is parsed into newParentId, which
                                     // is used as the new parent's key for children and as the ID
                                     // passed to the taxpayer step. A value that cannot be parsed
                                     // becomes 0 and counts as a failure.
-                                    Int64.TryParse(Convert.ToString(clsMySQLDatabaseUtil.ExecMySqlCommand(mysqlcon, mysqlcmd, "ExecuteNonQuery")), out lExceptionValue);
-                                    if (lExceptionValue > 0)
+                                    Int64.TryParse(Convert.ToString(clsMySQLDatabaseUtil.ExecMySqlCommand(mysqlcon, mysqlcmd, "ExecuteNonQuery")), out newParentId);
+                                    if (newParentId > 0)
                                     {
                                         // pOne marks success. Any later failure overwrites it, so
                                         // the commit test in finally sees the failure.
                                         GLOBALFUNCTIONS.pMessage(webex, GlobalVariableNew.pOne);   //successfull insertion
 
-                                        GLOBALFUNCTIONS.SetException(webex, lExceptionValue);
+                                        GLOBALFUNCTIONS.SetInsertedId(webex, newParentId);
 
                                         foreach (EntityBaseNew objChildRecords in objSelectedPArents.GetChild())
                                         {
                                             // The parent key must be set on each child before its
                                             // command is built, because BuildSaveCommand reads the
                                             // child's current values.
-                                            objChildRecords.SetBaseFKey(lExceptionValue);
+                                            objChildRecords.SetBaseFKey(newParentId);
 
                                             mysqlcmd = new MySqlCommand();
 
-                                            if (MySqlDatabaseSetup.BuildSaveCommand(objChildRecords, ref mysqlcmd))
+                                            if (MySqlEntityCommandBuilder.BuildSaveCommand(objChildRecords, ref mysqlcmd))
                                             {
-                                                Int64 pReturnValue1;
-                                                Int64.TryParse(Convert.ToString(clsMySQLDatabaseUtil.ExecMySqlCommand(mysqlcon, mysqlcmd, "ExecuteNonQuery")), out pReturnValue1);
+                                                Int64 childRowsAffected;
+                                                Int64.TryParse(Convert.ToString(clsMySQLDatabaseUtil.ExecMySqlCommand(mysqlcon, mysqlcmd, "ExecuteNonQuery")), out childRowsAffected);
                                                 // A child that affects no rows sets the error
                                                 // message and stops the remaining children. The
                                                 // check after the inner loop then also stops the
                                                 // parents.
-                                                if (pReturnValue1 == 0)
+                                                if (childRowsAffected == 0)
                                                 {
                                                     GLOBALFUNCTIONS.pMessage(webex, GlobalVariableNew.pDefaultExceptionMessage);
                                                     break;
@@ -101,7 +101,7 @@ namespace GSTDALC
                             }
 
                             // Stops processing further parents once any error message is present.
-                            if (Convert.ToString(GLOBALFUNCTIONS.pMessage(webex)) == GlobalVariableNew.pDefaultExceptionMessage)
+                            if (GLOBALFUNCTIONS.pMessage(webex) == GlobalVariableNew.pDefaultExceptionMessage)
                                 break;
                         }
 
@@ -112,13 +112,13 @@ namespace GSTDALC
                     GLOBALFUNCTIONS.pMessage(webex, GlobalVariableNew.pDefaultExceptionMessage);
                 }
 
-                if (Convert.ToString(GLOBALFUNCTIONS.pMessage(webex)) == GlobalVariableNew.pOne)
+                if (GLOBALFUNCTIONS.pMessage(webex) == GlobalVariableNew.pOne)
                 {
                     // The taxpayer list is added only after all parent and child inserts succeed.
                     // It uses the stored ID to pick the application context.
-                    if (CheckIfAlreadyAssesseeorExist((int)GLOBALFUNCTIONS.GetExceptionTypeID(webex), ref webex))
+                    if (CheckIfAlreadyAssesseeorExist((int)GLOBALFUNCTIONS.GetInsertedId(webex), ref webex))
                     {
-                        if (!(bool)GLOBALFUNCTIONS.pReturnTransactionStatusUsingApplication((int)GLOBALFUNCTIONS.GetExceptionTypeID(webex)).ExecuteOrmanageMethods("AddListOfAssessee", objAssesseeMasterList, ref webex))
+                        if (!(bool)GLOBALFUNCTIONS.GetCompanyAssesseeDalc((int)GLOBALFUNCTIONS.GetInsertedId(webex)).ExecuteOrmanageMethods("AddListOfAssessee", objAssesseeMasterList, ref webex))
                         {
                             GLOBALFUNCTIONS.pMessage(webex, GlobalVariableNew.pDefaultExceptionMessage);
                         }
@@ -134,13 +134,13 @@ namespace GSTDALC
             {
                 // Commit or rollback depends only on the message text, not on retValue. On
                 // rollback the stored ID is reset to 0.
-                if (Convert.ToString(GLOBALFUNCTIONS.pMessage(webex)) == GlobalVariableNew.pOne)
+                if (GLOBALFUNCTIONS.pMessage(webex) == GlobalVariableNew.pOne)
                 {
                     clsMySQLDatabaseUtil.CommitMySqlTran(mysqlcon);
                 }
                 else
                 {
-                    GLOBALFUNCTIONS.SetException(webex, 0);
+                    GLOBALFUNCTIONS.SetInsertedId(webex, 0);
                     clsMySQLDatabaseUtil.RollbackMySqlTran(mysqlcon);
                     retValue = false;
                 }
@@ -176,7 +176,7 @@ namespace GSTDALC
             else
             {
                 GLOBALFUNCTIONS.pMessage(webex, GlobalVariableNew.pDefaultExceptionMessage);
-                GLOBALFUNCTIONS.SetExceptionCaption(webex, StringTable.Get(216355));
+                GLOBALFUNCTIONS.SetFunctionName(webex, StringTable.Get(216355));
                 GLOBALFUNCTIONS.AddException(webex, "One/more Assessee already exist in database");
             }
 
@@ -221,7 +221,7 @@ namespace GSTDALC
                 {
                 }
             }
-            else if (AppDatabasetype == GlobalVariableNew.OLEDb)
+            else if (AppDatabasetype == GlobalVariableNew.SqlServer)
             {
                 clsDatabaseUtil objData = GetInstanceForSql(AppDatabaseName);
 

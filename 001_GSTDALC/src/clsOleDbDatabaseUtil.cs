@@ -404,7 +404,7 @@ namespace GSTDALC
         
         public static bool CreateOleDbConnection(string DatabaseName)
         {
-            return AddMSSQLConnectionData(BuildConnectionStringFromConfig(DatabaseName), DatabaseName);
+            return RegisterConnectionString(BuildConnectionStringFromConfig(DatabaseName), DatabaseName);
         }
 
         /// <summary>
@@ -413,8 +413,7 @@ namespace GSTDALC
         /// </summary>
         public static bool CreateAndRegisterConnection(string DatabaseServerName, string UID, string Pwd, string DatabaseName)
         {
-            string localConnectionString = "";
-            localConnectionString = string.Concat(new string[] { "Provider=SQLOLEDB.1;Integrated Security=SSPI;Persist Security Info=False;Data Source=",
+            string localConnectionString = string.Concat(new string[] { "Provider=SQLOLEDB.1;Integrated Security=SSPI;Persist Security Info=False;Data Source=",
                                                                  DatabaseServerName,
                                                                  "; Initial Catalog=",
                                                                  DatabaseName,
@@ -434,16 +433,16 @@ namespace GSTDALC
                 ObjCon.Close();
                 ConnectionTable.Clear();
             }
-            return AddMSSQLConnectionData(localConnectionString, DatabaseName);
+            return RegisterConnectionString(localConnectionString, DatabaseName);
         }
 
         /// <summary>Registers an Access (Jet) file under its name, test-opening it first.</summary>
         public static bool CreateAccessConnection(string Path, string UserName, string Password, string DatabaseName)
         {
-            return AddMSSQLConnectionData("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Path + "\\" + DatabaseName + ";User ID=" + UserName + ";Password=" + Password + ";", DatabaseName);
+            return RegisterConnectionString("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Path + "\\" + DatabaseName + ";User ID=" + UserName + ";Password=" + Password + ";", DatabaseName);
         }
 
-        private static bool AddMSSQLConnectionData(string localconnstr, string name)
+        private static bool RegisterConnectionString(string localconnstr, string name)
         {
             bool flag = false;
             try
@@ -461,7 +460,7 @@ namespace GSTDALC
             }
             catch (Exception Ex)
             {
-                ErrorLog(Convert.ToString(Ex.Message));
+                ErrorLog(Ex.Message);
                 flag = false;
             }
             return flag;
@@ -482,7 +481,7 @@ namespace GSTDALC
 
         /// <summary>
         /// The comparison is on trimmed names, matching how keys are stored in
-        /// AddMSSQLConnectionData.
+        /// RegisterConnectionString.
         /// </summary>
         private static bool Checkconnectionexist(string connName)
         {
@@ -548,7 +547,7 @@ namespace GSTDALC
                     for (short i = 0; i <= Querylist.Count - 1; i++)
                     {
                         adap.SelectCommand.CommandText = Querylist[i];
-                        int row = adap.Fill(ds, QueryTableName[i]);
+                        adap.Fill(ds, QueryTableName[i]);
                     }
                 }
                 catch (Exception Ex)

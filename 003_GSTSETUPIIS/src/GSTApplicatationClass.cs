@@ -43,7 +43,6 @@ namespace GSTSETUPIIS
         private bool CheckDbConnection()
         {
             bool result = false;
-            string ConString = string.Empty;
 
             Utility.WriteLog("GSTApplicatationClass/CheckDbConnection", "Method is called.");
 
@@ -55,9 +54,7 @@ namespace GSTSETUPIIS
 
             try
             {
-                MySqlConnection myConnection = null;
-
-                myConnection = new MySqlConnection(conStr);
+                MySqlConnection myConnection = new MySqlConnection(conStr);
 
                 myConnection.Open();
                 myConnection.Close();
@@ -124,7 +121,7 @@ namespace GSTSETUPIIS
             string strDiveLetter = "C";
             string tmpDiveLetter = strDiveLetter;
             string fullMySqlPath = "";
-            string mysqlIniDestPath = "";
+            string programFilesFolder = "";
 
             //Check if file name "mytemp.ini" present in folder
 
@@ -169,7 +166,7 @@ namespace GSTSETUPIIS
             }
             // This value decides the msi below: "C:\Program Files (x86)" selects mysql64.msi,
             // anything else selects mysql.msi.
-            mysqlIniDestPath = tmpDiveLetter;
+            programFilesFolder = tmpDiveLetter;
 
             if (Environment.Is64BitOperatingSystem == false)
             {
@@ -208,13 +205,9 @@ namespace GSTSETUPIIS
                 Utility.WriteLog("InstallMySql", "Installed MySql in case of Single User");
                 bool blnmsifileInstall = true;
                 string Source = null;
-                string datapath = null;
-                string sinstalldir = null;
-                string datapath32 = fullMySqlPath + "\\data";
-                string pathm32 = fullMySqlPath + "\\";
-                string p32 = fullMySqlPath;
+                string mySqlInstallDir = fullMySqlPath + "\\";
                 string tempQuery = "GRANT ALL PRIVILEGES ON *.* TO 'root'@'%' IDENTIFIED BY 'ROOT_PASSWORD_PLACEHOLDER' WITH GRANT OPTION;";
-                if (mysqlIniDestPath == strDiveLetter + ":\\Program Files (x86)")
+                if (programFilesFolder == strDiveLetter + ":\\Program Files (x86)")
                 {
                     Source = Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\Tools\\mysql64.msi";
                 }
@@ -222,17 +215,16 @@ namespace GSTSETUPIIS
                 {
                     Source = Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\Tools\\mysql.msi";
                 }
-                sinstalldir = "BrasatiaGST";
                 System.Diagnostics.Process aProcess = new System.Diagnostics.Process();
                 try
                 {
                     Utility.WriteLog("InstallMySql", "Install MySQL msi File");
                     // The path logged for the msi log differs from the one actually passed: the
                     // real log goes under the GSTWinService subfolder.
-                    Utility.WriteLog("InstallMySql", "/i \"" + Source + "\" /qn INSTALLDIR=\"" + pathm32 + "\" /L \"" + Application.StartupPath + "\\MSI-MySQL-Log.txt\"");
+                    Utility.WriteLog("InstallMySql", "/i \"" + Source + "\" /qn INSTALLDIR=\"" + mySqlInstallDir + "\" /L \"" + Application.StartupPath + "\\MSI-MySQL-Log.txt\"");
 
                     aProcess.StartInfo.FileName = "msiexec";
-                    aProcess.StartInfo.Arguments = "/i \"" + Source + "\" /qn INSTALLDIR=\"" + pathm32 + "\" /L \"" + Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\MSI-MySQL-Log.txt\"";
+                    aProcess.StartInfo.Arguments = "/i \"" + Source + "\" /qn INSTALLDIR=\"" + mySqlInstallDir + "\" /L \"" + Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\MSI-MySQL-Log.txt\"";
                     aProcess.Start();
                     // Each external step waits for its process to exit, because the next step
                     // needs the files it creates; exit codes are not checked, so only a failure to
@@ -250,14 +242,14 @@ namespace GSTSETUPIIS
                 {
                     if (blnmsifileInstall == true)
                     {
-                        Utility.WriteLog("InstallMySql", "Move My ini file to " + pathm32);
+                        Utility.WriteLog("InstallMySql", "Move My ini file to " + mySqlInstallDir);
                         if (File.Exists(Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\Tools\\mytemp.ini"))
                         {
                             try
                             {
                                 // The copy does not overwrite, so an my.ini already written by the
                                 // msi makes this throw and stops all later steps.
-                                File.Copy(Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\Tools\\mytemp.ini", pathm32 + "\\my.ini");
+                                File.Copy(Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\Tools\\mytemp.ini", mySqlInstallDir + "\\my.ini");
                             }
                             catch (System.Exception ex)
                             {
@@ -285,10 +277,10 @@ namespace GSTSETUPIIS
                         //'Run mysqlinstanceconfig.exe for InstanceInstall
                         Utility.WriteLog("InstallMySql", "Install MySQL Instance File");
                         aProcess = new System.Diagnostics.Process();
-                        aProcess.StartInfo.FileName = pathm32 + "bin\\mysqlinstanceconfig.exe";
+                        aProcess.StartInfo.FileName = mySqlInstallDir + "bin\\mysqlinstanceconfig.exe";
                         // The instance tool configures port 3312; the port in ConfigFile.xml has
                         // to match this, or the connection checks fail.
-                        aProcess.StartInfo.Arguments = "-i -q \" - l" + Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\mysql_install_log.txt\" \"-nMySQL Server 5.5\" \"-p" + p32 + "\" -v5.5.56 \" - c" + pathm32 + "my.ini\" ServerType=DEVELOPMENT DatabaseType=INNODB  ConnectionUsage=DSS Port=3312 ServiceName=WEBTELGST RootPassword=ROOT_PASSWORD_PLACEHOLDER";
+                        aProcess.StartInfo.Arguments = "-i -q \" - l" + Application.StartupPath + "\\" + mdl_global.GSTWinServiceName + "\\mysql_install_log.txt\" \"-nMySQL Server 5.5\" \"-p" + fullMySqlPath + "\" -v5.5.56 \" - c" + mySqlInstallDir + "my.ini\" ServerType=DEVELOPMENT DatabaseType=INNODB  ConnectionUsage=DSS Port=3312 ServiceName=WEBTELGST RootPassword=ROOT_PASSWORD_PLACEHOLDER";
                         aProcess.Start();
                         aProcess.WaitForExit();
                         Utility.WriteLog("InstallMySql", "Install MySQL Instance File Completed");
@@ -306,7 +298,7 @@ namespace GSTSETUPIIS
                     {
                         Utility.WriteLog("InstallMySql", "Set Password and Services to MySQL");
                         aProcess = new System.Diagnostics.Process();
-                        aProcess.StartInfo.FileName = pathm32 + "bin\\mysql.exe";
+                        aProcess.StartInfo.FileName = mySqlInstallDir + "bin\\mysql.exe";
                         // The grant lets root log in from any host with the configured password,
                         // and it only works once the instance step has set that password.
                         aProcess.StartInfo.Arguments = "-uroot -pROOT_PASSWORD_PLACEHOLDER -e \"" + tempQuery + "\"";
@@ -426,7 +418,6 @@ namespace GSTSETUPIIS
         private bool CheckDatabase(string dbName)
         {
             bool result = false;
-            string ConString = string.Empty;
 
             Utility.WriteLog("GSTApplicatationClass/CheckDatabase", "Method is called with Database Name: " + dbName);
 
@@ -436,9 +427,7 @@ namespace GSTSETUPIIS
 
             try
             {
-                MySqlConnection myConnection = null;
-
-                myConnection = new MySqlConnection(conStr);
+                MySqlConnection myConnection = new MySqlConnection(conStr);
 
                 myConnection.Open();
                 myConnection.Close();
@@ -531,8 +520,8 @@ namespace GSTSETUPIIS
             try
             {
 
-                MySqlConnection myConnection = new MySqlConnection();
-                MySqlCommand myCommand = new MySqlCommand();
+                MySqlConnection myConnection;
+                MySqlCommand myCommand;
                 string tmpDDLquery = null;
                 int xmlTableNodeCounter = 0;
                 XmlDocument xmldoc = new XmlDocument();

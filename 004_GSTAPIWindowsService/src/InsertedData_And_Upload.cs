@@ -73,7 +73,6 @@ namespace GST_API_WindowsService
             int flag = 0;
             UtilityFunction.WriteErrorLog("UPLOAD DATA PARTY MASTER : CALLED");
             ds = new DataSet();
-            DataSet dsTemp = new DataSet();
             PartyMaster_BLL PartyBal = new PartyMaster_BLL();
             ds = PartyBal.GetDataPartylist();
             // ds.Tables is never null on a DataSet the code can reach here, so the else branch is
@@ -158,12 +157,11 @@ namespace GST_API_WindowsService
                     UtilityFunction.WriteErrorLog(DateTime.Now + " Response Get" + response.IsSuccessStatusCode.ToString());
                     if (response.IsSuccessStatusCode)
                     {
-                        Result objResult = new Result();
                         // The body is first read as a JSON string and then deserialized again into
                         // Result. The API therefore returns the Result JSON wrapped inside a
                         // string value.
                         Task<object> readTask = response.Content.ReadAsAsync(typeof(string));
-                        objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
+                        Result objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
                         // A non-blank Error means the whole call was rejected. In that case
                         // nothing is marked as sent, and the rows keep their current state.
                         if (objResult.Error.Trim() == "")
@@ -202,13 +200,13 @@ namespace GST_API_WindowsService
         private void UpdatePartyMasterSet(string allIds)
         {
             PartyMaster_BLL PBLL = new PartyMaster_BLL();
-            int i = PBLL.UpdatePartyMasterSet(allIds);
+            PBLL.UpdatePartyMasterSet(allIds);
         }
 
         private void UpdatePartyMasterResult(List<Push_ErrorList> objErrorList)
         {
             PartyMaster_BLL PBLL = new PartyMaster_BLL();
-            int i = PBLL.UpdatePartyMasterResult(objErrorList);
+            PBLL.UpdatePartyMasterResult(objErrorList);
         }
 
         ////////---------------------------------------SALE----------------------------//////////////////////////
@@ -246,23 +244,23 @@ namespace GST_API_WindowsService
                         String invoiceNo = dtnew.Rows[dtnew.Rows.Count - 1]["InvoiceNo"].ToString().Replace("'", "''");
                         // These are the rows after the batch. If there are none, this batch is the
                         // last one and is sent whole.
-                        var rows1 = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
-                        if (rows1.Count() > 0)
+                        var remainingRows = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
+                        if (remainingRows.Count() > 0)
                         {
-                            DataTable dt1 = rows1.CopyToDataTable();
+                            DataTable remainder = remainingRows.CopyToDataTable();
                             // For example, with RecordCount 2000 and invoice 500 on rows 1998 to
                             // 2003, rows 1998 and 1999 are moved out. The batch sends 1998 rows,
                             // and invoice 500 is sent complete in the next batch.
-                            if (dt1.Select("InvoiceNo ='" + invoiceNo + "'").Length != 0)
+                            if (remainder.Select("InvoiceNo ='" + invoiceNo + "'").Length != 0)
                             {
-                                DataRow[] rows2 = dtnew.Select("InvoiceNo='" + invoiceNo + "'");
+                                DataRow[] lastDocumentRows = dtnew.Select("InvoiceNo='" + invoiceNo + "'");
 
-                                foreach (DataRow row123 in rows2)
+                                foreach (DataRow lastDocumentRow in lastDocumentRows)
                                 {
-                                    // ImportRow copies the row into dt1 before it is removed from
+                                    // ImportRow copies the row into remainder before it is removed from
                                     // dtnew. Swapping these two lines would lose the row.
-                                    dt1.ImportRow(row123);
-                                    dtnew.Rows.Remove(row123);
+                                    remainder.ImportRow(lastDocumentRow);
+                                    dtnew.Rows.Remove(lastDocumentRow);
                                 }
                             }
                             dsnew.Tables.Add(dtnew);
@@ -273,7 +271,7 @@ namespace GST_API_WindowsService
                             // InvoiceNo. The moved rows were appended at the end and must rejoin
                             // the other lines of their invoice. Invoice numbers are compared as
                             // the column's type, so a text column sorts as text.
-                            ds.Tables.Add(dt1.Select("1=1", "InvoiceNo ASC").CopyToDataTable());
+                            ds.Tables.Add(remainder.Select("1=1", "InvoiceNo ASC").CopyToDataTable());
                             UploadSalesRecursive(ds);
                         }
                         else
@@ -297,13 +295,13 @@ namespace GST_API_WindowsService
                 {
                     var groups = ds.Tables[0]
                   .AsEnumerable()
-                  .GroupBy(r => new { Col1 = r.Field<int>("Year"), Col2 = r.Field<int>("Month") })
+                  .GroupBy(r => new { Year = r.Field<int>("Year"), Month = r.Field<int>("Month") })
                   .ToList();
                     string json = string.Empty;
                     foreach (var grp in groups)
                     {
-                        int _Year = grp.Key.Col1;
-                        int _Month = grp.Key.Col2;
+                        int _Year = grp.Key.Year;
+                        int _Month = grp.Key.Month;
                         // Year and Month are integers, so they can be placed directly into the
                         // filter text without quoting.
                         DataTable dtnew = ds.Tables[0].Select("Year=" + _Year + " AND Month=" + _Month + "").CopyToDataTable();
@@ -338,9 +336,8 @@ namespace GST_API_WindowsService
                             HttpResponseMessage response = client.PostAsync("api/UploadData/Sale", str).Result;
                             if (response.IsSuccessStatusCode)
                             {
-                                Result objResult = new Result();
                                 Task<object> readTask = response.Content.ReadAsAsync(typeof(string));
-                                objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
+                                Result objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
                                 if (objResult.Error.Trim() == "")
                                 {
                                     // Marks the whole group as sent before storing any per-row
@@ -381,7 +378,7 @@ namespace GST_API_WindowsService
         private void UpdateSaleResult(List<Push_ErrorList> objErrorList, int year, int month)
         {
             Sales_BLL SBLL = new Sales_BLL();
-            int i = SBLL.UpdateSaleResult(objErrorList, year, month);
+            SBLL.UpdateSaleResult(objErrorList, year, month);
         }
 
         /// <summary>
@@ -390,13 +387,13 @@ namespace GST_API_WindowsService
         private void UpdateSaleResult(int year, int month)
         {
             Sales_BLL SBLL = new Sales_BLL();
-            int i = SBLL.UpdateSaleResult(year, month);
+            SBLL.UpdateSaleResult(year, month);
         }
 
         private void UpdateSaleSet(string AllIds)
         {
             Sales_BLL SBLL = new Sales_BLL();
-            int i = SBLL.UpdateSaleSet(AllIds);
+            SBLL.UpdateSaleSet(AllIds);
         }
 
         ///////////------------------------------PURCHASE\-----------------------------///////////////////////
@@ -430,18 +427,18 @@ namespace GST_API_WindowsService
                     {
                         // Quotes are doubled for the Select filter literal.
                         String invoiceNo = dtnew.Rows[dtnew.Rows.Count - 1]["InvoiceNo"].ToString().Replace("'", "''");
-                        var rows1 = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
-                        if (rows1.Count() > 0)
+                        var remainingRows = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
+                        if (remainingRows.Count() > 0)
                         {
-                            DataTable dt1 = rows1.CopyToDataTable();
-                            if (dt1.Select("InvoiceNo ='" + invoiceNo + "'").Length != 0)
+                            DataTable remainder = remainingRows.CopyToDataTable();
+                            if (remainder.Select("InvoiceNo ='" + invoiceNo + "'").Length != 0)
                             {
-                                DataRow[] rows2 = dtnew.Select("InvoiceNo='" + invoiceNo + "'");
+                                DataRow[] lastDocumentRows = dtnew.Select("InvoiceNo='" + invoiceNo + "'");
 
-                                foreach (DataRow row123 in rows2)
+                                foreach (DataRow lastDocumentRow in lastDocumentRows)
                                 {
-                                    dt1.ImportRow(row123);
-                                    dtnew.Rows.Remove(row123);
+                                    remainder.ImportRow(lastDocumentRow);
+                                    dtnew.Rows.Remove(lastDocumentRow);
                                 }
                             }
                             dsnew.Tables.Add(dtnew);
@@ -450,7 +447,7 @@ namespace GST_API_WindowsService
                             ds = new DataSet();
                             // The remainder is re-sorted so that rows moved back join the rest of
                             // their invoice.
-                            ds.Tables.Add(dt1.Select("1=1", "InvoiceNo ASC").CopyToDataTable());
+                            ds.Tables.Add(remainder.Select("1=1", "InvoiceNo ASC").CopyToDataTable());
                             Upload_PurchaseRecursive(ds);
                         }
                         else
@@ -474,13 +471,13 @@ namespace GST_API_WindowsService
                 {
                     var groups = ds.Tables[0]
                   .AsEnumerable()
-                  .GroupBy(r => new { Col1 = r.Field<int>("Year"), Col2 = r.Field<int>("Month") })
+                  .GroupBy(r => new { Year = r.Field<int>("Year"), Month = r.Field<int>("Month") })
                   .ToList();
                     string json = string.Empty;
                     foreach (var grp in groups)
                     {
-                        int _Year = grp.Key.Col1;
-                        int _Month = grp.Key.Col2;
+                        int _Year = grp.Key.Year;
+                        int _Month = grp.Key.Month;
                         DataTable dtnew = ds.Tables[0].Select("Year=" + _Year + " AND Month=" + _Month + "").CopyToDataTable();
 
                         String allIds = GetIds(dtnew);
@@ -513,9 +510,8 @@ namespace GST_API_WindowsService
                             UtilityFunction.WriteErrorLog("Purchase Api Response" + response.IsSuccessStatusCode.ToString());
                             if (response.IsSuccessStatusCode)
                             {
-                                Result objResult = new Result();
                                 Task<object> readTask = response.Content.ReadAsAsync(typeof(string));
-                                objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
+                                Result objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
                                 if (objResult.Error.Trim() == "")
                                 {
                                     UtilityFunction.WriteErrorLog("Purchase Api Update Purchase Data Set To 1");
@@ -556,19 +552,19 @@ namespace GST_API_WindowsService
         private void UpdatePurchaseResult(List<Push_ErrorList> objErrorList, int year, int month)
         {
             Purchase_BLL PBLL = new Purchase_BLL();
-            int i = PBLL.UpdatePurchaseResult(objErrorList, year, month);
+            PBLL.UpdatePurchaseResult(objErrorList, year, month);
         }
 
         private void UpdatePurchaseResult(int year, int month)
         {
             Purchase_BLL PBLL = new Purchase_BLL();
-            int i = PBLL.UpdatePurchaseResult(year, month);
+            PBLL.UpdatePurchaseResult(year, month);
         }
 
         private void UpdatePurchaseSet(string AllIds)
         {
             Purchase_BLL PBLL = new Purchase_BLL();
-            int i = PBLL.UpdatePurchaseSet(AllIds);
+            PBLL.UpdatePurchaseSet(AllIds);
         }
 
         /// <summary>
@@ -606,18 +602,18 @@ namespace GST_API_WindowsService
                         // The variable name says invoice, but it holds the NoteNum of the last
                         // row, with quotes doubled for Select.
                         String invoiceNo = dtnew.Rows[dtnew.Rows.Count - 1]["NoteNum"].ToString().Replace("'", "''");
-                        var rows1 = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
-                        if (rows1.Count() > 0)
+                        var remainingRows = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
+                        if (remainingRows.Count() > 0)
                         {
-                            DataTable dt1 = rows1.CopyToDataTable();
-                            if (dt1.Select("NoteNum ='" + invoiceNo + "'").Length != 0)
+                            DataTable remainder = remainingRows.CopyToDataTable();
+                            if (remainder.Select("NoteNum ='" + invoiceNo + "'").Length != 0)
                             {
-                                DataRow[] rows2 = dtnew.Select("NoteNum='" + invoiceNo + "'");
+                                DataRow[] lastDocumentRows = dtnew.Select("NoteNum='" + invoiceNo + "'");
 
-                                foreach (DataRow row123 in rows2)
+                                foreach (DataRow lastDocumentRow in lastDocumentRows)
                                 {
-                                    dt1.ImportRow(row123);
-                                    dtnew.Rows.Remove(row123);
+                                    remainder.ImportRow(lastDocumentRow);
+                                    dtnew.Rows.Remove(lastDocumentRow);
                                 }
                             }
                             dsnew.Tables.Add(dtnew);
@@ -626,7 +622,7 @@ namespace GST_API_WindowsService
                             ds = new DataSet();
                             // Re-sorts by NoteNum so moved rows sit next to the rest of their
                             // note.
-                            ds.Tables.Add(dt1.Select("1=1", "NoteNum ASC").CopyToDataTable());
+                            ds.Tables.Add(remainder.Select("1=1", "NoteNum ASC").CopyToDataTable());
                             Upload_DrCrNoteSalesRecursive(ds);
                         }
                         else
@@ -650,13 +646,13 @@ namespace GST_API_WindowsService
                 {
                     var groups = ds.Tables[0]
                   .AsEnumerable()
-                  .GroupBy(r => new { Col1 = r.Field<int>("Year"), Col2 = r.Field<int>("Month") })
+                  .GroupBy(r => new { Year = r.Field<int>("Year"), Month = r.Field<int>("Month") })
                   .ToList();
                     string json = string.Empty;
                     foreach (var grp in groups)
                     {
-                        int _Year = grp.Key.Col1;
-                        int _Month = grp.Key.Col2;
+                        int _Year = grp.Key.Year;
+                        int _Month = grp.Key.Month;
                         DataTable dtnew = ds.Tables[0].Select("Year=" + _Year + " AND Month=" + _Month + "").CopyToDataTable();
                         String allIds = GetIds(dtnew);
 
@@ -686,9 +682,8 @@ namespace GST_API_WindowsService
                             HttpResponseMessage response = client.PostAsync("api/UploadData/Crdrnote", str).Result;
                             if (response.IsSuccessStatusCode)
                             {
-                                Result objResult = new Result();
                                 Task<object> readTask = response.Content.ReadAsAsync(typeof(string));
-                                objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
+                                Result objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
                                 if (objResult.Error.Trim() == "")
                                 {
                                     // Marks the group as sent, then stores any per-row errors
@@ -726,19 +721,19 @@ namespace GST_API_WindowsService
         private void UpdateDrCrNoteResult(List<Push_ErrorList> objErrorList, int year, int month)
         {
             DrCrNote_BLL DBLL = new DrCrNote_BLL();
-            int i = DBLL.UpdateDrCrNoteResult(objErrorList, year, month);
+            DBLL.UpdateDrCrNoteResult(objErrorList, year, month);
         }
 
         private void UpdateDrCrNoteResult(int year, int month)
         {
             DrCrNote_BLL DBLL = new DrCrNote_BLL();
-            int i = DBLL.UpdateDrCrNoteResult(year, month);
+            DBLL.UpdateDrCrNoteResult(year, month);
         }
 
         private void UpdateDrCrNoteSet(string AllIds)
         {
             DrCrNote_BLL DBLL = new DrCrNote_BLL();
-            int i = DBLL.UpdateDrCrNoteSet(AllIds);
+            DBLL.UpdateDrCrNoteSet(AllIds);
         }
 
         /// <summary>
@@ -776,18 +771,18 @@ namespace GST_API_WindowsService
                         // NoteNum of the last batch row, with quotes doubled for the Select
                         // literal.
                         String invoiceNo = dtnew.Rows[dtnew.Rows.Count - 1]["NoteNum"].ToString().Replace("'", "''");
-                        var rows1 = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
-                        if (rows1.Count() > 0)
+                        var remainingRows = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
+                        if (remainingRows.Count() > 0)
                         {
-                            DataTable dt1 = rows1.CopyToDataTable();
-                            if (dt1.Select("NoteNum ='" + invoiceNo + "'").Length != 0)
+                            DataTable remainder = remainingRows.CopyToDataTable();
+                            if (remainder.Select("NoteNum ='" + invoiceNo + "'").Length != 0)
                             {
-                                DataRow[] rows2 = dtnew.Select("NoteNum='" + invoiceNo + "'");
+                                DataRow[] lastDocumentRows = dtnew.Select("NoteNum='" + invoiceNo + "'");
 
-                                foreach (DataRow row123 in rows2)
+                                foreach (DataRow lastDocumentRow in lastDocumentRows)
                                 {
-                                    dt1.ImportRow(row123);
-                                    dtnew.Rows.Remove(row123);
+                                    remainder.ImportRow(lastDocumentRow);
+                                    dtnew.Rows.Remove(lastDocumentRow);
                                 }
                             }
                             dsnew.Tables.Add(dtnew);
@@ -795,7 +790,7 @@ namespace GST_API_WindowsService
                             ds = null;
                             ds = new DataSet();
                             // Re-sorts by NoteNum so moved rows follow their note.
-                            ds.Tables.Add(dt1.Select("1=1", "NoteNum ASC").CopyToDataTable());
+                            ds.Tables.Add(remainder.Select("1=1", "NoteNum ASC").CopyToDataTable());
                             Upload_DrCrNotePurchaseRecursive(ds);
                         }
                         else
@@ -819,13 +814,13 @@ namespace GST_API_WindowsService
                 {
                     var groups = ds.Tables[0]
                   .AsEnumerable()
-                  .GroupBy(r => new { Col1 = r.Field<int>("Year"), Col2 = r.Field<int>("Month") })
+                  .GroupBy(r => new { Year = r.Field<int>("Year"), Month = r.Field<int>("Month") })
                   .ToList();
                     string json = string.Empty;
                     foreach (var grp in groups)
                     {
-                        int _Year = grp.Key.Col1;
-                        int _Month = grp.Key.Col2;
+                        int _Year = grp.Key.Year;
+                        int _Month = grp.Key.Month;
                         DataTable dtnew = ds.Tables[0].Select("Year=" + _Year + " AND Month=" + _Month + "").CopyToDataTable();
                         String allIds = GetIds(dtnew);
 
@@ -854,9 +849,8 @@ namespace GST_API_WindowsService
                             HttpResponseMessage response = client.PostAsync("api/UploadData/CrdrnotePurchase", str).Result;
                             if (response.IsSuccessStatusCode)
                             {
-                                Result objResult = new Result();
                                 Task<object> readTask = response.Content.ReadAsAsync(typeof(string));
-                                objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
+                                Result objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
                                 if (objResult.Error.Trim() == "")
                                 {
                                     // Marks the group as sent before storing per-row errors.
@@ -893,19 +887,19 @@ namespace GST_API_WindowsService
         private void UpdateDrCrNotePurchaseResult(List<Push_ErrorList> objErrorList, int year, int month)
         {
             DrCrNotePurchase_BLL DBLL = new DrCrNotePurchase_BLL();
-            int i = DBLL.UpdateDrCrNotePurchaseResult(objErrorList, year, month);
+            DBLL.UpdateDrCrNotePurchaseResult(objErrorList, year, month);
         }
 
         private void UpdateDrCrNotePurchaseResult(int year, int month)
         {
             DrCrNotePurchase_BLL DBLL = new DrCrNotePurchase_BLL();
-            int i = DBLL.UpdateDrCrNotePurchaseResult(year, month);
+            DBLL.UpdateDrCrNotePurchaseResult(year, month);
         }
 
         private void UpdateDrCrNotePurchaseSet(string AllIds)
         {
             DrCrNotePurchase_BLL DBLL = new DrCrNotePurchase_BLL();
-            int i = DBLL.UpdateDrCrNotePurchaseSet(AllIds);
+            DBLL.UpdateDrCrNotePurchaseSet(AllIds);
         }
 
         /// <summary>
@@ -940,18 +934,18 @@ namespace GST_API_WindowsService
                 {
                     // DocumentNo of the last batch row, with quotes doubled for Select.
                     String invoiceNo = dtnew.Rows[dtnew.Rows.Count - 1]["DocumentNo"].ToString().Replace("'", "''");
-                    var rows1 = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
-                    if (rows1.Count() > 0)
+                    var remainingRows = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
+                    if (remainingRows.Count() > 0)
                     {
-                        DataTable dt1 = rows1.CopyToDataTable();
-                        if (dt1.Select("DocumentNo ='" + invoiceNo + "'").Length != 0)
+                        DataTable remainder = remainingRows.CopyToDataTable();
+                        if (remainder.Select("DocumentNo ='" + invoiceNo + "'").Length != 0)
                         {
-                            DataRow[] rows2 = dtnew.Select("DocumentNo='" + invoiceNo + "'");
+                            DataRow[] lastDocumentRows = dtnew.Select("DocumentNo='" + invoiceNo + "'");
 
-                            foreach (DataRow row123 in rows2)
+                            foreach (DataRow lastDocumentRow in lastDocumentRows)
                             {
-                                dt1.ImportRow(row123);
-                                dtnew.Rows.Remove(row123);
+                                remainder.ImportRow(lastDocumentRow);
+                                dtnew.Rows.Remove(lastDocumentRow);
                             }
                         }
                         dsnew.Tables.Add(dtnew);
@@ -959,7 +953,7 @@ namespace GST_API_WindowsService
                         ds = null;
                         ds = new DataSet();
                         // Re-sorts by DocumentNo so moved rows follow their document.
-                        ds.Tables.Add(dt1.Select("1=1", "DocumentNo ASC").CopyToDataTable());
+                        ds.Tables.Add(remainder.Select("1=1", "DocumentNo ASC").CopyToDataTable());
                         Upload_AdvanceTaxRecursive(ds);
                     }
                     else
@@ -982,13 +976,13 @@ namespace GST_API_WindowsService
                 {
                     var groups = ds.Tables[0]
                   .AsEnumerable()
-                  .GroupBy(r => new { Col1 = r.Field<int>("Year"), Col2 = r.Field<int>("Month") })
+                  .GroupBy(r => new { Year = r.Field<int>("Year"), Month = r.Field<int>("Month") })
                   .ToList();
                     string json = string.Empty;
                     foreach (var grp in groups)
                     {
-                        int _Year = grp.Key.Col1;
-                        int _Month = grp.Key.Col2;
+                        int _Year = grp.Key.Year;
+                        int _Month = grp.Key.Month;
                         DataTable dtnew = ds.Tables[0].Select("Year=" + _Year + " AND Month=" + _Month + "").CopyToDataTable();
                         String allIds = GetIds(dtnew);
 
@@ -1016,9 +1010,8 @@ namespace GST_API_WindowsService
                             HttpResponseMessage response = client.PostAsync("api/UploadData/AdvanceTax", str).Result;
                             if (response.IsSuccessStatusCode)
                             {
-                                Result objResult = new Result();
                                 Task<object> readTask = response.Content.ReadAsAsync(typeof(string));
-                                objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
+                                Result objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
                                 if (objResult.Error.Trim() == "")
                                 {
                                     // Marks the group as sent before storing per-row errors.
@@ -1054,19 +1047,19 @@ namespace GST_API_WindowsService
         private void UpdateAdvanceTaxResult(List<Push_ErrorList> objErrorList, int year, int month)
         {
             AdvanceTax_BLL ABLL = new AdvanceTax_BLL();
-            int i = ABLL.UpdateAdvanceTaxResult(objErrorList, year, month);
+            ABLL.UpdateAdvanceTaxResult(objErrorList, year, month);
         }
 
         private void UpdateAdvanceTaxResult(int year, int month)
         {
             AdvanceTax_BLL ABLL = new AdvanceTax_BLL();
-            int i = ABLL.UpdateAdvanceTaxResult(year, month);
+            ABLL.UpdateAdvanceTaxResult(year, month);
         }
 
         private void UpdateAdvanceTaxSet(string AllIds)
         {
             AdvanceTax_BLL ABLL = new AdvanceTax_BLL();
-            int i = ABLL.UpdateAdvanceTaxSet(AllIds);
+            ABLL.UpdateAdvanceTaxSet(AllIds);
         }
 
         /// <summary>
@@ -1102,18 +1095,18 @@ namespace GST_API_WindowsService
                     if (dtnew != null && dtnew.Rows.Count > 0)
                     {
                         String invoiceNo = dtnew.Rows[dtnew.Rows.Count - 1]["DocumentNo"].ToString().Replace("'", "''");
-                        var rows1 = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
-                        if (rows1.Count() > 0)
+                        var remainingRows = ds.Tables[0].Rows.Cast<DataRow>().Skip(RecordCount);
+                        if (remainingRows.Count() > 0)
                         {
-                            DataTable dt1 = rows1.CopyToDataTable();
-                            if (dt1.Select("DocumentNo ='" + invoiceNo + "'").Length != 0)
+                            DataTable remainder = remainingRows.CopyToDataTable();
+                            if (remainder.Select("DocumentNo ='" + invoiceNo + "'").Length != 0)
                             {
-                                DataRow[] rows2 = dtnew.Select("DocumentNo='" + invoiceNo + "'");
+                                DataRow[] lastDocumentRows = dtnew.Select("DocumentNo='" + invoiceNo + "'");
 
-                                foreach (DataRow row123 in rows2)
+                                foreach (DataRow lastDocumentRow in lastDocumentRows)
                                 {
-                                    dt1.ImportRow(row123);
-                                    dtnew.Rows.Remove(row123);
+                                    remainder.ImportRow(lastDocumentRow);
+                                    dtnew.Rows.Remove(lastDocumentRow);
                                 }
                             }
                             dsnew.Tables.Add(dtnew);
@@ -1121,7 +1114,7 @@ namespace GST_API_WindowsService
                             ds = null;
                             ds = new DataSet();
                             // Re-sorts by DocumentNo so moved rows follow their document.
-                            ds.Tables.Add(dt1.Select("1=1", "DocumentNo ASC").CopyToDataTable());
+                            ds.Tables.Add(remainder.Select("1=1", "DocumentNo ASC").CopyToDataTable());
                             Upload_AdvanceTaxPurchaseRecursive(ds);
                         }
                         else
@@ -1145,13 +1138,13 @@ namespace GST_API_WindowsService
                 {
                     var groups = ds.Tables[0]
                   .AsEnumerable()
-                  .GroupBy(r => new { Col1 = r.Field<int>("Year"), Col2 = r.Field<int>("Month") })
+                  .GroupBy(r => new { Year = r.Field<int>("Year"), Month = r.Field<int>("Month") })
                   .ToList();
                     string json = string.Empty;
                     foreach (var grp in groups)
                     {
-                        int _Year = grp.Key.Col1;
-                        int _Month = grp.Key.Col2;
+                        int _Year = grp.Key.Year;
+                        int _Month = grp.Key.Month;
                         DataTable dtnew = ds.Tables[0].Select("Year=" + _Year + " AND Month=" + _Month + "").CopyToDataTable();
                         String allIds = GetIds(dtnew);
 
@@ -1179,9 +1172,8 @@ namespace GST_API_WindowsService
                             HttpResponseMessage response = client.PostAsync("api/UploadData/AdvanceTaxPurchase", str).Result;
                             if (response.IsSuccessStatusCode)
                             {
-                                Result objResult = new Result();
                                 Task<object> readTask = response.Content.ReadAsAsync(typeof(string));
-                                objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
+                                Result objResult = JsonConvert.DeserializeObject<Result>(readTask.Result.ToString());
                                 if (objResult.Error.Trim() == "")
                                 {
                                     // Marks the group as sent before storing per-row errors.
@@ -1217,19 +1209,19 @@ namespace GST_API_WindowsService
         private void UpdateAdvanceTaxPurchaseResult(List<Push_ErrorList> objErrorList, int year, int month)
         {
             AdvanceTaxPurchase_BLL ABLL = new AdvanceTaxPurchase_BLL();
-            int i = ABLL.UpdateAdvanceTaxPurchaseResult(objErrorList, year, month);
+            ABLL.UpdateAdvanceTaxPurchaseResult(objErrorList, year, month);
         }
 
         private void UpdateAdvanceTaxPurchaseResult(int year, int month)
         {
             AdvanceTaxPurchase_BLL ABLL = new AdvanceTaxPurchase_BLL();
-            int i = ABLL.UpdateAdvanceTaxPurchaseResult(year, month);
+            ABLL.UpdateAdvanceTaxPurchaseResult(year, month);
         }
 
         private void UpdateAdvanceTaxPurchaseSet(string AllIds)
         {
             AdvanceTaxPurchase_BLL ABLL = new AdvanceTaxPurchase_BLL();
-            int i = ABLL.UpdateAdvanceTaxPurchaseSet(AllIds);
+            ABLL.UpdateAdvanceTaxPurchaseSet(AllIds);
         }
 
         /// <summary>

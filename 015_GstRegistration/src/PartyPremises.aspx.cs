@@ -16,7 +16,7 @@ namespace GstRegistration
     public class PartyPremises : System.Web.UI.Page
     {
         gstrcomp2Entities1 ent;
-        System.Data.EntityClient.EntityConnection ob = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
+        System.Data.EntityClient.EntityConnection connection = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
 
         decimal partyid;
         decimal partypremiseid;
@@ -46,7 +46,7 @@ namespace GstRegistration
 
         protected void Page_Load(object sender, EventArgs e)
         {
-            ent = new gstrcomp2Entities1(ob);
+            ent = new gstrcomp2Entities1(connection);
             drp_CommCode.ServerChange += new EventHandler(drp_CommCode_ServerChange);
             drp_Division.ServerChange += new EventHandler(drp_Division_ServerChange);
 
@@ -98,8 +98,7 @@ namespace GstRegistration
         }
 
         private void BindCommCode(string selected = "") {
-            DataSet ds = new System.Data.DataSet();
-            ds = Utility.GetCommCode();
+            DataSet ds = Utility.GetCommCode();
             if (ds != null)
             {
                 drp_CommCode.DataTextField = "CommText";
@@ -112,8 +111,7 @@ namespace GstRegistration
         }
 
         private void BindDivision(string commCode, string selected = "") {
-            DataSet ds = new System.Data.DataSet();
-            ds = Utility.GetDivision(commCode);
+            DataSet ds = Utility.GetDivision(commCode);
             if (ds != null)
             {
                 drp_Division.DataTextField = "DivText";
@@ -126,8 +124,7 @@ namespace GstRegistration
         }
 
         private void BindRange(string divisionCode, string selected = "") {
-            DataSet ds = new System.Data.DataSet();
-            ds = Utility.GetRange(divisionCode);
+            DataSet ds = Utility.GetRange(divisionCode);
             if (ds != null)
             {
                 drp_Range.DataTextField = "RangeText";

@@ -1,4 +1,5 @@
 using System;
+using System.Web.Configuration;
 using System.Web.UI;
 using System.Web.UI.WebControls;
 
@@ -8,10 +9,10 @@ namespace GstRegistration
     {
         private AutoPostRequest.GstRegistration objGstRegistration;
         private gstrcomp2Entities1 ent;
-        System.Data.EntityClient.EntityConnection ob = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
+        System.Data.EntityClient.EntityConnection connection = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
         protected void Page_PreInit(object sender, EventArgs e)
         {
-            ent = new gstrcomp2Entities1(ob);
+            ent = new gstrcomp2Entities1(connection);
             if (Session["USERTYPE"] != null && (Session["USERTYPE"].ToString().ToLower() == "admin" || Session["USERTYPE"].ToString().ToLower() == "employee"))
                 this.MasterPageFile ="~/admin.master";
         }
@@ -52,9 +53,9 @@ namespace GstRegistration
             decimal Partyid = Convert.ToDecimal(Session["PartyId"]);
             decimal Premiseid = Convert.ToDecimal(Session["PREMISEID"]);
 
-            //hard coded
-            string userName = "portaluser";
-            string password = "YOUR_PASSWORD";
+            //portal account credentials from configuration
+            string userName = WebConfigurationManager.AppSettings["PortalUserName"];
+            string password = WebConfigurationManager.AppSettings["PortalPassword"];
 
             if (txtCaptcha.Text.Trim().Length == 0)
             {

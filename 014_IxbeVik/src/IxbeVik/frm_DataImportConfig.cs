@@ -47,7 +47,6 @@ namespace IxbeVik
 
         private bool btnOk_Validate()
         {
-            bool flag = true;
             if (this.wcAccountingPackage.SelectedIndex <= -1)
             {
                 MessageBox.Show("Please select the accounting package.", GlobalVeriable.ApplicationName, MessageBoxButtons.OK, MessageBoxIcon.Warning);
@@ -62,19 +61,19 @@ namespace IxbeVik
                 this.wcAccountingPackage.Focus();
                 return false;
             }
-            return flag;
+            return true;
         }
 
         private void btnOk_Click(object sender, EventArgs e)
         {
             if (this.btnOk_Validate())
             {
-                this.SaveDBConfigInformation();
+                this.SavePackageChoice();
                 MessageBox.Show("Connection details are saved successfully.", GlobalVeriable.ApplicationName, MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
         }
 
-        private void SaveDBConfigInformation()
+        private void SavePackageChoice()
         {
             // Text is one of the enum names bound in SendOption, so parsing it back cannot fail
             // for a listed entry.
@@ -118,7 +117,7 @@ namespace IxbeVik
 
         private void frm_DataImportConfig_Load(object sender, EventArgs e)
         {
-            this.LoadCompanysDetails();
+            this.LoadSavedPackage();
         }
 
         protected override void Dispose(bool disposing)
@@ -213,19 +212,18 @@ namespace IxbeVik
         /// Restores the saved package; a missing file, a missing key or an unparsable value leaves
         /// the combo at its default because every failure is swallowed.
         /// </summary>
-        private void LoadCompanysDetails()
+        private void LoadSavedPackage()
         {
             try
             {
-                string str = "";
-                str = Path.Combine(this._rootDirectoryPath, "Files", this._settingFileName);
+                string str = Path.Combine(this._rootDirectoryPath, "Files", this._settingFileName);
                 if (File.Exists(str))
                 {
                     XmlDocument document = new XmlDocument();
                     // No resolver, so the file cannot pull in external DTDs or entities while
                     // loading.
                     document.XmlResolver = null;
-                    document.Load(Path.Combine(str));
+                    document.Load(str);
                     if (document != null)
                     {
                         XmlNodeList list = document.SelectNodes("configuration/appSettings");

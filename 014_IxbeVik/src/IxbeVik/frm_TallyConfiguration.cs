@@ -81,14 +81,14 @@ namespace IxbeVik
         /// Validates the server name, port and tally path text boxes
         /// </summary>
         /// <returns></returns>
-        private bool ValidatePort()
+        private bool ValidateInputs()
         {
             // The checks run in order: server name, port, path, then tally.exe. Only the first
             // failing field gets a message and the focus.
             bool Isvalid = false;
             if (txt_ServerNameFirst.Text.Trim().Length <= 0)
             {
-                MessageBox.Show("Server name cannot be empty.", "TallyBridge", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show("Server name cannot be empty.", GlobalVeriable.ApplicationName, MessageBoxButtons.OK, MessageBoxIcon.Error);
                 txt_ServerNameFirst.Focus();
 
                 return Isvalid;
@@ -96,24 +96,23 @@ namespace IxbeVik
             else if (txt_PortFirst.Text.Trim().Length <= 0)
             {
 
-                DialogResult dr = MessageBox.Show(ClsCommon.MSG_PORT_EMPTY, "TallyBridge", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(ClsCommon.MSG_PORT_EMPTY, GlobalVeriable.ApplicationName, MessageBoxButtons.OK, MessageBoxIcon.Error);
                 txt_PortFirst.Focus();
 
                 return Isvalid;
             }
             else if (txt_Path.Text.Trim().Length <= 0)
             {
-                DialogResult dr = MessageBox.Show(ClsCommon.MSG_PATH_EMPTY, "TallyBridge", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(ClsCommon.MSG_PATH_EMPTY, GlobalVeriable.ApplicationName, MessageBoxButtons.OK, MessageBoxIcon.Error);
                 txt_Path.Focus();
 
                 return Isvalid;
             }
             else if (!System.IO.File.Exists(txt_Path.Text.Trim() + "\\tally.exe"))
             {
-                System.Windows.Forms.DialogResult dr = MessageBox.Show(ClsCommon.MSG_TALLY_NOT_EXIST, "TallyBridge", MessageBoxButtons.YesNo, MessageBoxIcon.Question);
-                // This integer comparison is the same as dr == DialogResult.Yes. Answering Yes
-                // accepts a folder without tally.exe.
-                if (Convert.ToInt32(System.Windows.Forms.DialogResult.Yes) == (int)dr)
+                System.Windows.Forms.DialogResult dr = MessageBox.Show(ClsCommon.MSG_TALLY_NOT_EXIST, GlobalVeriable.ApplicationName, MessageBoxButtons.YesNo, MessageBoxIcon.Question);
+                // Answering Yes accepts a folder without tally.exe.
+                if (dr == DialogResult.Yes)
                 {
                    Isvalid = true;
                 }
@@ -137,10 +136,10 @@ namespace IxbeVik
         private void btn_Ok_Click(object sender, System.EventArgs e)
         {
             // Nothing is written unless all fields pass validation.
-            if (ValidatePort())
+            if (ValidateInputs())
             {
                 setInfoINXML();
-                DialogResult dr = MessageBox.Show("Tally configuration saved successfully.", "TallyBridge", MessageBoxButtons.OK);
+                MessageBox.Show("Tally configuration saved successfully.", GlobalVeriable.ApplicationName, MessageBoxButtons.OK);
             }
         }
 
@@ -150,15 +149,13 @@ namespace IxbeVik
         /// </summary>
         private void setInfoINXML()
         {
-            System.Text.StringBuilder strSQL = new StringBuilder();
-            // Each Append returns the same builder, so these locals all refer to strSQL. The
-            // document is built in that one buffer.
-            StringBuilder TallyDataXML = strSQL.Append("<?xml version=\"1.0\" standalone='no' ?>" + "\r\n");
-            strSQL.Append("<TallyConfiguration>" + "\r\n");
-            StringBuilder serverName = strSQL.Append("<TallyServerName>" + txt_ServerNameFirst.Text + "</TallyServerName>" + "\r\n");
-            StringBuilder Port1 = strSQL.Append("<TallyPort1>" + txt_PortFirst.Text + "</TallyPort1>" + "\r\n");
-            strSQL.Append("<TallyPath>" + txt_Path.Text + "</TallyPath>" + "\r\n");
-            StringBuilder TallyConfiguration = strSQL.Append("</TallyConfiguration>");
+            System.Text.StringBuilder configXml = new StringBuilder();
+            configXml.Append("<?xml version=\"1.0\" standalone='no' ?>" + "\r\n");
+            configXml.Append("<TallyConfiguration>" + "\r\n");
+            configXml.Append("<TallyServerName>" + txt_ServerNameFirst.Text + "</TallyServerName>" + "\r\n");
+            configXml.Append("<TallyPort1>" + txt_PortFirst.Text + "</TallyPort1>" + "\r\n");
+            configXml.Append("<TallyPath>" + txt_Path.Text + "</TallyPath>" + "\r\n");
+            configXml.Append("</TallyConfiguration>");
 
             try
             {
@@ -166,7 +163,7 @@ namespace IxbeVik
                 // The settings folder is created on first save.
                 if (!Directory.Exists(SettingFolderpath))
                 {
-                    DirectoryInfo dir = Directory.CreateDirectory(SettingFolderpath);
+                    Directory.CreateDirectory(SettingFolderpath);
                 }
                 if (Directory.Exists(SettingFolderpath))
                 {
@@ -177,7 +174,7 @@ namespace IxbeVik
                         File.Delete(SettingFolderpath + "\\" + configPath);
                     }
                     //Create Configuration XML File
-                    File.WriteAllText(SettingFolderpath + "\\" + configPath, strSQL.ToString());
+                    File.WriteAllText(SettingFolderpath + "\\" + configPath, configXml.ToString());
                     IsSelectionCancel = false;
                     // Close does not leave this method, so the port file below is still written
                     // after the form closes.
@@ -216,7 +213,7 @@ namespace IxbeVik
         {
             // The form closes only after the user confirms. DialogResult is not set here, so
             // callers should read IsSelectionCancel.
-            if (System.Windows.Forms.DialogResult.Yes == MessageBox.Show(ClsCommon.MSG_CONFIRM_CANCEL, "TallyBridge", MessageBoxButtons.YesNo, MessageBoxIcon.Question))
+            if (System.Windows.Forms.DialogResult.Yes == MessageBox.Show(ClsCommon.MSG_CONFIRM_CANCEL, GlobalVeriable.ApplicationName, MessageBoxButtons.YesNo, MessageBoxIcon.Question))
             {
                 IsSelectionCancel = true;
                 this.Close();
@@ -231,28 +228,27 @@ namespace IxbeVik
         /// <param name="e"></param>
         private void btn_Browse_Click(object sender, System.EventArgs e)
         {
-            String str1 = "";
-            String str2 = "";
+            String fullPath = "";
+            String fileName = "";
             // "tally.exe" is preset as the file name so the user can confirm it directly.
             _OpenFileDialog_1.FileName = ("tally.exe");
             _OpenFileDialog_1.Filter = ("Tally.ERP9 Files (.exe)|*.exe|All Files (*.*)|*.*");
-            // This integer comparison is the same as ShowDialog() == DialogResult.OK.
-            if (Convert.ToInt32(DialogResult.OK) == (int)_OpenFileDialog_1.ShowDialog())
+            if (_OpenFileDialog_1.ShowDialog() == DialogResult.OK)
             {
                 // SafeFileNames holds names without folders. Only the last name is kept.
-                foreach (String s1 in _OpenFileDialog_1.SafeFileNames)
+                foreach (String safeFileName in _OpenFileDialog_1.SafeFileNames)
                 {
-                    str2 = s1;
+                    fileName = safeFileName;
                 }
-                foreach (String s2 in _OpenFileDialog_1.FileNames)
+                foreach (String selectedFile in _OpenFileDialog_1.FileNames)
                 {
-                    str1 = s2;
-                    if (str1.Contains(str2))
+                    fullPath = selectedFile;
+                    if (fullPath.Contains(fileName))
                     {
                         // The file name is cut off the full path, leaving the folder with its
                         // trailing separator. For example, "C:\Tally\tally.exe" minus "tally.exe"
                         // gives "C:\Tally\".
-                        txt_Path.Text = str1.Substring(0, str1.Length - str2.Length);
+                        txt_Path.Text = fullPath.Substring(0, fullPath.Length - fileName.Length);
                     }
                 }
             }

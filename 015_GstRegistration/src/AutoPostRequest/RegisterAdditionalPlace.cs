@@ -10,7 +10,7 @@ namespace AutoPostRequest
     {
         gstrcomp2Entities1 ent;
         List<PartyAdditionalPlace> objPlaceList;
-        System.Data.EntityClient.EntityConnection ob = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
+        System.Data.EntityClient.EntityConnection connection = new System.Data.EntityClient.EntityConnection(Utility.getconstr());
         public RegisterAdditionalPlace(ExecuteRequest exreq)
         {
             this.cookies = exreq.cookies;
@@ -21,7 +21,7 @@ namespace AutoPostRequest
         public string RegAddtinalPlace(decimal partyid, decimal partypremiseid, ref string res)
         {
             string returntext = string.Empty;
-            ent = new gstrcomp2Entities1(ob);
+            ent = new gstrcomp2Entities1(connection);
             // Only rows with delflag 0 are active; soft-deleted places are excluded.
             objPlaceList = ent.PartyAdditionalPlaces.Where(p => p.PartyID == partyid && p.PartyPremiseID == partypremiseid && p.delflag == 0).ToList();
             if (objPlaceList != null && objPlaceList.Count > 0)
@@ -46,10 +46,9 @@ namespace AutoPostRequest
 
         private string GetPostString(PartyAdditionalPlace objPartyAdditionalPlace, ref string res)
         {
-            string returnvalue = string.Empty;
             // Field values are concatenated without escaping, so a quote or backslash in any
             // address or contact field ends up unescaped in the output.
-            returnvalue = "\"add\":{\"stcd\":\"" + objPartyAdditionalPlace.StateCode + "\",\"bno\":\"" + objPartyAdditionalPlace.BuildingNo + "\",\"flno\":\"" + objPartyAdditionalPlace.FloorNo + "\",\"bnm\":\"" + objPartyAdditionalPlace.BuildingName + "\",\"st\":\"" + objPartyAdditionalPlace.StreetRoad + "\",\"loc\":\"" + objPartyAdditionalPlace.Area + "\",\"dst\":\"" + objPartyAdditionalPlace.City + "\",\"pncd\":\"" + objPartyAdditionalPlace.PIN + "\"}," +
+            string returnvalue = "\"add\":{\"stcd\":\"" + objPartyAdditionalPlace.StateCode + "\",\"bno\":\"" + objPartyAdditionalPlace.BuildingNo + "\",\"flno\":\"" + objPartyAdditionalPlace.FloorNo + "\",\"bnm\":\"" + objPartyAdditionalPlace.BuildingName + "\",\"st\":\"" + objPartyAdditionalPlace.StreetRoad + "\",\"loc\":\"" + objPartyAdditionalPlace.Area + "\",\"dst\":\"" + objPartyAdditionalPlace.City + "\",\"pncd\":\"" + objPartyAdditionalPlace.PIN + "\"}," +
                "\"contdtls\":{\"em\":\"" + objPartyAdditionalPlace.Email + "\",\"mbno\":\"" + objPartyAdditionalPlace.Mobile + "\",\"tlphno\":\"" + objPartyAdditionalPlace.PhoneNo + "\",\"fxno\":\"" + objPartyAdditionalPlace.FAXNo + "\"}," +
                "\"psnt\":\"" + GetValue(objPartyAdditionalPlace, "psnt") + "\",\"ntbz\":[" + GetValue(objPartyAdditionalPlace, "ntbz") + "]";
             return returnvalue;

@@ -15,9 +15,9 @@ namespace GSTDALC
     /// caller's command partly filled in that case.
     /// </summary>
     [Serializable]
-    internal sealed class MySqlDatabaseSetup
+    internal sealed class MySqlEntityCommandBuilder
     {
-        public MySqlDatabaseSetup()
+        public MySqlEntityCommandBuilder()
         {
         }
 
@@ -105,7 +105,7 @@ namespace GSTDALC
 
                             // The parameter name must match the "@" + PName placeholder added
                             // above, or execution fails on an unbound parameter.
-                            MySqlParameter msqlpar = argMySqlCommand.Parameters.Add(CreateParameter("@" + argObject.PName, objValue, argObject.Type));
+                            argMySqlCommand.Parameters.Add(CreateParameter("@" + argObject.PName, objValue, argObject.Type));
                         }
                     }
                     while (argObject.GetNextChildColumn());
@@ -120,7 +120,7 @@ namespace GSTDALC
                 catch (Exception objExp)
                 {
                     retValue = false;
-                    GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                    GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                     GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
                 }
             }
@@ -137,12 +137,12 @@ namespace GSTDALC
                         {
                             // The ID column goes only into the WHERE clause and is never set. pID
                             // stays 0 if no column matches ValidationsNew.pIDCAPS.
-                            if (Convert.ToString(argObject.PName).ToUpper() == ValidationsNew.pIDCAPS)
+                            if (argObject.PName.ToUpper() == ValidationsNew.pIDCAPS)
                             {
                                 pID = Convert.ToInt64(argObject.PValue);
                             }
                             else
-                                if (argObject.PKeyName.ToUpper() == Convert.ToString(argObject.PName).ToUpper())
+                                if (argObject.PKeyName.ToUpper() == argObject.PName.ToUpper())
                                 {
                                     objQueryBuilder = objQueryBuilder.Append(argObject.PName + StringTable.Get(216168));
                                     break;
@@ -161,12 +161,12 @@ namespace GSTDALC
                     catch (Exception objExp)
                     {
                         retValue = false;
-                        GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                        GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                         GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
                     }
                 }
                 else
-                    if (argObject.PAction != 3)
+                    if (argObject.EAction != StateofEntity.Delete)
                     {
                         objQueryBuilder.Append(" update " + argObject.Tablename + " set ");
                         argObject.GetFirstChildColumn();
@@ -177,7 +177,7 @@ namespace GSTDALC
                         {
                             do
                             {
-                                if (Convert.ToString(argObject.PName).ToUpper() == ValidationsNew.pIDCAPS)
+                                if (argObject.PName.ToUpper() == ValidationsNew.pIDCAPS)
                                 {
                                     pID = Convert.ToInt64(argObject.PValue);
                                 }
@@ -222,7 +222,7 @@ namespace GSTDALC
                         catch (Exception objExp)
                         {
                             retValue = false;
-                            GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                            GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                             GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
                         }
                     }
@@ -305,7 +305,7 @@ namespace GSTDALC
                                 objValue = argObject.PValue;
                             }
 
-                            MySqlParameter msqlpar = argMySqlCommand.Parameters.Add(CreateParameter("@" + argObject.PName, objValue, argObject.GetColumn(argObject.PName).Type));
+                            argMySqlCommand.Parameters.Add(CreateParameter("@" + argObject.PName, objValue, argObject.GetColumn(argObject.PName).Type));
                         }
                     }
                     while (argObject.GetNextChildColumn());
@@ -318,17 +318,16 @@ namespace GSTDALC
                 catch (Exception objExp)
                 {
                     retValue = false;
-                    GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                    GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                     GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
                 }
             }
             else
             {
-                Int64 pID = 0;
                 // For existing rows the ID is read before any branch. Convert.ToInt64 throws here
                 // on a non-numeric value, outside any try block, so that exception reaches the
                 // caller.
-                pID = Convert.ToInt64(argObject.GetColumn(ValidationsNew.pIDCAPS).PValue);
+                Int64 pID = Convert.ToInt64(argObject.GetColumn(ValidationsNew.pIDCAPS).PValue);
 
                 if (argObject.PAction == 1)
                 {
@@ -348,12 +347,12 @@ namespace GSTDALC
                     catch (Exception objExp)
                     {
                         retValue = false;
-                        GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                        GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                         GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
                     }
                 }
                 else
-                    if (argObject.PAction == 3)
+                    if (argObject.EAction == StateofEntity.Delete)
                     {
                         // Action 3 builds a delete from the StringTable prefix plus the table
                         // name, using the same ID clause as the updates.
@@ -370,7 +369,7 @@ namespace GSTDALC
                         catch (Exception objExp)
                         {
                             retValue = false;
-                            GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                            GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                             GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
                         }
                     }
@@ -384,7 +383,7 @@ namespace GSTDALC
                         {
                             do
                             {
-                                if (Convert.ToString(argObject.PName).ToUpper() != ValidationsNew.pIDCAPS)
+                                if (argObject.PName.ToUpper() != ValidationsNew.pIDCAPS)
                                 {
                                     if (pCommaPlaced == 0)
                                     {
@@ -408,7 +407,7 @@ namespace GSTDALC
                                         objValue = argObject.PValue;
                                     }
 
-                                    MySqlParameter msqlpar = argMySqlCommand.Parameters.Add(CreateParameter("@" + argObject.PName, objValue, argObject.GetColumn(argObject.PName).Type));
+                                    argMySqlCommand.Parameters.Add(CreateParameter("@" + argObject.PName, objValue, argObject.GetColumn(argObject.PName).Type));
                                 }
                             }
                             while (argObject.GetNextChildColumn());
@@ -422,7 +421,7 @@ namespace GSTDALC
                         catch (Exception objExp)
                         {
                             retValue = false;
-                            GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                            GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                             GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
                         }
                     }
@@ -443,12 +442,11 @@ namespace GSTDALC
 
             if (argObject.PEntityStatus != 0)
             {
-                Int64 pID = 0;
-                pID = Convert.ToInt64(argObject.GetColumn(ValidationsNew.pIDCAPS).PValue);
+                Int64 pID = Convert.ToInt64(argObject.GetColumn(ValidationsNew.pIDCAPS).PValue);
 
                 if (argObject.PAction != 1)
                 {
-                    if (argObject.PAction == 3)
+                    if (argObject.EAction == StateofEntity.Delete)
                     {
                         objQueryBuilder.Append(StringTable.Get(149830) + argObject.Tablename);
 
@@ -465,7 +463,7 @@ namespace GSTDALC
                         catch (Exception objExp)
                         {
                             retValue = false;
-                            GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                            GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                             GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
                         }
                     }
@@ -498,7 +496,7 @@ namespace GSTDALC
             catch (Exception objExp)
             {
                 retValue = false;
-                GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                 GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
             }
 
@@ -522,12 +520,11 @@ namespace GSTDALC
 
             try
             {
-                Int64 pID = 0;
-                pID = Convert.ToInt64(argObject.GetColumn(ValidationsNew.pIDCAPS).PValue);
+                Int64 pID = Convert.ToInt64(argObject.GetColumn(ValidationsNew.pIDCAPS).PValue);
 
                 do
                 {
-                    if (Convert.ToString(argObject.PName).ToUpper() != ValidationsNew.pIDCAPS)
+                    if (argObject.PName.ToUpper() != ValidationsNew.pIDCAPS)
                     {
                         if (pCommaPlaced == 0)
                         {
@@ -574,7 +571,7 @@ namespace GSTDALC
             catch (Exception objExp)
             {
                 retValue = false;
-                GLOBALFUNCTIONS.AddException(objException, Convert.ToString(ExceptionsNew.GetException(objExp)));
+                GLOBALFUNCTIONS.AddException(objException, ExceptionsNew.GetException(objExp));
                 GLOBALFUNCTIONS.pMessage(objException, ValidationsNew.pDefaultExceptionMessage);
             }
 

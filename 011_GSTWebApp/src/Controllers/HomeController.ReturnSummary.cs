@@ -27,20 +27,17 @@ namespace GSTWebApp.Controllers
                 dbContext = new GSTContext();
                 if (ReturnType == "GSTR-1")
                 {
-                    List<ReturnSummary> ReturnSummaryList = new List<ReturnSummary>();
-                    ReturnSummaryList = ReturnSummaryGSTR(ReturnType, MonthlyDetailId);
+                    List<ReturnSummary> ReturnSummaryList = ReturnSummaryGSTR(ReturnType, MonthlyDetailId);
                     return View("ReturnSummaryGSTR1", ReturnSummaryList);
                 }
                 else if (ReturnType == "GSTR-2")
                 {
-                    List<ReturnSummary> ReturnSummaryList = new List<ReturnSummary>();
-                    ReturnSummaryList = ReturnSummaryGSTR(ReturnType, MonthlyDetailId);
+                    List<ReturnSummary> ReturnSummaryList = ReturnSummaryGSTR(ReturnType, MonthlyDetailId);
                     return View("ReturnSummaryGSTR2", ReturnSummaryList);
                 }
                 else if (ReturnType == "GSTR-3")
                 {
-                    List<ReturnSummaryDetail> ReturnSummaryDetailList = new List<ReturnSummaryDetail>();
-                    ReturnSummaryDetailList = ReturnSummaryDetail(ReturnType, MonthlyDetailId);
+                    List<ReturnSummaryDetail> ReturnSummaryDetailList = GetReturnSummaryDetails(ReturnType, MonthlyDetailId);
                     return View("ReturnSummaryGSTR3", ReturnSummaryDetailList);
                 }
             }
@@ -68,20 +65,19 @@ namespace GSTWebApp.Controllers
                 if (ReturnType == "GSTR-1")
                 {
                     ViewBag.Heading = "Summary of Details of Outward Supplies";
-                    List<ReturnSummaryDetail> ReturnSummaryDetailList = new List<ReturnSummaryDetail>();
-                    ReturnSummaryDetailList = ReturnSummaryDetail(ReturnType, MonthlyDetailId);
+                    List<ReturnSummaryDetail> ReturnSummaryDetailList = GetReturnSummaryDetails(ReturnType, MonthlyDetailId);
                     return View("SummaryDetailGSTR1", ReturnSummaryDetailList); ;
                 }
                 else if (ReturnType == "GSTR-2")
                 {
                     ViewBag.Heading = "Summary of Details of Inward Supplies";
-                    List<ReturnSummaryDetail> ReturnSummaryDetailList = new List<ReturnSummaryDetail>();
-                    ReturnSummaryDetailList = ReturnSummaryDetail(ReturnType, MonthlyDetailId);
+                    List<ReturnSummaryDetail> ReturnSummaryDetailList = GetReturnSummaryDetails(ReturnType, MonthlyDetailId);
                     return View("SummaryDetailGSTR2", ReturnSummaryDetailList); ;
                 }
             }
             catch (Exception ex)
             {
+                throw;
             }
             // On fallback an empty list is passed so the GSTR-1 detail view always receives a
             // non-null model.
@@ -91,8 +87,8 @@ namespace GSTWebApp.Controllers
         }
 
         /// <summary>
-        /// Returns a partial view for GSTR-1 and GSTR-2 only. For other types or on exception, it
-        /// returns a full default view with no model.
+        /// Returns a partial view for GSTR-1 and GSTR-2 only. For other types it returns a full
+        /// default view with no model. Exceptions propagate to the caller.
         /// </summary>
         public ActionResult GetOtherDetail(string ReturnType, long MonthlyDetailId)
         {
@@ -101,19 +97,18 @@ namespace GSTWebApp.Controllers
                 dbContext = new GSTContext();
                 if (ReturnType == "GSTR-1")
                 {
-                    List<OtherSuppliesDetail> OtherDetailList = new List<OtherSuppliesDetail>();
-                    OtherDetailList = OtherSupplyDetail(ReturnType, MonthlyDetailId);
+                    List<OtherSuppliesDetail> OtherDetailList = OtherSupplyDetail(ReturnType, MonthlyDetailId);
                     return PartialView("_GetOtherDetailGSTR1", OtherDetailList);
                 }
                 else if (ReturnType == "GSTR-2")
                 {
-                    List<OtherSuppliesDetail> OtherDetailList = new List<OtherSuppliesDetail>();
-                    OtherDetailList = OtherSupplyDetail(ReturnType, MonthlyDetailId);
+                    List<OtherSuppliesDetail> OtherDetailList = OtherSupplyDetail(ReturnType, MonthlyDetailId);
                     return PartialView("_GetOtherDetailGSTR2", OtherDetailList);
                 }
             }
             catch (Exception ex)
             {
+                throw;
             }
             return View();
         }
