@@ -1,5 +1,4 @@
 using System;
-using System.Web.Configuration;
 using System.Web.UI;
 using System.Web.UI.WebControls;
 
@@ -54,8 +53,8 @@ namespace GstRegistration
             decimal Premiseid = Convert.ToDecimal(Session["PREMISEID"]);
 
             //portal account credentials from configuration
-            string userName = WebConfigurationManager.AppSettings["PortalUserName"];
-            string password = WebConfigurationManager.AppSettings["PortalPassword"];
+            string userName = System.Configuration.ConfigurationManager.AppSettings["PortalUserName"];
+            string password = System.Configuration.ConfigurationManager.AppSettings["PortalPassword"];
 
             if (txtCaptcha.Text.Trim().Length == 0)
             {
