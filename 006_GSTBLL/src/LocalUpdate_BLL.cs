@@ -170,7 +170,7 @@ namespace GSTBLL
 			bool retVal = false;
 			GetRemotClassObject bmm = new GetRemotClassObject();
 
-			double installedModuleVersion = Convert.ToDouble(0);
+			double installedModuleVersion = 0;
 			byte[] Temp = null;
 
 			int retry = 0;
