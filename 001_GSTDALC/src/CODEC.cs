@@ -32,9 +32,9 @@ public class CODEC
 
         }
 
-        catch (Exception ex)
+        catch (Exception)
         {
-            return ex.Message;
+            throw;
         }
     }
 
@@ -58,9 +58,9 @@ public class CODEC
             return ASCIIEncoding.ASCII.GetString(ms.ToArray());
 
         }
-        catch (Exception ex)
+        catch (Exception)
         {
-            return ex.Message;
+            throw;
         }
     }
 }
