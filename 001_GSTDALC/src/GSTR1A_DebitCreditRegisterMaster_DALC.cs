@@ -48,8 +48,8 @@ namespace GSTDALC
         }
 
         /// <summary>
-        /// The party lookup goes through gst_debitcreditnotemaster, not its 1A copy, so the same id
-        /// has to be present in the base table for a party row to come back.
+        /// The party lookup goes through gst_debitcreditnotemaster1A, so the party row returned is
+        /// the one the amendment note refers to.
         /// </summary>
         public DataSet GetDrCrData1A(long InvoiceId, ref BrasatiaException.BrasatiaException webexception)
         {
@@ -59,7 +59,7 @@ namespace GSTDALC
             {
                 lstQuery.Add("gst_partymaster", "Select ID ,DealerName ,DisplayName "
                                 + ",TIN,Statecode from gst_partymaster " +
-                                "Where DelFlag = 0 and id in (select partymasterid from gst_debitcreditnotemaster where id=" + InvoiceId + ")");
+                                "Where DelFlag = 0 and id in (select partymasterid from gst_debitcreditnotemaster1A where id=" + InvoiceId + ")");
                 lstQuery.Add("gst_debitcreditnotemaster1A", "Select Id, PartyMasterID, MonthID, NoteNum, SupplyType from gst_debitcreditnotemaster1A where id=" + InvoiceId);
                 lstQuery.Add("gst_debitcreditnotedetails1A", "Select Id, DebitCreditNoteMasterId, NoteNum, Crdbdate, InvoiceNo, InvoiceDate, DifferVal, NoteType," +
                     "reasoncode, IGSTRate, IGSTValue, CGSTRate, CGSTValue, SGSTRate, SGSTValue from gst_debitcreditnotedetails1A where DebitCreditNoteMasterId = " + InvoiceId);
