@@ -180,8 +180,8 @@ namespace GSTDALC
         /// </summary>
         public bool Insertgst_3boutsuptoreverse(int Fyear, int Month, string ProcName, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception, decimal a_totaltaxval, decimal a_inttax, decimal a_centax, decimal a_statetax, decimal a_cess, decimal b_totaltaxval, decimal b_inttax, decimal b_centax, decimal b_statetax, decimal b_cess, decimal c_totaltaxval, decimal c_inttax, decimal c_centax, decimal c_statetax, decimal c_cess, decimal d_totaltaxval, decimal d_inttax, decimal d_centax, decimal d_statetax, decimal d_cess, decimal e_totaltaxval, decimal e_inttax, decimal e_centax, decimal e_statetax, decimal e_cess, string FlagC1, string FlagC2, string FlagC3, string FlagC4, string FlagC5, decimal FlagN1, decimal FlagN2, decimal FlagN3, decimal FlagN4, decimal FlagN5)
         {
-            // Starts true and is replaced only by the helper's result, so a path that never calls
-            // the helper reports success.
+            // Starts true and is replaced by the helper's result, or by false on an exception, so a
+            // path that never calls the helper reports success.
             bool Result = true;
             try
             {
@@ -240,11 +240,12 @@ namespace GSTDALC
             }
             catch (Exception ex)
             {
-                // An exception here is logged to webex and not rethrown, so Result keeps whatever
-                // it held before, which is true if the call never returned. Callers should check
-                // the exception object as well as the return value.
+                // An exception here is logged to webex and not rethrown, and the method then
+                // returns false. Callers should check the exception object as well as the return
+                // value.
                 CommonFunction.RunTimeMessage(webex, nullMessage);
                 CommonFunction.ErrorMessage(webex, CommonFunction.ReturnErr(ex));
+                Result = false;
             }
             return Result;
         }
@@ -289,6 +290,7 @@ namespace GSTDALC
             {
                 CommonFunction.RunTimeMessage(webex, nullMessage);
                 CommonFunction.ErrorMessage(webex, CommonFunction.ReturnErr(ex));
+                Result = false;
             }
             return Result;
         }
@@ -330,6 +332,7 @@ namespace GSTDALC
             {
                 CommonFunction.RunTimeMessage(webex, nullMessage);
                 CommonFunction.ErrorMessage(webex, CommonFunction.ReturnErr(ex));
+                Result = false;
             }
             return Result;
         }
@@ -370,6 +373,7 @@ namespace GSTDALC
             {
                 CommonFunction.RunTimeMessage(webex, nullMessage);
                 CommonFunction.ErrorMessage(webex, CommonFunction.ReturnErr(ex));
+                Result = false;
             }
             return Result;
         }
@@ -452,6 +456,7 @@ namespace GSTDALC
             {
                 CommonFunction.RunTimeMessage(webex, nullMessage);
                 CommonFunction.ErrorMessage(webex, CommonFunction.ReturnErr(ex));
+                Result = false;
             }
             return Result;
         }
@@ -494,6 +499,7 @@ namespace GSTDALC
             {
                 CommonFunction.RunTimeMessage(webex, nullMessage);
                 CommonFunction.ErrorMessage(webex, CommonFunction.ReturnErr(ex));
+                Result = false;
             }
             return Result;
         }
@@ -573,6 +579,7 @@ namespace GSTDALC
             {
                 CommonFunction.RunTimeMessage(webex, nullMessage);
                 CommonFunction.ErrorMessage(webex, CommonFunction.ReturnErr(ex));
+                Result = false;
             }
             return Result;
         }
@@ -618,6 +625,7 @@ namespace GSTDALC
             {
                 CommonFunction.RunTimeMessage(webex, nullMessage);
                 CommonFunction.ErrorMessage(webex, CommonFunction.ReturnErr(ex));
+                Result = false;
             }
             return Result;
         }
@@ -650,6 +658,7 @@ namespace GSTDALC
             {
                 CommonFunction.RunTimeMessage(webex, nullMessage);
                 CommonFunction.ErrorMessage(webex, CommonFunction.ReturnErr(ex));
+                Result = false;
             }
             return Result;
         }
