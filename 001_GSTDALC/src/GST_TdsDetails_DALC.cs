@@ -47,7 +47,8 @@ namespace GSTDALC
                     {
                         // Months 10 to 12 already have two digits, so year and month are joined
                         // directly, e.g. 2017 and 11 give 201711.
-                        LstQuery.Add("gst_tdsdetails", "Select id,  AssesseeID,  PremiseForFyearID,   MonthID,  Fyear,  PartyMasterID,  PartyName,  PartyGSTIN,  PartyStateCode,  IsPartyRegistered,  Flag_Status,  Contract_No,  Contract_Date,  Contract_Value,  Invoice_No,  Invoice_Date,  Invoice_Value,  Payment_Date,  Taxable_Value,  IGST_Rate,  IGST_Value,  CGST_Rate,  CGST_Value,  SGST_Rate,  SGST_Value from gst_tdsdetails WHERE AssesseeId=" + Assesseeid + " and PremiseForFyearId=" + PremiseId + " and (case when monthid>9 then STR_TO_DATE(concat(fyear, monthid ),'%Y%m') else STR_TO_DATE(concat(fyear,0, monthid ),'%Y%m') end)<=STR_TO_DATE(" + UtilityFunction.DBNullToStr(Fyear) + UtilityFunction.DBNullToStr(MonthId) + ",'%Y%m') and id NOT IN (SELECT TDSDEDUCTEDID FROM gst_tdsdepositdetails WHERE AssesseeId=" + Assesseeid + " and PremiseForFyearId=" + PremiseId + ")");
+                        LstQuery.Add("gst_tdsdetails", "Select id,  AssesseeID,  PremiseForFyearID,   MonthID,  Fyear,  PartyMasterID,  PartyName,  PartyGSTIN,  PartyStateCode,  IsPartyRegistered,  Flag_Status,  Contract_No,  Contract_Date,  Contract_Value,  Invoice_No,  Invoice_Date,  Invoice_Value,  Payment_Date,  Taxable_Value,  IGST_Rate,  IGST_Value,  CGST_Rate,  CGST_Value,  SGST_Rate,  SGST_Value, Org_Id from gst_tdsdetails WHERE AssesseeId=" + Assesseeid + " and PremiseForFyearId=" + PremiseId + " and (case when monthid>9 then STR_TO_DATE(concat(fyear, monthid ),'%Y%m') else STR_TO_DATE(concat(fyear,0, monthid ),'%Y%m') end)<=STR_TO_DATE(" + UtilityFunction.DBNullToStr(Fyear) + UtilityFunction.DBNullToStr(MonthId) + ",'%Y%m') and id NOT IN (SELECT TDSDEDUCTEDID FROM gst_tdsdepositdetails WHERE AssesseeId=" + Assesseeid + " and PremiseForFyearId=" + PremiseId + ")");
+                        LstQuery.Add("gst_tdsdetailsA", "Select id,  AssesseeID,  PremiseForFyearID,   MonthID,  Fyear,  PartyMasterID,  PartyName,  PartyGSTIN,  PartyStateCode,  IsPartyRegistered,  Flag_Status,  Contract_No,  Contract_Date,  Contract_Value,  Invoice_No,  Invoice_Date,  Invoice_Value,  Payment_Date,  Taxable_Value,  IGST_Rate,  IGST_Value,  CGST_Rate,  CGST_Value,  SGST_Rate,  SGST_Value from gst_tdsdetails where id in(select org_id from gst_tdsdetails WHERE AssesseeId=" + Assesseeid + " and PremiseForFyearId=" + PremiseId + " and (case when monthid>9 then STR_TO_DATE(concat(fyear, monthid ),'%Y%m') else STR_TO_DATE(concat(fyear,0, monthid ),'%Y%m') end)<=STR_TO_DATE(" + UtilityFunction.DBNullToStr(Fyear) + UtilityFunction.DBNullToStr(MonthId) + ",'%Y%m') and id NOT IN (SELECT TDSDEDUCTEDID FROM gst_tdsdepositdetails WHERE AssesseeId=" + Assesseeid + " and PremiseForFyearId=" + PremiseId + ") and isammended=1)");
                     }
                 }
                 // Success is written to webex, not to the webexception argument passed by ref.
@@ -78,8 +79,8 @@ namespace GSTDALC
                        "from gst_2purchaseregistermaster m " +
                        "where m.assesseeid=" + Assesseeid + " and m.premiseforfyearid=" + PremiseId + " and m.partymasterid=" + PartyId + " " +
                        "and m.Fyear=" + Fyear + " and m.MonthId=" + MonthId + "";
-            // InvList holds ids already chosen on screen; an empty string adds no filter.
-            if (InvList != "")
+            // InvList holds ids already chosen on screen; an empty or null list adds no filter.
+            if (!string.IsNullOrEmpty(InvList))
             {
                 // ToIdList throws FormatException on a non-numeric item; that happens outside the
                 // try below, so it reaches the caller.
@@ -123,9 +124,8 @@ namespace GSTDALC
                 // The contract number is the only free text in this query, so it is escaped before
                 // being placed inside quotes.
                 string safeContractNo = MySql.Data.MySqlClient.MySqlHelper.EscapeString(Contract_No ?? "");
-                // An empty InvList makes ToIdList return an empty string, which leaves "not in ()"
-                // in the SQL; the exception from that lands in the catch below.
-                LstQuery.Add("gst_tdsdetails", "Select id,  AssesseeID,  PremiseForFyearID,   MonthID,  Fyear,  PartyMasterID,  PartyName,  PartyGSTIN,  PartyStateCode,  IsPartyRegistered,  Flag_Status,  Contract_No,  Contract_Date,  Contract_Value,  Invoice_No,  Invoice_Date,Invoice_Id,  Invoice_Value,  Payment_Date,  Taxable_Value,  IGST_Rate,  IGST_Value,  CGST_Rate,  CGST_Value,  SGST_Rate,  SGST_Value from gst_tdsdetails WHERE AssesseeId=" + Assesseeid + " and PremiseForFyearId=" + PremiseId + " and Fyear=" + Fyear + " and MonthId=" + MonthId + " and PartyMasterId=" + PartyMasterId + " and Contract_no='" + safeContractNo + "' and id not in (" + ToIdList(InvList) + ")");
+                // An empty InvList adds no id filter.
+                LstQuery.Add("gst_tdsdetails", "Select id,  AssesseeID,  PremiseForFyearID,   MonthID,  Fyear,  PartyMasterID,  PartyName,  PartyGSTIN,  PartyStateCode,  IsPartyRegistered,  Flag_Status,  Contract_No,  Contract_Date,  Contract_Value,  Invoice_No,  Invoice_Date,Invoice_Id,  Invoice_Value,  Payment_Date,  Taxable_Value,  IGST_Rate,  IGST_Value,  CGST_Rate,  CGST_Value,  SGST_Rate,  SGST_Value from gst_tdsdetails WHERE AssesseeId=" + Assesseeid + " and PremiseForFyearId=" + PremiseId + " and Fyear=" + Fyear + " and MonthId=" + MonthId + " and PartyMasterId=" + PartyMasterId + " and Contract_no='" + safeContractNo + "'" + (string.IsNullOrEmpty(InvList) ? "" : " and id not in (" + ToIdList(InvList) + ")"));
                 ds = GetDataSet(LstQuery, ref webexception);
                 webex.Message = "Success";
             }
