@@ -32,8 +32,8 @@ namespace GSTDALC
             }
             catch (Exception e)
             {
-                webex.Message = "Failed";
-                webex.DatabaseError = e.Message;
+                webexception.Message = "Failed";
+                webexception.DatabaseError = e.Message;
             }
             return ds;
         }
