@@ -197,9 +197,8 @@ namespace GSTDALC
 
 
         /// <summary>
-        /// Expects five result tables. Assessee and premise are passed only to MySQL; on SQL Server
-        /// the procedure gets just month, year and state, so its signature must not require the
-        /// other two.
+        /// Expects five result tables. Month, year, state, assessee and premise are passed to both
+        /// MySQL and SQL Server, so the procedure on either side must accept all of them.
         /// </summary>
         public DataSet GetDataPrint_GSTReport_GetDataSet_ByUSPName(int Fyear, int Month, String ProcName, String StateCode, long AssesseeId, long PremiseId, ref WebtelException.WebtelException webexception)
         {
@@ -221,6 +220,8 @@ namespace GSTDALC
                 colParm.Add(clsSQLUtility.CreateParam("@Month2", Month));
                 colParm.Add(clsSQLUtility.CreateParam("@Year1", Fyear));
                 colParm.Add(clsSQLUtility.CreateParam("@state", StateCode));
+                colParm.Add(clsSQLUtility.CreateParam("@iAssessmentID", AssesseeId));
+                colParm.Add(clsSQLUtility.CreateParam("@iPremiseID", PremiseId));
                 DS = clsSQLUtility.GetDataset(this, ProcName, colParm, ref webexception);
             }
             try
