@@ -299,6 +299,7 @@ namespace GSTDALC
 
                     IsClose = true;
                     IsOpen = false;
+                    Transaction = false;
                     SqlConnection.ClearAllPools();
                 }
                 catch (Exception e)
@@ -485,6 +486,8 @@ namespace GSTDALC
             catch (Exception e)
             {
                 SetError(Convert.ToString(e));
+                if (TransactionStarted)
+                    throw;
             }
             return value;
         }
@@ -781,6 +784,8 @@ namespace GSTDALC
             {
                 WebtelException.WebtelException webEx = new WebtelException.WebtelException();
                 webEx.LogErrorStringInDatabase(Convert.ToString(e));
+                if (TransactionStarted)
+                    throw;
             }
             return value;
         }
@@ -858,7 +863,7 @@ namespace GSTDALC
                         }
                         else
                         {
-                            Obj = objEntity.GetMember();
+                            Obj = objEntity.GetMember() ?? DBNull.Value;
                         }
 
                         cmd.Parameters.Add(clsDatabaseUtil.AddParameter("@" + objEntity.PropertyName(), Obj
