@@ -244,6 +244,7 @@ namespace GSTDALC
                     CurrentCon.Close();
                     flag = true;
                     IsOpen = false;
+                    Transaction = false;
                     System.GC.Collect();
                 }
                 catch (Exception Ex)
@@ -294,7 +295,7 @@ namespace GSTDALC
                                                 GSTUtility.clsSQLServer.Userid, 
                                                 "; Password=", 
                                                 GSTUtility.clsSQLServer.Password,
-                                                "; Max Pool Size=50;Connection Lifetime=100;Allow Zero Datetime=True",
+                                                "; Max Pool Size=50;Connection Lifetime=100;Allow Zero Datetime=True;",
                                                 GSTUtility.clsSQLServer.ConnectionOptions });
         }
 
@@ -476,13 +477,15 @@ namespace GSTDALC
                 {
                     Command.Transaction = TR;
                 }
-                // Zero is returned both when no rows were affected and when an error occurred, so
-                // callers cannot tell these apart by the value.
+                // Outside a transaction, zero is returned both when no rows were affected and when an
+                // error occurred, so callers cannot tell these apart by the value.
                 retval = Command.ExecuteNonQuery();
             }
             catch (Exception Ex)
             {
                 ErrorLog(Ex.Message);
+                if (TransactionStarted)
+                    throw;
             }
             return retval;
         }
@@ -509,6 +512,8 @@ namespace GSTDALC
                 BrasatiaException.BrasatiaException objEx = GSTUtility.clsGlobal.GetNewException();
                 objEx.ConstructBrasatiaException(Ex.Message);
                 GSTUtility.clsGlobal.SetException(objEx, "0");
+                if (TransactionStarted)
+                    throw;
             }
             return retval;
         }

@@ -57,7 +57,7 @@ namespace GSTUtility
         public static string ApplicationServerName = "";
         public static string Userid = "";
         public static string Password = "";
-        /// <summary>Appended after the fixed options, so it starts with its own ";".</summary>
+        /// <summary>Appended after the fixed options and their closing ";", so it starts with its own key.</summary>
         public static string ConnectionOptions = "";
     }
 }
