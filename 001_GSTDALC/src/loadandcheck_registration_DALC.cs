@@ -36,15 +36,18 @@ namespace GSTDALC
             }
              else if (AppDatabasetype == (int)AppDatabaseType.SQLSERVER)
             {
-                // On SQL Server the parameter list stays empty, so AssesseeId and PremiseId reach
-                // only the MySQL call.
+                // On SQL Server AssesseeId and PremiseId are passed under the same parameter names
+                // as on MySQL.
                 List<SqlParameter> myParameters = new List<SqlParameter>();
+                myParameters.Add(new SqlParameter("a_assesseeid", AssesseeId));
+                myParameters.Add(new SqlParameter("a_premiseid", PremiseId));
                 myDataset = SqlHelper.GetDataSet(this, ProcName, myParameters, ref webexception);
             }
             // If neither database type matches, the empty DataSet created above is returned and
             // the table checks below find no tables.
             try
             {
+                webex.Set_Success(true);
                 if (myDataset != null)
                 {
                     // Tables are looked up by name, so the procedure must return tables named
@@ -56,9 +59,8 @@ namespace GSTDALC
                     }
                     else
                     {
-                        // A missing table sets success to false, but the Set_Success(true) after
-                        // these checks always runs when nothing throws, so the final state is
-                        // success.
+                        // A missing table sets success to false, and since Set_Success(true) runs
+                        // before these checks, the final state is failure.
                         webex.Set_Success(false);
                     }
                     if (myDataset.Tables[ClsRegistration.FAILUREOWNERS] != null)
@@ -94,7 +96,6 @@ namespace GSTDALC
                         webex.Set_Success(false);
                     }
                 }
-                webex.Set_Success(true);
             }
             catch (Exception e)
             {
