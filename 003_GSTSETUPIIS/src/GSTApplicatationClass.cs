@@ -82,7 +82,7 @@ namespace GSTSETUPIIS
             Utility.WriteLog("GSTApplicatationClass/CheckandRunMysql", "Method is called.");
 
             bool result = false;
-            WinServiceHelper ws = new WinServiceHelper("BrasatiaGST", "localhost");
+            WinServiceHelper ws = new WinServiceHelper("WEBTELGST", "localhost");
 
             ServiceStatus serviceStatus = ws.CheckServiceExist();
 
