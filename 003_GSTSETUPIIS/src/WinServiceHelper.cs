@@ -79,6 +79,14 @@ namespace GSTSETUPIIS
             {
                 ReturnResult = ServiceStatus.Exception;
             }
+            catch (InvalidOperationException)
+            {
+                ReturnResult = ServiceStatus.Exception;
+            }
+            catch (ArgumentException)
+            {
+                ReturnResult = ServiceStatus.Exception;
+            }
             finally
             {
                 sttemp = null;
