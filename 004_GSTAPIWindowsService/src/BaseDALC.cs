@@ -443,10 +443,10 @@ namespace GST_API_WindowsService
                     else
                     {
                         webex.InsertedId = 0;
-                        mysqlcon.RollBack();
+                        if (mysqlcon != null) mysqlcon.RollBack();
                         success = false;
                     }
-                    mysqlcon.Close();
+                    if (mysqlcon != null) mysqlcon.Close();
                     // The connection field is cleared after use. This instance cannot run another
                     // MySQL operation through mysqlcon, so a new BaseDALC is needed for each
                     // InsertNew call.
@@ -507,10 +507,10 @@ namespace GST_API_WindowsService
                     else
                     {
                         webex.InsertedId = 0;
-                        con.RollBack();
+                        if (con != null) con.RollBack();
                         success = false;
                     }
-                    con.Close();
+                    if (con != null) con.Close();
                     // con is cleared here. GetDataSet and InsertNew on SQL Server both need con
                     // set by a constructor, so each instance serves one such call.
                     con = null;
