@@ -361,6 +361,13 @@ namespace GSTEntity
                     if (IListType != null)
                     {
                         IList list = (IList)fclonINFO[i].GetValue(objClone);
+                        if (ReferenceEquals(list, enumerable))
+                        {
+                            list = (IList)Activator.CreateInstance(list.GetType());
+                            foreach (object item in enumerable)
+                                list.Add(item);
+                            fclonINFO[i].SetValue(objClone, list);
+                        }
                         foreach (object obj in enumerable)
                         {
                             Interface = obj.GetType().GetInterface("ICloneable", true);
@@ -417,6 +424,13 @@ namespace GSTEntity
                     if (IListType != null)
                     {
                         IList list = (IList)fclonPROP[i].GetValue(objClone, null);
+                        if (ReferenceEquals(list, enumerable))
+                        {
+                            list = (IList)Activator.CreateInstance(list.GetType());
+                            foreach (object item in enumerable)
+                                list.Add(item);
+                            fclonPROP[i].SetValue(objClone, list, null);
+                        }
                         foreach (object obj in enumerable)
                         {
                             Interface = obj.GetType().GetInterface("ICloneable", true);
@@ -491,6 +505,13 @@ namespace GSTEntity
                     if (IListType != null)
                     {
                         IList list = (IList)fclonINFO[i].GetValue(objClone);
+                        if (ReferenceEquals(list, enumerable))
+                        {
+                            list = (IList)Activator.CreateInstance(list.GetType());
+                            foreach (object item in enumerable)
+                                list.Add(item);
+                            fclonINFO[i].SetValue(objClone, list);
+                        }
                         foreach (object obj in enumerable)
                         {
                             Interface = obj.GetType().GetInterface("ICloneable", true);
@@ -547,6 +568,13 @@ namespace GSTEntity
                     if (IListType != null)
                     {
                         IList list = (IList)fclonPROP[i].GetValue(objClone, null);
+                        if (ReferenceEquals(list, enumerable))
+                        {
+                            list = (IList)Activator.CreateInstance(list.GetType());
+                            foreach (object item in enumerable)
+                                list.Add(item);
+                            fclonPROP[i].SetValue(objClone, list, null);
+                        }
                         foreach (object obj in enumerable)
                         {
                             Interface = obj.GetType().GetInterface("ICloneable", true);
@@ -851,7 +879,7 @@ namespace GSTEntity
         public bool InitPos()
         {
             bool Status = true;
-            if (this.Childs.Count - 1 == 0)
+            if (this.Childs.Count == 0)
                 Status = false;
             else
                 this.Position = 0;
@@ -867,7 +895,7 @@ namespace GSTEntity
         {
             bool MoveStatus = true;
             this.Position = this.Position + 1;
-            if (this.Position >= this.Childs.Count - 1)
+            if (this.Position >= this.Childs.Count)
                 MoveStatus = false;
             return MoveStatus;
         }
@@ -890,7 +918,7 @@ namespace GSTEntity
         public bool IsLastItem()
         {
             bool bval = false;
-            if (this.Position + 1 == this.Childs.Count - 1)
+            if (this.Position + 1 == this.Childs.Count)
                 bval = true;
             return bval;
         }
