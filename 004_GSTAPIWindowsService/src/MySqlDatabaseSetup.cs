@@ -58,9 +58,8 @@ namespace GST_API_WindowsService
                         // default applies to them.
                         if (objEntity.CurrObjVal() != null)
                         {
-                            // Only the last field closes both lists, so it is expected to hold a
-                            // value. It is written with a leading comma, so an earlier field must
-                            // already have been written.
+                            // A last field with a value closes both lists. It is written with a
+                            // leading comma, so an earlier field must already have been written.
                             if (objEntity.IsLastItem())
                             {
                                 objInsertSqlquery.Append(" , " + objEntity.GetObjName() + " ) ");
@@ -106,6 +105,11 @@ namespace GST_API_WindowsService
                             // name, so field names must be unique within the entity. A repeated
                             // name would add the same parameter twice.
                             cmd.Parameters.Add(AddParameter("?args_" + objEntity.GetObjName(), objParameterValue, objEntity.CurrObjMySqlDbType()));
+                        }
+                        else if (objEntity.IsLastItem())
+                        {
+                            objInsertSqlquery.Append(" ) ");
+                            objValueSqlquery.Append(" ) ");
                         }
 
                     } while (objEntity.MoveNext());
@@ -594,6 +598,8 @@ namespace GST_API_WindowsService
                     }
                 } while (objEntity.MoveNext());
 
+                if (icount == 0)
+                    objInsertSqlquery.Append("Id = Id");
                 objInsertSqlquery.Append(" WHERE Id = ?args_Id");
                 cmd.Parameters.Add(AddParameter("?args_Id", lngID, MySqlDbType.Int64));
 
