@@ -28,8 +28,8 @@ namespace GST_API_WindowsService
         /// </summary>
         private int TimeOut = 120;
         /// <summary>
-        /// Set by BeginTransaction and cleared only by a successful Commit or RollBack. While it is
-        /// true, every command run through this instance is enlisted in TR.
+        /// Set by BeginTransaction and cleared by a successful Commit or RollBack, or by Close. While
+        /// it is true, every command run through this instance is enlisted in TR.
         /// </summary>
         private bool Transaction = false;
         private bool ConnectionExist = false;
@@ -340,8 +340,8 @@ namespace GST_API_WindowsService
         }
 
         /// <summary>
-        /// Does nothing and returns false unless Open succeeded. The Transaction flag is not
-        /// touched here, so finish any transaction with Commit or RollBack first.
+        /// Does nothing and returns false unless Open succeeded. The Transaction flag is cleared, so
+        /// finish any transaction with Commit or RollBack first.
         /// </summary>
         public bool Close()
         {
@@ -354,6 +354,7 @@ namespace GST_API_WindowsService
                     CurrentCon.Dispose();
                     b_flag = true;
                     IsOpen = false;
+                    Transaction = false;
                 }
                 catch (Exception e)
                 {
@@ -1002,7 +1003,7 @@ namespace GST_API_WindowsService
         /// <summary>
         /// Updates only the fields for which IsProperChange() is true, plus the WHERE on Id. Unlike
         /// the UPDATE in GetInsertQuery, a changed field with a null value is not skipped: for
-        /// VarChar it becomes a single space, and for other types the null is passed as the
+        /// VarChar it becomes a single space, and for other types DBNull is passed as the
         /// parameter value.
         /// </summary>
         public static bool GetUpdateQuretyNew(EntityBaseNew objEntity, ref SqlCommand cmd)
@@ -1066,7 +1067,7 @@ namespace GST_API_WindowsService
                             ObjVal = objEntity.CurrObjectVal().ToString();
                     }
                     else
-                        ObjVal = objEntity.CurrObjectVal();
+                        ObjVal = objEntity.CurrObjectVal() ?? DBNull.Value;
                     cmd.Parameters.Add(AddParameter("@" + objEntity.GetObjectName(), ObjVal, objEntity.CurrObjSqlDbType(objEntity.GetObjectName())));
                 }
                 while (objEntity.MoveNext());
