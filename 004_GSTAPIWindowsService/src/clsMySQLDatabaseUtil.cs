@@ -77,13 +77,12 @@ namespace GST_API_WindowsService
         }
 
         /// <summary>
-        /// Opens a new connection on every call. retvalue starts true and is never set to false, so
-        /// a failed open or an empty localcon still reports success and sets ConOpened. The only
-        /// sign of the error is the message in the shared error object.
+        /// Opens a new connection on every call. A failed open or an empty localcon returns false
+        /// and leaves ConOpened false. The error message is kept in the shared error object.
         /// </summary>
         public bool Open()
         {
-            bool retvalue = true;
+            bool retvalue = false;
             if (localcon.Length > 0)
             {
                 try
@@ -201,7 +200,7 @@ namespace GST_API_WindowsService
 
         /// <summary>
         /// Disposes the connection, so another Open is needed before further commands. The
-        /// transaction flag is left as it is.
+        /// transaction flag is cleared.
         /// </summary>
         public bool Close()
         {
@@ -214,6 +213,7 @@ namespace GST_API_WindowsService
                     CurrentCon.Dispose();
                     retvalue = true;
                     this.IsOpen = false;
+                    this.Transaction = false;
                 }
                 catch (Exception Ex)
                 {
