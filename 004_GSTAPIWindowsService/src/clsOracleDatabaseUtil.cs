@@ -77,12 +77,12 @@ namespace GST_API_WindowsService
         }
 
         /// <summary>
-        /// retvalue is never set to false, so a failed Oracle open still reports true and sets
+        /// A failed Oracle open or a missing connection string returns false and clears
         /// ConOpened. The error appears only in the shared error object.
         /// </summary>
         public bool Open()
         {
-            bool retvalue = true;
+            bool retvalue = false;
             if (localcon.Length > 0)
             {
                 try
@@ -520,8 +520,8 @@ namespace GST_API_WindowsService
         }
 
         /// <summary>
-        /// The parameter list is typed as MySqlParameter. Each one is passed to the Oracle
-        /// collection as a plain object.
+        /// The parameter list is typed as MySqlParameter. Each one is copied into an
+        /// OracleParameter by name, value and direction.
         /// </summary>
         public DataSet ExecuteProcedure(OracleCommand Command, string ProcedureName, List<MySqlParameter> _ParameterList)
         {
@@ -537,7 +537,7 @@ namespace GST_API_WindowsService
                     Command.CommandText = ProcedureName;
                     foreach (MySqlParameter param in _ParameterList)
                     {
-                        Command.Parameters.Add((object)param);
+                        Command.Parameters.Add(new OracleParameter(param.ParameterName, param.Value) { Direction = param.Direction });
                     }
 
                     if (TransactionStarted)

@@ -62,6 +62,7 @@ namespace Oracle.ManagedDataAccess.Client
 
         public string ParameterName { get; }
         public object Value { get; }
+        public ParameterDirection Direction { get; set; } = ParameterDirection.Input;
     }
 
     public class OracleCommand
