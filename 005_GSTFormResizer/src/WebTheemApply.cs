@@ -59,6 +59,9 @@ namespace GSTFormResizer
                             WCFrame.GradientEndColor = DefaultBackGroundController.GetDefaultColour();
                             WCFrame.GradientMode = System.Drawing.Drawing2D.LinearGradientMode.Vertical;
                         }
+                        try {
+                            this.UpdateTheemInController(ControlObj, WebIDTheem);
+                        } catch (Exception ex) { }
                     }
                     else if (ControlObj is WebFormCaption)
                     {
@@ -127,7 +130,7 @@ namespace GSTFormResizer
         /// <param name="Tid">Web Theem ID</param>
         private void UpdateTheemInController(Control pcControl, EnmThemeType Tid)
         {
-            // Children of a label, radio button or gradient control are never visited, because the
+            // Children of a label, radio button or caption are never visited, because the
             // first matching type branch ends the check.
             if (pcControl.HasChildren)
             {
@@ -153,6 +156,9 @@ namespace GSTFormResizer
                                 WCFrame.GradientEndColor = DefaultBackGroundController.GetDefaultColour();
                                 WCFrame.GradientMode = System.Drawing.Drawing2D.LinearGradientMode.Horizontal;
                             }
+                            try {
+                                this.UpdateTheemInController(ControlObj, Tid);
+                            } catch (Exception ex) { }
                         }
                         else if (ControlObj is WebFormCaption)
                         {
