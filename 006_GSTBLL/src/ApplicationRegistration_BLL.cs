@@ -16,7 +16,7 @@ namespace GSTBLL
     /// Business-layer wrapper over the remoting data layer for server activation, client
     /// registration and the party master settings. Every server call follows one pattern. A socket
     /// failure asks the user to retry or closes the application. Any other failure is logged and
-    /// may end the loop.
+    /// ends the loop.
     /// </summary>
     public class ApplicationRegistration_BLL : bll_UtilFunction
     {
@@ -36,14 +36,13 @@ namespace GSTBLL
         /// Reassigned by most methods below before each call, so it holds only the latest error
         /// context.
         /// </summary>
-        public BrasatiaException.BrasatiaException webex;
+        public BrasatiaException.BrasatiaException webex = new BrasatiaException.BrasatiaException();
         #endregion  - BrasatiaException Variable -
         
         #region - .Net Controls Variable -
         /// <summary>
         /// Drives every retry loop in this class. It keeps its value between calls on the same
-        /// instance, so a Retry left over from an earlier socket failure also makes a later
-        /// non-socket failure loop again.
+        /// instance; a non-socket failure clears it, so that failure ends the loop.
         /// </summary>
         DialogResult dr;
         #endregion - .Net Controls Variable -
@@ -172,8 +171,9 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     webex.CreateErrorLog(_BLLConstants.cst_ErrActivatingServer + UtilityBLL.GetFormatedErrorMsg(ex));
-                    // `continue` jumps to the loop condition. If no socket prompt has set dr to
-                    // Retry, the loop ends and false is returned.
+                    dr = DialogResult.None;
+                    // `continue` jumps to the loop condition. dr is cleared above, so the loop
+                    // ends and false is returned.
                     continue;
                 }
             } while (dr == DialogResult.Retry);
@@ -213,6 +213,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     webex.CreateErrorLog(_BLLConstants.cst_ErrConnectingToServer + UtilityBLL.GetFormatedErrorMsg(ex));
+                    dr = DialogResult.None;
                     continue;
                 }
             } while (dr == DialogResult.Retry);
@@ -255,6 +256,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     webex.CreateErrorLog(_BLLConstants.cst_ErrGettingServerPath + UtilityBLL.GetFormatedErrorMsg(ex));
+                    dr = DialogResult.None;
                     continue;
                 }
             } while (dr == DialogResult.Retry);
@@ -297,6 +299,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     webex.CreateErrorLog(_BLLConstants.cst_ErrValidGettingValidClient + UtilityBLL.GetFormatedErrorMsg(ex));
+                    dr = DialogResult.None;
                     continue;
                 }
             } while (dr == DialogResult.Retry);
@@ -344,6 +347,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     webex.CreateErrorLog(_BLLConstants.cst_ErrAddiClient + UtilityBLL.GetFormatedErrorMsg(ex));
+                    dr = DialogResult.None;
                     continue;
                 }
 
@@ -387,6 +391,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     webex.CreateErrorLog(_BLLConstants.cst_ErrRemovingClinet + UtilityBLL.GetFormatedErrorMsg(ex));
+                    dr = DialogResult.None;
                     continue;
                 }
             } while (dr == DialogResult.Retry);
@@ -426,6 +431,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     webex.CreateErrorLog(_BLLConstants.cst_ErrClinetList + UtilityBLL.GetFormatedErrorMsg(ex));
+                    dr = DialogResult.None;
                     continue;
                 }
             } while (dr == DialogResult.Retry);
@@ -464,6 +470,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     webex.CreateErrorLog(_BLLConstants.cst_ErrSettingDBType + UtilityBLL.GetFormatedErrorMsg(ex));
+                    dr = DialogResult.None;
                     continue;
                 }
             } while (dr == DialogResult.Retry);
@@ -505,6 +512,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     webex.CreateErrorLog(_BLLConstants.cst_ErrSettingMasterLavel + UtilityBLL.GetFormatedErrorMsg(ex));
+                    dr = DialogResult.None;
                     continue;
                 }
             } while (dr == DialogResult.Retry);
