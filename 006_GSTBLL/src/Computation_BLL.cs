@@ -15,8 +15,8 @@ namespace GSTBLL
 
         #region  - .Net Controls Variable -
         /// <summary>
-        /// Shared by all retry loops in this instance. A stored Retry can make a later general
-        /// failure repeat the call.
+        /// Shared by all retry loops in this instance. A general failure ends the loop whatever
+        /// it holds.
         /// </summary>
         DialogResult dr;
 
@@ -69,10 +69,9 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    // The result of the dialog is not used. The loop then continues or ends
-                    // depending on dr.
+                    // The result of the dialog is not used. The loop then ends.
                     DialogResult dialogResult = UtilityBLL.SetException(this, ex, _BLLConstants.cst_ErrGetComputation);
-                    continue;
+                    break;
                 }
             } while (dr == DialogResult.Retry);
 
@@ -111,7 +110,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult dialogResult = UtilityBLL.SetException(this, ex, _BLLConstants.cst_ErrGetInvoiceData);
-                    continue;
+                    break;
                 }
 
             } while (dr == DialogResult.Retry);
@@ -151,7 +150,7 @@ namespace GSTBLL
                 {
                     // Reuses the message key of the debit/credit note screen.
                     DialogResult dialogResult = UtilityBLL.SetException(this, ex, _BLLConstants.csb_GetDCN);
-                    continue;
+                    break;
                 }
             } while (dr == DialogResult.Retry);
 
@@ -198,7 +197,7 @@ namespace GSTBLL
                 {
                     // Shares its message key with GetDataComputation.
                     DialogResult dialogResult = UtilityBLL.SetException(this, ex, _BLLConstants.cst_ErrGetComputation);
-                    continue;
+                    break;
                 }
             } while (dr == DialogResult.Retry);
 
@@ -236,7 +235,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     UtilityBLL.SetException(this, ex, _BLLConstants.cst_GetGSTR1Data);
-                    continue;
+                    break;
                 }
             } while (dr == DialogResult.Retry);
 
@@ -273,7 +272,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     UtilityBLL.SetException(this, ex, _BLLConstants.cst_GetGSTR2Data);
-                    continue;
+                    break;
                 }
             } while (dr == DialogResult.Retry);
 
@@ -311,7 +310,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     UtilityBLL.SetException(this, ex, _BLLConstants.cst_GetInvalidData);
-                    continue;
+                    break;
                 }
             } while (dr == DialogResult.Retry);
 
@@ -347,7 +346,7 @@ namespace GSTBLL
                 {
                     // Uses the month-year error key.
                     DialogResult dialogResult = UtilityBLL.SetException(this, ex, _BLLConstants.Err_GetDistinctMonthYear_BLL);
-                    continue;
+                    break;
                 }
             } while (dr == DialogResult.Retry);
             return DataSet_MonthYear;
