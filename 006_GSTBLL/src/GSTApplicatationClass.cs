@@ -72,9 +72,9 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    // This result goes into a new local variable, not the field, so the loop
-                    // condition is unchanged and the call is attempted again.
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#1");
+                    // The error is reported and the loop ends, returning the current flag.
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#1");
+                    break;
                 }
             }
             return flag;
@@ -117,9 +117,9 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    // The local DialogResult leaves the field untouched, so the loop repeats the
-                    // check.
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#2");
+                    // The error is reported and the loop ends, returning the current flag.
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#2");
+                    break;
                 }
             }
             return flag;
@@ -162,7 +162,8 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#3");
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#3");
+                    break;
                 }
             }
             return flag;
@@ -205,7 +206,8 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#4");
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#4");
+                    break;
                 }
             }
             return flag;
@@ -247,7 +249,8 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#6");
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#6");
+                    break;
                 }
             }
             return flag;
@@ -289,7 +292,8 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#7");
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#7");
+                    break;
                 }
             }
             return flag;
@@ -332,7 +336,8 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#7");
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#7");
+                    break;
                 }
             }
             return flag;
