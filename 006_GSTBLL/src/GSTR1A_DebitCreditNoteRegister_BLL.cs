@@ -133,8 +133,9 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     // Only socket failures prompt for a retry. Other failures are reported, and
-                    // the loop usually stops.
+                    // the loop stops.
                     DialogResult dialogResult = UtilityBLL.SetException(this, ex, _BLLConstants.cst_AddGSTR1A_DebitCreditNoteDetails);
+                    dr = DialogResult.None;
                     continue;
                 }
 
@@ -183,6 +184,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult dialogResult = UtilityBLL.SetException(this, ex, _BLLConstants.cst_Delete);
+                    dr = DialogResult.None;
                     continue;
                 }
 
@@ -228,6 +230,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     UtilityBLL.SetException(this, ex, _BLLConstants.cst_GetDrCrData1A);
+                    dr = DialogResult.None;
                     continue;
                 }
 
@@ -277,6 +280,7 @@ namespace GSTBLL
                 {
                     // Reuses an existing duplicate-record message key.
                     DialogResult dialogResult = UtilityBLL.SetException(this, ex, _BLLConstants.cst_ErrAssDegnExist);
+                    dr = DialogResult.None;
                     continue;
                 }
 
