@@ -200,7 +200,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    error(ex, "Edit Failure.");
+                    Option = error(ex, "Edit Failure.");
                 }
             } while (Option == System.Windows.Forms.DialogResult.Retry);
             return ds;
@@ -271,7 +271,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    error(ex, "Input Can Not Be Updated.");
+                    Option = error(ex, "Input Can Not Be Updated.");
                 }
             } while (Option == System.Windows.Forms.DialogResult.Retry);
             return ds;
