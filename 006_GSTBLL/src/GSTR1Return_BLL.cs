@@ -47,6 +47,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     error(ex, "Error.");
+                    Option = System.Windows.Forms.DialogResult.None;
                 }
             }
             while (Option == System.Windows.Forms.DialogResult.Retry);
