@@ -156,7 +156,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    error(ex, "Male Can Not Completed.");
+                    Option = error(ex, "Male Can Not Completed.");
                 }
             }
             while (Option == System.Windows.Forms.DialogResult.Retry);
@@ -194,7 +194,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    error(ex, "Male Can Not Completed.");
+                    Option = error(ex, "Male Can Not Completed.");
                 }
             }
             while (Option == System.Windows.Forms.DialogResult.Retry);
