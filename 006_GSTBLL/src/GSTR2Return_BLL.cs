@@ -47,6 +47,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     error(ex, "Error.");
+                    break;
                 }
             }
             while (Option == System.Windows.Forms.DialogResult.Retry);
