@@ -119,7 +119,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    error(ex, "Input Can Not Be Saved.");
+                    Option = error(ex, "Input Can Not Be Saved.");
                 }
             } while (Option == System.Windows.Forms.DialogResult.Retry);
             return Insert;
@@ -154,7 +154,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    error(ex, "Input Can Not Be Updated.");
+                    Option = error(ex, "Input Can Not Be Updated.");
                 }
             } while (Option == System.Windows.Forms.DialogResult.Retry);
             return ds;
@@ -200,7 +200,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    error(ex, "Edit Failure.");
+                    Option = error(ex, "Edit Failure.");
                 }
             } while (Option == System.Windows.Forms.DialogResult.Retry);
             return ds;
@@ -273,7 +273,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    error(ex, "Input Can Not Be Saved.");
+                    Option = error(ex, "Input Can Not Be Saved.");
                 }
             } while (Option == System.Windows.Forms.DialogResult.Retry);
             return ds;
@@ -309,7 +309,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    error(ex, "Input Can Not Be Saved.");
+                    Option = error(ex, "Input Can Not Be Saved.");
                 }
             } while (Option == System.Windows.Forms.DialogResult.Retry);
             return ds;
@@ -347,7 +347,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    error(ex, "Input Can Not Be Saved.");
+                    Option = error(ex, "Input Can Not Be Saved.");
                 }
             } while (Option == System.Windows.Forms.DialogResult.Retry);
             return ds;
@@ -386,7 +386,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    error(ex, "Input Can Not Be Saved.");
+                    Option = error(ex, "Input Can Not Be Saved.");
                 }
             } while (Option == System.Windows.Forms.DialogResult.Retry);
             return ds;
@@ -499,7 +499,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    error(ex, "Input Can Not Be Saved.");
+                    Option = error(ex, "Input Can Not Be Saved.");
                 }
             } while (Option == System.Windows.Forms.DialogResult.Retry);
             return ds;
