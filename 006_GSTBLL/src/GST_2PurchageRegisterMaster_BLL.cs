@@ -129,7 +129,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.CheckField);
+                    res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.CheckField);
                 }
             } while (res == DialogResult.Retry);
             return result;
@@ -165,7 +165,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.SelectRecord);
+                    res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.SelectRecord);
                 }
             } while (res == DialogResult.Retry);
             return ds;
@@ -201,7 +201,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.SelectRecord);
+                    res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.SelectRecord);
                 }
             } while (res == DialogResult.Retry);
             return result;
@@ -236,7 +236,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.CheckField);
+                    res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.CheckField);
                 }
             } while (res == DialogResult.Retry);
             return ds;
@@ -271,7 +271,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, Msg.CheckField);
+                    res = ExceptionMsg.addMsg(this, ex, Msg.CheckField);
                 }
             } while (res == DialogResult.Retry);
             return ds;
@@ -304,7 +304,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.CheckField);
+                    res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.CheckField);
                 }
             } while (res == DialogResult.Retry);
             return ds;
@@ -342,7 +342,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.UpdateRecord);
+                    res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.UpdateRecord);
                 }
             } while (res == DialogResult.Retry);
             return isRecordUpdated;
@@ -377,7 +377,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.Deletion);
+                    res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.Deletion);
                 }
             } while (res == DialogResult.Retry);
             return result;
@@ -409,7 +409,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.SelectRecord);
+                    res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.SelectRecord);
                 }
             } while (res == DialogResult.Retry);
             return ds;
@@ -444,7 +444,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, Msg.CheckField);
+                    res = ExceptionMsg.addMsg(this, ex, Msg.CheckField);
                 }
             } while (res == DialogResult.Retry);
             return ds;
