@@ -135,7 +135,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.Insert);
+                    res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.Insert);
                 }
             } while (res == DialogResult.Retry);
             return result;
@@ -171,7 +171,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.CheckField);
+                    res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.CheckField);
                 }
             } while (res == DialogResult.Retry);
             return ds;
@@ -206,7 +206,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.SelectRecord);
+                    res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.SelectRecord);
                 }
             } while (res == DialogResult.Retry);
             return ds;
