@@ -108,7 +108,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.Insert);
+                    res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.Insert);
                 }
             } while (res == DialogResult.Retry);
             return result;
@@ -143,7 +143,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.CheckField);
+                    res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.CheckField);
                 }
             } while (res == DialogResult.Retry);
             return ds;
