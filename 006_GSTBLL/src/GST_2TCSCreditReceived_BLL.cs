@@ -75,7 +75,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.Insert);
+                    res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.Insert);
                 }
             } while (res == DialogResult.Retry);
             return result;
@@ -113,7 +113,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.Insert);
+                    res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.Insert);
                 }
             } while (res == DialogResult.Retry);
             return result;
@@ -150,7 +150,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.SelectRecord);
+                    res = ExceptionMsg.addMsg(this, ex, GSTUtility.Msg.SelectRecord);
                 }
             } while (res == DialogResult.Retry);
             return ds;
@@ -186,7 +186,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    DialogResult res = ExceptionMsg.addMsg(this, ex, Msg.CheckField);
+                    res = ExceptionMsg.addMsg(this, ex, Msg.CheckField);
                 }
             } while (res == DialogResult.Retry);
             return ds;
