@@ -122,7 +122,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    CustomMessageBox("GetData_API_Authentication", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
+                    retDialog = CustomMessageBox("GetData_API_Authentication", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
                 }
             } while (retDialog == DialogResult.Yes);
             return dsResults;
