@@ -129,22 +129,23 @@ namespace GSTBLL
             return retValue;
         }
         /// <summary>
-        /// Stamps the given Id on the master with DeleteRow 0 and logs it. The data sent is the
-        /// compressed lstEPC, so the master only reaches the payload if it was added to a record
-        /// earlier.
+        /// Stamps the given Id on the master with DeleteRow 0 and logs it. The master is queued
+        /// into lstEPC before the first attempt, and the compressed lstEPC is sent.
         /// </summary>
         public bool DeleteAdvanceTaxRegister(long Id, out BrasatiaException webexception)
         {
             bool retValue = false;
             webexception = new BrasatiaException();
+            Data_AdvanceTaxMaster.Id = Id;
+            Data_AdvanceTaxMaster.DeleteRow = (int)GSTUtility.DeletedRow.Delete;
+            AddToLog(Data_AdvanceTaxMaster);
+            AddAdvanceTaxMaster();
+            AddAdvancetaxRecord();
 
             do
             {
                 try
                 {
-                    Data_AdvanceTaxMaster.Id = Id;
-                    Data_AdvanceTaxMaster.DeleteRow = 0;
-                    AddToLog(Data_AdvanceTaxMaster);
                     // Stored in the inherited fields before the send, for use by inherited code.
                     strComputerName = this.GetComputerName();
                     strIPAddress = this.GetLocalMachineIP();
@@ -230,9 +231,8 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    // The dialog answer is not stored here. Whether the loop repeats depends on
-                    // the value retDialog already holds.
-                    CustomMessageBox("utilMsg.MsgOnDeleteException", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
+                    // The dialog answer is stored here. A Yes answer repeats the call.
+                    retDialog = CustomMessageBox("utilMsg.MsgOnDeleteException", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
                 }
             } while (retDialog == DialogResult.Yes);
             return dsResult;
@@ -298,8 +298,8 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    // The dialog answer is not stored here, as in GetInvoiceData.
-                    CustomMessageBox("utilMsg.MsgOnDeleteException", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
+                    // The dialog answer is stored here, as in GetInvoiceData.
+                    retDialog = CustomMessageBox("utilMsg.MsgOnDeleteException", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
                 }
             } while (retDialog == DialogResult.Yes);
             return dsResults;
@@ -366,7 +366,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    CustomMessageBox("utilMsg.MsgOnDeleteException", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
+                    retDialog = CustomMessageBox("utilMsg.MsgOnDeleteException", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
                 }
             } while (retDialog == DialogResult.Yes);
             return dsResults;
@@ -398,7 +398,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    CustomMessageBox("GetCurrentMonthData", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
+                    retDialog = CustomMessageBox("GetCurrentMonthData", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
                 }
             } while (retDialog == DialogResult.Yes);
             return dsResults;
@@ -429,7 +429,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    CustomMessageBox("GetCurrentYearData", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
+                    retDialog = CustomMessageBox("GetCurrentYearData", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
                 }
             } while (retDialog == DialogResult.Yes);
             return dsResults;
