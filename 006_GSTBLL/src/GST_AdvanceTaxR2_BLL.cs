@@ -165,7 +165,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    CustomMessageBox("GetInvoiceData", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
+                    retDialog = CustomMessageBox("GetInvoiceData", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
                 }
             } while (retDialog == DialogResult.Yes);
             return dsResult;
@@ -231,7 +231,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    CustomMessageBox("GetAdvanceList", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
+                    retDialog = CustomMessageBox("GetAdvanceList", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
                 }
             } while (retDialog == DialogResult.Yes);
             return dsResults;
@@ -294,7 +294,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    CustomMessageBox("GetCurrentMonthData", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
+                    retDialog = CustomMessageBox("GetCurrentMonthData", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
                 }
             } while (retDialog == DialogResult.Yes);
             return dsResults;
@@ -325,7 +325,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    CustomMessageBox("GetCurrentYearData", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
+                    retDialog = CustomMessageBox("GetCurrentYearData", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
                 }
             } while (retDialog == DialogResult.Yes);
             return dsResults;
