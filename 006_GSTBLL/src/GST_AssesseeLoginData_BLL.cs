@@ -128,7 +128,7 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    CustomMessageBox("utilMsg.MsgOnFillDatasetException", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
+                    retDialog = CustomMessageBox("utilMsg.MsgOnFillDatasetException", ex.ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Information);
                 }
             } while (retDialog == DialogResult.Yes);
             return dsResults;
