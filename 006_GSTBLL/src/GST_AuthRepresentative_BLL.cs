@@ -62,8 +62,7 @@ namespace GSTBLL
             bool response = false;
             webexception = new BrasatiaException.BrasatiaException();
 
-            // The loop repeats only while _result is Retry, and _result is a field, so a Retry
-            // left over from an earlier call also drives this loop.
+            // The loop repeats only while the socket prompt leaves _result at Retry.
             do
             {
 
@@ -89,9 +88,9 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    // Other errors are logged and not rethrown; the loop then repeats only if
-                    // _result is still Retry from an earlier socket error.
+                    // Other errors are logged and not rethrown, and the loop ends.
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    break;
                 }
             } while (_result == DialogResult.Retry);
 
@@ -132,6 +131,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    break;
                 }
             } while (_result == DialogResult.Retry);
 
@@ -170,6 +170,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    break;
                 }
             } while (_result == DialogResult.Retry);
             return response;
