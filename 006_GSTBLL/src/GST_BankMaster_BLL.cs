@@ -86,6 +86,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    break;
                 }
             } while (_result == DialogResult.Retry);
 
@@ -124,6 +125,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    break;
                 }
             } while (_result == DialogResult.Retry);
 
@@ -163,6 +165,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    break;
                 }
             }
             while (_result == DialogResult.Retry);
