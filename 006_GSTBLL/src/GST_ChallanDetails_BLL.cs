@@ -81,6 +81,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    _result = DialogResult.OK;
                 }
             } while (_result == DialogResult.Retry);
 
@@ -118,6 +119,7 @@ namespace GSTBLL
                catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    _result = DialogResult.OK;
                 }
             } while (_result == DialogResult.Retry);
 
@@ -153,6 +155,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    _result = DialogResult.OK;
                 }
             } while (_result == DialogResult.Retry);
 
