@@ -151,19 +151,21 @@ namespace GSTBLL
         }
 
         /// <summary>
-        /// Marks challan Id as deleted and sends the queue. The Id goes into DataGST_Challan, so it
-        /// only reaches the server if that header is linked into Pchild.
+        /// Marks challan Id as deleted and sends the queue. The Id goes into DataGST_Challan, and
+        /// that header is queued into Pchild before the first attempt.
         /// </summary>
         public bool DeleteChallan(long Id, out BrasatiaException.BrasatiaException webexception)
         {
             bool flag = false;
             webexception = ErrorHandler.SetWebException();
+            DataGST_Challan.ChallanId = Id;
+            DataGST_Challan.DeleteRow = (int)GSTUtility.DeletedRow.Delete;
+            AddGST_Challan();
+            AddChallanRecord();
             do
             {
                 try
                 {
-                    DataGST_Challan.ChallanId = Id;
-                    DataGST_Challan.DeleteRow = (int)GSTUtility.DeletedRow.Delete;
                     // These three calls run before serialization so that whatever they set is part
                     // of the payload.
                     Activate();
