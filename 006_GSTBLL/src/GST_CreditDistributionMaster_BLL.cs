@@ -104,8 +104,9 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    // The local result leaves the field unchanged, so the insert is retried.
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#1");
+                    // The error is shown once and the insert stops.
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#1");
+                    break;
                 }
             }
             return flg;
@@ -150,7 +151,8 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#2");
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#2");
+                    break;
                 }
             }
             return ds;
@@ -192,7 +194,8 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#3");
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#3");
+                    break;
                 }
             }
             return ds;
