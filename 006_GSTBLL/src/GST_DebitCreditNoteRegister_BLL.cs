@@ -136,9 +136,13 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    // The local variable hides the field, so the loop does not end here and the
-                    // insert is attempted again.
+                    // The local variable hides the field; the insert is attempted again only when
+                    // the answer is Retry.
                     DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#1");
+                    if (DR != System.Windows.Forms.DialogResult.Retry)
+                    {
+                        break;
+                    }
                 }
             }
             return flg;
@@ -182,6 +186,10 @@ namespace GSTBLL
                 catch (Exception exception)
                 {
                     DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#2");
+                    if (DR != System.Windows.Forms.DialogResult.Retry)
+                    {
+                        break;
+                    }
                 }
             }
             return flg;
@@ -226,6 +234,10 @@ namespace GSTBLL
                 catch (Exception exception)
                 {
                     DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#3");
+                    if (DR != System.Windows.Forms.DialogResult.Retry)
+                    {
+                        break;
+                    }
                 }
             }
             return ds;
@@ -275,6 +287,10 @@ namespace GSTBLL
                 catch (Exception exception)
                 {
                     DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#4");
+                    if (DR != System.Windows.Forms.DialogResult.Retry)
+                    {
+                        break;
+                    }
                 }
             }
             return flg;
@@ -318,6 +334,10 @@ namespace GSTBLL
                 catch (Exception exception)
                 {
                     DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#5");
+                    if (DR != System.Windows.Forms.DialogResult.Retry)
+                    {
+                        break;
+                    }
                 }
             }
             return flg;
@@ -362,6 +382,10 @@ namespace GSTBLL
                 catch (Exception exception)
                 {
                     DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#6");
+                    if (DR != System.Windows.Forms.DialogResult.Retry)
+                    {
+                        break;
+                    }
                 }
             }
             return ds;
@@ -405,6 +429,10 @@ namespace GSTBLL
                 catch (Exception exception)
                 {
                     DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#7");
+                    if (DR != System.Windows.Forms.DialogResult.Retry)
+                    {
+                        break;
+                    }
                 }
             }
             return ds;
@@ -452,6 +480,10 @@ namespace GSTBLL
                 catch (Exception exception)
                 {
                     DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#8");
+                    if (DR != System.Windows.Forms.DialogResult.Retry)
+                    {
+                        break;
+                    }
                 }
             }
             return flg;
@@ -497,6 +529,10 @@ namespace GSTBLL
                 catch (Exception exception)
                 {
                     DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#9");
+                    if (DR != System.Windows.Forms.DialogResult.Retry)
+                    {
+                        break;
+                    }
                 }
             }
             return ds;
@@ -542,6 +578,10 @@ namespace GSTBLL
                 catch (Exception exception)
                 {
                     DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#10");
+                    if (DR != System.Windows.Forms.DialogResult.Retry)
+                    {
+                        break;
+                    }
                 }
             }
             return ds;
