@@ -92,8 +92,9 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    // The local DialogResult hides the field, so the insert loops again.
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#1");
+                    // The error is shown once and the insert stops.
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#1");
+                    break;
                 }
             }
             return flg;
@@ -134,7 +135,8 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#2");
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#2");
+                    break;
                 }
             }
             return ds;
