@@ -102,8 +102,12 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    // The result goes into a local variable, so the loop runs the insert again.
+                    // The result goes into a local variable; only Retry runs the insert again.
                     DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#1");
+                    if (DR != System.Windows.Forms.DialogResult.Retry)
+                    {
+                        break;
+                    }
                 }
             }
             return flg;
@@ -147,6 +151,10 @@ namespace GSTBLL
                 catch (Exception exception)
                 {
                     DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#2");
+                    if (DR != System.Windows.Forms.DialogResult.Retry)
+                    {
+                        break;
+                    }
                 }
             }
             return ds;
