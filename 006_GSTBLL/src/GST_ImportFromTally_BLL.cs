@@ -67,6 +67,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult result = new CallBrasaTiaException()._BrasaTiaException(this, ex, _xcption.SocketError);
+                    msg_dg = DialogResult.Abort;
                     continue;
                 }
                 break;
@@ -104,6 +105,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult result = new CallBrasaTiaException()._BrasaTiaException(this, ex, _xcption.InsertError);
+                    msg_dg = DialogResult.Abort;
                     continue;
                 }
                 break;
@@ -140,6 +142,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult result = new CallBrasaTiaException()._BrasaTiaException(this, ex, _xcption.SocketError);
+                    msg_dg = DialogResult.Abort;
                     continue;
                 }
                 break;
