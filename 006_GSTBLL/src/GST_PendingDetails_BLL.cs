@@ -89,8 +89,8 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "GST_PendingDetails_Split_001");
-                    // After the coded message, the loop repeats only if the field is still OK from
-                    // an earlier Retry.
+                    // After the coded message, the field is reset so the loop does not repeat.
+                    log_DialogResult = DialogResult.None;
                     continue;
                 }
                 break;
@@ -130,6 +130,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "GST_PendingDetails_Split_002");
+                    log_DialogResult = DialogResult.None;
                     continue;
                 }
                 break;
@@ -168,6 +169,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "GST_PendingDetails_Split_003");
+                    log_DialogResult = DialogResult.None;
                     continue;
                 }
                 break;
