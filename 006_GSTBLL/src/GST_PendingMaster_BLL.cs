@@ -17,7 +17,7 @@ namespace GSTBLL
         /// <summary>
         /// Holds its value between calls, since it is a field and not a local. It starts as
         /// DialogResult.None, so the retry loops below exit by default. Once a Retry has set it to
-        /// OK, it stays OK until another socket error changes it.
+        /// OK, it stays OK until another error changes it.
         /// </summary>
         private DialogResult log_DialogResult;
 
@@ -101,8 +101,8 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "G1_Pending_Master_BLL_001");
-                    // Shows the coded message, then leaves the loop unless an earlier Retry left
-                    // the field at OK.
+                    // Shows the coded message, then leaves the loop.
+                    log_DialogResult = DialogResult.None;
                     continue;
                 }
                 // Reached only on success.
@@ -142,6 +142,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "G1_Pending_Master_BLL_002");
+                    log_DialogResult = DialogResult.None;
                     continue;
                 }
                 break;
@@ -179,6 +180,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "G1_Pending_Master_BLL_003");
+                    log_DialogResult = DialogResult.None;
                     continue;
                 }
                 break;
