@@ -86,9 +86,8 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "PremiseMaster_BLL_001");
-                    // Leaves the loop unless the field is still OK from an earlier Retry. In that
-                    // case the call repeats.
-                    continue;
+                    // Leaves the loop whatever the field holds from an earlier Retry.
+                    break;
                 }
                 // Reached only when the server call succeeds.
                 break;
@@ -130,7 +129,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "PremiseMaster_BLL_002");
-                    continue;
+                    break;
                 }
                 break;
             } while (log_DialogResult == DialogResult.OK);
@@ -171,7 +170,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "PremiseMaster_BLL_003");
-                    continue;
+                    break;
                 }
                 break;
             }
@@ -210,7 +209,7 @@ namespace GSTBLL
                 {
                     // Shares its message code with the unfiltered overload.
                     DialogResult message = fun_showValidationMessage(ex, "PremiseMaster_BLL_003");
-                    continue;
+                    break;
                 }
                 break;
             }
@@ -249,7 +248,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "GST_BLL_025");
-                    continue;
+                    break;
                 }
                 break;
             }
@@ -290,7 +289,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "GST_BLL_022");
-                    continue;
+                    break;
                 }
                 break;
             }
@@ -329,7 +328,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "GST_BLL_022");
-                    continue;
+                    break;
                 }
                 break;
             }
@@ -368,7 +367,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "PremiseMaster_BLL_003");
-                    continue;
+                    break;
                 }
                 break;
             }
@@ -407,7 +406,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "GST_BLL_025");
-                    continue;
+                    break;
                 }
                 break;
             }
@@ -446,7 +445,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "GST_BLL_010");
-                    continue;
+                    break;
                 }
                 break;
             }
@@ -486,7 +485,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "GST_BLL_026");
-                    continue;
+                    break;
                 }
                 break;
             }
@@ -526,7 +525,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "GST_BLL_026");
-                    continue;
+                    break;
                 }
                 break;
             }
@@ -566,7 +565,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "GST_BLL_025");
-                    continue;
+                    break;
                 }
                 break;
             }
