@@ -87,8 +87,8 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult message = fun_showValidationMessage(ex, "GST_PrimaryAuthorisedSignatory_025");
-                    // Repeats only if the field still holds OK from an earlier Retry. Otherwise
-                    // the loop exits after the message.
+                    // The loop exits after the message.
+                    log_DialogResult = DialogResult.None;
                     continue;
                 }
                 break;
