@@ -107,9 +107,9 @@ namespace GSTBLL
                 }
                 catch (Exception ex)
                 {
-                    // Non-socket errors are shown and logged only. The loop repeats only if
-                    // m_DialogResult is still Retry from an earlier socket failure.
+                    // Non-socket errors are shown and logged, and then the loop ends.
                     DialogResult dlgresult = UtilFun.DisplayAndLogException(this, ex, "InsertTDSDetails");
+                    break;
                 }
             }
             while (m_DialogResult == DialogResult.Retry);
@@ -149,6 +149,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult dlgresult = UtilFun.DisplayAndLogException(this, ex, "UpdateTDSDetails");
+                    break;
                 }
             }
             while (m_DialogResult == DialogResult.Retry);
@@ -189,6 +190,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult dlgresult = UtilFun.DisplayAndLogException(this, ex, "GetDataTdsDetailsForDeposit");
+                    break;
                 }
             }
             while (m_DialogResult == DialogResult.Retry);
@@ -226,6 +228,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult dlgresult = UtilFun.DisplayAndLogException(this, ex, "GetpurchaseList");
+                    break;
                 }
             }
             while (m_DialogResult == DialogResult.Retry);
@@ -263,6 +266,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult dlgresult = UtilFun.DisplayAndLogException(this, ex, "GetTdsDetailsByContractNo");
+                    break;
                 }
             }
             while (m_DialogResult == DialogResult.Retry);
@@ -300,6 +304,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult dlgresult = UtilFun.DisplayAndLogException(this, ex, "GetTDSDetailsById");
+                    break;
                 }
             }
             while (m_DialogResult == DialogResult.Retry);
@@ -337,6 +342,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult dlgresult = UtilFun.DisplayAndLogException(this, ex, "GetTDSDetailsList");
+                    break;
                 }
             }
             while (m_DialogResult == DialogResult.Retry);
