@@ -92,6 +92,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult dlgresult = UtilFun.DisplayAndLogException(this, ex, "InsertUserMaster");
+                    break;
                 }
             }
             while (m_DialogResult == DialogResult.Retry);
@@ -128,6 +129,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult dlgresult = UtilFun.DisplayAndLogException(this, ex, "GetLoginDataData");
+                    break;
                 }
             }
             while (m_DialogResult == DialogResult.Retry);
@@ -165,6 +167,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult dlgresult = UtilFun.DisplayAndLogException(this, ex, "IsExistUserName");
+                    break;
                 }
             }
             while (m_DialogResult == DialogResult.Retry);
@@ -224,6 +227,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult dlgresult = UtilFun.DisplayAndLogException(this, ex, "InsertUserMaster");
+                    break;
                 }
             }
             while (m_DialogResult == DialogResult.Retry);
@@ -264,6 +268,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult dlgresult = UtilFun.DisplayAndLogException(this, ex, "GetLoginData");
+                    break;
                 }
             }
             while (m_DialogResult == DialogResult.Retry);
