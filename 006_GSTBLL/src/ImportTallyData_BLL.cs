@@ -58,6 +58,7 @@ namespace GSTBLL
                catch (Exception ex)
                {
                    DialogResult dlgresult = UtilFun.DisplayAndLogException(this, ex, "GetMasterData");
+                   break;
                }
            }
            while (m_DialogResult == DialogResult.Retry);
