@@ -100,6 +100,7 @@ namespace GSTBLL
 				catch (Exception ex)
 				{
 					DialogResult dlgre = ApplicationException(this, ex, "OrganisationMaster_BLL InsertOrganisation() ");
+					retryCancel = DialogResult.Cancel;
 				}
 
 			}
@@ -139,6 +140,7 @@ namespace GSTBLL
 				catch (Exception ex)
 				{
 					DialogResult dlgre = ApplicationException(this, ex, "OrganisationMaster_BLL InsertOrganisationMaster() ");
+					retryCancel = DialogResult.Cancel;
 				}
 
 			}
