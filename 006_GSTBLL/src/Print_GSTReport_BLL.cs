@@ -67,6 +67,7 @@ namespace GSTBLL
 				catch (Exception ex)
 				{
 					DialogResult dlgre = ApplicationException(this, ex, "GetDataSet_ByUSPName() ");
+					this.retryCancel = DialogResult.None;
 				}
 
 			}
@@ -106,6 +107,7 @@ namespace GSTBLL
 				catch (Exception ex)
 				{
 					DialogResult dlgre = ApplicationException(this, ex, "GetData_GSTR1() ");
+					this.retryCancel = DialogResult.None;
 				}
 
 			}
@@ -145,6 +147,7 @@ namespace GSTBLL
 				catch (Exception ex)
 				{
 					DialogResult dlgre = ApplicationException(this, ex, "GetData_GSTR1FileJson() ");
+					this.retryCancel = DialogResult.None;
 				}
 
 			}
