@@ -91,6 +91,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    _result = DialogResult.OK;
                 }
             } while (_result == DialogResult.Retry);
 
@@ -130,6 +131,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    _result = DialogResult.OK;
                 }
             } while (_result == DialogResult.Retry);
 
@@ -167,6 +169,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    _result = DialogResult.OK;
                 }
             } while (_result == DialogResult.Retry);
 
