@@ -42,9 +42,9 @@ namespace GSTWebApp
                 System.Text.Encoding encoding = System.Text.Encoding.UTF8;
                 return encoding.GetString(ms.ToArray());
             }
-            catch (Exception e)
+            catch (Exception)
             {
-                return e.Message;
+                throw;
             }
         }
 
@@ -61,9 +61,9 @@ namespace GSTWebApp
                 cs.FlushFinalBlock();
                 return Convert.ToBase64String(ms.ToArray());
             }
-            catch (Exception e)
+            catch (Exception)
             {
-                return e.Message;
+                throw;
             }
         }
 
@@ -74,8 +74,8 @@ namespace GSTWebApp
             builder.DataSource = serverIP;
             builder.InitialCatalog = "comp" + compid;
             builder.IntegratedSecurity = false;
-            builder.UserID = "sa";
-            builder.Password = "<db-password>";
+            builder.UserID = System.Configuration.ConfigurationManager.AppSettings["dbuserid"];
+            builder.Password = System.Configuration.ConfigurationManager.AppSettings["dbpassword"];
 
             string providerString = builder.ToString();
 
@@ -96,8 +96,8 @@ namespace GSTWebApp
             builder.DataSource = serverIP;
             builder.InitialCatalog = "comp" + compid;
             builder.IntegratedSecurity = false;
-            builder.UserID = "sa";
-            builder.Password = "<db-password>";
+            builder.UserID = System.Configuration.ConfigurationManager.AppSettings["dbuserid"];
+            builder.Password = System.Configuration.ConfigurationManager.AppSettings["dbpassword"];
 
             string providerString = builder.ToString();
             return providerString;
@@ -109,8 +109,8 @@ namespace GSTWebApp
             builder.DataSource = serverIP;
             builder.InitialCatalog = "gstmaster";
             builder.IntegratedSecurity = false;
-            builder.UserID = "sa";
-            builder.Password = "<db-password>";
+            builder.UserID = System.Configuration.ConfigurationManager.AppSettings["dbuserid"];
+            builder.Password = System.Configuration.ConfigurationManager.AppSettings["dbpassword"];
 
             string providerString = builder.ToString();
             return providerString;
