@@ -23,9 +23,8 @@ namespace IxbeVik.Tally
         /// </summary>
         public string CompanyName;
         /// <summary>
-        /// The result of the last fetch. It is replaced only when at least one response came back;
-        /// otherwise it keeps its earlier contents, or stays null before the first successful
-        /// fetch.
+        /// The result of the last fetch. It is replaced by a new list when at least one response
+        /// came back, and set to null otherwise.
         /// </summary>
         private List<GSTEntity.Tally.DebitCreditNote> _DebitCreditNote;
         private DateTime _PeriodFrom;
@@ -105,8 +104,8 @@ namespace IxbeVik.Tally
 
         /// <summary>
         /// Entry point. The period and the voucher types are stored in fields first because
-        /// GetCompanyList and the voucher parser read them from there. The return value can be
-        /// null, or the previous call's list, when no response succeeded.
+        /// GetCompanyList and the voucher parser read them from there. The return value is null
+        /// when no response succeeded.
         /// </summary>
         public List<GSTEntity.Tally.DebitCreditNote> GetDebitCreditNoteList(DateTime PeriodFrom, DateTime PeriodTo, List<string> PurchaseVoucherType)
         {
@@ -126,8 +125,8 @@ namespace IxbeVik.Tally
 
         #region Get Methods For Debit Credit Note
         /// <summary>
-        /// Parses every collected response into _DebitCreditNote. The list is reset only when there
-        /// is at least one response, so an empty input leaves the previous result in place.
+        /// Parses every collected response into _DebitCreditNote. The list is reset when there is
+        /// at least one response, and set to null for an empty input.
         /// </summary>
         private void GetDebitCreditNoteBill(List<string> szCompanyList)
         {
@@ -148,6 +147,10 @@ namespace IxbeVik.Tally
                     // manager with one built on this document's name table.
                     this.GetDebitCreditNoteDetailResponse(doc);
                 }
+            }
+            else
+            {
+                _DebitCreditNote = null;
             }
         }
 
