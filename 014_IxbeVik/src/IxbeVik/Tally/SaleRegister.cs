@@ -51,8 +51,8 @@ namespace IxbeVik.Tally
         }
 
         /// <summary>
-        /// Sends one request per sales voucher type and returns the raw response text of each
-        /// request that succeeded. Failed requests are dropped without notice, so the result may
+        /// Sends one request per sales voucher type and returns the distinct raw response texts of
+        /// the requests that succeeded. Failed requests are dropped without notice, so the result may
         /// hold fewer entries than SaleLed, or none.
         /// </summary>
         private List<string> GetSaleList()
@@ -79,7 +79,7 @@ namespace IxbeVik.Tally
                     TallyResult result = PushXML(xmlStr);
                     // Only the success code is accepted. Any other result code drops that voucher
                     // type's response.
-                    if (result.ResultCode == PrimaryBlobLoader.GetInt32(2804))
+                    if (result.ResultCode == PrimaryBlobLoader.GetInt32(2804) && !DayBookList.Contains(result.ResultData))
                     {
                         DayBookList.Add(result.ResultData);
                     }
