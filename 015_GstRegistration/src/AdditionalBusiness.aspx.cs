@@ -224,7 +224,7 @@ namespace GstRegistration
                     // city, PIN, email, mobile and a non-zero possession, plus at least one active
                     // nature of business. Floor, building name, phone and fax are optional.
                     // Incomplete IDs are collected for highlighting.
-                    if (objadd.BuildingNo != null && objadd.BuildingNo.Trim() != "" && objadd.StreetRoad != null && objadd.StreetRoad.Trim() != "" && objadd.Area != null && objadd.Area.Trim() != "" && objadd.StateCode != null && objadd.StateCode.Trim() != "" && objadd.City != null && objadd.City.Trim() != "" && objadd.PIN != null && objadd.PIN.Trim() != "" && objadd.Email != null && objadd.Email.Trim() != "" && objadd.Mobile != null && objadd.Mobile.Trim() != "" && objadd.NatureofPossessionID.HasValue && objadd.NatureofPossessionID != 0 && resultbus != null && resultbus.Count > 0)
+                    if (objadd.BuildingNo != null && objadd.BuildingNo.Trim() != "" && objadd.StreetRoad != null && objadd.StreetRoad.Trim() != "" && objadd.Area != null && objadd.Area.Trim() != "" && objadd.StateCode != null && objadd.StateCode.Trim() != "" && objadd.City != null && objadd.City.Trim() != "" && objadd.City != "Select" && objadd.PIN != null && objadd.PIN.Trim() != "" && objadd.Email != null && objadd.Email.Trim() != "" && objadd.Mobile != null && objadd.Mobile.Trim() != "" && objadd.NatureofPossessionID.HasValue && objadd.NatureofPossessionID != 0 && resultbus != null && resultbus.Count > 0)
                     {
 
                     }
@@ -237,7 +237,7 @@ namespace GstRegistration
                 // The "*" marks the end so the last ", " can be cut. For example, "5, 9, " becomes
                 // "5, 9, *" and then "5, 9".
                 AdditionalBusinessID +="*";
-                AdditionalBusinessID = AdditionalBusinessID.Replace(", *", "");
+                AdditionalBusinessID = AdditionalBusinessID.Replace(", *", "").Replace("*", "");
                 // Only when no entry is incomplete does validation move on to the summary page.
                 if (AdditionalBusinessID.Trim() == "")
                 {
