@@ -357,6 +357,7 @@ namespace GstRegistration
 
                             System.Drawing.Image img = System.Drawing.Image.FromFile(Server.MapPath("~/Document/BankAccountDetails/") + uploadName, true);
                             Utility.SaveJpeg(Server.MapPath("~/Document/BankAccountDetails/" + bankpath), img, per);
+                            img.Dispose();
                             File.Delete(Server.MapPath("~/Document/BankAccountDetails/") + uploadName);
                             long newSize = (new FileInfo(Server.MapPath("~/Document/BankAccountDetails/" + bankpath)).Length / 1024);
                             if ((ddlDocumentType.Value == "BANS") && (newSize > 500))
