@@ -198,7 +198,8 @@ namespace GstRegistration
                     emailid.Value = dt.Rows[0]["CorEmail"].ToString();
                     pwd.Value = dt.Rows[0]["ClientPassword"].ToString();
                     confPass.Value = dt.Rows[0]["ClientPassword"].ToString();
-                    drpEmpType.SelectedValue = dt.Rows[0]["TypeOfEmployee"].ToString();
+                    if (drpEmpType.Items.FindByValue(dt.Rows[0]["TypeOfEmployee"].ToString()) != null)
+                        drpEmpType.SelectedValue = dt.Rows[0]["TypeOfEmployee"].ToString();
                     Mob.Text = dt.Rows[0]["CorMobile"].ToString();
                     Fax.Text = dt.Rows[0]["CorFax"].ToString();
                 }
