@@ -21,7 +21,7 @@ namespace GstRegistration
             if (Request.Url.ToString().ToUpper().Contains("OBTERO.NORBENEX.COM"))
             {
 
-                if (Session["USERTYPE"].ToString() == "CLIENT")
+                if (Convert.ToString(Session["USERTYPE"]) == "CLIENT")
                 {
                     if (Request.Url.ToString().ToUpper().Contains("PARTYMASTER.ASPX"))
                     {
@@ -39,7 +39,7 @@ namespace GstRegistration
                     partyid = Convert.ToDecimal(Session["PartyId"]);
                     PremiseID = Convert.ToDecimal(Session["PREMISEID"]);
                     if (Session["PARTYNAME"] != null && Session["PREMISESNAME"] != null)
-                        lblUserName.InnerHtml = "Party Name : " + Session["PARTYNAME"].ToString() + " &nbsp; , &nbsp; Premises Name : " + Session["PREMISESNAME"].ToString();
+                        lblUserName.InnerHtml = "Party Name : " + HttpUtility.HtmlEncode(Session["PARTYNAME"].ToString()) + " &nbsp; , &nbsp; Premises Name : " + HttpUtility.HtmlEncode(Session["PREMISESNAME"].ToString());
                     
                     BindValidateImages();
 
