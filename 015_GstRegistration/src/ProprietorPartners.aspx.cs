@@ -437,6 +437,7 @@ namespace GstRegistration
             }
             catch (Exception)
             {
+                msg.InnerText = "Data could not be saved. Please check the entered details.";
             }
         }
         private void CheckFormData(int i)
@@ -458,8 +459,10 @@ namespace GstRegistration
                         ImagPath = DateTime.Now.Ticks + "_" + GetUploadFileName();
                         string tempPath = Server.MapPath("~/ProfileImage/" + Guid.NewGuid().ToString("N") + "_" + GetUploadFileName());
                         FileUpload1.PostedFile.SaveAs(tempPath);
-                        var img = System.Drawing.Image.FromFile(tempPath, true);
-                        Utility.SaveJpeg(Server.MapPath("~/ProfileImage/" + ImagPath), img, quality);
+                        using (var img = System.Drawing.Image.FromFile(tempPath, true))
+                        {
+                            Utility.SaveJpeg(Server.MapPath("~/ProfileImage/" + ImagPath), img, quality);
+                        }
                         System.IO.File.Delete(tempPath);
                         if (new FileInfo(Server.MapPath("~/ProfileImage/" + ImagPath)).Length / 1024 > 100)
                         {
@@ -473,8 +476,10 @@ namespace GstRegistration
                         ImagPath = DateTime.Now.Ticks + "_" + GetUploadFileName();
                         string tempPath = Server.MapPath("~/ProfileImage/" + Guid.NewGuid().ToString("N") + "_" + GetUploadFileName());
                         FileUpload1.PostedFile.SaveAs(tempPath);
-                        var img = System.Drawing.Image.FromFile(tempPath, true);
-                        Utility.SaveJpeg(Server.MapPath("~/ProfileImage/" + ImagPath), img, quality);
+                        using (var img = System.Drawing.Image.FromFile(tempPath, true))
+                        {
+                            Utility.SaveJpeg(Server.MapPath("~/ProfileImage/" + ImagPath), img, quality);
+                        }
                         System.IO.File.Delete(tempPath);
                         if (new FileInfo(Server.MapPath("~/ProfileImage/" + ImagPath)).Length / 1024 > 100)
                         {
@@ -618,7 +623,7 @@ namespace GstRegistration
                         Entity.SaveChanges();
 
 
-                        SetIsVerified(partyid, PremiseID, Id);
+                        SetIsVerified(partyid, PremiseID, intId);
                     }
                 }
 
@@ -642,6 +647,7 @@ namespace GstRegistration
             }
             catch (Exception)
             {
+                msg.InnerText = "Data could not be updated. Please check the entered details.";
             }
         }
         private void ClearBox()
