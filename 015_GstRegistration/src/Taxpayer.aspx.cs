@@ -569,7 +569,7 @@ namespace GstRegistration
 
                     party.TradeName = txt_tradename.Value;
 
-                    if (party.ConstitutionMasterID == 8)
+                    if (Convert.ToInt32(this.drp_constitution.Value) == 8)
                     {
                         party.ProprietorName = txt_legalname.Value;
                     }
@@ -610,7 +610,6 @@ namespace GstRegistration
                         {
                             ent.ExistingRegistrations.DeleteObject(row);
                         }
-                        ent.SaveChanges();
                         if (!string.IsNullOrEmpty(Request.Form["ddlRegType"]) && !string.IsNullOrEmpty(Request.Form["regno"]) && !string.IsNullOrEmpty(Request.Form["dtReg"]))
                         {
                             string[] regType = Request.Form["ddlRegType"].Split(',');
@@ -753,6 +752,7 @@ namespace GstRegistration
                 System.Drawing.Image i1 = System.Drawing.Image.FromFile(base.Server.MapPath("~/Document/ConstitutionProof/") + this.file_Proof.FileName.ToString(), true);
 
                 Utility.SaveJpeg(base.Server.MapPath("~/Document/ConstitutionProof/" + fileName), i1, i);
+                i1.Dispose();
                 File.Delete(base.Server.MapPath("~/Document/ConstitutionProof/" + this.file_Proof.FileName.ToString()));
                 if ((((new System.IO.FileInfo(base.Server.MapPath("~/Document/ConstitutionProof/" + fileName)).Length) / 1048576) > 1))
                 {
