@@ -84,9 +84,8 @@ namespace GstRegistration
                         return retval;
                     }
                 }
-                // objPremise is dereferenced without a null check, so this line depends on the
-                // premise row existing for this party.
-                if (objPremise.StateCode == null || objPremise.StateCode.Trim() == "")
+                // A missing premise row for this party fails the check here.
+                if (objPremise == null || objPremise.StateCode == null || objPremise.StateCode.Trim() == "")
                 {
                     retval = 0;
                     return retval;
@@ -225,7 +224,7 @@ namespace GstRegistration
                     retval = 0;
                     return retval;
                 }
-                if (objPar.City == null || objPar.City.Trim() == "")
+                if (objPar.City == null || objPar.City.Trim() == "" || objPar.City.Trim() == "Select")
                 {
                     retval = 0;
                     return retval;
@@ -312,7 +311,7 @@ namespace GstRegistration
                     retval = 0;
                     return retval;
                 }
-                if (objAdd.City == null || objAdd.City.Trim() == "")
+                if (objAdd.City == null || objAdd.City.Trim() == "" || objAdd.City == "Select")
                 {
                     retval = 0;
                     return retval;
