@@ -108,8 +108,8 @@ namespace GstRegistration
         {
             //check Taxpayer detail
             PartyMaster objTaxpayer = obj.PartyMasters.Where(party => party.ID == partyid).FirstOrDefault();
-            // objPrincipal is dereferenced below without a null check, so a party with no matching
-            // premise throws here instead of being reported as a gap.
+            // A party with no matching premise has its State reported as a gap, and the
+            // jurisdiction checks below are skipped.
             PartyPremise objPrincipal = obj.PartyPremises.Where(pp => pp.PartyMasterID == partyid && pp.ID == premiseid).FirstOrDefault();
 
             //Taxpayer detail
@@ -197,7 +197,7 @@ namespace GstRegistration
                     }
                 }
 
-                if (objPrincipal.StateCode == null || objPrincipal.StateCode.Trim() == "")
+                if (objPrincipal == null || objPrincipal.StateCode == null || objPrincipal.StateCode.Trim() == "")
                 {
                     if (dr["FieldName"].ToString() == "")
                     {
@@ -213,7 +213,7 @@ namespace GstRegistration
                 // Null and 0 both mean the premise is not under central jurisdiction, so a ward is
                 // required. "Select" counts as missing because it is a dropdown's placeholder
                 // value.
-                if (objPrincipal.IsUnderCenterJuris == null || objPrincipal.IsUnderCenterJuris == 0)
+                if (objPrincipal != null && (objPrincipal.IsUnderCenterJuris == null || objPrincipal.IsUnderCenterJuris == 0))
                 {
                     if (objPrincipal.WardCircle == null || objPrincipal.WardCircle.Trim() == "" || objPrincipal.WardCircle.Trim() == "Select")
                     {
@@ -231,7 +231,7 @@ namespace GstRegistration
 
                 // Jurisdiction 1 needs the commissionerate, division and range codes instead of a
                 // ward. Other values need neither set of fields.
-                if (objPrincipal.IsUnderCenterJuris != null && objPrincipal.IsUnderCenterJuris == 1)
+                if (objPrincipal != null && objPrincipal.IsUnderCenterJuris != null && objPrincipal.IsUnderCenterJuris == 1)
                 {
                     if (String.IsNullOrEmpty(objPrincipal.CommissionerateCode) || objPrincipal.CommissionerateCode.Trim() == "Select")
                     {
@@ -460,7 +460,7 @@ namespace GstRegistration
                     }
                 }
 
-                if (objPrincipal.City == null || objPrincipal.City.Trim() == "")
+                if (objPrincipal.City == null || objPrincipal.City.Trim() == "" || objPrincipal.City.Trim() == "Select")
                 {
                     if (dr["FieldName"].ToString() == "")
                     {
@@ -653,7 +653,7 @@ namespace GstRegistration
                         }
                     }
 
-                    if (objAdd.City == null || objAdd.City.Trim() == "")
+                    if (objAdd.City == null || objAdd.City.Trim() == "" || objAdd.City == "Select")
                     {
                         if (dr["FieldName"].ToString() == "")
                         {
