@@ -1,5 +1,6 @@
 using System;
 using System.Linq;
+using System.Globalization;
 using System.Web;
 using System.Web.UI;
 using System.Web.UI.WebControls;
@@ -109,12 +110,13 @@ namespace GstRegistration
                                          select p).FirstOrDefault();
             if (objVar != null)
             {
-                // The stored number is turned back into dd-MM-yyyy, the layout AddData slices
-                // apart when saving.
+                // The stored number is turned back into dd-MM-yyyy, the layout AddData reads
+                // when saving.
                 txt_Date.Value = Utility.NumberToDate(objVar.varDate.ToString()).ToString("dd-MM-yyyy");
                 txt_Designation.Value = objVar.Designation;
                 txt_Place.Value = objVar.Place;
-                drp_Name.SelectedValue = Convert.ToString(objVar.AuthorizedSignatoryID);
+                if (drp_Name.Items.FindByValue(Convert.ToString(objVar.AuthorizedSignatoryID)) != null)
+                    drp_Name.SelectedValue = Convert.ToString(objVar.AuthorizedSignatoryID);
                 chk_Confirm.Checked = (objVar.IsAccept == 1 ? true : false);
             }
             // When opened with a url query parameter, Previous is hidden and the saved fields are
@@ -225,6 +227,12 @@ namespace GstRegistration
             VerificationGST objVarDb = (from p in Entity.VerificationGSTs
                                         where p.PartyMasterID == partyid && p.PremiseID == PremiseID
                                          select p).FirstOrDefault();
+            DateTime enteredDate;
+            if (!DateTime.TryParseExact(txt_Date.Value.Trim(), new[] { "dd-MM-yyyy", "d-M-yyyy", "dd/MM/yyyy", "d/M/yyyy", "dd.MM.yyyy", "d.M.yyyy" }, CultureInfo.InvariantCulture, DateTimeStyles.None, out enteredDate))
+            {
+                msg.InnerHtml = "Enter Date as dd-MM-yyyy";
+                return;
+            }
             // Only one record per party and premise is used. If one exists it is updated in place;
             // otherwise a new row is inserted.
             if (objVarDb == null )
@@ -238,10 +246,9 @@ namespace GstRegistration
                 objVar.AuthorizedSignatoryID = Convert.ToInt32(drp_Name.SelectedValue);
                 objVar.Place = txt_Place.Value.Trim();
                 objVar.Designation = txt_Designation.Value.Trim();
-                // txt_Date must be exactly dd-MM-yyyy: day from chars 0-1, month from 3-4, year
-                // from 6-9. For example, "05-03-2024" becomes 5 March 2024. Shorter or non-numeric
-                // text throws here.
-                objVar.varDate = Utility.DateToNumber(new DateTime(Convert.ToInt32(txt_Date.Value.Substring(6, 4)), Convert.ToInt32(txt_Date.Value.Substring(3, 2)), Convert.ToInt32(txt_Date.Value.Substring(0, 2))));
+                // txt_Date is read as day-month-year. For example, "05-03-2024" becomes 5 March
+                // 2024. Text that cannot be read was rejected above.
+                objVar.varDate = Utility.DateToNumber(enteredDate);
                 Entity.VerificationGSTs.AddObject(objVar);
                 Entity.SaveChanges();
                 msg.InnerText = "";
@@ -256,9 +263,9 @@ namespace GstRegistration
                 objVarDb.AuthorizedSignatoryID = Convert.ToInt32(drp_Name.SelectedValue);
                 objVarDb.Place = txt_Place.Value.Trim();
                 objVarDb.Designation = txt_Designation.Value.Trim();
-                // Uses the same dd-MM-yyyy slicing as the insert branch, so both paths store the
+                // Uses the same parsed date as the insert branch, so both paths store the
                 // date in the same numeric form.
-                objVarDb.varDate = Utility.DateToNumber(new DateTime(Convert.ToInt32(txt_Date.Value.Substring(6, 4)), Convert.ToInt32(txt_Date.Value.Substring(3, 2)), Convert.ToInt32(txt_Date.Value.Substring(0, 2))));
+                objVarDb.varDate = Utility.DateToNumber(enteredDate);
                 Entity.SaveChanges();
                 Page.ClientScript.RegisterStartupScript(this.GetType(), "msg",
                        "showMessage('Data has been saved.', 'success');", true);
