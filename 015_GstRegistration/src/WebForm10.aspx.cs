@@ -341,11 +341,11 @@ namespace GstRegistration
                                                 && objKMPP.village.Trim() != ""
                                                 && objKMPP.pinno != null
                                                 && objKMPP.pinno != 0
-                                                && objKMPP.statecode.Trim() != ""
                                                 && objKMPP.statecode != null
+                                                && objKMPP.statecode.Trim() != ""
                                                 && objKMPP.statecode != "0"
-                                                && objKMPP.city.Trim() != ""
                                                 && objKMPP.city != null
+                                                && objKMPP.city.Trim() != ""
                                                 && objKMPP.city != "Select"
                                                 && DocumentMaster != null
                                                 && DocumentMaster.DocType != null
@@ -388,11 +388,11 @@ namespace GstRegistration
                                                 && objKMPP.village.Trim() != ""
                                                 && objKMPP.pinno != null
                                                 && objKMPP.pinno != 0
-                                                && objKMPP.statecode.Trim() != ""
                                                 && objKMPP.statecode != null
+                                                && objKMPP.statecode.Trim() != ""
                                                 && objKMPP.statecode != "0"
-                                                && objKMPP.city.Trim() != ""
                                                 && objKMPP.city != null
+                                                && objKMPP.city.Trim() != ""
                                                 && objKMPP.city != "Select"
                                                 && DocumentMaster != null
                                                 && DocumentMaster.imagefl != null
@@ -826,6 +826,9 @@ namespace GstRegistration
             }
             catch
             {
+                msg.InnerHtml = "Data could not be saved. Please check the entered details.";
+                msg.Style.Add(HtmlTextWriterStyle.Color, "red");
+                msg.Style.Add(HtmlTextWriterStyle.FontWeight, "bolder");
             }
         }
 
@@ -942,6 +945,9 @@ namespace GstRegistration
             }
             catch
             {
+                msg.InnerHtml = "Data could not be updated. Please check the entered details.";
+                msg.Style.Add(HtmlTextWriterStyle.Color, "red");
+                msg.Style.Add(HtmlTextWriterStyle.FontWeight, "bolder");
             }
         }
 
@@ -967,8 +973,10 @@ namespace GstRegistration
                     }
                     filepath = DateTime.Now.Ticks.ToString() + "_" + FileUpload1.FileName.ToString();
                     FileUpload1.PostedFile.SaveAs(Server.MapPath("~/ProfileImage/" + FileUpload1.FileName.ToString()));
-                    System.Drawing.Image imgPhoto = System.Drawing.Image.FromFile(Server.MapPath("~/ProfileImage/") + FileUpload1.FileName.ToString(), true);
-                    Utility.SaveJpeg(Server.MapPath("~/ProfileImage/" + filepath), imgPhoto, quality);
+                    using (System.Drawing.Image imgPhoto = System.Drawing.Image.FromFile(Server.MapPath("~/ProfileImage/") + FileUpload1.FileName.ToString(), true))
+                    {
+                        Utility.SaveJpeg(Server.MapPath("~/ProfileImage/" + filepath), imgPhoto, quality);
+                    }
                     System.IO.File.Delete(Server.MapPath("~/ProfileImage/" + FileUpload1.FileName.ToString()));
 
                     FileInfo fi = new FileInfo(Server.MapPath("~/ProfileImage/" + filepath));
@@ -1026,8 +1034,10 @@ namespace GstRegistration
                         }
                         filepath = DateTime.Now.Ticks.ToString() + "_" + FileUpload2.FileName.ToString();
                         FileUpload2.PostedFile.SaveAs(Server.MapPath("~/Document/PrimaryAuthorized/" + FileUpload2.FileName.ToString()));
-                        System.Drawing.Image imgPhoto = System.Drawing.Image.FromFile(Server.MapPath("~/Document/PrimaryAuthorized/") + FileUpload2.FileName.ToString(), true);
-                        Utility.SaveJpeg(Server.MapPath("~/Document/PrimaryAuthorized/" + filepath), imgPhoto, quality);
+                        using (System.Drawing.Image imgPhoto = System.Drawing.Image.FromFile(Server.MapPath("~/Document/PrimaryAuthorized/") + FileUpload2.FileName.ToString(), true))
+                        {
+                            Utility.SaveJpeg(Server.MapPath("~/Document/PrimaryAuthorized/" + filepath), imgPhoto, quality);
+                        }
                         System.IO.File.Delete(Server.MapPath("~/Document/PrimaryAuthorized/" + FileUpload2.FileName.ToString()));
 
                         FileInfo fi = new FileInfo(Server.MapPath("~/Document/PrimaryAuthorized/" + filepath));
