@@ -93,7 +93,7 @@ namespace GstRegistration
                 conn.Open();
 
                 var excelSheets = conn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, null);
-                string sheetName = excelSheets.Rows[1]["TABLE_NAME"].ToString();  // get excel sheet name
+                string sheetName = excelSheets.Rows[excelSheets.Rows.Count > 1 ? 1 : 0]["TABLE_NAME"].ToString();  // get excel sheet name
                 conn.Close();
 
                 File.WriteAllText(Server.MapPath("~/log.txt"), Environment.NewLine + "before connection");
@@ -178,6 +178,8 @@ namespace GstRegistration
             catch (Exception ex)
             {
                 File.WriteAllText(Server.MapPath("~/log.txt"), "Exception: " + ex.Message + Environment.NewLine + ex.InnerException);
+                msg.Style.Add(HtmlTextWriterStyle.Color, "Red");
+                msg.InnerText = "Import failed. Some records may not have been imported.";
             }
 
         }
