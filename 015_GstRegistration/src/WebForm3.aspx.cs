@@ -385,6 +385,7 @@ namespace GstRegistration
                         file_Proof.PostedFile.SaveAs(Server.MapPath("~/Document/PrincipalBusiness/" + tempName));
                         System.Drawing.Image img = System.Drawing.Image.FromFile(Server.MapPath("~/Document/PrincipalBusiness/") + tempName, true);
                         Utility.SaveJpeg(Server.MapPath("~/Document/PrincipalBusiness/" + filename), img, scale); //Function is defined in Utilty Class
+                        img.Dispose();
                         File.Delete(Server.MapPath("~/Document/PrincipalBusiness/" + tempName));
                         // Integer division rounds down, so 100.9 KB counts as 100 and still passes
                         // a 100 KB limit below.
@@ -537,7 +538,7 @@ namespace GstRegistration
                 }
 
             }
-            catch (Exception) { }
+            catch (Exception) { msg.InnerText = "Data could not be saved. Please check the entered details and try again."; }
 
         }
         private bool Validate()
