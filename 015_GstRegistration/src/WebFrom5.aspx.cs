@@ -130,6 +130,9 @@ namespace GstRegistration
             }
             catch (Exception)
             {
+                msg.InnerText = "Data could not be saved.";
+                msg.Style.Add(HtmlTextWriterStyle.Color, "red");
+                msg.Style.Add(HtmlTextWriterStyle.FontWeight, "bolder");
             }
 
         }
