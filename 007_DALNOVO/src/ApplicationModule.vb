@@ -54,8 +54,8 @@ Module ApplicationModule
 
     ''' <summary>
     ''' GetProcessesByName takes the name without ".exe". HasExited is checked right after
-    ''' CloseMainWindow with no wait, so a process still shutting down is killed. Any exception
-    ''' stops the loop and is ignored, so later processes in the list stay open.
+    ''' CloseMainWindow with no wait, so a process still shutting down is killed. An exception
+    ''' for one process is ignored and the loop goes on to the next process in the list.
     ''' </summary>
     Public Sub CloseAutoBackupExe()
         Try
@@ -63,8 +63,12 @@ Module ApplicationModule
             Dim procall() As Process
             procall = Process.GetProcessesByName(AutoBackupexe)
             For Each thisproc In procall
-                thisproc.CloseMainWindow()
-                If thisproc.HasExited = False Then thisproc.Kill()
+                Try
+                    thisproc.CloseMainWindow()
+                    If thisproc.HasExited = False Then thisproc.Kill()
+                Catch ex As Exception
+
+                End Try
             Next
         Catch ex As Exception
 
@@ -77,8 +81,12 @@ Module ApplicationModule
 
             procall = Process.GetProcessesByName(ClientExe)
             For Each thisproc In procall
-                thisproc.CloseMainWindow()
-                If thisproc.HasExited = False Then thisproc.Kill()
+                Try
+                    thisproc.CloseMainWindow()
+                    If thisproc.HasExited = False Then thisproc.Kill()
+                Catch ex As Exception
+
+                End Try
             Next
 
 
@@ -94,8 +102,12 @@ Module ApplicationModule
             Dim procall() As Process
             procall = Process.GetProcessesByName(ServerExe)
             For Each thisproc In procall
-                thisproc.CloseMainWindow()
-                If thisproc.HasExited = False Then thisproc.Kill()
+                Try
+                    thisproc.CloseMainWindow()
+                    If thisproc.HasExited = False Then thisproc.Kill()
+                Catch ex As Exception
+
+                End Try
             Next
 
         Catch ex As Exception
@@ -112,8 +124,12 @@ Module ApplicationModule
             Dim procall() As Process
             procall = Process.GetProcessesByName(LiveUpdateExe)
             For Each thisproc In procall
-                thisproc.CloseMainWindow()
-                If thisproc.HasExited = False Then thisproc.Kill()
+                Try
+                    thisproc.CloseMainWindow()
+                    If thisproc.HasExited = False Then thisproc.Kill()
+                Catch ex As Exception
+
+                End Try
             Next
         Catch ex As Exception
 
