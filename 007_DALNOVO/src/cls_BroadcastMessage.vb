@@ -21,10 +21,13 @@ Public Class cls_BroadcastMessage
 
             ' Without the broadcast option, SendTo to the broadcast address throws and nothing is
             ' sent.
-            IpSocket.SetSocketOption(System.Net.Sockets.SocketOptionLevel.Socket, _
-                                     System.Net.Sockets.SocketOptionName.Broadcast, 1)
-            IpSocket.SendTo(sendMessage, endPoint)
-            IpSocket.Close()
+            Try
+                IpSocket.SetSocketOption(System.Net.Sockets.SocketOptionLevel.Socket, _
+                                         System.Net.Sockets.SocketOptionName.Broadcast, 1)
+                IpSocket.SendTo(sendMessage, endPoint)
+            Finally
+                IpSocket.Close()
+            End Try
             IpSocket = Nothing
             endPoint = Nothing
         Catch ex As Exception
@@ -44,18 +47,20 @@ Public Class cls_BroadcastMessage
             Dim ipEndPoint As New System.Net.IPEndPoint(System.Net.IPAddress.Any, 9050)
             Dim tempEndPoint As System.Net.EndPoint
 
-            ipsocket.Bind(ipEndPoint)
+            Try
+                ipsocket.Bind(ipEndPoint)
 
-            tempEndPoint = ipEndPoint
+                tempEndPoint = ipEndPoint
 
-            ReDim receive(1024)
-            ' Blocks until a datagram arrives. The buffer holds 1025 bytes, and a longer datagram
-            ' throws.
-            dataLenght = ipsocket.ReceiveFrom(receive, tempEndPoint)
+                ReDim receive(1024)
+                ' Blocks until a datagram arrives. The buffer holds 1025 bytes, and a longer datagram
+                ' throws.
+                dataLenght = ipsocket.ReceiveFrom(receive, tempEndPoint)
 
-            receivedText = System.Text.Encoding.ASCII.GetString(receive, 0, dataLenght)
-
-            ipsocket.Close()
+                receivedText = System.Text.Encoding.ASCII.GetString(receive, 0, dataLenght)
+            Finally
+                ipsocket.Close()
+            End Try
             ipsocket = Nothing
         Catch ex As Exception
         End Try
