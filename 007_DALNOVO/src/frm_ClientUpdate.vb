@@ -232,6 +232,8 @@ Public Class frm_ClientUpdate
                 WriteLog("unpack - skipped entry " & zipEntry.Name.ToString)
                 Continue For
             End If
+            Directory.CreateDirectory(Path.GetDirectoryName(targetPath))
+            If targetPath.EndsWith("\") OrElse targetPath.EndsWith("/") Then Continue For
             inFile = myWebZipFile.GetInputStream(zipEntry)
             outFile = File.Create(targetPath)
 
@@ -247,6 +249,7 @@ Public Class frm_ClientUpdate
                 End If
             Loop
             outFile.Close()
+            inFile.Close()
         Next
 
         myWebZipFile.Close()
@@ -433,6 +436,7 @@ Public Class frm_ClientUpdate
                     File.Copy(dia.FullName, Application.StartupPath & "\" & dia.Name, True)
                 End If
             Catch ex As Exception
+                WriteLog(ex.ToString & " ->RollBack_" & dia.Name)
 
             End Try
         Next
