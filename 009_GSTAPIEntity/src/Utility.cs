@@ -24,8 +24,8 @@ namespace GSTAPI.Entity
             sqlb.DataSource = DataSource;
             sqlb.InitialCatalog = "comp" + compid;
             sqlb.IntegratedSecurity = false;
-            sqlb.UserID = "sa";
-            sqlb.Password = "<db-password>";
+            sqlb.UserID = ConfigurationManager.AppSettings["dbuserid"];
+            sqlb.Password = ConfigurationManager.AppSettings["dbpassword"];
 
             EntityConnectionStringBuilder eb = new EntityConnectionStringBuilder();
             eb.Provider = "System.Data.SqlClient";
@@ -46,8 +46,8 @@ namespace GSTAPI.Entity
             sqlb.DataSource = DataSource;
             sqlb.InitialCatalog = "comp" + compid;
             sqlb.IntegratedSecurity = false;
-            sqlb.UserID = "sa";
-            sqlb.Password = "<db-password>";
+            sqlb.UserID = ConfigurationManager.AppSettings["dbuserid"];
+            sqlb.Password = ConfigurationManager.AppSettings["dbpassword"];
 
             return sqlb.ToString();
         }
@@ -63,8 +63,8 @@ namespace GSTAPI.Entity
             sqlb.InitialCatalog = "gstmaster";
 
             sqlb.IntegratedSecurity = false;
-            sqlb.UserID = "sa";
-            sqlb.Password = "<db-password>";
+            sqlb.UserID = ConfigurationManager.AppSettings["dbuserid"];
+            sqlb.Password = ConfigurationManager.AppSettings["dbpassword"];
 
             return sqlb.ToString();
         }
