@@ -386,7 +386,7 @@ Public Class frm_Splash
     Public Shared Function CheckandRunMysql() As Boolean
         Dim IsMySQLRunning As Boolean
         IsMySQLRunning = False
-        Dim objWinServiceHelper As New WinServiceHelper("BrasatiaGST", "localhost")
+        Dim objWinServiceHelper As New WinServiceHelper("WEBTELGST", "localhost")
         If objWinServiceHelper.CheckServiceExist() = ServiceStatus.Exist Then
             If objWinServiceHelper.CheckServiceRuning() = False Then
                 objWinServiceHelper.RunWndService()
