@@ -107,6 +107,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    _result = DialogResult.OK;
                 }
             } while (_result == DialogResult.Retry);
 
@@ -148,6 +149,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    _result = DialogResult.OK;
                 }
             } while (_result == DialogResult.Retry);
 
@@ -189,6 +191,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    _result = DialogResult.OK;
                 }
             } while (_result == DialogResult.Retry);
 
@@ -230,6 +233,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    _result = DialogResult.OK;
                 }
             } while (_result == DialogResult.Retry);
 
@@ -273,6 +277,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    _result = DialogResult.OK;
                 }
             }
             while (_result == DialogResult.Retry);

@@ -82,6 +82,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    _result = DialogResult.OK;
                 }
             } while (_result == DialogResult.Retry);
 
@@ -119,6 +120,7 @@ namespace GSTBLL
                catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    _result = DialogResult.OK;
                 }
             } while (_result == DialogResult.Retry);
 
@@ -154,6 +156,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     WriteLogFile(ex, MethodBase.GetCurrentMethod().Name);
+                    _result = DialogResult.OK;
                 }
             } while (_result == DialogResult.Retry);
 
