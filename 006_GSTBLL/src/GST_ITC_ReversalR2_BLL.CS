@@ -67,6 +67,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult result = new CallBrasaTiaException()._BrasaTiaException(this, ex, _xcption.InsertError);
+                    msg_dg = DialogResult.Abort;
                     continue;
                 }
                 break;

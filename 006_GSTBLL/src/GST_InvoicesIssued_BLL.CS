@@ -67,6 +67,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult result = new CallBrasaTiaException()._BrasaTiaException(this, ex, _xcption.DeleteError);
+                    msg_dg = DialogResult.Abort;
                     continue;
                 }
                 break;
@@ -103,6 +104,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult result = new CallBrasaTiaException()._BrasaTiaException(this, ex, _xcption.SocketError);
+                    msg_dg = DialogResult.Abort;
                     continue;
                 }
                 break;
@@ -140,6 +142,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult result = new CallBrasaTiaException()._BrasaTiaException(this, ex, _xcption.InsertError);
+                    msg_dg = DialogResult.Abort;
                     continue;
                 }
                 break;
@@ -177,6 +180,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult result = new CallBrasaTiaException()._BrasaTiaException(this, ex, _xcption.UpdateError);
+                    msg_dg = DialogResult.Abort;
                     continue;
                 }
                 break;

@@ -202,6 +202,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult result = new CallBrasaTiaException()._BrasaTiaException(this, ex, _xcption.SelectError);
+                    msg_dg = DialogResult.Abort;
                     continue;
                 }
                 break;
@@ -238,6 +239,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult result = new CallBrasaTiaException()._BrasaTiaException(this, ex, _xcption.SelectError);
+                    msg_dg = DialogResult.Abort;
                     continue;
                 }
                 break;
@@ -274,6 +276,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult result = new CallBrasaTiaException()._BrasaTiaException(this, ex, _xcption.SelectError);
+                    msg_dg = DialogResult.Abort;
                     continue;
                 }
                 break;
@@ -310,6 +313,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult result = new CallBrasaTiaException()._BrasaTiaException(this, ex, _xcption.SocketError);
+                    msg_dg = DialogResult.Abort;
                     continue;
                 }
                 break;
@@ -347,6 +351,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult result = new CallBrasaTiaException()._BrasaTiaException(this, ex, _xcption.InsertError);
+                    msg_dg = DialogResult.Abort;
                     continue;
                 }
                 break;
@@ -391,6 +396,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult result = new CallBrasaTiaException()._BrasaTiaException(this, ex, _xcption.InsertError);
+                    msg_dg = DialogResult.Abort;
                     continue;
                 }
                 break;
@@ -428,6 +434,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult result = new CallBrasaTiaException()._BrasaTiaException(this, ex, _xcption.InsertError);
+                    msg_dg = DialogResult.Abort;
                     continue;
                 }
                 break;
@@ -464,6 +471,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult result = new CallBrasaTiaException()._BrasaTiaException(this, ex, _xcption.UpdateError);
+                    msg_dg = DialogResult.Abort;
                     continue;
                 }
                 break;
@@ -500,6 +508,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult result = new CallBrasaTiaException()._BrasaTiaException(this, ex, _xcption.SelectError);
+                    msg_dg = DialogResult.Abort;
                     continue;
                 }
                 break;
@@ -536,6 +545,7 @@ namespace GSTBLL
                 catch (Exception ex)
                 {
                     DialogResult result = new CallBrasaTiaException()._BrasaTiaException(this, ex, _xcption.DeleteError);
+                    msg_dg = DialogResult.Abort;
                     continue;
                 }
                 break;
