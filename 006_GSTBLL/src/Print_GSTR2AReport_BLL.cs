@@ -68,6 +68,7 @@ namespace GSTBLL
 				catch (Exception ex)
 				{
 					DialogResult dlgre = ApplicationException(this, ex, "GetDataSet_ByUSPName() ");
+					this.retryCancel = DialogResult.None;
 				}
 
 			}
@@ -107,6 +108,7 @@ namespace GSTBLL
 				catch (Exception ex)
 				{
 					DialogResult dlgre = ApplicationException(this, ex, "GetData_GSTR1() ");
+					this.retryCancel = DialogResult.None;
 				}
 
 			}

@@ -67,6 +67,7 @@ namespace GSTBLL
 				catch (Exception ex)
 				{
 					DialogResult dlgre = ApplicationException(this, ex, "GetDataSet_ByUSPName() ");
+					this.retryCancel = DialogResult.None;
 				}
 
 			}
@@ -106,6 +107,7 @@ namespace GSTBLL
 				catch (Exception ex)
 				{
 					DialogResult dlgre = ApplicationException(this, ex, "GetData_GSTR2() ");
+					this.retryCancel = DialogResult.None;
 				}
 
 			}
