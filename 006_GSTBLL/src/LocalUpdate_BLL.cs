@@ -371,6 +371,7 @@ namespace GSTBLL
 				{
 					this.webex = Util.Exception();
 					Util.Exception(this.webex,"LocalUpdate_BLL Get_ServerVersion() "+ex.ToString());
+					this.retryCancel = DialogResult.None;
 				}
 			}
 			while (this.retryCancel == DialogResult.Retry);
@@ -410,6 +411,7 @@ namespace GSTBLL
 				{
 					this.webex = Util.Exception();
 					Util.Exception(this.webex,"LocalUpdate_BLL Get_ServerLocalUpdateVersion() "+ex.ToString());
+					this.retryCancel = DialogResult.None;
 				}
 			}
 			while (this.retryCancel == DialogResult.Retry);
@@ -449,6 +451,7 @@ namespace GSTBLL
 				{
 					this.webex = Util.Exception();
 					Util.Exception(this.webex,"LocalUpdate_BLL Get_ServerConfigXML() "+ex.ToString());
+					this.retryCancel = DialogResult.None;
 				}
 			}
 			while (this.retryCancel == DialogResult.Retry);
@@ -488,6 +491,7 @@ namespace GSTBLL
 				{
 					this.webex = Util.Exception();
 					Util.Exception(this.webex,"LocalUpdate_BLL CreateServerTempFolder() "+ex.ToString());
+					this.retryCancel = DialogResult.None;
 				}
 			}
 			while (this.retryCancel == DialogResult.Retry);
@@ -582,6 +586,7 @@ namespace GSTBLL
 				{
 					this.webex = Util.Exception();
 					Util.Exception(this.webex,"LocalUpdate_BLL TransferZipFileFromClientToServer() "+ex.ToString());
+					this.retryCancel = DialogResult.None;
 				}
 			}
 			while (this.retryCancel == DialogResult.Retry);
@@ -621,6 +626,7 @@ namespace GSTBLL
 				{
 					this.webex = Util.Exception();
 					Util.Exception(this.webex,"LocalUpdate_BLL CloseServerandUpdate() "+ex.ToString());
+					this.retryCancel = DialogResult.None;
 				}
 			}
 			while (this.retryCancel == DialogResult.Retry);
