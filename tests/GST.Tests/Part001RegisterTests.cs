@@ -82,6 +82,16 @@ namespace GST.Tests
         }
 
         [Fact]
+        public void AnAmendedNoteIsReadWithItsOwnParty()
+        {
+            Part001Tests.CreateDatabase("gst001_notes1a");
+            long party = Part001Registers.Put("gst_partymaster", new { AssesseeID = 1, PremiseID = 2, DealerName = "Asha" });
+            long note = Part001Registers.Put("gst_debitcreditnotemaster1A", new { PartyMasterID = party, MonthID = 5, NoteNum = "CN-1" });
+            var ex = Holder();
+            Assert.Equal(new object[] { "Asha" }, Part001Registers.Column(new GSTR1A_DebitCreditRegisterMaster_DALC().GetDrCrData1A(note, ref ex).Tables["gst_partymaster"], "DealerName"));
+        }
+
+        [Fact]
         public void ThePurchaseRegisterListsAMonthAndIsCleared()
         {
             Part001Tests.CreateDatabase("gst001_purchase");
@@ -155,7 +165,7 @@ namespace GST.Tests
         public void TdsDeductionsAndDepositsAreListedForAMonth()
         {
             Part001Tests.CreateDatabase("gst001_tds");
-            long tds = Part001Registers.Put("gst_tdsdetails", new { AssesseeID = 1, PremiseForFyearID = 2, Fyear = 2017, MonthID = 5, Contract_No = "C-1", Taxable_Value = 10000m, IGST_Value = 200m });
+            long tds = Part001Registers.Put("gst_tdsdetails", new { AssesseeID = 1, PremiseForFyearID = 2, Fyear = 2017, MonthID = 5, PartyMasterID = 9, Contract_No = "C-1", Taxable_Value = 10000m, IGST_Value = 200m });
             Part001Registers.Put("gst_tdsdetails", new { AssesseeID = 1, PremiseForFyearID = 2, Fyear = 2017, MonthID = 5, Contract_No = "C-2", Taxable_Value = 5000m, IGST_Value = 100m });
             long deposit = Part001Registers.Put("GST_TDSDeposit", new { AssesseeId = 1, premiseid = 2, financialyear = 2017, monthid = 5, ChallanNo = "CH-1", IGST = 300m });
             Part001Registers.Put("GST_TDSDepositDt", new { DepositId = deposit, AssesseeId = 1, premiseid = 2, financialyear = 2017, monthid = 5, TDSDetailsId = tds, IGST = 200m });
@@ -165,6 +175,7 @@ namespace GST.Tests
             Assert.Equal(new object[] { 200m, 100m }, Part001Registers.Column(month.Tables["gst_tdsdetails"], "IGST_Value"));
             Assert.Equal(1, new GST_TdsDetails_DALC().GetDataGST_TDSDetailsById(1, 2, 2017, 5, tds, ref ex).Tables[0].Rows.Count);
             Assert.Equal(0, new GST_TdsDetails_DALC().GetDataGST_TDSDetailsList(1, 2, 2017, 6, ref ex).Tables[0].Rows.Count);
+            Assert.Equal(1, new GST_TdsDetails_DALC().GetDataGST_TDSDetailsByContractNo(1, 2, 9, 2017, 5, "C-1", "", ref ex).Tables["gst_tdsdetails"].Rows.Count);
 
             DataSet deposits = new GST_TDSDeposit_DALC().GetDataGST_TDSDepositList(2017, 5, 1, 2, ref ex);
             Assert.Equal(new object[] { 300m }, Part001Registers.Column(deposits.Tables["GST_TDSDeposit"], "IGST"));

@@ -90,7 +90,7 @@ namespace GST.Tests
         }
 
         [Fact]
-        public void ABatchWhoseLastStatementTouchesNothingIsRolledBack()
+        public void ABatchWhoseLastStatementTouchesNothingOrWhoseStatementFailsIsRolledBack()
         {
             UseDatabase("gst001_rollback");
             var ex = new BrasatiaException.BrasatiaException();
@@ -98,6 +98,8 @@ namespace GST.Tests
             Assert.Equal("Rolled Back, No Entry.", ex.Message);
             Assert.Equal(3, Parties(ref ex).Rows.Count);
             Assert.True(new BaseDALC().Delete(new List<string> { "delete from gst_partymaster where PartyCode = 'none'", "delete from gst_partymaster where PartyCode = 'P1'" }, ref ex));
+            Assert.Equal(2, Parties(ref ex).Rows.Count);
+            Assert.False(new BaseDALC().Delete(new List<string> { "delete from gst_partymaster where PartyCode = 'P2'", "delete from no_such_table", "delete from gst_partymaster where PartyCode = 'P3'" }, ref ex));
             Assert.Equal(2, Parties(ref ex).Rows.Count);
         }
 
