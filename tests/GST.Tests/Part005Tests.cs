@@ -13,14 +13,14 @@ namespace GST.Tests
     /// <summary>005_GSTFormResizer: the three jobs called on a form the way a client form calls them, under Xvfb.</summary>
     public class Part005Tests
     {
-        /// <summary>A form with a caption, a panel, a button, a label, a list and a grid at the top, and a panel, button,
-        /// label and radio button nested in a plain container.</summary>
+        /// <summary>A form with a caption, a panel holding a label, a button, a label, a list and a grid at the top, and a
+        /// panel, button, label and radio button nested in a plain container.</summary>
         class SampleForm : Form
         {
             public WebFormCaption Caption = new WebFormCaption();
             public WebGradientPanel Panel = new WebGradientPanel(), NestedPanel = new WebGradientPanel();
             public Button Button = new Button(), NestedButton = new Button();
-            public Label Label = new Label(), NestedLabel = new Label();
+            public Label Label = new Label(), NestedLabel = new Label(), PanelLabel = new Label();
             public RadioButton NestedRadio = new RadioButton();
             public ListView List = new ListView();
             public DataGridView Grid = new DataGridView();
@@ -34,6 +34,7 @@ namespace GST.Tests
                 Grid.Columns[0].Width = 100;
                 var holder = new Panel();
                 NestedPanel.Controls.Add(NestedButton);
+                Panel.Controls.Add(PanelLabel);
                 holder.Controls.AddRange(new Control[] { NestedPanel, NestedLabel, NestedRadio });
                 Controls.AddRange(new Control[] { Caption, Panel, Button, Label, List, Grid, holder });
             }
@@ -76,6 +77,7 @@ namespace GST.Tests
                 Assert.Equal(CaptionGradientStartColour.BackColour(), form.Caption.GradientStartColor);
                 Assert.Equal(CaptionGradientEndColour.BackColour(), form.Caption.GradientEndColor);
                 Assert.Equal(DefaultBackGroundController.GetDefaultTextColour(), form.Label.ForeColor);
+                Assert.Equal(DefaultBackGroundController.GetDefaultTextColour(), form.PanelLabel.ForeColor);
                 Assert.Equal(DefaultBackGroundController.GetDefaultTextColour(), form.NestedRadio.ForeColor);
                 Assert.Equal(10f, form.Label.Font.SizeInPoints);
                 Assert.True(form.List.GridLines);
