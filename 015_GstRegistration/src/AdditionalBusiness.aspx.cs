@@ -293,7 +293,7 @@ namespace GstRegistration
                     // IDs up to 41 the new row gets 42, and the very first row gets 1.
                     if (ent.PartyAdditionalPlaces.Count() > 0)
                     {
-                        id = Convert.ToDecimal(ent.PartyAdditionalPlaces.OrderByDescending(r => r.ID).FirstOrDefault().ID);
+                        id = ent.PartyAdditionalPlaces.OrderByDescending(r => r.ID).FirstOrDefault().ID;
                     }
                     dbOBJ_Add = new PartyAdditionalPlace();
 

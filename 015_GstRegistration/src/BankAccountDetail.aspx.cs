@@ -270,7 +270,7 @@ namespace GstRegistration
                 {
                     if (ent.BankAccountDetails.Count() > 0)
                     {
-                        id = Convert.ToDecimal((from r in ent.BankAccountDetails orderby r.ID descending select r).FirstOrDefault().ID);
+                        id = (from r in ent.BankAccountDetails orderby r.ID descending select r).FirstOrDefault().ID;
                     }
                     obj = new BankAccountDetail();
                     obj.ID = ++id;

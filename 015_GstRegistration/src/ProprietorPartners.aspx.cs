@@ -259,7 +259,7 @@ namespace GstRegistration
             decimal intId = 0;
             if (Entity.KMPs.Count() > 0)
             {
-                intId = Convert.ToDecimal(Entity.KMPs.OrderByDescending(r => r.ID).FirstOrDefault().ID);
+                intId = Entity.KMPs.OrderByDescending(r => r.ID).FirstOrDefault().ID;
                 intId = intId + 1;
             }
             else
@@ -273,7 +273,7 @@ namespace GstRegistration
             decimal intId = 0;
             if (Entity.DocumentMasters.Count() > 0)
             {
-                intId = Convert.ToDecimal(Entity.DocumentMasters.OrderByDescending(r => r.ID).FirstOrDefault().ID);
+                intId = Entity.DocumentMasters.OrderByDescending(r => r.ID).FirstOrDefault().ID;
                 intId = intId + 1;
             }
             else

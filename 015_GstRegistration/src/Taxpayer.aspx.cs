@@ -618,7 +618,7 @@ namespace GstRegistration
 
                             if (ent.ExistingRegistrations.Count() > 0)
                             {
-                                ID = Convert.ToDecimal(ent.ExistingRegistrations.OrderByDescending(r => r.ID).FirstOrDefault().ID);
+                                ID = ent.ExistingRegistrations.OrderByDescending(r => r.ID).FirstOrDefault().ID;
                             }
                             else
                             {

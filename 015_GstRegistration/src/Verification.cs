@@ -319,7 +319,7 @@ namespace GstRegistration
             // .ID would throw.
             if (Entity.VerificationGSTs.Count() > 0)
             {
-                Id = Convert.ToDecimal(Entity.VerificationGSTs.OrderByDescending(r => r.ID).FirstOrDefault().ID);
+                Id = Entity.VerificationGSTs.OrderByDescending(r => r.ID).FirstOrDefault().ID;
                 Id = Id + 1;
             }
             else

@@ -522,7 +522,7 @@ namespace GstRegistration
             decimal k = 0;
             if (Entity.KMPs.Count() > 0)
             {
-                k = Convert.ToDecimal(Entity.KMPs.OrderByDescending(r => r.ID).FirstOrDefault().ID);
+                k = Entity.KMPs.OrderByDescending(r => r.ID).FirstOrDefault().ID;
                 k += 1;
             }
             else
@@ -537,7 +537,7 @@ namespace GstRegistration
             decimal k = 0;
             if (Entity.DocumentMasters.Count() > 0)
             {
-                k = Convert.ToDecimal(Entity.DocumentMasters.OrderByDescending(r => r.ID).FirstOrDefault().ID);
+                k = Entity.DocumentMasters.OrderByDescending(r => r.ID).FirstOrDefault().ID;
                 k += 1;
             }
             else

@@ -300,8 +300,8 @@ namespace GstRegistration
                     {
                         int isCenterJurisdiction = 0; if (chkIsCenter.Checked) { isCenterJurisdiction = 1; }
                         ent.usp_PartyMasterInsert(0, pname.Value.Trim(), PAN.Value.Trim(), propname.Value.Trim(), tradename.Value.Trim(), 0, Convert.ToInt32(drp_constitution.Value), "", drp_state.Value, Pnumber.Value.Trim(), legalname2.Value.Trim(), drp_Ward.Value, centerj.Value.Trim(), reason.Value.Trim(), RegSource, 0, email.Value.Trim()  ,mobile.Value.Trim(),logName.Value.Trim(),pwd.Value.Trim(), isCenterJurisdiction,"","","");
-                        Session["PARTYID"] = Convert.ToDecimal(ent.PartyMasters.OrderByDescending(r => r.ID).FirstOrDefault().ID);
-                        Session["PREMISEID"] = Convert.ToDecimal(ent.PartyPremises.OrderByDescending(r => r.ID).FirstOrDefault().ID);
+                        Session["PARTYID"] = ent.PartyMasters.OrderByDescending(r => r.ID).FirstOrDefault().ID;
+                        Session["PREMISEID"] = ent.PartyPremises.OrderByDescending(r => r.ID).FirstOrDefault().ID;
 
                         Session["PARTYNAME"] = pname.Value.Trim();
                         Session["PREMISESNAME"] = drp_state.Value;

@@ -205,7 +205,7 @@ namespace GstRegistration
                     {
                         // This is the highest ID across all parties, not just this premise, so IDs
                         // stay unique in the whole table.
-                        erid = Convert.ToDecimal(Entity.ExistingRegistrations.OrderByDescending(r => r.ID).FirstOrDefault().ID);
+                        erid = Entity.ExistingRegistrations.OrderByDescending(r => r.ID).FirstOrDefault().ID;
                     }
                     else
                     {

@@ -256,7 +256,7 @@ namespace GstRegistration
                         // example, if the max ID is 40 and three codes are posted, the new rows
                         // get 41, 42 and 43. The maximum is taken over every party, not just this
                         // one.
-                        cnt2 = Convert.ToDecimal(ent.GoodsServiceMasters.OrderByDescending(r => r.ID).FirstOrDefault().ID);
+                        cnt2 = ent.GoodsServiceMasters.OrderByDescending(r => r.ID).FirstOrDefault().ID;
                     }
                     else
                     {
@@ -304,7 +304,7 @@ namespace GstRegistration
                     {
                         // AddGoods has already saved its rows before this runs, so the maximum
                         // here includes the goods inserted on this same save.
-                        cnt2 = Convert.ToDecimal(ent.GoodsServiceMasters.OrderByDescending(r => r.ID).FirstOrDefault().ID);
+                        cnt2 = ent.GoodsServiceMasters.OrderByDescending(r => r.ID).FirstOrDefault().ID;
                     }
                     else
                     {
