@@ -123,12 +123,12 @@ namespace GSTBLL
                                 // Takes the first matching node. A missing node or non-numeric
                                 // text throws and is handled by the general catch, not the socket
                                 // one.
-                                ServerPort = Convert.ToInt32(Convert.ToInt32(XNodeList[0].InnerText));
+                                ServerPort = Convert.ToInt32(XNodeList[0].InnerText);
                                 break;
                             default:
                                 CommXml.LoadXml(XDoc, TempDLLName);
                                 XNodeList = CommXml.Selectnode(XDoc, "URLS/Tcp");
-                                ServerPort = Convert.ToInt32(Convert.ToInt32(XNodeList[0].InnerText));
+                                ServerPort = Convert.ToInt32(XNodeList[0].InnerText);
                                 break;
                         }
                     }
