@@ -12,7 +12,7 @@ public class CODEC
 
     public static string Encrypt2(string strText, string strEncrKey)
     {
-        byte[] chars2 = new byte[8];
+        byte[] chars2;
         byte[] bTemp = { 0x00, 0x00, 0x00, 0x00, 0x00, 0x00, 0x00, 0x00 };
 
         try
@@ -40,7 +40,7 @@ public class CODEC
 
     public static string Decrypt2(string strText, string sDecrKey)
     {
-        byte[] chars2 = new byte[8];
+        byte[] chars2;
         byte[] bTemp = { 0x00, 0x00, 0x00, 0x00, 0x00, 0x00, 0x00, 0x00 };
 
         byte[] byteData = new byte[strText.Length + 5 - 1 + 1];
