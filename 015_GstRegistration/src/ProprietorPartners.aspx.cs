@@ -925,57 +925,57 @@ namespace GstRegistration
 
             if (e.CommandName == "EditPartners")
             {
-                var KMPPPP = Entity.KMPs.FirstOrDefault(d => d.ID == KMPID && d.PremiseID == PremiseID && d.PartyMasterID == partyid);
+                var objKMP = Entity.KMPs.FirstOrDefault(d => d.ID == KMPID && d.PremiseID == PremiseID && d.PartyMasterID == partyid);
                 var docMas = Entity.DocumentMasters.FirstOrDefault(d => d.kmpid == KMPID);
 
 
-                txt_FirstName.Value = KMPPPP.FirstName;
-                txt_MiddleName.Value = KMPPPP.MiddleName;
-                txt_LastName.Value = KMPPPP.LastName;
-                txt_FH_FN.Value = KMPPPP.FatherFirstName;
-                txt_FH_MN.Value = KMPPPP.FatherMiddleName;
-                txt_FH_LN.Value = KMPPPP.FatherLastName;
-                txt_DOB.Value = (KMPPPP.dob == 0 ? "" : Utility.NumberToDate(KMPPPP.dob.ToString()).ToString("dd-MM-yyyy"));
-                if (KMPPPP.gender == 1)
+                txt_FirstName.Value = objKMP.FirstName;
+                txt_MiddleName.Value = objKMP.MiddleName;
+                txt_LastName.Value = objKMP.LastName;
+                txt_FH_FN.Value = objKMP.FatherFirstName;
+                txt_FH_MN.Value = objKMP.FatherMiddleName;
+                txt_FH_LN.Value = objKMP.FatherLastName;
+                txt_DOB.Value = (objKMP.dob == 0 ? "" : Utility.NumberToDate(objKMP.dob.ToString()).ToString("dd-MM-yyyy"));
+                if (objKMP.gender == 1)
                 {
                     rdo_Male.Checked = true;
                 }
-                else if (KMPPPP.gender == 2)
+                else if (objKMP.gender == 2)
                 {
                     rdo_FeMale.Checked = true;
                 }
-                else if (KMPPPP.gender == 3)
+                else if (objKMP.gender == 3)
                 {
                     rdo_Other.Checked = true;
                 }
-                txt_Mobile.Value = KMPPPP.mobno;
-                txt_Email.Value = KMPPPP.email;
-                txt_Telephone.Value = KMPPPP.phone;
-                txt_Designation.Value = KMPPPP.desig;
-                txt_DIN.Value = KMPPPP.Din;
-                txt_PAN.Value = KMPPPP.PAN;
-                txt_Aadhar.Value = KMPPPP.aadharno;
-                txt_Flat.Value = KMPPPP.flatno;
-                txt_Floor.Value = KMPPPP.floorno;
-                txt_Building.Value = KMPPPP.premisename;
-                txt_Road.Value = KMPPPP.roadno;
-                txt_Village.Value = KMPPPP.village;
-                drp_state.Value = Convert.ToString(KMPPPP.statecode);
+                txt_Mobile.Value = objKMP.mobno;
+                txt_Email.Value = objKMP.email;
+                txt_Telephone.Value = objKMP.phone;
+                txt_Designation.Value = objKMP.desig;
+                txt_DIN.Value = objKMP.Din;
+                txt_PAN.Value = objKMP.PAN;
+                txt_Aadhar.Value = objKMP.aadharno;
+                txt_Flat.Value = objKMP.flatno;
+                txt_Floor.Value = objKMP.floorno;
+                txt_Building.Value = objKMP.premisename;
+                txt_Road.Value = objKMP.roadno;
+                txt_Village.Value = objKMP.village;
+                drp_state.Value = objKMP.statecode;
                 BindDistrict(drp_state.Value, "Select");
-                drp_Dis.Value = Convert.ToString(KMPPPP.city);
-                txt_Pincode.Value = (KMPPPP.pinno == 0 ? "" : Convert.ToString(KMPPPP.pinno));
-                if (KMPPPP.nationality == "1")
+                drp_Dis.Value = objKMP.city;
+                txt_Pincode.Value = (objKMP.pinno == 0 ? "" : Convert.ToString(objKMP.pinno));
+                if (objKMP.nationality == "1")
                 {
                     rdo_Yes.Checked = true;
                 }
-                else if (KMPPPP.nationality == "2")
+                else if (objKMP.nationality == "2")
                 {
                     rdo_No.Checked = true;
                 }
 
-                txt_Passport.Value = KMPPPP.passportno;
-                rdo_Authorized_Yes.Checked = (KMPPPP.IsAuthrorizedSignatory == 1 ? true : false);
-                rdo_Authorized_No.Checked = (KMPPPP.IsAuthrorizedSignatory == 0 ? true : false);
+                txt_Passport.Value = objKMP.passportno;
+                rdo_Authorized_Yes.Checked = (objKMP.IsAuthrorizedSignatory == 1 ? true : false);
+                rdo_Authorized_No.Checked = (objKMP.IsAuthrorizedSignatory == 0 ? true : false);
                 Image1.ImageUrl = docMas.imagefl == "" ? "~/images/default.png" : "~/ProfileImage/" + docMas.imagefl;
                 lbl_ImagePath.Text = docMas.imagefl;
 
