@@ -1160,8 +1160,8 @@ namespace GstRegistration
 
             if (e.CommandName == "EditPartners")
             {
-                KMP objKMP = new KMP();
-                DocumentMaster objDoc = new DocumentMaster();
+                KMP objKMP;
+                DocumentMaster objDoc;
 
                 decimal partyid = Convert.ToDecimal(Session["PartyId"]);
                 decimal PremiseID = Convert.ToDecimal(Session["PREMISEID"]);
@@ -1184,7 +1184,7 @@ namespace GstRegistration
                 txt_FH_FN.Value = objKMP.FatherFirstName;
                 txt_FH_MN.Value = objKMP.FatherMiddleName;
                 txt_FH_LN.Value = objKMP.FatherLastName;
-                txt_DOB.Value = objKMP.dob == 0 ? "" : Convert.ToString(Utility.NumberToDate(objKMP.dob.ToString()).ToString("dd-MM-yyyy"));
+                txt_DOB.Value = objKMP.dob == 0 ? "" : Utility.NumberToDate(objKMP.dob.ToString()).ToString("dd-MM-yyyy");
                 if (objKMP.gender == 1)
                 {
                     rdo_Male.Checked = true;
@@ -1229,11 +1229,11 @@ namespace GstRegistration
                 txt_Road.Value = objKMP.roadno;
                 txt_Village.Value = objKMP.village;
 
-                drp_state.Value = Convert.ToString(objKMP.statecode);
+                drp_state.Value = objKMP.statecode;
 
                 this.BindDistrict(drp_state.Value, "Select");
 
-                drp_Dis.Value = Convert.ToString(objKMP.city);
+                drp_Dis.Value = objKMP.city;
 
                 txt_Pincode.Value = objKMP.pinno == 0 ? "" : Convert.ToString(objKMP.pinno);
 
@@ -1255,7 +1255,7 @@ namespace GstRegistration
 
                 lbl_ImagePath.Text = objDoc.imagefl;
 
-                drp_docType.Value = Convert.ToString(objDoc.DocType);
+                drp_docType.Value = objDoc.DocType;
 
                 lbl_DocName.Text = objDoc.filepdf;
 
