@@ -742,17 +742,17 @@ namespace GstRegistration
                     return fileName;
                 }
 
-                int i = 40;
+                int quality = 40;
                 if (kb > 1500)
                 {
-                    i = 10;
+                    quality = 10;
                 }
                 fileName = (System.DateTime.Now.Ticks) + "_" + this.file_Proof.FileName.ToString();
                 this.file_Proof.PostedFile.SaveAs(base.Server.MapPath("~/Document/ConstitutionProof/" + this.file_Proof.FileName.ToString()));
-                System.Drawing.Image i1 = System.Drawing.Image.FromFile(base.Server.MapPath("~/Document/ConstitutionProof/") + this.file_Proof.FileName.ToString(), true);
+                System.Drawing.Image img = System.Drawing.Image.FromFile(base.Server.MapPath("~/Document/ConstitutionProof/") + this.file_Proof.FileName.ToString(), true);
 
-                Utility.SaveJpeg(base.Server.MapPath("~/Document/ConstitutionProof/" + fileName), i1, i);
-                i1.Dispose();
+                Utility.SaveJpeg(base.Server.MapPath("~/Document/ConstitutionProof/" + fileName), img, quality);
+                img.Dispose();
                 File.Delete(base.Server.MapPath("~/Document/ConstitutionProof/" + this.file_Proof.FileName.ToString()));
                 if ((((new System.IO.FileInfo(base.Server.MapPath("~/Document/ConstitutionProof/" + fileName)).Length) / 1048576) > 1))
                 {
