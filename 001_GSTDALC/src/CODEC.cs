@@ -12,7 +12,7 @@ public class CODEC
 
     public static string Encrypt2(string strText, string strEncrKey)
     {
-        byte[] chars2 = new byte[8];
+        byte[] chars2;
         byte[] bTemp = { 0x00, 0x00, 0x00, 0x00, 0x00, 0x00, 0x00, 0x00 };
 
         try
@@ -32,15 +32,15 @@ public class CODEC
 
         }
 
-        catch (Exception ex)
+        catch (Exception)
         {
-            return ex.Message;
+            throw;
         }
     }
 
     public static string Decrypt2(string strText, string sDecrKey)
     {
-        byte[] chars2 = new byte[8];
+        byte[] chars2;
         byte[] bTemp = { 0x00, 0x00, 0x00, 0x00, 0x00, 0x00, 0x00, 0x00 };
 
         byte[] byteData = new byte[strText.Length + 5 - 1 + 1];
@@ -58,9 +58,9 @@ public class CODEC
             return ASCIIEncoding.ASCII.GetString(ms.ToArray());
 
         }
-        catch (Exception ex)
+        catch (Exception)
         {
-            return ex.Message;
+            throw;
         }
     }
 }

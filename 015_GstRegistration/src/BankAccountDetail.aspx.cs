@@ -270,7 +270,7 @@ namespace GstRegistration
                 {
                     if (ent.BankAccountDetails.Count() > 0)
                     {
-                        id = Convert.ToDecimal((from r in ent.BankAccountDetails orderby r.ID descending select r).FirstOrDefault().ID);
+                        id = (from r in ent.BankAccountDetails orderby r.ID descending select r).FirstOrDefault().ID;
                     }
                     obj = new BankAccountDetail();
                     obj.ID = ++id;
@@ -357,6 +357,7 @@ namespace GstRegistration
 
                             System.Drawing.Image img = System.Drawing.Image.FromFile(Server.MapPath("~/Document/BankAccountDetails/") + uploadName, true);
                             Utility.SaveJpeg(Server.MapPath("~/Document/BankAccountDetails/" + bankpath), img, per);
+                            img.Dispose();
                             File.Delete(Server.MapPath("~/Document/BankAccountDetails/") + uploadName);
                             long newSize = (new FileInfo(Server.MapPath("~/Document/BankAccountDetails/" + bankpath)).Length / 1024);
                             if ((ddlDocumentType.Value == "BANS") && (newSize > 500))

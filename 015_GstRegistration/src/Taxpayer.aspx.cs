@@ -569,7 +569,7 @@ namespace GstRegistration
 
                     party.TradeName = txt_tradename.Value;
 
-                    if (party.ConstitutionMasterID == 8)
+                    if (Convert.ToInt32(this.drp_constitution.Value) == 8)
                     {
                         party.ProprietorName = txt_legalname.Value;
                     }
@@ -610,7 +610,6 @@ namespace GstRegistration
                         {
                             ent.ExistingRegistrations.DeleteObject(row);
                         }
-                        ent.SaveChanges();
                         if (!string.IsNullOrEmpty(Request.Form["ddlRegType"]) && !string.IsNullOrEmpty(Request.Form["regno"]) && !string.IsNullOrEmpty(Request.Form["dtReg"]))
                         {
                             string[] regType = Request.Form["ddlRegType"].Split(',');
@@ -619,7 +618,7 @@ namespace GstRegistration
 
                             if (ent.ExistingRegistrations.Count() > 0)
                             {
-                                ID = Convert.ToDecimal(ent.ExistingRegistrations.OrderByDescending(r => r.ID).FirstOrDefault().ID);
+                                ID = ent.ExistingRegistrations.OrderByDescending(r => r.ID).FirstOrDefault().ID;
                             }
                             else
                             {
@@ -743,16 +742,17 @@ namespace GstRegistration
                     return fileName;
                 }
 
-                int i = 40;
+                int quality = 40;
                 if (kb > 1500)
                 {
-                    i = 10;
+                    quality = 10;
                 }
                 fileName = (System.DateTime.Now.Ticks) + "_" + this.file_Proof.FileName.ToString();
                 this.file_Proof.PostedFile.SaveAs(base.Server.MapPath("~/Document/ConstitutionProof/" + this.file_Proof.FileName.ToString()));
-                System.Drawing.Image i1 = System.Drawing.Image.FromFile(base.Server.MapPath("~/Document/ConstitutionProof/") + this.file_Proof.FileName.ToString(), true);
+                System.Drawing.Image img = System.Drawing.Image.FromFile(base.Server.MapPath("~/Document/ConstitutionProof/") + this.file_Proof.FileName.ToString(), true);
 
-                Utility.SaveJpeg(base.Server.MapPath("~/Document/ConstitutionProof/" + fileName), i1, i);
+                Utility.SaveJpeg(base.Server.MapPath("~/Document/ConstitutionProof/" + fileName), img, quality);
+                img.Dispose();
                 File.Delete(base.Server.MapPath("~/Document/ConstitutionProof/" + this.file_Proof.FileName.ToString()));
                 if ((((new System.IO.FileInfo(base.Server.MapPath("~/Document/ConstitutionProof/" + fileName)).Length) / 1048576) > 1))
                 {

@@ -341,11 +341,11 @@ namespace GstRegistration
                                                 && objKMPP.village.Trim() != ""
                                                 && objKMPP.pinno != null
                                                 && objKMPP.pinno != 0
-                                                && objKMPP.statecode.Trim() != ""
                                                 && objKMPP.statecode != null
+                                                && objKMPP.statecode.Trim() != ""
                                                 && objKMPP.statecode != "0"
-                                                && objKMPP.city.Trim() != ""
                                                 && objKMPP.city != null
+                                                && objKMPP.city.Trim() != ""
                                                 && objKMPP.city != "Select"
                                                 && DocumentMaster != null
                                                 && DocumentMaster.DocType != null
@@ -388,11 +388,11 @@ namespace GstRegistration
                                                 && objKMPP.village.Trim() != ""
                                                 && objKMPP.pinno != null
                                                 && objKMPP.pinno != 0
-                                                && objKMPP.statecode.Trim() != ""
                                                 && objKMPP.statecode != null
+                                                && objKMPP.statecode.Trim() != ""
                                                 && objKMPP.statecode != "0"
-                                                && objKMPP.city.Trim() != ""
                                                 && objKMPP.city != null
+                                                && objKMPP.city.Trim() != ""
                                                 && objKMPP.city != "Select"
                                                 && DocumentMaster != null
                                                 && DocumentMaster.imagefl != null
@@ -522,7 +522,7 @@ namespace GstRegistration
             decimal k = 0;
             if (Entity.KMPs.Count() > 0)
             {
-                k = Convert.ToDecimal(Entity.KMPs.OrderByDescending(r => r.ID).FirstOrDefault().ID);
+                k = Entity.KMPs.OrderByDescending(r => r.ID).FirstOrDefault().ID;
                 k += 1;
             }
             else
@@ -537,7 +537,7 @@ namespace GstRegistration
             decimal k = 0;
             if (Entity.DocumentMasters.Count() > 0)
             {
-                k = Convert.ToDecimal(Entity.DocumentMasters.OrderByDescending(r => r.ID).FirstOrDefault().ID);
+                k = Entity.DocumentMasters.OrderByDescending(r => r.ID).FirstOrDefault().ID;
                 k += 1;
             }
             else
@@ -826,6 +826,9 @@ namespace GstRegistration
             }
             catch
             {
+                msg.InnerHtml = "Data could not be saved. Please check the entered details.";
+                msg.Style.Add(HtmlTextWriterStyle.Color, "red");
+                msg.Style.Add(HtmlTextWriterStyle.FontWeight, "bolder");
             }
         }
 
@@ -942,6 +945,9 @@ namespace GstRegistration
             }
             catch
             {
+                msg.InnerHtml = "Data could not be updated. Please check the entered details.";
+                msg.Style.Add(HtmlTextWriterStyle.Color, "red");
+                msg.Style.Add(HtmlTextWriterStyle.FontWeight, "bolder");
             }
         }
 
@@ -967,8 +973,10 @@ namespace GstRegistration
                     }
                     filepath = DateTime.Now.Ticks.ToString() + "_" + FileUpload1.FileName.ToString();
                     FileUpload1.PostedFile.SaveAs(Server.MapPath("~/ProfileImage/" + FileUpload1.FileName.ToString()));
-                    System.Drawing.Image imgPhoto = System.Drawing.Image.FromFile(Server.MapPath("~/ProfileImage/") + FileUpload1.FileName.ToString(), true);
-                    Utility.SaveJpeg(Server.MapPath("~/ProfileImage/" + filepath), imgPhoto, quality);
+                    using (System.Drawing.Image imgPhoto = System.Drawing.Image.FromFile(Server.MapPath("~/ProfileImage/") + FileUpload1.FileName.ToString(), true))
+                    {
+                        Utility.SaveJpeg(Server.MapPath("~/ProfileImage/" + filepath), imgPhoto, quality);
+                    }
                     System.IO.File.Delete(Server.MapPath("~/ProfileImage/" + FileUpload1.FileName.ToString()));
 
                     FileInfo fi = new FileInfo(Server.MapPath("~/ProfileImage/" + filepath));
@@ -1026,8 +1034,10 @@ namespace GstRegistration
                         }
                         filepath = DateTime.Now.Ticks.ToString() + "_" + FileUpload2.FileName.ToString();
                         FileUpload2.PostedFile.SaveAs(Server.MapPath("~/Document/PrimaryAuthorized/" + FileUpload2.FileName.ToString()));
-                        System.Drawing.Image imgPhoto = System.Drawing.Image.FromFile(Server.MapPath("~/Document/PrimaryAuthorized/") + FileUpload2.FileName.ToString(), true);
-                        Utility.SaveJpeg(Server.MapPath("~/Document/PrimaryAuthorized/" + filepath), imgPhoto, quality);
+                        using (System.Drawing.Image imgPhoto = System.Drawing.Image.FromFile(Server.MapPath("~/Document/PrimaryAuthorized/") + FileUpload2.FileName.ToString(), true))
+                        {
+                            Utility.SaveJpeg(Server.MapPath("~/Document/PrimaryAuthorized/" + filepath), imgPhoto, quality);
+                        }
                         System.IO.File.Delete(Server.MapPath("~/Document/PrimaryAuthorized/" + FileUpload2.FileName.ToString()));
 
                         FileInfo fi = new FileInfo(Server.MapPath("~/Document/PrimaryAuthorized/" + filepath));
@@ -1150,8 +1160,8 @@ namespace GstRegistration
 
             if (e.CommandName == "EditPartners")
             {
-                KMP objKMP = new KMP();
-                DocumentMaster objDoc = new DocumentMaster();
+                KMP objKMP;
+                DocumentMaster objDoc;
 
                 decimal partyid = Convert.ToDecimal(Session["PartyId"]);
                 decimal PremiseID = Convert.ToDecimal(Session["PREMISEID"]);
@@ -1174,7 +1184,7 @@ namespace GstRegistration
                 txt_FH_FN.Value = objKMP.FatherFirstName;
                 txt_FH_MN.Value = objKMP.FatherMiddleName;
                 txt_FH_LN.Value = objKMP.FatherLastName;
-                txt_DOB.Value = objKMP.dob == 0 ? "" : Convert.ToString(Utility.NumberToDate(objKMP.dob.ToString()).ToString("dd-MM-yyyy"));
+                txt_DOB.Value = objKMP.dob == 0 ? "" : Utility.NumberToDate(objKMP.dob.ToString()).ToString("dd-MM-yyyy");
                 if (objKMP.gender == 1)
                 {
                     rdo_Male.Checked = true;
@@ -1219,11 +1229,11 @@ namespace GstRegistration
                 txt_Road.Value = objKMP.roadno;
                 txt_Village.Value = objKMP.village;
 
-                drp_state.Value = Convert.ToString(objKMP.statecode);
+                drp_state.Value = objKMP.statecode;
 
                 this.BindDistrict(drp_state.Value, "Select");
 
-                drp_Dis.Value = Convert.ToString(objKMP.city);
+                drp_Dis.Value = objKMP.city;
 
                 txt_Pincode.Value = objKMP.pinno == 0 ? "" : Convert.ToString(objKMP.pinno);
 
@@ -1245,7 +1255,7 @@ namespace GstRegistration
 
                 lbl_ImagePath.Text = objDoc.imagefl;
 
-                drp_docType.Value = Convert.ToString(objDoc.DocType);
+                drp_docType.Value = objDoc.DocType;
 
                 lbl_DocName.Text = objDoc.filepdf;
 
