@@ -136,13 +136,9 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    // The local variable hides the field; the insert is attempted again only when
-                    // the answer is Retry.
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#1");
-                    if (DR != System.Windows.Forms.DialogResult.Retry)
-                    {
-                        break;
-                    }
+                    // The error is shown once and the insert stops.
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#1");
+                    break;
                 }
             }
             return flg;
@@ -185,11 +181,8 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#2");
-                    if (DR != System.Windows.Forms.DialogResult.Retry)
-                    {
-                        break;
-                    }
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#2");
+                    break;
                 }
             }
             return flg;
@@ -233,11 +226,8 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#3");
-                    if (DR != System.Windows.Forms.DialogResult.Retry)
-                    {
-                        break;
-                    }
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#3");
+                    break;
                 }
             }
             return ds;
@@ -286,11 +276,8 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#4");
-                    if (DR != System.Windows.Forms.DialogResult.Retry)
-                    {
-                        break;
-                    }
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#4");
+                    break;
                 }
             }
             return flg;
@@ -333,11 +320,8 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#5");
-                    if (DR != System.Windows.Forms.DialogResult.Retry)
-                    {
-                        break;
-                    }
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#5");
+                    break;
                 }
             }
             return flg;
@@ -381,11 +365,8 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#6");
-                    if (DR != System.Windows.Forms.DialogResult.Retry)
-                    {
-                        break;
-                    }
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#6");
+                    break;
                 }
             }
             return ds;
@@ -428,11 +409,8 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#7");
-                    if (DR != System.Windows.Forms.DialogResult.Retry)
-                    {
-                        break;
-                    }
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#7");
+                    break;
                 }
             }
             return ds;
@@ -479,11 +457,8 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#8");
-                    if (DR != System.Windows.Forms.DialogResult.Retry)
-                    {
-                        break;
-                    }
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#8");
+                    break;
                 }
             }
             return flg;
@@ -528,11 +503,8 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#9");
-                    if (DR != System.Windows.Forms.DialogResult.Retry)
-                    {
-                        break;
-                    }
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#9");
+                    break;
                 }
             }
             return ds;
@@ -577,11 +549,8 @@ namespace GSTBLL
                 }
                 catch (Exception exception)
                 {
-                    DialogResult DR = ShowNormalDialogBox(exception, this.TracingLocationName + "#10");
-                    if (DR != System.Windows.Forms.DialogResult.Retry)
-                    {
-                        break;
-                    }
+                    ShowNormalDialogBox(exception, this.TracingLocationName + "#10");
+                    break;
                 }
             }
             return ds;
