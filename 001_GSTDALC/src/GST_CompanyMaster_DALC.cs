@@ -184,13 +184,13 @@ namespace GSTDALC
                 {
                     lstQuery["m_gst_premises"] = "select transactionid from t_gst_assessee_master,m_gst_premises where t_gst_assessee_master.delflag = 'N' and t_gst_assessee_master.assessee_id= " + "A" + AssesseeId + " and t_gst_assessee_master.assessee_id = m_gst_premises.AssesseeId ";
                     lstQuery["m_gst_company_uidmapping"] = " select transactionid from t_gst_assessee_master,m_gst_company_uidmapping where t_gst_assessee_master.delflag = 'N' and t_gst_assessee_master.assessee_id =" + "A" + AssesseeId + "  and m_gst_company_uidmapping.AssesseeId = t_gst_assessee_master.assessee_id ";
-                    lstQuery["t_gst_user"] = "select * from t_gst_user,t_gst_assessee_master where t_gst_user.delflag='N' and t_gst_assessee_master.assessee_id= " + "A" + AssesseeId + " and t_gst_user.UId = m_gst_company_uidmapping.Uidmappingid";
+                    lstQuery["t_gst_user"] = "select * from t_gst_user,t_gst_assessee_master,m_gst_company_uidmapping where t_gst_user.delflag='N' and t_gst_assessee_master.assessee_id= " + "A" + AssesseeId + " and m_gst_company_uidmapping.AssesseeId = t_gst_assessee_master.assessee_id and t_gst_user.UId = m_gst_company_uidmapping.Uidmappingid";
                 }
                 else if (AppDatabasetype== DatabaseType.MYSQL)
                 {
                     lstQuery["m_gst_premises"] = "select transactionid from t_gst_assessee_master,m_gst_premises where t_gst_assessee_master.delflag = 'N' and t_gst_assessee_master.assessee_id= " + AssesseeId + " and t_gst_assessee_master.assessee_id = m_gst_premises.AssesseeId ";
                     lstQuery["m_gst_company_uidmapping"] = " select transactionid from t_gst_assessee_master,m_gst_company_uidmapping where t_gst_assessee_master.delflag = 'N' and t_gst_assessee_master.assessee_id =" + AssesseeId + "  and m_gst_company_uidmapping.AssesseeId = t_gst_assessee_master.assessee_id ";
-                    lstQuery["t_gst_user"] = "select * from t_gst_user,t_gst_assessee_master where t_gst_user.delflag='N' and t_gst_assessee_master.assessee_id= " + AssesseeId + " and t_gst_user.UId = m_gst_company_uidmapping.Uidmappingid";
+                    lstQuery["t_gst_user"] = "select * from t_gst_user,t_gst_assessee_master,m_gst_company_uidmapping where t_gst_user.delflag='N' and t_gst_assessee_master.assessee_id= " + AssesseeId + " and m_gst_company_uidmapping.AssesseeId = t_gst_assessee_master.assessee_id and t_gst_user.UId = m_gst_company_uidmapping.Uidmappingid";
                 }
                 ds = base.PerformDataOperation(lstQuery, ref webexception);
                 if (ds != null)

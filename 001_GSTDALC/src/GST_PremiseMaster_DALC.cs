@@ -247,10 +247,7 @@ namespace GSTDALC
                     {
                         SqlCommand sqlCommand = Queryhelper.GetSqlServerCommand();
                         sqlCommand.CommandType = CommandType.StoredProcedure;
-                        // The SQL Server branch sends the auditor query key, not
-                        // Queries.CheckPremiseExist, so the two providers run different queries
-                        // here.
-                        sqlCommand.Parameters.AddWithValue(Constants.MySql_Param_Q_Type, Queries.CheckPremiseExistForAuditor);
+                        sqlCommand.Parameters.AddWithValue(Constants.MySql_Param_Q_Type, Queries.CheckPremiseExist);
                         int count = Convert.ToInt32(sqlDatabaseUtil.ExecuteScalar(sqlCommand));
                         sqlDatabaseUtil.Close();
                         sqlCommand = null;

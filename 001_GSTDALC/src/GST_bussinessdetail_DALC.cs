@@ -58,7 +58,7 @@ namespace GSTDALC
             }
             catch (Exception _ex)
             {
-                resultSucccess = true;
+                resultSucccess = false;
                 Utilityobj.SetStatusMessage(webex, Constants.DALC_EXCEP);
                 webexception.expMessage = _ex.Message;
             }

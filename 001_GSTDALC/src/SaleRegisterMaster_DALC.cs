@@ -133,9 +133,9 @@ namespace GSTDALC
             try
             {
                 SetDictionaryValue(dbParams, "mode", "P.IfInvoicenoExist");
-                // Filters on assessee, premise and financial year only; the Id and InvoiceNo
-                // arguments are not used in this filter.
-                SetDictionaryValue(dbParams, "where", "F_get_querystring_rxv('assesseeid',@assesseeid) = " + AssesseeId + " and F_get_querystring_rxv('premiseid',@assesseeid) = " + PremiseId + " and F_get_querystring_rxv('financialyear',@assesseeid) = " + Fyear + "");
+                // The same number in the assessee's premise and year counts; the invoice of Id
+                // itself (the one being edited) does not.
+                SetDictionaryValue(dbParams, "where", "F_get_querystring_rxv('assesseeid',@assesseeid) = " + AssesseeId + " and F_get_querystring_rxv('premiseid',@assesseeid) = " + PremiseId + " and F_get_querystring_rxv('financialyear',@assesseeid) = " + Fyear + " and F_get_querystring_rxv('InvoiceNo',@assesseeid) = '" + (InvoiceNo == null ? null : MySql.Data.MySqlClient.MySqlHelper.EscapeString(InvoiceNo)) + "' and F_get_querystring_rxv('Id',@assesseeid) <> " + Id + "");
                 
                 resultDs = SelectData(dbParams, ref webexception);
                 // FormartDS and FormartDT unwrap the nested result; both levels must be non-empty

@@ -422,16 +422,15 @@ namespace GSTDALC
                                                                  ";PWD=", 
                                                                  Pwd,
                                                                  ";" });
-            // Re-registering an existing name first test-opens the new string, then clears the
-            // whole registry, dropping every other registered database as well, so the add below
-            // stores the new string. If the open throws, the exception reaches the caller rather
-            // than being logged.
+            // Re-registering an existing name first test-opens the new string, then removes that
+            // name's entry, so the add below stores the new string. If the open throws, the
+            // exception reaches the caller rather than being logged.
             if (Checkconnectionexist(DatabaseName))
             {
                 OleDbConnection ObjCon = new OleDbConnection(localConnectionString);
                 ObjCon.Open();
                 ObjCon.Close();
-                ConnectionTable.Clear();
+                ConnectionTable.Remove(DatabaseName.Trim());
             }
             return RegisterConnectionString(localConnectionString, DatabaseName);
         }

@@ -63,6 +63,8 @@ namespace GST.Tests
             Assert.Equal(new object[] { 1000m, 500m }, Part001Registers.Column(month.Tables["invoicelist"], "ItemTaxableAmount"));
             Assert.True(new SaleRegisterMaster_DALC().IfInvoiceExist(1, 2, 2017, 0, "INV-1", ref ex));
             Assert.False(new SaleRegisterMaster_DALC().IfInvoiceExist(1, 2, 2018, 0, "INV-1", ref ex));
+            Assert.False(new SaleRegisterMaster_DALC().IfInvoiceExist(1, 2, 2017, 0, "INV-9", ref ex));
+            Assert.False(new SaleRegisterMaster_DALC().IfInvoiceExist(1, 2, 2017, first, "INV-1", ref ex));
 
             Assert.True(new SaleRegisterMaster_DALC().DeleteSaleByInvoiceId(first, ref ex));
             Assert.False(new SaleRegisterMaster_DALC().DeleteSaleByInvoiceId(first, ref ex));
