@@ -18,6 +18,11 @@ namespace GstRegistration
             ent = new gstrcomp2Entities1(connection);
             if (Session["LOGINNAME"] != null && Session["PASSWORD"] != null && Session["USERTYPE"] != null)
             {
+                // A client sees and updates only the premises it signed in for.
+                if (Convert.ToString(Session["USERTYPE"]) == "CLIENT" && Convert.ToString(Session["PREMISEID"]) != (IsPostBack ? hdnPremiseId.Value : Request.QueryString["premise"]))
+                {
+                    Response.Redirect(Utility.GetPageUrl("login"));
+                }
                 if (!IsPostBack)
                 {
                     BindPageData(Convert.ToDecimal(Request.QueryString["party"]), Convert.ToDecimal(Request.QueryString["premise"]));

@@ -221,12 +221,21 @@ INSERT INTO partymasterlogin (Id, username, password, partyid, premiseid) VALUES
             admin.PostBack("LiveStatus.aspx?party=35&premise=35", "txtCaptcha", Captcha(admin), "btnUpdateStatus", "Check");
             Assert.Equal("ARN " + arn + ": Pending for Processing", Message(admin, "lblMsg"));
             Assert.Equal("ARN " + arn + ": Pending for Processing\t1", Sql("SELECT LiveStatus, DATE(LiveStatusDate) = CURDATE() FROM partypremise WHERE ID = 35"));
+            client.Page("LiveStatus.aspx?party=35&premise=35");
+            client.PostBack("LiveStatus.aspx?party=35&premise=35", "txtCaptcha", Captcha(client), "btnUpdateStatus", "Check");
+            Assert.Equal("ARN " + arn + ": Pending for Processing", Message(client, "lblMsg"));
 
             // A premises of the same PAN in another state, never posted there: not found, nothing saved.
             Sql("INSERT INTO partypremise (ID, PartyMasterID, PremiseName, StateCode, ProvisinalNumber, Delflag) VALUES (135, 35, 'Client 35 Lucknow', '09', '09AAACW0035E1Z5', 0)");
             admin.Page("LiveStatus.aspx?party=35&premise=135");
             admin.PostBack("LiveStatus.aspx?party=35&premise=135", "txtCaptcha", Captcha(admin), "btnUpdateStatus", "Check");
             Assert.Equal("No registration application found for this PAN.", Message(admin, "lblMsg"));
+            Assert.Equal("NULL", Sql("SELECT IFNULL(LiveStatus, 'NULL') FROM partypremise WHERE ID = 135"));
+
+            // The client reaches no premises but its own, neither by the address nor by the form.
+            Assert.NotNull(client.Get("LiveStatus.aspx?party=35&premise=135").Headers.Location);
+            client.Page("LiveStatus.aspx?party=35&premise=35");
+            client.PostBack("LiveStatus.aspx?party=35&premise=35", "hdnPremiseId", "135", "txtCaptcha", Captcha(client), "btnUpdateStatus", "Check");
             Assert.Equal("NULL", Sql("SELECT IFNULL(LiveStatus, 'NULL') FROM partypremise WHERE ID = 135"));
         }
 
