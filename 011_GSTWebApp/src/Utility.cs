@@ -22,7 +22,8 @@ namespace GSTWebApp
     {
         
         #region GlobalVariables
-        public const string Encriptdecriptkey = "CHANGEME";
+        public static string Encriptdecriptkey = ConfigurationManager.AppSettings["Encriptdecriptkey"];
+        public static string LinkKey = ConfigurationManager.AppSettings["LinkKey"];
         public static string serverIP = ConfigurationManager.AppSettings["DataSource"];
         #endregion
 

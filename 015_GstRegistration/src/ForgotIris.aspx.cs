@@ -58,7 +58,7 @@ namespace GstRegistration
 
                             Encryption64 encryption = new Encryption64();
                             
-                            string forgotLink = "http://" + Request.Url.Host + "/partyregistrationiris.aspx?uname=" + encryption.Encrypt(Request.Form["uid"].ToString(), "!#$a54?3") + "&type=" + encryption.Encrypt(obj.type.ToString(), "!#$a54?3");
+                            string forgotLink = "http://" + Request.Url.Host + "/partyregistrationiris.aspx?uname=" + encryption.Encrypt(Request.Form["uid"].ToString(), Utility.LinkKey) + "&type=" + encryption.Encrypt(obj.type.ToString(), Utility.LinkKey);
                             if (Utility.SendMailtoContact("<div width='600' ><h3>Forgot Password</h3><p> Hi " + Request.Form["uid"] + ",<br/>You requested a password reset for your account at " + Request.Url.Host + " .</p><p> You can do this by clicking the Link below.</p><p> <a href='" + forgotLink + "' >Click Here To Reset Password </a> </p> </div>", recipientEmail, "Reset Password Link "))
                             {
                                 msgSuccess.InnerText = "Reset Password link succesfully sent to your Registered Email ID...";

@@ -165,7 +165,7 @@ namespace GstRegistration
             if (Request.QueryString["uname"] != null && Request.QueryString["uname"].Trim() != "")
             {
                 Encryption64 e64 = new Encryption64();
-                loginid.Value = e64.Decrypt(Request.QueryString["uname"].Trim(), "!#$a54?3");
+                loginid.Value = e64.Decrypt(Request.QueryString["uname"].Trim(), Utility.LinkKey);
                 loginid.Disabled = true;
                 msg.InnerText = "Party Premise Already Exist. Enter password to Login.";
 

@@ -222,7 +222,7 @@ namespace GstRegistration
                 //sending mail
 
                 Encryption64 enc = new Encryption64();
-                var url = Request.Url.Host.ToString() + "/partyregistration.aspx?id=" + enc.Encrypt(obj.ID.ToString(), "!#$a54?3") + "&partyid=" + enc.Encrypt(partyid.ToString(), "!#$a54?3");
+                var url = Request.Url.Host.ToString() + "/partyregistration.aspx?id=" + enc.Encrypt(obj.ID.ToString(), Utility.LinkKey) + "&partyid=" + enc.Encrypt(partyid.ToString(), Utility.LinkKey);
                 Utility.SendMailtoContact(Utility.GetRegMessageTemplate(party.PartyName, url), party.email, "GST Registration");
                 msg.InnerText = "Data has been saved.";
                 ClearBox();

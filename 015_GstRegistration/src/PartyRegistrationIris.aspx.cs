@@ -23,11 +23,11 @@ namespace GstRegistration
 
             if (Request.QueryString["id"] != null)
             {
-                id = Convert.ToInt32(crypt.Decrypt(Request.QueryString["id"], "!#$a54?3"));
+                id = Convert.ToInt32(crypt.Decrypt(Request.QueryString["id"], Utility.LinkKey));
             }
             if (Request.QueryString["partyid"] != null)
             {
-                partyid = Convert.ToInt32(crypt.Decrypt(Request.QueryString["partyid"], "!#$a54?3"));
+                partyid = Convert.ToInt32(crypt.Decrypt(Request.QueryString["partyid"], Utility.LinkKey));
             }
             if (id > 0 && partyid > 0)
             {
@@ -42,7 +42,7 @@ namespace GstRegistration
                     msg.Style.Add(HtmlTextWriterStyle.Color, "red");
                     msg.Style.Add(HtmlTextWriterStyle.FontWeight, "bolder");
                     Encryption64 crypt1 = new Encryption64();
-                    Response.Redirect(Utility.GetPageUrl("login")+"?uname=" + crypt1.Encrypt(dr.FirstOrDefault().username, "!#$a54?3"));
+                    Response.Redirect(Utility.GetPageUrl("login")+"?uname=" + crypt1.Encrypt(dr.FirstOrDefault().username, Utility.LinkKey));
 
                 }
             }
@@ -51,10 +51,10 @@ namespace GstRegistration
             {
                 Encryption64 crypt1 = new Encryption64();
                 int type = 0;
-                string uname = crypt1.Decrypt(Request.QueryString["uname"],"!#$a54?3");
+                string uname = crypt1.Decrypt(Request.QueryString["uname"],Utility.LinkKey);
                 if (!string.IsNullOrEmpty(Request.QueryString["type"]))
                 {
-                    type = Convert.ToInt32(crypt1.Decrypt(Request.QueryString["type"], "!#$a54?3"));
+                    type = Convert.ToInt32(crypt1.Decrypt(Request.QueryString["type"], Utility.LinkKey));
                 }
                 uid.Value = uname;
                 uid.Disabled = true;

@@ -309,7 +309,7 @@ namespace GstRegistration
                         if(Convert.ToString(Session["USERTYPE"])!= "CLIENT")
                         {
                             Encryption64 enk = new Encryption64();
-                            string completeurl = Request.Url.Host + "/" + Utility.GetPageUrl("partyregistration") + "?id=" + enk.Encrypt(Session["PREMISEID"].ToString(), "!#$a54?3") + "&partyid=" + enk.Encrypt(Session["PARTYID"].ToString(), "!#$a54?3");
+                            string completeurl = Request.Url.Host + "/" + Utility.GetPageUrl("partyregistration") + "?id=" + enk.Encrypt(Session["PREMISEID"].ToString(), Utility.LinkKey) + "&partyid=" + enk.Encrypt(Session["PARTYID"].ToString(), Utility.LinkKey);
 
                             Utility.SendMailtoContact(Utility.GetRegMessageTemplate(pname.Value, completeurl), email.Value.Trim(), "GST Registration");
                         }

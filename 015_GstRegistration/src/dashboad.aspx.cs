@@ -83,7 +83,7 @@ namespace GstRegistration
                     pid = premiseid.ToString();
                 }
                 var hostname = Request.Url.ToString().Split('/')[2];
-                string url1 = "http://" + hostname + "/partyregistration.aspx?id=" + e64.Encrypt(pid, "!#$a54?3") + "&partyid=" + e64.Encrypt(dataItem["ID"].Text, "!#$a54?3") ?? "";
+                string url1 = "http://" + hostname + "/partyregistration.aspx?id=" + e64.Encrypt(pid, Utility.LinkKey) + "&partyid=" + e64.Encrypt(dataItem["ID"].Text, Utility.LinkKey) ?? "";
                 string message = "<h4> Dear , </br> " + dataItem["PartyName"].Text +
                     " </br> Thanks For adding new premise in GST . </h4><br/> <p><a href=" + url1 + "> Click Here To Login</a> </p>";
                 ent.SaveChanges();
