@@ -53,7 +53,9 @@ namespace GST.Tests
                     psi.EnvironmentVariables["MONO_IOMAP"] = "all";
                     using (var service = Process.Start(psi))
                     {
-                        bool posted = Repo.WaitFor(() => Directory.Exists(Path.Combine(api, "Response")) && Directory.GetFiles(Path.Combine(api, "Response"), "Sale.*").Length > 0, 90);
+                        // Posted, and the service has marked the posted sales read.
+                        bool posted = Repo.WaitFor(() => Directory.Exists(Path.Combine(api, "Response")) && Directory.GetFiles(Path.Combine(api, "Response"), "Sale.*").Length > 0
+                            && Repo.Mysql("SELECT COUNT(*) FROM " + database + ".gst_saleregister WHERE IsRead = 1").Trim() != "0", 90);
                         service.Kill();
                         Assert.True(posted, "the service posted no responses");
                     }
