@@ -225,8 +225,9 @@ namespace GST_API_WindowsService
         /// <summary>
         /// Takes the first RecordCount rows as a batch. If the last invoice in that batch continues
         /// into the rest of the table, all of that invoice's rows are moved out of the batch into
-        /// the rest. An invoice is then never split across two API calls. The method recurses on
-        /// the rest, once per batch.
+        /// the rest, unless they are the whole batch. An invoice is then split across API calls
+        /// only when it has more rows than RecordCount. The method recurses on the rest, once per
+        /// batch.
         /// </summary>
         private void UploadSalesRecursive(DataSet ds)
         {
@@ -251,7 +252,7 @@ namespace GST_API_WindowsService
                             // For example, with RecordCount 2000 and invoice 500 on rows 1998 to
                             // 2003, rows 1998 and 1999 are moved out. The batch sends 1998 rows,
                             // and invoice 500 is sent complete in the next batch.
-                            if (remainder.Select("InvoiceNo ='" + invoiceNo + "'").Length != 0)
+                            if (remainder.Select("InvoiceNo ='" + invoiceNo + "'").Length != 0 && dtnew.Select("InvoiceNo<>'" + invoiceNo + "'").Length != 0)
                             {
                                 DataRow[] lastDocumentRows = dtnew.Select("InvoiceNo='" + invoiceNo + "'");
 
@@ -411,8 +412,8 @@ namespace GST_API_WindowsService
             }
         }
         /// <summary>
-        /// Keeps every InvoiceNo within a single batch; see UploadSalesRecursive for the rule and
-        /// an example.
+        /// Keeps every InvoiceNo that fits in a batch within a single batch; see UploadSalesRecursive
+        /// for the rule and an example.
         /// </summary>
         private void Upload_PurchaseRecursive(DataSet ds)
         {
@@ -431,7 +432,7 @@ namespace GST_API_WindowsService
                         if (remainingRows.Count() > 0)
                         {
                             DataTable remainder = remainingRows.CopyToDataTable();
-                            if (remainder.Select("InvoiceNo ='" + invoiceNo + "'").Length != 0)
+                            if (remainder.Select("InvoiceNo ='" + invoiceNo + "'").Length != 0 && dtnew.Select("InvoiceNo<>'" + invoiceNo + "'").Length != 0)
                             {
                                 DataRow[] lastDocumentRows = dtnew.Select("InvoiceNo='" + invoiceNo + "'");
 
@@ -586,7 +587,7 @@ namespace GST_API_WindowsService
 
         /// <summary>
         /// The same document-preserving split as sales, using NoteNum. All rows of one note go in
-        /// the same batch.
+        /// the same batch, unless it has more rows than a batch holds.
         /// </summary>
         private void Upload_DrCrNoteSalesRecursive(DataSet ds)
         {
@@ -606,7 +607,7 @@ namespace GST_API_WindowsService
                         if (remainingRows.Count() > 0)
                         {
                             DataTable remainder = remainingRows.CopyToDataTable();
-                            if (remainder.Select("NoteNum ='" + invoiceNo + "'").Length != 0)
+                            if (remainder.Select("NoteNum ='" + invoiceNo + "'").Length != 0 && dtnew.Select("NoteNum<>'" + invoiceNo + "'").Length != 0)
                             {
                                 DataRow[] lastDocumentRows = dtnew.Select("NoteNum='" + invoiceNo + "'");
 
@@ -755,7 +756,8 @@ namespace GST_API_WindowsService
         }
 
         /// <summary>
-        /// Keeps each NoteNum in one batch; the rule is the same as UploadSalesRecursive.
+        /// Keeps each NoteNum that fits in a batch in one batch; the rule is the same as
+        /// UploadSalesRecursive.
         /// </summary>
         private void Upload_DrCrNotePurchaseRecursive(DataSet ds)
         {
@@ -775,7 +777,7 @@ namespace GST_API_WindowsService
                         if (remainingRows.Count() > 0)
                         {
                             DataTable remainder = remainingRows.CopyToDataTable();
-                            if (remainder.Select("NoteNum ='" + invoiceNo + "'").Length != 0)
+                            if (remainder.Select("NoteNum ='" + invoiceNo + "'").Length != 0 && dtnew.Select("NoteNum<>'" + invoiceNo + "'").Length != 0)
                             {
                                 DataRow[] lastDocumentRows = dtnew.Select("NoteNum='" + invoiceNo + "'");
 
@@ -938,7 +940,7 @@ namespace GST_API_WindowsService
                     if (remainingRows.Count() > 0)
                     {
                         DataTable remainder = remainingRows.CopyToDataTable();
-                        if (remainder.Select("DocumentNo ='" + invoiceNo + "'").Length != 0)
+                        if (remainder.Select("DocumentNo ='" + invoiceNo + "'").Length != 0 && dtnew.Select("DocumentNo<>'" + invoiceNo + "'").Length != 0)
                         {
                             DataRow[] lastDocumentRows = dtnew.Select("DocumentNo='" + invoiceNo + "'");
 
@@ -1081,7 +1083,8 @@ namespace GST_API_WindowsService
         }
 
         /// <summary>
-        /// Keeps each DocumentNo in one batch; the rule is the same as UploadSalesRecursive.
+        /// Keeps each DocumentNo that fits in a batch in one batch; the rule is the same as
+        /// UploadSalesRecursive.
         /// </summary>
         private void Upload_AdvanceTaxPurchaseRecursive(DataSet ds)
         {
@@ -1099,7 +1102,7 @@ namespace GST_API_WindowsService
                         if (remainingRows.Count() > 0)
                         {
                             DataTable remainder = remainingRows.CopyToDataTable();
-                            if (remainder.Select("DocumentNo ='" + invoiceNo + "'").Length != 0)
+                            if (remainder.Select("DocumentNo ='" + invoiceNo + "'").Length != 0 && dtnew.Select("DocumentNo<>'" + invoiceNo + "'").Length != 0)
                             {
                                 DataRow[] lastDocumentRows = dtnew.Select("DocumentNo='" + invoiceNo + "'");
 
