@@ -283,6 +283,9 @@ namespace GSTBLL.Example
             return update.CreateServerTempFolder() && update.TransferZipFileFromClientToServer();
         }
 
+        /// <summary>Fetches the server's version file, then each module archive newer there than the client's.</summary>
+        public bool DownloadUpdate() => new LocalUpdate_BLL().TransferZipFileFromServerToClient();
+
         /// <summary>The client's local update version (Brasatia_GSTServerConfig.XML).</summary>
         public decimal LocalUpdateVersion() => new LocalUpdate_BLL().Get_LocalUpdateVersion();
 

@@ -167,7 +167,7 @@ namespace GSTBLL
 		/// </summary>
 		private bool TransferZipFileFromServerToClient(XmlDocument downloadedConfig, XmlDocument installedConfig)
 		{
-			bool retVal = false;
+			bool retVal = true;
 			GetRemotClassObject bmm = new GetRemotClassObject();
 
 			double installedModuleVersion = 0;
@@ -181,8 +181,8 @@ namespace GSTBLL
 				// Throws if the element for a key is missing from either settings file.
 				double serverModuleVersion = Util.DLblForParseDouble(downloadedConfig.GetElementsByTagName(key).Item(0).InnerText);
 				installedModuleVersion = Util.DLblForParseDouble(installedConfig.GetElementsByTagName(key).Item(0).InnerText);
-				// Equal versions skip the download; retVal then keeps its earlier value, so a
-				// first module that is already current ends the loop as a failure.
+				// Equal versions skip the download; retVal then keeps its earlier value, which is
+				// true at the start and after each module that was downloaded.
 				if (serverModuleVersion > installedModuleVersion)
 				{
 					Temp = null;
@@ -195,12 +195,12 @@ namespace GSTBLL
 						if (Temp != null)
 						{
 							// A download counts only when the server marks the result
-							// "Confirmation"; continue jumps to the loop test, which ends the loop
-							// once the write succeeded.
+							// "Confirmation"; once the write succeeded, continue jumps to the loop
+							// test, which ends the loop. A failed write counts as an attempt.
 							if (webex.Get_ExceptionNumber() == "Confirmation")
 							{
 								retVal = TransferZipFileFromServerToClient(Temp, val + "App.ZIP");
-								continue;
+								if (retVal) continue;
 							}
 						}
 						retry = retry + 1;

@@ -260,6 +260,13 @@ namespace GST.Tests
                 Assert.Equal("archive", File.ReadAllText(Path.Combine(received, "TallyImportApp.ZIP")));
                 Assert.Equal(File.ReadAllText(Path.Combine(local, "Brasatia_GSTServerConfig.XML")), File.ReadAllText(Path.Combine(received, "Brasatia_GSTServerConfig.XML")));
                 Assert.Contains("<Major>1</Major>", session.Client.ServerConfig());
+
+                // Modules as current on the server as on the client: nothing to fetch, and the update succeeds.
+                string installed = Path.Combine(session.Folder, "Brasatia_ServerDBLocalUpdateInfo.TMP");
+                Directory.CreateDirectory(installed);
+                File.Copy(Path.Combine(local, "Brasatia_GSTServerConfig.XML"), Path.Combine(installed, "Brasatia_GSTServerConfig.XML"));
+                File.Copy(Path.Combine(local, "Brasatia_GSTServerConfig.XML"), Path.Combine(session.Folder, "Config", "Major_Minor_Bug_Version.xml"), true);
+                Assert.True(session.Client.DownloadUpdate());
             }
         }
     }
