@@ -238,6 +238,8 @@ Public Class frm_ClientUpdate
             outFile = File.Create(targetPath)
 
             Do
+                ' A read that fails (On Error Resume Next) leaves this 0, which ends the loop
+                iCount = 0
                 iCount = inFile.Read(strData, 0, BuffSize)
                 If iCount > 0 Then
                     outFile.Write(strData, 0, iCount)

@@ -215,6 +215,8 @@ Public Class frm_LiveUpdate
                 Continue While
             End If
 
+            Directory.CreateDirectory(Path.GetDirectoryName(pTargetPath))
+            If pTargetPath.EndsWith("/") OrElse pTargetPath.EndsWith("\") Then Continue While
             pFileStream = System.IO.File.Create(pTargetPath)
 
             ' read until there is no data left
