@@ -59,6 +59,21 @@ namespace GST.Tests
             }
             Assert.False(File.Exists(Path.Combine(app, "HostApp.zip")));
             Assert.DoesNotContain("Assembly Path", File.ReadAllText(log));
+
+            // Without an ExtractFolder no file type is registered, and the user's other types stay.
+            string home = Path.Combine(Repo.Temp, Path.GetRandomFileName());
+            string other = Path.Combine(home, ".mono", "registry", "CurrentUser", "software", "classes", "other");
+            Directory.CreateDirectory(other);
+            File.WriteAllText(exe + ".config", File.ReadAllText(exe + ".config").Replace("value=\"webgst\"", "value=\"\""));
+            var psi = new System.Diagnostics.ProcessStartInfo("mono", "\"" + exe + "\"") { UseShellExecute = false, WorkingDirectory = app };
+            psi.EnvironmentVariables["MONO_IOMAP"] = "all";
+            psi.EnvironmentVariables["HOME"] = home;
+            using (var p = System.Diagnostics.Process.Start(psi))
+            {
+                Assert.True(Repo.WaitFor(() => File.ReadAllText(log).Split('\n').Length > 2, 60), "webse did not start");
+                if (!p.WaitForExit(3000)) p.Kill();
+            }
+            Assert.True(Directory.Exists(other), "the user's file types were deleted");
         }
 
         [Theory]

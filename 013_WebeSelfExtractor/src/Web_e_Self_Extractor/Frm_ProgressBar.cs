@@ -49,6 +49,12 @@ public partial class Frm_ProgressBar : Form
 
     private void RegisterAutoRun()
     {
+        // Without an ExtractFolder there is no file type to register, and its empty key name would
+        // stand for the whole Classes tree.
+        if (ExtractFolder.Trim() == "")
+        {
+            return;
+        }
         string Extension = ExtractFolder;
         // A missing leading dot is added, so a configured "abc" becomes ".abc" with FileType
         // "abc".
