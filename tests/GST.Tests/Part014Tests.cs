@@ -85,6 +85,16 @@ namespace GST.Tests
             Assert.Equal("9100", saved.DocumentElement["TallyPort1"].InnerText);
             Assert.Equal(tally, saved.DocumentElement["TallyPath"].InnerText);
             Assert.Equal("9100\\" + Environment.NewLine, File.ReadAllText(Path.Combine(tally, "TB_Port.txt")));
+
+            // A settings folder that can't be made is not reported as saved.
+            Directory.Delete(Path.Combine(folder, "Setting"), true);
+            File.WriteAllText(Path.Combine(folder, "Setting"), "");
+            using (var form = ShowConfiguration(tally))
+            {
+                var messages = Answering(() => Find<Button>(form, "btn_Ok").PerformClick(), "OK");
+                Assert.DoesNotContain("Tally configuration saved successfully.", messages);
+                Assert.NotEqual(DialogResult.OK, form.DialogResult);
+            }
         }
 
         [Fact]
@@ -166,7 +176,6 @@ namespace GST.Tests
 
         frm_DataImportConfig ShowImportConfig()
         {
-            Directory.CreateDirectory(Path.Combine(folder, "Files"));
             var form = new frm_DataImportConfig();
             form.SendOption(folder, "DataImportConfig.xml");
             form.Show();
@@ -187,6 +196,17 @@ namespace GST.Tests
             using (var form = ShowImportConfig())
             {
                 Assert.Equal("Excel", Find<ComboBox>(form, "wcAccountingPackage").Text);
+            }
+
+            // A file that can't be written is not reported as saved.
+            File.Delete(Path.Combine(folder, "Files", "DataImportConfig.xml"));
+            Directory.CreateDirectory(Path.Combine(folder, "Files", "DataImportConfig.xml"));
+            using (var form = ShowImportConfig())
+            {
+                Find<ComboBox>(form, "wcAccountingPackage").Text = "Excel";
+                var messages = Answering(() => Find<Button>(form, "btnDbConnetion").PerformClick(), "OK");
+                Assert.DoesNotContain("Connection details are saved successfully.", messages);
+                Assert.NotEqual(DialogResult.OK, form.DialogResult);
             }
         }
 

@@ -69,7 +69,11 @@ namespace IxbeVik
             if (this.btnOk_Validate())
             {
                 this.SavePackageChoice();
-                MessageBox.Show("Connection details are saved successfully.", GlobalVeriable.ApplicationName, MessageBoxButtons.OK, MessageBoxIcon.Information);
+                // OK is set only once the file is written.
+                if (this.DialogResult == DialogResult.OK)
+                {
+                    MessageBox.Show("Connection details are saved successfully.", GlobalVeriable.ApplicationName, MessageBoxButtons.OK, MessageBoxIcon.Information);
+                }
             }
         }
 
@@ -89,12 +93,11 @@ namespace IxbeVik
             builder.AppendLine("</configuration>");
             try
             {
-                // Only the root folder is created; if its "Files" subfolder is absent,
-                // WriteAllText throws and the catch leaves the dialog open with the result
-                // unchanged.
-                if (!Directory.Exists(this._rootDirectoryPath))
+                // The "Files" subfolder is created with the root. If the write still fails, the
+                // catch shows why and leaves the dialog open with the result unchanged.
+                if (!Directory.Exists(Path.Combine(this._rootDirectoryPath, "Files")))
                 {
-                    Directory.CreateDirectory(this._rootDirectoryPath);
+                    Directory.CreateDirectory(Path.Combine(this._rootDirectoryPath, "Files"));
                 }
                 if (Directory.Exists(this._rootDirectoryPath))
                 {
@@ -110,8 +113,9 @@ namespace IxbeVik
                     base.Close();
                 }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                MessageBox.Show(ex.Message, GlobalVeriable.ApplicationName, MessageBoxButtons.OK, MessageBoxIcon.Warning);
             }
         }
 

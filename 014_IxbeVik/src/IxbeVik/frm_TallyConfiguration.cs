@@ -139,7 +139,11 @@ namespace IxbeVik
             if (ValidateInputs())
             {
                 setInfoINXML();
-                MessageBox.Show("Tally configuration saved successfully.", GlobalVeriable.ApplicationName, MessageBoxButtons.OK);
+                // OK is set only once the configuration file is written.
+                if (this.DialogResult == DialogResult.OK)
+                {
+                    MessageBox.Show("Tally configuration saved successfully.", GlobalVeriable.ApplicationName, MessageBoxButtons.OK);
+                }
             }
         }
 
@@ -182,8 +186,9 @@ namespace IxbeVik
                     this.Close();
                 }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                MessageBox.Show(ex.Message, GlobalVeriable.ApplicationName, MessageBoxButtons.OK, MessageBoxIcon.Warning);
             }
 
             #region Create Same port file in tally folder.
