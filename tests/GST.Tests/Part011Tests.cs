@@ -178,8 +178,9 @@ INSERT INTO wardmaster (WardCode, WardName, StateCode) VALUES ('OT001', 'Test Wa
         [Fact]
         public void TheWardsOfAStateComeAsJson()
         {
-            var wards = JArray.Parse(Browser.Text(Browser.SignedIn().Post("Party/BindDropdownWard", "id", "97")));
-            Assert.Equal("[{\"Selected\":false,\"Text\":\"Test Ward\",\"Value\":\"OT001\"}]", wards.ToString(Newtonsoft.Json.Formatting.None));
+            var b = Browser.SignedIn();
+            foreach (var response in new[] { b.Post("Party/BindDropdownWard", "id", "97"), b.Get("Party/BindDropdownWard?id=97") })
+                Assert.Equal("[{\"Selected\":false,\"Text\":\"Test Ward\",\"Value\":\"OT001\"}]", JArray.Parse(Browser.Text(response)).ToString(Newtonsoft.Json.Formatting.None));
         }
 
         [Fact]

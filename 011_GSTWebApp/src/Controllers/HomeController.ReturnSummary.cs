@@ -12,7 +12,7 @@ namespace GSTWebApp.Controllers
         /// <summary>
         /// Picks the view by exact, case-sensitive match on ReturnType. GSTR-1 and GSTR-2 get
         /// ReturnSummary rows and GSTR-3 gets ReturnSummaryDetail rows. Any other value, or any
-        /// exception, falls through to the default view.
+        /// exception (with its message), falls through to the default view.
         /// </summary>
         public ActionResult ReturnSummary(int PartyId, int PremiseId, long MonthlyDetailId, string ReturnType)
         {
@@ -43,9 +43,10 @@ namespace GSTWebApp.Controllers
             }
             catch (Exception ex)
             {
+                TempData["Error"] = ex.Message;
             }
-            // Reached for an unknown return type or after a swallowed exception. The default view
-            // gets no model.
+            // Reached for an unknown return type or after an exception, whose message the layout
+            // shows. The default view gets no model.
             ViewBag.Heading = "Return Summary";
             return View();
         }

@@ -371,8 +371,8 @@ namespace GSTWebApp.Controllers
         public JsonResult BindDropdownWard(string id)
         {
             var findWard = GetWard(id, "");
-            SelectList wards = new SelectList(findWard, "Value", "Text", JsonRequestBehavior.AllowGet);
-            return Json(wards);
+            SelectList wards = new SelectList(findWard, "Value", "Text");
+            return Json(wards, JsonRequestBehavior.AllowGet);
         }
     }
 }
