@@ -180,9 +180,9 @@ namespace GSTDALC
         /// </summary>
         public bool Insertgst_3boutsuptoreverse(int Fyear, int Month, string ProcName, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception, decimal a_totaltaxval, decimal a_inttax, decimal a_centax, decimal a_statetax, decimal a_cess, decimal b_totaltaxval, decimal b_inttax, decimal b_centax, decimal b_statetax, decimal b_cess, decimal c_totaltaxval, decimal c_inttax, decimal c_centax, decimal c_statetax, decimal c_cess, decimal d_totaltaxval, decimal d_inttax, decimal d_centax, decimal d_statetax, decimal d_cess, decimal e_totaltaxval, decimal e_inttax, decimal e_centax, decimal e_statetax, decimal e_cess, string FlagC1, string FlagC2, string FlagC3, string FlagC4, string FlagC5, decimal FlagN1, decimal FlagN2, decimal FlagN3, decimal FlagN4, decimal FlagN5)
         {
-            // Starts true and is replaced by the helper's result, or by false on an exception, so a
-            // path that never calls the helper reports success.
-            bool Result = true;
+            // Starts false and is replaced by the helper's result, so a path that never calls the
+            // helper (a database other than MySQL) reports that nothing was saved.
+            bool Result = false;
             try
             {
                 // Only the MySQL provider is handled in this and the following save methods.
@@ -257,7 +257,7 @@ namespace GSTDALC
         /// </summary>
         public bool Insertgst_3bdetailsofinterstatesupofunper(int Fyear, int Month, string ProcName, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception, decimal pos, decimal totaltaxval, decimal inttax, string FlagC1, string FlagC2, string FlagC3, string FlagC4, string FlagC5, decimal FlagN1, decimal FlagN2, decimal FlagN3, decimal FlagN4, decimal FlagN5)
         {
-            bool Result = true;
+            bool Result = false;
             try
             {
                 if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
@@ -301,7 +301,7 @@ namespace GSTDALC
         /// </summary>
         public bool Insertgst_3bdetailsofinterstatesupofcompo(int Fyear, int Month, string ProcName, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception, decimal pos, decimal totaltaxval, decimal inttax, string FlagC1, string FlagC2, string FlagC3, string FlagC4, string FlagC5, decimal FlagN1, decimal FlagN2, decimal FlagN3, decimal FlagN4, decimal FlagN5)
         {
-            bool Result = true;
+            bool Result = false;
             try
             {
                 if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
@@ -342,7 +342,7 @@ namespace GSTDALC
         /// </summary>
         public bool Insertgst_3bdetailsofinterstatesupofuinholder(int Fyear, int Month, string ProcName, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception, decimal pos, decimal totaltaxval, decimal inttax, string FlagC1, string FlagC2, string FlagC3, string FlagC4, string FlagC5, decimal FlagN1, decimal FlagN2, decimal FlagN3, decimal FlagN4, decimal FlagN5)
         {
-            bool Result = true;
+            bool Result = false;
             try
             {
                 if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
@@ -385,7 +385,7 @@ namespace GSTDALC
         /// </summary>
         public bool Insertgst_3beligibleitc(int Fyear, int Month, string ProcName, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception, decimal a1_itax, decimal a1_ctax, decimal a1_stax, decimal a1_cess, decimal a2_itax, decimal a2_ctax, decimal a2_stax, decimal a2_cess, decimal a3_itax, decimal a3_ctax, decimal a3_stax, decimal a3_cess, decimal a4_itax, decimal a4_ctax, decimal a4_stax, decimal a4_cess, decimal a5_itax, decimal a5_ctax, decimal a5_stax, decimal a5_cess, decimal b1_itax, decimal b1_ctax, decimal b1_stax, decimal b1_cess, decimal b2_itax, decimal b2_ctax, decimal b2_stax, decimal b2_cess, decimal c_itax, decimal c_ctax, decimal c_stax, decimal c_cess, decimal d1_itax, decimal d1_ctax, decimal d1_stax, decimal d1_cess, decimal d2_itax, decimal d2_ctax, decimal d2_stax, decimal d2_cess, string FlagC1, string FlagC2, string FlagC3, string FlagC4, string FlagC5, decimal FlagN1, decimal FlagN2, decimal FlagN3, decimal FlagN4, decimal FlagN5)
         {
-            bool Result = true;
+            bool Result = false;
             try
             {
                 if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
@@ -467,7 +467,7 @@ namespace GSTDALC
         /// </summary>
         public bool Insertgst_3bexmnilnongst(int Fyear, int Month, string ProcName, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception, decimal exempt_interstate, decimal exempt_intrastate, decimal non_interstate, decimal non_intrastate, string FlagC1, string FlagC2, string FlagC3, string FlagC4, string FlagC5, decimal FlagN1, decimal FlagN2, decimal FlagN3, decimal FlagN4, decimal FlagN5)
         {
-            bool Result = true;
+            bool Result = false;
             try
             {
                 if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
@@ -512,7 +512,7 @@ namespace GSTDALC
         /// </summary>
         public bool Insertgst_3bpaymentoftax(int Fyear, int Month, string ProcName, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception, decimal int_taxpayable, decimal int_inttax, decimal int_centax, decimal int_sttax, decimal int_cess, decimal int_taxpaidtds, decimal int_taxpaidcash, decimal int_interest, decimal int_latefee, decimal cen_taxpayable, decimal cen_inttax, decimal cen_centax, decimal cen_sttax, decimal cen_cess, decimal cen_taxpaidtds, decimal cen_taxpaidcash, decimal cen_interest, decimal cen_latefee, decimal st_taxpayable, decimal st_inttax, decimal st_centax, decimal st_sttax, decimal st_cess, decimal st_taxpaidtds, decimal st_taxpaidcash, decimal st_interest, decimal st_latefee, decimal cess_taxpayable, decimal cess_inttax, decimal cess_centax, decimal cess_sttax, decimal cess_cess, decimal cess_taxpaidtds, decimal cess_taxpaidcash, decimal cess_interest, decimal cess_latefee, string FlagC1, string FlagC2, string FlagC3, string FlagC4, string FlagC5, decimal FlagN1, decimal FlagN2, decimal FlagN3, decimal FlagN4, decimal FlagN5)
         {
-            bool Result = true;
+            bool Result = false;
             try
             {
                 if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
@@ -591,7 +591,7 @@ namespace GSTDALC
         /// </summary>
         public bool Insertgst_3btdstcscredit(int Fyear, int Month, string ProcName, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception, decimal tds_itax, decimal tds_ctax, decimal tds_sttax, decimal tcs_ctax, decimal tcs_itax, decimal tcs_sttax, string FlagC1, string FlagC2, string FlagC3, string FlagC4, string FlagC5, decimal FlagN1, decimal FlagN2, decimal FlagN3, decimal FlagN4, decimal FlagN5)
         {
-            bool Result = true;
+            bool Result = false;
             try
             {
                 if (AppDatabasetype == GSTUtility.DatabaseType.mysql)
@@ -638,7 +638,7 @@ namespace GSTDALC
         /// </summary>
         public bool deletedata(int Fyear, int Month, string StateCode, double GSTAsseessId, double GSTPremiseId, ref BrasatiaException.BrasatiaException webexception, string ProcName)
         {
-            bool Result = true;
+            bool Result = false;
             try
             {
                 if (AppDatabasetype == GSTUtility.DatabaseType.mysql)

@@ -41,8 +41,8 @@ namespace GSTDALC
             }
             catch (Exception e)
             {
-                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
-                populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
+                SetStatusMessage(webexception, "DALC: Database exception...Operation failed");
+                populateExceptionDetails(webexception, ExceptionCategory.DATAACCESS, e);
             }
             return resultDs;
         }
@@ -65,8 +65,8 @@ namespace GSTDALC
             }
             catch (Exception e)
             {
-                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
-                populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
+                SetStatusMessage(webexception, "DALC: Database exception...Operation failed");
+                populateExceptionDetails(webexception, ExceptionCategory.DATAACCESS, e);
             }
             return resultDs;
         }

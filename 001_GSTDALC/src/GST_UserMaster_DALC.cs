@@ -38,8 +38,8 @@ namespace GSTDALC
             }
             catch (Exception e)
             {
-                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
-                populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
+                SetStatusMessage(webexception, "DALC: Database exception...Operation failed");
+                populateExceptionDetails(webexception, ExceptionCategory.DATAACCESS, e);
             }
             return resultDs;
         }
@@ -107,8 +107,8 @@ namespace GSTDALC
             }
             catch (Exception e)
             {
-                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
-                populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
+                SetStatusMessage(webexception, "DALC: Database exception...Operation failed");
+                populateExceptionDetails(webexception, ExceptionCategory.DATAACCESS, e);
             }
             return resultDs;
         }
@@ -130,8 +130,8 @@ namespace GSTDALC
             }
             catch (Exception e)
             {
-                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
-                populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
+                SetStatusMessage(webexception, "DALC: Database exception...Operation failed");
+                populateExceptionDetails(webexception, ExceptionCategory.DATAACCESS, e);
             }
             return resultDs;
         }

@@ -123,6 +123,11 @@ namespace GSTDALC
                             GLOBALFUNCTIONS.pMessage(webex, GlobalVariableNew.pDefaultExceptionMessage);
                         }
                     }
+                    else
+                    {
+                        // The database exists already, or its version check or scripts failed.
+                        GLOBALFUNCTIONS.pMessage(webex, GlobalVariableNew.pDefaultExceptionMessage);
+                    }
                 }
             }
             catch (Exception Expected)

@@ -56,10 +56,10 @@ namespace GSTDALC
             }
             catch (Exception e)
             {
-                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
+                SetStatusMessage(webexception, "DALC: Database exception...Operation failed");
                 // The exception is swallowed here; callers must inspect the exception object
                 // instead of relying on a throw.
-                populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
+                populateExceptionDetails(webexception, ExceptionCategory.DATAACCESS, e);
             }
             return resultDs;
         }
@@ -117,8 +117,8 @@ namespace GSTDALC
             }
             catch (Exception e)
             {
-                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
-                populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
+                SetStatusMessage(webexception, "DALC: Database exception...Operation failed");
+                populateExceptionDetails(webexception, ExceptionCategory.DATAACCESS, e);
             }
             return resultDs;
         }
@@ -176,8 +176,8 @@ namespace GSTDALC
             }
             catch (Exception e)
             {
-                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
-                populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
+                SetStatusMessage(webexception, "DALC: Database exception...Operation failed");
+                populateExceptionDetails(webexception, ExceptionCategory.DATAACCESS, e);
             }
 
             return resultDs;
@@ -224,8 +224,8 @@ namespace GSTDALC
             }
             catch (Exception e)
             {
-                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
-                populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
+                SetStatusMessage(webexception, "DALC: Database exception...Operation failed");
+                populateExceptionDetails(webexception, ExceptionCategory.DATAACCESS, e);
             }
 
             return resultDs;
@@ -248,8 +248,8 @@ namespace GSTDALC
             }
             catch (Exception e)
             {
-                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
-                populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
+                SetStatusMessage(webexception, "DALC: Database exception...Operation failed");
+                populateExceptionDetails(webexception, ExceptionCategory.DATAACCESS, e);
             }
 
             return resultDs;
@@ -270,8 +270,8 @@ namespace GSTDALC
             }
             catch (Exception e)
             {
-                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
-                populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
+                SetStatusMessage(webexception, "DALC: Database exception...Operation failed");
+                populateExceptionDetails(webexception, ExceptionCategory.DATAACCESS, e);
             }
 
             return resultDs;
@@ -297,8 +297,8 @@ namespace GSTDALC
             }
             catch (Exception e)
             {
-                SetStatusMessage(webex, "DALC: Database exception...Operation failed");
-                populateExceptionDetails(webex, ExceptionCategory.DATAACCESS, e);
+                SetStatusMessage(webexception, "DALC: Database exception...Operation failed");
+                populateExceptionDetails(webexception, ExceptionCategory.DATAACCESS, e);
             }
 
             return resultDs;

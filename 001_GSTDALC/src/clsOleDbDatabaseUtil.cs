@@ -195,10 +195,9 @@ namespace GSTDALC
                 _UserID = GSTUtility.clsDataSecurity.Decrypt(GSTUtility.clsXmlDocument.GetNodevalue(xmlDoc, "User_Id"), 6).ToString();
 
                 _Password = GSTUtility.clsDataSecurity.Decrypt(GSTUtility.clsXmlDocument.GetNodevalue(xmlDoc, "Password"), 7).ToString();
-                // Integrated Security=SSPI is set together with UID and Password. With the
-                // SQLOLEDB provider, integrated security generally takes precedence, so the
-                // Windows identity may be used instead of these credentials.
-                localConnectionString = string.Concat(new string[] { "Provider=SQLOLEDB.1;Integrated Security=SSPI;Persist Security Info=False;Data Source=",
+                // The SQL login from the file signs in (no integrated security, which would take
+                // precedence over UID and Password).
+                localConnectionString = string.Concat(new string[] { "Provider=SQLOLEDB.1;Persist Security Info=False;Data Source=",
                                                                      _DatabaseServerName,
                                                                      "; Initial Catalog=",
                                                                      DatabaseName,
@@ -413,7 +412,7 @@ namespace GSTDALC
         /// </summary>
         public static bool CreateAndRegisterConnection(string DatabaseServerName, string UID, string Pwd, string DatabaseName)
         {
-            string localConnectionString = string.Concat(new string[] { "Provider=SQLOLEDB.1;Integrated Security=SSPI;Persist Security Info=False;Data Source=",
+            string localConnectionString = string.Concat(new string[] { "Provider=SQLOLEDB.1;Persist Security Info=False;Data Source=",
                                                                  DatabaseServerName,
                                                                  "; Initial Catalog=",
                                                                  DatabaseName,
