@@ -189,11 +189,10 @@ namespace GstRegistration
                 {
                     foreach (ExistingRegistration obj in lst)
                     {
-                        // The existing rows are deleted and saved before the new rows are read, so
-                        // the new set fully replaces the old one rather than merging with it.
+                        // The existing rows are deleted in the same save as the new rows, so the
+                        // new set fully replaces the old one, and a refused row keeps the old set.
                         Entity.ExistingRegistrations.DeleteObject(obj);
                     }
-                    Entity.SaveChanges();
                     // The browser posts every field that shares a name as one comma-joined value,
                     // so splitting it gives one entry per on-screen row. The three arrays are
                     // matched by index. A comma typed inside a value adds an extra entry and
@@ -247,8 +246,8 @@ namespace GstRegistration
                             }
                         }
                     }
-                    // All new rows are inserted in a single save after every row has passed
-                    // validation.
+                    // The old rows are deleted and the new rows inserted in a single save after
+                    // every row has passed validation.
                     Entity.SaveChanges();
                     msg.InnerText = "Data has been saved.";
                     msg.Style.Add(HtmlTextWriterStyle.Color, "green");
