@@ -235,6 +235,9 @@ namespace GSTBLL
 				}
 				try
 				{
+					// A module's package goes into its own folder ("GST_BLL\App.ZIP"), which the
+					// emptied temp folder doesn't hold yet.
+					Directory.CreateDirectory(CFG_UpdateTempFolder + sZipFileName.Substring(0, sZipFileName.LastIndexOf('\\') + 1));
 					BinaryWriter LBinaryWriterFile = Util.File.CreateBinaryWriterFile(Util.File.OpenReadWriteFile(CFG_UpdateTempFolder + sZipFileName, FileMode.OpenOrCreate, FileAccess.Write));
 					LBinaryWriterFile.Write(AppZipTemp);
 					Util.File.DisposeAll(LBinaryWriterFile);
