@@ -66,11 +66,13 @@ Public Class Part007Tests
             WriteArchive(Path.Combine(folder, name & ".zip"), name & ".txt", name)
         Next
         WriteArchive(Path.Combine(folder, "WGSTSRV.zip"), "WGSTSRV.exe", ProgramText("new"))
+        WriteArchive(Path.Combine(folder, "templets.zip"), "Templets/templets.txt", "templets")
 
         RunWithLiveUpdate(app, Sub() Assert.True(Repo.WaitFor(Function() Started(app) <> "", 120), "no program was started"))
         Assert.Equal("new" & vbLf, Started(app))
         Assert.Equal(ProgramText("new"), File.ReadAllText(Path.Combine(app, "WGSTSRV.exe")))
         Assert.Equal("GSTDALC", File.ReadAllText(Path.Combine(app, "GSTDALC.txt")))
+        Assert.Equal("templets", File.ReadAllText(Path.Combine(app, "Templets", "templets.txt")))
         Assert.Equal(NewerVersion("server"), File.ReadAllText(Path.Combine(app, "Config", "gstliveupdate.xml")))
         Assert.True(File.Exists(Path.Combine(app, "LocalUpdate", "WGSTSRV.zip")), "the archive was not kept for the clients")
     End Sub
@@ -117,6 +119,33 @@ Public Class Part007Tests
         Assert.Equal(ProgramText("new"), File.ReadAllText(Path.Combine(app, "WGST.exe")))
         Assert.Equal(NewerVersion("client"), File.ReadAllText(Path.Combine(app, "Config", "gstliveupdate.xml")))
         Assert.True(File.Exists(Path.Combine(app, "LocalUpdate", "WGST.zip")), "the archive was not kept")
+    End Sub
+
+    <Fact>
+    Public Sub ClientUpdateStopsAtAnEntryThatCannotBeReadAndStillStartsTheClient()
+        Dim app As String = PrepareApp("Client")
+        Repo.WriteScript(Path.Combine(app, "WGST.exe"), ProgramText("old"))
+        Dim fromServer As String = Path.Combine(app, "WGSTLTemp")
+        Directory.CreateDirectory(fromServer)
+        File.WriteAllText(Path.Combine(fromServer, "gstliveupdate.xml"), NewerVersion("client"))
+        ' An archive damaged halfway through its entry, so that reading the entry fails after its first part.
+        Dim data(300000) As Byte
+        Call New Random(1).NextBytes(data)
+        Dim archive As String = Path.Combine(fromServer, "WGST.zip")
+        WriteArchive(archive, "data.txt", Convert.ToBase64String(data))
+        Dim bytes As Byte() = File.ReadAllBytes(archive)
+        For i As Integer = bytes.Length \ 2 To bytes.Length \ 2 + 199
+            bytes(i) = bytes(i) Xor CByte(&H5A)
+        Next
+        File.WriteAllBytes(archive, bytes)
+        File.WriteAllText(Path.Combine(app, "IsLocalUpdate.txt"), "")
+
+        Using p As Process = Repo.StartMono(Path.Combine(app, "DALNOVO.exe"))
+            Dim ended As Boolean = p.WaitForExit(60000)
+            If Not ended Then p.Kill()
+            Assert.True(ended, "DALNOVO stayed open")
+        End Using
+        Assert.Equal("old" & vbLf, Started(app))
     End Sub
 
     ''' <summary>The run type closes the client always and the server only when it is Server, then starts the
