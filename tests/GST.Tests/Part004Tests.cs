@@ -114,14 +114,15 @@ namespace GST.Tests
 
             // The first three rows end inside invoice C, so C goes whole into the next batch; the first
             // batch holds two months and goes as two requests.
-            Assert.Equal(new[] { "2019/4:A", "2019/5:B", "2019/5:C,C" },
-                Kept(api, "UploadData", "Sale").Select(u => u["Year"] + "/" + u["Month"] + ":" + string.Join(",", u["Push_Data_List"].Select(r => (string)r["InvoiceNo"]))));
+            Assert.Equal(new[] { "2019/4:A", "2019/5:B", "2019/5:C,C" }, Batches(api));
             Assert.Equal("4", Repo.Mysql("SELECT COUNT(*) FROM gst004batch.gst_saleregister WHERE IsCompleted = 1 AND IsSuccess = 1").Trim());
 
             // An invoice with more rows than a batch holds goes over as many batches as it needs.
             api = Sync("gst004long", 1, ("Sale", "[" + Sale("A", "A1", 2019, 4, "1001") + "," + Sale("C", "C1", 2019, 5, "1003") + "," + Sale("C", "C2", 2019, 5, "1004") + "]"));
-            Assert.Equal(new[] { "2019/4:A", "2019/5:C", "2019/5:C" },
-                Kept(api, "UploadData", "Sale").Select(u => u["Year"] + "/" + u["Month"] + ":" + string.Join(",", u["Push_Data_List"].Select(r => (string)r["InvoiceNo"]))));
+            Assert.Equal(new[] { "2019/4:A", "2019/5:C", "2019/5:C" }, Batches(api));
+
+            // Each sale request as "year/month:its invoice numbers".
+            string[] Batches(string folder) => Kept(folder, "UploadData", "Sale").Select(u => u["Year"] + "/" + u["Month"] + ":" + string.Join(",", u["Push_Data_List"].Select(r => (string)r["InvoiceNo"]))).ToArray();
         }
 
         [Fact]

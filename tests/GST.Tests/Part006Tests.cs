@@ -263,13 +263,13 @@ namespace GST.Tests
 
                 // Modules as current on the server as on the client: nothing to fetch, and the update succeeds.
                 string installed = Path.Combine(session.Folder, "Brasatia_ServerDBLocalUpdateInfo.TMP");
+                string served = Path.Combine(session.Folder, "Config", "Major_Minor_Bug_Version.xml");
                 Directory.CreateDirectory(installed);
                 File.Copy(Path.Combine(local, "Brasatia_GSTServerConfig.XML"), Path.Combine(installed, "Brasatia_GSTServerConfig.XML"));
-                File.Copy(Path.Combine(local, "Brasatia_GSTServerConfig.XML"), Path.Combine(session.Folder, "Config", "Major_Minor_Bug_Version.xml"), true);
+                File.Copy(Path.Combine(local, "Brasatia_GSTServerConfig.XML"), served, true);
                 Assert.True(session.Client.DownloadUpdate());
 
                 // A module newer on the server is fetched into its own folder of the client's temp folder.
-                string served = Path.Combine(session.Folder, "Config", "Major_Minor_Bug_Version.xml");
                 File.WriteAllText(served, File.ReadAllText(served).Replace("<BLL>1</BLL>", "<BLL>2</BLL>"));
                 Directory.CreateDirectory(Path.Combine(session.Folder, "LocalUpdate", "GST_BLL"));
                 File.WriteAllText(Path.Combine(session.Folder, "LocalUpdate", "GST_BLL", "App.ZIP"), "module");
