@@ -178,13 +178,13 @@ namespace GSTDALC
 
             try
             {
-                // On MSSQL and Sybase the assessee_id is compared with "A" followed by the number.
+                // On MSSQL and Sybase the assessee_id is compared with the quoted text "A" followed by the number.
                 // On MySQL the bare number is used. Other database types add no queries.
                 if (AppDatabasetype==DatabaseType.MSSQL || AppDatabasetype==  DatabaseType.SYBASE)
                 {
-                    lstQuery["m_gst_premises"] = "select transactionid from t_gst_assessee_master,m_gst_premises where t_gst_assessee_master.delflag = 'N' and t_gst_assessee_master.assessee_id= " + "A" + AssesseeId + " and t_gst_assessee_master.assessee_id = m_gst_premises.AssesseeId ";
-                    lstQuery["m_gst_company_uidmapping"] = " select transactionid from t_gst_assessee_master,m_gst_company_uidmapping where t_gst_assessee_master.delflag = 'N' and t_gst_assessee_master.assessee_id =" + "A" + AssesseeId + "  and m_gst_company_uidmapping.AssesseeId = t_gst_assessee_master.assessee_id ";
-                    lstQuery["t_gst_user"] = "select * from t_gst_user,t_gst_assessee_master,m_gst_company_uidmapping where t_gst_user.delflag='N' and t_gst_assessee_master.assessee_id= " + "A" + AssesseeId + " and m_gst_company_uidmapping.AssesseeId = t_gst_assessee_master.assessee_id and t_gst_user.UId = m_gst_company_uidmapping.Uidmappingid";
+                    lstQuery["m_gst_premises"] = "select transactionid from t_gst_assessee_master,m_gst_premises where t_gst_assessee_master.delflag = 'N' and t_gst_assessee_master.assessee_id= 'A" + AssesseeId + "' and t_gst_assessee_master.assessee_id = m_gst_premises.AssesseeId ";
+                    lstQuery["m_gst_company_uidmapping"] = " select transactionid from t_gst_assessee_master,m_gst_company_uidmapping where t_gst_assessee_master.delflag = 'N' and t_gst_assessee_master.assessee_id ='A" + AssesseeId + "'  and m_gst_company_uidmapping.AssesseeId = t_gst_assessee_master.assessee_id ";
+                    lstQuery["t_gst_user"] = "select * from t_gst_user,t_gst_assessee_master,m_gst_company_uidmapping where t_gst_user.delflag='N' and t_gst_assessee_master.assessee_id= 'A" + AssesseeId + "' and m_gst_company_uidmapping.AssesseeId = t_gst_assessee_master.assessee_id and t_gst_user.UId = m_gst_company_uidmapping.Uidmappingid";
                 }
                 else if (AppDatabasetype== DatabaseType.MYSQL)
                 {
