@@ -573,6 +573,8 @@ namespace GSTDALC
             catch (Exception Ex)
             {
                 ErrorLog(Ex.Message);
+                if (TransactionStarted)
+                    throw;
             }
             return retval;
         }
