@@ -114,7 +114,7 @@ namespace GSTBLL
 		/// <summary>
 		/// Empties the temp folder, fetches the server settings file into it, then downloads every
 		/// module whose version there is higher than the client copy. Returns false when any file
-		/// is missing or any download fails.
+		/// is missing or unreadable, or any download fails.
 		/// </summary>
 		public bool TransferZipFileFromServerToClient()
 		{
@@ -130,6 +130,8 @@ namespace GSTBLL
 					XmlDocument installedConfig = new XmlDocument();
 					XmlDocument downloadedConfig = new XmlDocument();
 					webex = Util.Exception();
+					// Stays true only while both settings files load.
+					retVal = true;
 
 					try
 					{
@@ -153,9 +155,8 @@ namespace GSTBLL
 						Util.Exception(webex,"LocalUpdate_BLL TransferZipFileFromServerToClient() "+ex.ToString());
 					}
 
-					// Runs even if a load above failed; a document left empty makes the version
-					// lookups throw, which is not caught here.
-					retVal = TransferZipFileFromServerToClient(downloadedConfig, installedConfig);
+					// Runs only when both loaded; an empty document would make the version lookups throw.
+					if (retVal) retVal = TransferZipFileFromServerToClient(downloadedConfig, installedConfig);
 				}
 			}
 			return retVal;

@@ -275,6 +275,10 @@ namespace GST.Tests
                 File.WriteAllText(Path.Combine(session.Folder, "LocalUpdate", "GST_BLL", "App.ZIP"), "module");
                 Assert.True(session.Client.DownloadUpdate());
                 Assert.Equal("module", File.ReadAllText(Path.Combine(session.Folder, "Brasatia_GSTClientConfig.XML", "GST_BLL", "App.ZIP")));
+
+                // A client settings file that can't be read ends the update as failed.
+                File.WriteAllText(Path.Combine(installed, "Brasatia_GSTServerConfig.XML"), "<unreadable");
+                Assert.False(session.Client.DownloadUpdate());
             }
         }
     }
