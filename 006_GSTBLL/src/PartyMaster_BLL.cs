@@ -170,6 +170,11 @@ namespace GSTBLL
                         flag = base.CallXmlMethodToInsertData(this, out webexception);
                     }
                 }
+                // A party that fails ends the insert, so its failure is what the caller gets.
+                if (!flag)
+                {
+                    break;
+                }
             }
             return flag;
         }
@@ -364,10 +369,14 @@ namespace GSTBLL
         {
             bool flag = false;
             webexception = new BrasatiaException();
+            // CallFunctionToInsertData puts each record it sends in listPartyParty, so a retry
+            // starts again from the queued parties.
+            List<EntityPChild> parties = this.listPartyParty;
             do
             {
                 try
                 {
+                    this.listPartyParty = parties;
                     if (ApplicationRegistration_BLL.GlobalPartyMasterType == PartyMasterType.Vendor)
                     {
                         byte[] bytes = clsReflection.ObjectToByteArray(this.listPartyParty);
