@@ -53,8 +53,8 @@ Module ApplicationModule
 
 
     ''' <summary>
-    ''' GetProcessesByName takes the name without ".exe". HasExited is checked right after
-    ''' CloseMainWindow with no wait, so a process still shutting down is killed. An exception
+    ''' GetProcessesByName takes the name without ".exe". A process that got the close request has
+    ''' 10 seconds to end before it is killed; one without a main window is killed at once. An exception
     ''' for one process is ignored and the loop goes on to the next process in the list.
     ''' </summary>
     Public Sub CloseAutoBackupExe()
@@ -64,7 +64,7 @@ Module ApplicationModule
             procall = Process.GetProcessesByName(AutoBackupexe)
             For Each thisproc In procall
                 Try
-                    thisproc.CloseMainWindow()
+                    If thisproc.CloseMainWindow() Then thisproc.WaitForExit(10000)
                     If thisproc.HasExited = False Then thisproc.Kill()
                 Catch ex As Exception
 
@@ -82,7 +82,7 @@ Module ApplicationModule
             procall = Process.GetProcessesByName(ClientExe)
             For Each thisproc In procall
                 Try
-                    thisproc.CloseMainWindow()
+                    If thisproc.CloseMainWindow() Then thisproc.WaitForExit(10000)
                     If thisproc.HasExited = False Then thisproc.Kill()
                 Catch ex As Exception
 
@@ -103,7 +103,7 @@ Module ApplicationModule
             procall = Process.GetProcessesByName(ServerExe)
             For Each thisproc In procall
                 Try
-                    thisproc.CloseMainWindow()
+                    If thisproc.CloseMainWindow() Then thisproc.WaitForExit(10000)
                     If thisproc.HasExited = False Then thisproc.Kill()
                 Catch ex As Exception
 
