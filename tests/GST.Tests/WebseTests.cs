@@ -43,6 +43,15 @@ namespace GST.Tests
             Assert.Equal("second", File.ReadAllText(Path.Combine(app, "sub", "two.txt")));
             Assert.False(File.Exists(Path.Combine(Path.GetDirectoryName(app), "escaped.txt")), "an entry leaving the folder was written");
             Assert.Contains("Found the HostApp.zip file", File.ReadAllText(Path.Combine(app, "start.log")));
+
+            // An archive that can't be read is reported once the configured program is started.
+            app = Prepare(out exe);
+            using (var p = Repo.StartMono(exe, "launcher", "WebGST", Path.Combine(Repo.Temp, "missing.zip")))
+            {
+                bool reported = Repo.WaitFor(() => File.Exists(Path.Combine(app, "started.txt")) && Screen.Click("OK"), 60);
+                if (!p.HasExited) p.Kill();
+                Assert.True(reported, "the unreadable archive was not reported");
+            }
         }
 
         [Fact]

@@ -314,6 +314,8 @@ public partial class Frm_ProgressBar : Form
         catch (Exception ex)
         {
             WriteLog("Exception Error In Unpack  Server : " + ex.Message);
+            // Shown with the failed entries once the setup programs are started.
+            ErrorMessages = ErrorMessages + zippath + "  " + ex.Message + Environment.NewLine;
         }
     }
 
