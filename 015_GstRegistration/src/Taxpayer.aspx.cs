@@ -590,6 +590,7 @@ namespace GstRegistration
                     party.DocumentPath = GetFilePath(ref msg);
 
                     party.statecode = this.drp_state.Value;
+                    premise.StateCode = this.drp_state.Value;
 
                     premise.WardCircle = this.drp_Ward.Value;
                     premise.CenterJurisdiction = this.txt_jurisdiction.Value;
