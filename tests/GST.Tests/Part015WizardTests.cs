@@ -152,7 +152,7 @@ INSERT INTO partymasterlogin (Id, username, password, partyid, premiseid) VALUES
             Assert.Equal("2", Sql("SELECT COUNT(*) FROM existingregistration WHERE PartyMasterID = 31"));   // a refused save keeps them
             b.Page("Taxpayer.aspx");
             b.PostBack("Taxpayer.aspx", "drp_state", "09", "ddlRegType", "svat,cin", "regno", "07123456789,U12345DL2017PTC123456", "dtReg", "01-04-2017,01-04-2017", "btnNext", "Save");
-            Assert.Matches("<option selected=\"selected\" value=\"09\">", b.Page("Taxpayer.aspx"));     // a changed state shows again
+            Assert.Contains("<option selected=\"selected\" value=\"09\">", b.Page("Taxpayer.aspx"));     // a changed state shows again
 
             AddSignatory(b, "ABCPV1234L", false);       // a company's signatory needs the letter of authorisation
             Assert.Equal("0", Sql("SELECT IsVerified FROM kmp WHERE PartyMasterID = 31"));
